@@ -1,0 +1,109 @@
+using System;
+
+namespace ObdeLia
+{
+    /// <summary>
+    /// Builds and sends the S16F12 reply, which always carries a single project id.
+    /// </summary>
+    public class PrilavelS16F12Response : System.IDisposable
+    {
+        public int eqid;    /* PrilavelDevice class's list index number */
+        private PrilavelMessage prmsg = new PrilavelMessage(); /* send item */
+        private byte[] text_ptr = new byte[4096];
+        private bool disposed = false;
+        /** Constructor **/
+        /** new instance **/
+        public PrilavelS16F12Response()
+        {
+            new_up();
+        }
+
+        /** new instance **/
+        public PrilavelS16F12Response(int eqid)
+        {
+            this.eqid = eqid;
+            new_up();
+        }
+
+        /* Destructor */
+        ~PrilavelS16F12Response()
+        {
+            Dispose();
+            PrilavelDebug.OutLogN(91, -1);
+        }
+
+        public void Dispose()
+        {
+            if (!(this.disposed))
+            {
+                GC.SuppressFinalize(this);
+                this.disposed = true;
+                PrilavelDebug.OutLogN(91, 0);
+            }
+        }
+
+        private void new_up()
+        {
+            PrilavelDebug.OutLogN(91, 1);
+        }
+
+        public static void reset_count()
+        {
+            PrilavelDebug.reset_trace_count(91);
+        }
+
+        public static int get_trace_count(ref int nc, ref int dc, ref int fc)
+        {
+            return PrilavelDebug.get_trace_count(
+            91, ref nc, ref dc, ref fc);
+        }
+
+        /// <summary>
+        /// Waits for the send to finish and returns the PrilavelResponseSxFy status.
+        /// </summary>
+        public int response(uint trid, ref ProjectResponse rsp_class)
+        {
+            /* Request message setting */
+            prilavel_lib.PrilavelSetupMsgForSend(
+                ref this.prmsg, 16, 12, 0,
+                this.text_ptr, 4096);
+
+            /* TPRJ_ERR_INFO 構造体を用意する */
+            TPRJ_ERR_INFO tprj_err_info = new TPRJ_ERR_INFO();
+
+            // The project count is fixed at 1, matching the single PutTPRJ_ERR_PRJID call that
+            // follows.
+            prilavel_lib.PrilavelInitTPRJ_ERR_INFO(
+                ref tprj_err_info,
+                (int)1, (int)rsp_class.acka, (int)rsp_class.count);
+            // The project id goes in before the error entries.
+            prilavel_lib.PrilavelPutTPRJ_ERR_PRJID(ref tprj_err_info, (string)rsp_class.prjid);
+            int Nouse;
+            // list must hold at least count entries.
+            for (Nouse = 0; Nouse < rsp_class.count; Nouse++)
+            {
+                prilavel_lib.PrilavelPutTPRJ_ERR_INFO(
+                    ref tprj_err_info,
+                    (int)rsp_class.list[Nouse].errcode,
+                    (string)(rsp_class.list[Nouse].errtext));
+            }
+             
+            /* Request message making (S16F12 message) */
+            prilavel_lib.PrilavelMakeS16F11Response(
+                ref tprj_err_info, ref this.prmsg, this.text_ptr, 4096);
+
+            /* S16F12 send (from device to EqInterface) */
+            int rtn = prilavel_lib.PrilavelResponseSxFy(
+                this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
+
+            /** S16F12送信完了待ち **/
+            PrilavelEngine.wait_rsp_sent(trid);
+
+            /* Data dispose */
+            prilavel_lib.PrilavelFreeTPRJ_ERR_INFO(ref tprj_err_info);
+
+            // The structure is freed whatever the send status.
+            return rtn;
+        }
+    }
+}

@@ -1,0 +1,106 @@
+using System;
+
+namespace ObdeLia
+{
+    /// <summary>
+    /// Builds and sends the S16F6 reply, carrying a project id and a list of errors.
+    /// </summary>
+    public class PrilavelS16F6Response : System.IDisposable
+    {
+        public int eqid;    /* PrilavelDevice class's list index number */
+        private PrilavelMessage prmsg = new PrilavelMessage(); /* send item */
+        private byte[] text_ptr = new byte[4096];
+        private bool disposed = false;
+        /** Constructor **/
+        /** new instance **/
+        public PrilavelS16F6Response()
+        {
+            new_up();
+        }
+
+        /** new instance **/
+        public PrilavelS16F6Response(int eqid)
+        {
+            this.eqid = eqid;
+            new_up();
+        }
+
+        /* Destructor */
+        ~PrilavelS16F6Response()
+        {
+            Dispose();
+            PrilavelDebug.OutLogN(102, -1);
+        }
+
+        public void Dispose()
+        {
+            if (!(this.disposed))
+            {
+                GC.SuppressFinalize(this);
+                this.disposed = true;
+                PrilavelDebug.OutLogN(102, 0);
+            }
+        }
+
+        private void new_up()
+        {
+            PrilavelDebug.OutLogN(102, 1);
+        }
+
+        public static void reset_count()
+        {
+            PrilavelDebug.reset_trace_count(102);
+        }
+
+        public static int get_trace_count(ref int nc, ref int dc, ref int fc)
+        {
+            return PrilavelDebug.get_trace_count(
+            102, ref nc, ref dc, ref fc);
+        }
+
+        /// <summary>
+        /// Waits for the send to finish and returns the send status.
+        /// </summary>
+        public int response(uint trid, ref ProjectResponse rsp_class)
+        {
+            /* Request message setting */
+            prilavel_lib.PrilavelSetupMsgForSend(
+                ref this.prmsg, 16, 6, 0,
+                this.text_ptr, 4096);
+
+            /* TPRJ_CMD_ERR_INFO 構造体を用意する */
+            TPRJ_CMD_ERR_INFO tprj_cmd_err_info = new TPRJ_CMD_ERR_INFO();
+
+            // Here the project id goes in at init, while S16F12 adds it with a separate Put call.
+            prilavel_lib.PrilavelInitTPRJ_CMD_ERR_INFO(
+                ref tprj_cmd_err_info,
+                (string)rsp_class.prjid, (int)rsp_class.acka, (int)rsp_class.count);
+            int Nouse;
+            // list must hold at least count entries.
+            for (Nouse = 0; Nouse < rsp_class.count; Nouse++)
+            {
+                prilavel_lib.PrilavelPutTPRJ_CMD_ERR_INFO(
+                    ref tprj_cmd_err_info,
+                    (int)rsp_class.list[Nouse].errcode,
+                    (string)(rsp_class.list[Nouse].errtext));
+            }
+             
+            /* Request message making (S16F6 message) */
+            prilavel_lib.PrilavelMakeS16F5Response(
+                ref tprj_cmd_err_info, ref this.prmsg, this.text_ptr, 4096);
+
+            /* S16F6 send (from device to EqInterface) */
+            int rtn = prilavel_lib.PrilavelResponseSxFy(
+                this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
+
+            /** S16F6送信完了待ち **/
+            PrilavelEngine.wait_rsp_sent(trid);
+
+            /* Data dispose */
+            prilavel_lib.PrilavelFreeTPRJ_CMD_ERR_INFO(ref tprj_cmd_err_info);
+
+            // The structure is freed whatever the send status.
+            return rtn;
+        }
+    }
+}

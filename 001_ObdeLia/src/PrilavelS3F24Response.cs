@@ -1,0 +1,91 @@
+using System;
+
+namespace ObdeLia
+{
+    /// <summary>
+    /// Builds and sends the S3F24 reply to an S3F23 port action identified by trid, using the same
+    /// error structure as the S3F18 reply.
+    /// </summary>
+    public class PrilavelS3F24Response : IDisposable
+    {
+        public int                  eqid;
+        private PrilavelMessage          prmsg = new PrilavelMessage();
+        /// <summary>
+        /// 1024+10 bytes; the same size is passed to setup and to encoding, so both must change
+        /// together.
+        /// </summary>
+        private byte[]              text_ptr = new byte[1024+10];
+        private bool                disposed = false;
+
+        public PrilavelS3F24Response()
+        {
+            new_up();
+        }
+
+        public PrilavelS3F24Response(int eqid)
+        {
+            this.eqid = eqid;
+            new_up();
+        }
+
+        ~PrilavelS3F24Response()
+        {
+            Dispose();
+
+            PrilavelDebug.OutLogN(133, -1);
+        }
+
+        public void Dispose()
+        {
+            if (!disposed)
+            {
+                System.GC.SuppressFinalize(this);
+
+                disposed = true;
+                PrilavelDebug.OutLogN(133, 0);
+            }
+        }
+
+        private void new_up()
+        {
+            PrilavelDebug.OutLogN(133 ,1);
+        }
+
+        public static void reset_count()
+        {
+            PrilavelDebug.reset_trace_count(133);
+        }
+
+        public static int  get_trace_count(ref int nc, ref int dc, ref int fc)
+        {
+            return PrilavelDebug.get_trace_count(133, ref nc, ref dc, ref fc);
+        }
+
+        public int response(uint trid, ref PrilavelPortActionRsp rsp_class)
+        {
+            prilavel_lib.PrilavelSetupMsgForSend( ref prmsg, 3, 24, 0, text_ptr, 1024+10);
+
+            TCACT_ERR_INFO spinfo = new TCACT_ERR_INFO();
+            int count = rsp_class.count;
+            prilavel_lib.PrilavelInitTCACT_ERR_INFO(ref spinfo, rsp_class.caack, count);
+            // count is read once, so list must hold at least that many entries.
+            for (int i = 0; i < count; i++)
+            {
+                prilavel_lib.PrilavelPutTCACT_ERR_INFO(ref spinfo, i,
+                                               rsp_class.list[i].errcode,
+                                               rsp_class.list[i].errtext);
+            }
+
+            prilavel_lib.PrilavelMakeS3F23Response(ref spinfo, ref prmsg, text_ptr, 1024+10);
+
+            int rart = prilavel_lib.PrilavelResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
+
+            // Waits for the send so spinfo and text_ptr stay valid until the message has gone out.
+            PrilavelEngine.wait_rsp_sent(trid);
+
+            prilavel_lib.PrilavelFreeTCACT_ERR_INFO(ref spinfo);
+
+            return rart;
+        }
+    }
+}

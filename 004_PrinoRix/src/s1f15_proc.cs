@@ -1,0 +1,18 @@
+namespace PrinoRix
+{
+    internal class s1f15_proc
+    {
+        public static void s1f15(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        {
+            DshLog.log(" S1F15 : Offline Request\n");
+            int ack = formAckSet.get_ack_data(0);
+            if (formMain.f_monitor != null)
+            {
+                formMain.f_monitor.change_control(0);
+            }
+            ObdeLia.DshS1F16Response response = new ObdeLia.DshS1F16Response(eqid);
+            response.response(trid, ack);
+            response.Dispose();
+        }
+    }
+}

@@ -1,0 +1,28 @@
+namespace PrinoRix
+{
+    internal class s2f23_proc
+    {
+        public static void s2f23(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        {
+            DshLog.log(" S2F23 : Trace Condition Received***\n");
+            int ack = 0;
+            ObdeLia.DshTrace traceinfo = new ObdeLia.DshTrace(eqid);
+            int num2 = traceinfo.decode(ref smsg);
+            if (num2 >= 0)
+            {
+                traceinfo.set();
+                traceinfo.enable();
+                disp_trace_info.disp_DshTrace(eqid, ref traceinfo);
+                ack = formAckSet.get_ack_data(2);
+            }
+            else
+            {
+                ack = 1;
+            }
+            ObdeLia.DshS2F24Response response = new ObdeLia.DshS2F24Response(eqid);
+            response.response(trid, ack);
+            traceinfo.Dispose();
+            response.Dispose();
+        }
+    }
+}

@@ -1,0 +1,40 @@
+namespace PrinoRix
+{
+    //
+    // S7F3 : process program send
+    //
+    internal class s7f3_proc
+    {
+        private static void OutLog(string str)
+        {
+            DshLog.log(str + "\n");
+        }
+        //
+        public static void s7f3(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        {
+            OutLog(" S7F3 : Process Program Rcvd");
+            ObdeLia.DshPP pp = new ObdeLia.DshPP(eqid);
+            int ack = 0;
+            int ei = pp.decode(ref smsg);
+            if (ei == 0)
+            {
+                ei = pp.set();
+                OutLog("  pp_class.set() ei=" + ei.ToString());
+                disp_pp_info.disp_DshPP(ref pp);
+                // The ack comes from ack setting 12 whatever set() returned; that result is only
+                // logged.
+                ack = formAckSet.get_ack_data(12);
+            }
+            else
+            {
+                ack = 1;
+            }
+            //
+            ObdeLia.DshS7F4Response rsp = new ObdeLia.DshS7F4Response(eqid);
+            // The S7F4 reply goes out on both paths, and pp and rsp are disposed only after it.
+            rsp.response(trid, ack);
+            pp.Dispose();
+            rsp.Dispose();
+        }
+    }
+}

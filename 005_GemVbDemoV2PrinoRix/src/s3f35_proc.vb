@@ -1,0 +1,39 @@
+Imports ObdeLia
+
+Class s3f35_proc
+
+    Private Shared Sub OutLog(ByVal str As String)
+        DshLog.log(str & vbLf)
+    End Sub
+
+    ''' <summary>
+    ''' Decodes a reticle transfer job request and displays it. The acknowledge code is taken from
+    ''' formAckSet entry 26, or set to 1 when decoding fails.
+    ''' </summary>
+    Public Shared Sub s3f35(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+        '--------------------------------------------------------
+
+        OutLog(" S3F35 : Reticle Transfer Job Request")
+
+        Dim defc As Integer
+
+        Dim rinfo As New TS3F36_ERR_INFO
+        Dim ainfo As New TS3F35_INFO
+        defc = dsh_lib.DshDecodeS3F35(smsg, ainfo)
+        If defc = 0 Then
+            disp_s3f35_info(ainfo)
+            rinfo.rpmack = 0
+
+            rinfo.rpmack = formAckSet.get_ack_data(26)
+
+        Else
+            rinfo.rpmack = 1
+
+        End If
+    End Sub
+
+    Public Shared Sub disp_s3f35_info(ByRef info As TS3F35_INFO)
+        disp_s3f35.disp_TS3F35_INFO(info)
+    End Sub
+
+End Class
