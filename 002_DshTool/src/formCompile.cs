@@ -241,7 +241,7 @@ public class formCompile:Form	{
 				File.Delete("AAZZ");
 			}
 			ProcessStartInfo psi = new ProcessStartInfo();
-			psi.FileName = "DshCompile.exe";
+			psi.FileName = COMOPILER;
 			psi.Arguments = "\"" + fname + "\" \"" + LOGFILE + "\" \"" + LOGFLAG + "\"";
 			psi.WindowStyle = ProcessWindowStyle.Hidden;
 			Process proc = Process.Start(psi);
