@@ -16,7 +16,7 @@ namespace ObdeLia
     public class FormattedProgramAckResponse : IDisposable
     {
         public int eqid = 0;	/* この変数は自発的に設定しないこと */
-        private PrilavelMessage prmsg = new PrilavelMessage();
+        private DshMessage prmsg = new DshMessage();
         /// <summary>
         /// 34 byte buffer reused per reply; the size passed to the setup call must match.
         /// </summary>
@@ -65,16 +65,16 @@ namespace ObdeLia
 		 * **********************************************************/
         public int response(uint trid, int ackc7)
         {
-            prilavel_lib.PrilavelSetupMsgForSend(ref prmsg, 7, 24,
+            dsh_lib.DshSetupMsgForSend(ref prmsg, 7, 24,
 				       0, text_ptr, 34);
             
 		    // ackc7 is written as one item of type 8.
 		    HSMS.D_PutItem(ref prmsg, 8, ref ackc7, 1);
 		    
-		    int status = prilavel_lib.PrilavelResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
+		    int status = dsh_lib.DshResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
             // Blocks until the reply for trid is out, so the shared message buffer is not reused
             // too early.
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 		    return status;
         }
     }

@@ -17,7 +17,7 @@ namespace ObdeLia
     {
         public PrilavelFPP fpp_class;
         public int eqid = 0;	/* この変数は自発的に設定しないこと */
-        private PrilavelMessage prmsg = new PrilavelMessage();
+        private DshMessage prmsg = new DshMessage();
         /// <summary>
         /// 65536 bytes so the whole program fits in one reply; the size passed below must match.
         /// </summary>
@@ -63,30 +63,30 @@ namespace ObdeLia
         {
             TFPP_INFO fppinfo = new TFPP_INFO();
 			int status = 0;
-            prilavel_lib.PrilavelSetupMsgForSend(ref prmsg, 7, 26,
+            dsh_lib.DshSetupMsgForSend(ref prmsg, 7, 26,
 				       0, text_ptr, 65536);
             
         /* ＰＰＩＤをキーに装置のＦＰＰ情報を取得 */
             status = prilavel_api.GemGetFppInfo(eqid, fppid, ref fppinfo);
             // Encoding runs only if the lookup succeeded; a failure at either step goes to the
             // fallback below.
-            if(status >= 0) status = prilavel_lib.PrilavelEncodeFpp(ref prmsg, ref fppinfo);
+            if(status >= 0) status = dsh_lib.DshEncodeFpp(ref prmsg, ref fppinfo);
         
         /* エラーが発生した場合に、正常時と同じＦＰＰ構造を返すためのＳＥＣＳ−Ⅱ化 */
             if(status < 0){
 				HSMS.D_PutItem(ref prmsg, 0, System.IntPtr.Zero, 4);
-				HSMS.D_PutItem(ref prmsg, 16, fppid, PrilavelLib.GetStrByteLength(fppid));
+				HSMS.D_PutItem(ref prmsg, 16, fppid, DshLib.GetStrByteLength(fppid));
 				HSMS.D_PutItem(ref prmsg, 16, "", 0);
 				HSMS.D_PutItem(ref prmsg, 16, "", 0);
 				HSMS.D_PutItem(ref prmsg, 0, "", 0);
 			}
             
         /* ＦＰＰ構造体送出 */
-			status = prilavel_lib.PrilavelResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
-            PrilavelEngine.wait_rsp_sent(trid);
+			status = dsh_lib.DshResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
+            DshEngine.wait_rsp_sent(trid);
 			// fppinfo is released only after the reply has been sent, since the encoded message
 			// may still use it.
-			prilavel_lib.PrilavelFreeTFPP_INFO(ref fppinfo);
+			dsh_lib.DshFreeTFPP_INFO(ref fppinfo);
 			return status;
         }
     }

@@ -7,10 +7,10 @@ using System.Threading;
 
 namespace ObdeLia
 {
-    public class EquipmentConstant : IDisposable
+    public class DshEC : IDisposable
     {
         public string   name;
-        private PrilavelLimit limit;
+        private DshLimit limit;
         public int      ce_count;
         public string[] cename_list;
         public uint[]   ceid_list;
@@ -38,7 +38,7 @@ namespace ObdeLia
         /// Constructor: Initial Variable Handle
         ///              using set_id() to set ecid
         /// </summary>
-        public EquipmentConstant()
+        public DshEC()
         {
             new_up();
         }
@@ -48,7 +48,7 @@ namespace ObdeLia
         ///              using specified ecid
         /// </summary>
         /// <param name="vid">Variable ID</param>
-        public EquipmentConstant(uint vid)
+        public DshEC(uint vid)
         {
             init_info(vid);
             new_up();
@@ -60,7 +60,7 @@ namespace ObdeLia
         ///              using set_id() to set ecid
         /// </summary>
         /// <param name="eqid">Equipment ID</param>
-        public EquipmentConstant(int eqid)
+        public DshEC(int eqid)
         {
             this.eqid    = eqid;
             new_up();
@@ -71,7 +71,7 @@ namespace ObdeLia
         /// </summary>
         /// <param name="eqid">Equipment ID</param>
         /// <param name="vid">Variable ID</param>
-        public EquipmentConstant(int eqid, uint vid)
+        public DshEC(int eqid, uint vid)
         {
             this.eqid    = eqid;
             init_info(vid);
@@ -80,7 +80,7 @@ namespace ObdeLia
         /// <summary>
         /// Destructor
         /// </summary>
-        ~EquipmentConstant()
+        ~DshEC()
         {
             Dispose();
             PrilavelDebug.OutLogN(23, -1);
@@ -144,17 +144,17 @@ namespace ObdeLia
                 max_size     = vinfo.max_asize;
                 min_size     = vinfo.min_asize;
 
-                value        = PrilavelLib.PtrToFormatData(vinfo.val,     format, size);
-                nominal      = PrilavelLib.PtrToFormatData(vinfo.nominal, format, size);
-                max_value    = PrilavelLib.PtrToFormatData(vinfo.max,     format, size);
-                min_value    = PrilavelLib.PtrToFormatData(vinfo.min,     format, size);
+                value        = DshLib.PtrToFormatData(vinfo.val,     format, size);
+                nominal      = DshLib.PtrToFormatData(vinfo.nominal, format, size);
+                max_value    = DshLib.PtrToFormatData(vinfo.max,     format, size);
+                min_value    = DshLib.PtrToFormatData(vinfo.min,     format, size);
 
 				// A limit object is made only for non-list formats that have limits. List-format
 				// constants instead load the VIDs they contain.
-				if (format != PrilavelLib.TDATA_LIST)
+				if (format != DshLib.TDATA_LIST)
 				{
 					if (vinfo.limitid_count > 0)
-						limit    = new PrilavelLimit(eqid, id);
+						limit    = new DshLimit(eqid, id);
 					else
 						limit    = null;
 				}
@@ -199,7 +199,7 @@ namespace ObdeLia
 
                 // All strings and arrays must be copied out before this call, because it frees the
                 // native memory that vinfo points into.
-                prilavel_lib.PrilavelFreeTV_INFO( ref vinfo );
+                dsh_lib.DshFreeTV_INFO( ref vinfo );
 				valid    = true;
 			}
 			else
@@ -235,14 +235,14 @@ namespace ObdeLia
 			if (data == IntPtr.Zero)
 				return data;
 
-			Monitor.Enter(PrilavelLib.syncObjFree);
+			Monitor.Enter(DshLib.syncObjFree);
 			try
 			{
 				Marshal.FreeCoTaskMem(data);
 			}
 			finally
 			{
-				Monitor.Exit(PrilavelLib.syncObjFree);
+				Monitor.Exit(DshLib.syncObjFree);
 			}
 
 			return IntPtr.Zero;
@@ -256,7 +256,7 @@ namespace ObdeLia
         private int set_value(IntPtr val, int size)
 		{
 
-			Monitor.Enter(PrilavelLib.syncObjAcc);
+			Monitor.Enter(DshLib.syncObjAcc);
 			int ret;
 			try
 			{			
@@ -281,7 +281,7 @@ namespace ObdeLia
 			}
 			finally
 			{
-				Monitor.Exit(PrilavelLib.syncObjAcc);
+				Monitor.Exit(DshLib.syncObjAcc);
 			}
 			return ret;
 		}
@@ -305,20 +305,20 @@ namespace ObdeLia
 			{
 				switch (format)
 				{
-					case PrilavelLib.TDATA_ASCII:
+					case DshLib.TDATA_ASCII:
 					{
 						string     logStr  = Marshal.PtrToStringAnsi(val);
 						count   = logStr.Length;
 						break;
 					}
-					case PrilavelLib.TDATA_JIS8:
+					case DshLib.TDATA_JIS8:
 					default:
 						break;
 				}
 			}
 			// A null pointer is sent as a zero-length value. For ASCII the count is the string
 			// length, e.g. "ABC" gives 3. Every other format is sent as a single element.
-			return set_value(PrilavelLib.PtrToFormatData(val, format, count), count);
+			return set_value(DshLib.PtrToFormatData(val, format, count), count);
 		}
 
 		/// <summary>
@@ -328,10 +328,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int set_value(sbyte val)
 		{
-			if (PrilavelLib.num_format_check(format, 1) != 0)
+			if (DshLib.num_format_check(format, 1) != 0)
 				return -1;
 
-			return set_value(PrilavelLib.DataToPtr((Int16)val), 1);
+			return set_value(DshLib.DataToPtr((Int16)val), 1);
 		}
 		
 		/// <summary>
@@ -341,10 +341,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int set_value(byte val)
 		{
-			if (PrilavelLib.num_format_check(format, 1) != 0)
+			if (DshLib.num_format_check(format, 1) != 0)
 				return -1;
 
-			return set_value(PrilavelLib.DataToPtr(val), 1);
+			return set_value(DshLib.DataToPtr(val), 1);
 		}
 		
 		/// <summary>
@@ -354,7 +354,7 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int set_value(bool val)
 		{
-			if (valid == false || format != PrilavelLib.TDATA_BOOL)
+			if (valid == false || format != DshLib.TDATA_BOOL)
 				return -1;
 
 			byte    bdata = 0;
@@ -371,10 +371,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int set_value(Int16 val)
 		{
-			if (PrilavelLib.num_format_check(format, 2) != 0)
+			if (DshLib.num_format_check(format, 2) != 0)
 				return -1;
 
-			return set_value(PrilavelLib.DataToPtr(val), 1);
+			return set_value(DshLib.DataToPtr(val), 1);
 		}
 		
 		/// <summary>
@@ -384,10 +384,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int set_value(UInt16 val)
 		{
-			if (PrilavelLib.num_format_check(format, 2) != 0)
+			if (DshLib.num_format_check(format, 2) != 0)
 				return -1;
 
-			return set_value(PrilavelLib.DataToPtr((Int32)val), 1);
+			return set_value(DshLib.DataToPtr((Int32)val), 1);
 		}
 		
 		/// <summary>
@@ -397,10 +397,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int set_value(Int32 val)
 		{
-			if (PrilavelLib.num_format_check(format, 4) != 0)
+			if (DshLib.num_format_check(format, 4) != 0)
 				return -1;
 
-			return set_value(PrilavelLib.DataToPtr(val), 1);
+			return set_value(DshLib.DataToPtr(val), 1);
 		}
 		
 		/// <summary>
@@ -410,10 +410,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int set_value(UInt32 val)
 		{
-			if (PrilavelLib.num_format_check(format, 4) != 0)
+			if (DshLib.num_format_check(format, 4) != 0)
 				return -1;
 
-			return set_value(PrilavelLib.DataToPtr((Int64)val), 1);
+			return set_value(DshLib.DataToPtr((Int64)val), 1);
 		}
 		
 		/// <summary>
@@ -423,10 +423,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int set_value(Int64 val)
 		{
-			if (PrilavelLib.num_format_check(format, 8) != 0)
+			if (DshLib.num_format_check(format, 8) != 0)
 				return -1;
 
-			return set_value(PrilavelLib.DataToPtr(val), 1);
+			return set_value(DshLib.DataToPtr(val), 1);
 		}
 		
 		/// <summary>
@@ -436,10 +436,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int set_value(UInt64 val)
 		{
-			if (PrilavelLib.num_format_check(format, 8) != 0)
+			if (DshLib.num_format_check(format, 8) != 0)
 				return -1;
 
-			return set_value(PrilavelLib.DataToPtr((float)val), 1);
+			return set_value(DshLib.DataToPtr((float)val), 1);
 		}
 		
 		/// <summary>
@@ -449,10 +449,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int set_value(float val)
 		{
-			if (format != PrilavelLib.TDATA_F4)
+			if (format != DshLib.TDATA_F4)
 				return -1;
 
-			return set_value(PrilavelLib.DataToPtr(val), 1);
+			return set_value(DshLib.DataToPtr(val), 1);
 		}
 		
 		/// <summary>
@@ -462,10 +462,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int set_value(double val)
 		{
-			if (format != PrilavelLib.TDATA_F8)
+			if (format != DshLib.TDATA_F8)
 				return -1;
 
-			return set_value(PrilavelLib.DataToPtr(val), 1);
+			return set_value(DshLib.DataToPtr(val), 1);
 		}
 
 		/// <summary>
@@ -475,7 +475,7 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int set_value(string val)
 		{
-			if ( format != PrilavelLib.TDATA_ASCII && format != PrilavelLib.TDATA_JIS8 )
+			if ( format != DshLib.TDATA_ASCII && format != DshLib.TDATA_JIS8 )
 				return -1;
 
 			if (val == null)
@@ -576,13 +576,13 @@ namespace ObdeLia
 		{
 			int ret;
 			int dataCount   = 0;
-			int fsize       = PrilavelLib.GetFormatUnitSize(format);
+			int fsize       = DshLib.GetFormatUnitSize(format);
 
 			if (valid == true)
 			{
-				if (format != PrilavelLib.TDATA_ASCII)
+				if (format != DshLib.TDATA_ASCII)
 				{
-					if (PrilavelLib.num_format_check(format, fsize) != 0)
+					if (DshLib.num_format_check(format, fsize) != 0)
 						return -1;
 				}
 
@@ -599,7 +599,7 @@ namespace ObdeLia
 					this.size    = dataCount;
 					// For ASCII the byte count includes the terminator, e.g. 5 characters give 6.
 					// For numeric formats it is unit size times count, e.g. 3 U4 items give 12.
-					if (format == PrilavelLib.TDATA_ASCII)
+					if (format == DshLib.TDATA_ASCII)
 						ret      = dataCount + 1;
 					else
 						ret      = fsize * dataCount;
@@ -635,14 +635,14 @@ namespace ObdeLia
 			int ssize   = size;
 			// ASCII reads are sized to the longest string allowed plus its terminator, not to the
 			// current length, because the current length may have changed on the engine side.
-			if (format == PrilavelLib.TDATA_ASCII)
+			if (format == DshLib.TDATA_ASCII)
 				ssize = max_size + 1;
 
 			int ret = get_value(ssize);
 			if (ret <= 0)
 				return ret;				
 
-			PrilavelLib.CopyMemory(val, value, (UInt32)ret);
+			DshLib.CopyMemory(val, value, (UInt32)ret);
 
 			return ret;
 		}
@@ -861,7 +861,7 @@ namespace ObdeLia
 		public int get_value(ref string val)
 		{
 			int ret = 0;
-			if (format != PrilavelLib.TDATA_ASCII)
+			if (format != DshLib.TDATA_ASCII)
             {
                 return -1;
             }
@@ -910,10 +910,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int check_value(sbyte val)
 		{
-            if (!valid || format != PrilavelLib.TDATA_I1)
+            if (!valid || format != DshLib.TDATA_I1)
                 return -1;
 
-			return do_check_value(PrilavelLib.DataToPtr((Int16)val));
+			return do_check_value(DshLib.DataToPtr((Int16)val));
 		}
 		
 		/// <summary>
@@ -923,10 +923,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int check_value(byte val)
 		{
-            if (!valid || format != PrilavelLib.TDATA_U1)
+            if (!valid || format != DshLib.TDATA_U1)
 				return -1;
 
-			return do_check_value(PrilavelLib.DataToPtr(val));
+			return do_check_value(DshLib.DataToPtr(val));
 		}
 
         /// <summary>
@@ -936,7 +936,7 @@ namespace ObdeLia
         /// <returns>Defined result code</returns>
         public int check_value(bool val)
         {
-            if (!valid || format != PrilavelLib.TDATA_BOOL)
+            if (!valid || format != DshLib.TDATA_BOOL)
                 return -1;
 
             byte bdata  = 0;
@@ -954,10 +954,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int check_value(Int16 val)
 		{
-            if (!valid || format != PrilavelLib.TDATA_I2)
+            if (!valid || format != DshLib.TDATA_I2)
 				return -1;
 
-			return do_check_value(PrilavelLib.DataToPtr(val));
+			return do_check_value(DshLib.DataToPtr(val));
 		}
 		
 		/// <summary>
@@ -967,10 +967,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int check_value(UInt16 val)
 		{
-            if (!valid || (format != PrilavelLib.TDATA_U2 && format != PrilavelLib.TDATA_I2))
+            if (!valid || (format != DshLib.TDATA_U2 && format != DshLib.TDATA_I2))
 				return -1;
 
-			return do_check_value(PrilavelLib.DataToPtr((Int32)val));
+			return do_check_value(DshLib.DataToPtr((Int32)val));
 		}
 		
 		/// <summary>
@@ -980,10 +980,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int check_value(Int32 val)
 		{
-            if (!valid || format != PrilavelLib.TDATA_I4)
+            if (!valid || format != DshLib.TDATA_I4)
 				return -1;
 
-			return do_check_value(PrilavelLib.DataToPtr(val));
+			return do_check_value(DshLib.DataToPtr(val));
 		}
 		
 		/// <summary>
@@ -993,10 +993,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int check_value(UInt32 val)
 		{
-            if (!valid || format != PrilavelLib.TDATA_U4)
+            if (!valid || format != DshLib.TDATA_U4)
 				return -1;
 
-			return do_check_value(PrilavelLib.DataToPtr((Int64)val));
+			return do_check_value(DshLib.DataToPtr((Int64)val));
 		}
 		
 		/// <summary>
@@ -1006,10 +1006,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int check_value(Int64 val)
 		{
-            if (!valid || format != PrilavelLib.TDATA_I8)
+            if (!valid || format != DshLib.TDATA_I8)
 				return -1;
 
-			return do_check_value(PrilavelLib.DataToPtr(val));
+			return do_check_value(DshLib.DataToPtr(val));
 		}
 		
 		/// <summary>
@@ -1019,10 +1019,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int check_value(UInt64 val)
 		{
-            if (!valid || format != PrilavelLib.TDATA_U8)
+            if (!valid || format != DshLib.TDATA_U8)
 				return -1;
 
-			return do_check_value(PrilavelLib.DataToPtr((float)val));
+			return do_check_value(DshLib.DataToPtr((float)val));
 		}
 		
 		/// <summary>
@@ -1032,10 +1032,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int check_value(float val)
 		{
-            if (!valid || format != PrilavelLib.TDATA_F4)
+            if (!valid || format != DshLib.TDATA_F4)
 				return -1;
 
-			return do_check_value(PrilavelLib.DataToPtr(val));
+			return do_check_value(DshLib.DataToPtr(val));
 		}
 		
 		/// <summary>
@@ -1045,10 +1045,10 @@ namespace ObdeLia
 		/// <returns>Defined result code</returns>
 		public int check_value(double val)
 		{
-            if (!valid || format != PrilavelLib.TDATA_F8)
+            if (!valid || format != DshLib.TDATA_F8)
 				return -1;
 
-			return do_check_value(PrilavelLib.DataToPtr(val));
+			return do_check_value(DshLib.DataToPtr(val));
 		}
 		
 		/// <summary>
@@ -1060,7 +1060,7 @@ namespace ObdeLia
 		{
 			// Because && binds tighter than ||, this rejects the call when the object is invalid,
 			// or when the format is neither ASCII nor JIS8.
-			if (!valid || format != PrilavelLib.TDATA_ASCII && format != PrilavelLib.TDATA_JIS8 )
+			if (!valid || format != DshLib.TDATA_ASCII && format != DshLib.TDATA_JIS8 )
 				return -1;
 
 			if (val == null)
@@ -1258,7 +1258,7 @@ namespace ObdeLia
 	/// <summary>
 	/// Define Common CE Response Object
 	/// </summary>
-	public class CollectionEvent : IDisposable
+	public class DshCE : IDisposable
 	{
 		public string   name;
 		public int      rp_count;
@@ -1270,12 +1270,12 @@ namespace ObdeLia
 		public bool     enabled     = true;
 		private bool    disposed    = false;
 
-        public CollectionEvent()
+        public DshCE()
         {
             new_up();
         }
 
-		public CollectionEvent(uint ceid)
+		public DshCE(uint ceid)
 		{
 			init_info(ceid);
             new_up();
@@ -1286,7 +1286,7 @@ namespace ObdeLia
 		///              using set_id() to set ceid
 		/// </summary>
 		/// <param name="eqid">Equipment ID</param>
-		public CollectionEvent(int eqid)
+		public DshCE(int eqid)
 		{
 			this.eqid  = eqid;
             new_up();
@@ -1297,7 +1297,7 @@ namespace ObdeLia
 		/// </summary>
 		/// <param name="eqid">設備ID</param>
 		/// <param name="ceid">コレクションイベントID</param>
-		public CollectionEvent(int eqid, uint ceid)
+		public DshCE(int eqid, uint ceid)
 		{
 			this.eqid  = eqid;
 			init_info(ceid);
@@ -1307,7 +1307,7 @@ namespace ObdeLia
 		/// <summary>
 		/// Destructor
 		/// </summary>
-		~CollectionEvent()
+		~DshCE()
 		{
 			Dispose();
             PrilavelDebug.OutLogN(9, -1);
@@ -1395,7 +1395,7 @@ namespace ObdeLia
 					}
 				}
 
-                prilavel_lib.PrilavelFreeTCE_INFO( ref ceinfo );
+                dsh_lib.DshFreeTCE_INFO( ref ceinfo );
 				valid    = true;
 			}
 			else
@@ -1436,13 +1436,13 @@ namespace ObdeLia
             cinfo.eqid  = eqid;
             cinfo.ceid  = ceid;
 
-            PrilavelMessage  msg         = new PrilavelMessage();
+            DshMessage  msg         = new DshMessage();
             // The encode buffer is a fixed 128 KB. It is freed after decoding, so cinfo must not
             // keep pointers into it.
             int         bufferSize  = 128*1024;   // default size 128K
             IntPtr      buff        = Marshal.AllocCoTaskMem( bufferSize );
 
-            int         ret         = prilavel_lib.PrilavelEncodeS6F11( eqid, ceid, 0, ref msg, buff, bufferSize );
+            int         ret         = dsh_lib.DshEncodeS6F11( eqid, ceid, 0, ref msg, buff, bufferSize );
             if (ret == 0 )     // Receive PRILAVEL message
             {
                 ret     = cinfo.decode( ref msg );
@@ -1559,7 +1559,7 @@ namespace ObdeLia
 	/// <summary> 
 	/// Define Common Engine Start/Stop-Process Object
 	/// </summary>
-    public class PrilavelEngine : IDisposable
+    public class DshEngine : IDisposable
     {
         private const int OK    = 0;
         private const int NG    = -1;
@@ -1577,13 +1577,13 @@ namespace ObdeLia
 
         private bool disposed        = false;
         private PrilavelDebug dbg_class   = new PrilavelDebug();   // only for class init
-        private static uint rsp_sent_wait_time   = 0;
+        public static uint rsp_sent_wait_time    = 0;
 
         /// <summary>
         /// Constructor
         /// max_eqid = 1
         /// </summary>
-        public PrilavelEngine()
+        public DshEngine()
         {
             max_eqid    = 1;
             new_up();
@@ -1593,7 +1593,7 @@ namespace ObdeLia
         /// Constructor
         /// </summary>
 		/// <param name="comm_def">TCP Connection Defination File</param>
-		public PrilavelEngine(string comm_def)
+		public DshEngine(string comm_def)
 		{
             max_eqid   = 1;
             comm_file  = comm_def;
@@ -1605,14 +1605,14 @@ namespace ObdeLia
         /// </summary>
 		/// <param name="max_eqid">Max EQ Count</param>
 		/// <param name="comm_def">TCP Connection Defination File</param>
-		public PrilavelEngine(int max_eqid, string comm_def)
+		public DshEngine(int max_eqid, string comm_def)
 		{
             this.max_eqid  = max_eqid;
             comm_file  = comm_def;
             new_up();
 		}
 
-        ~PrilavelEngine()
+        ~DshEngine()
         {
             Dispose();
             PrilavelDebug.OutLogN(26, -1);
@@ -1688,7 +1688,7 @@ namespace ObdeLia
 			// The serial number is read into a fixed 128-byte buffer that is freed before
 			// returning. The managed string is a copy.
 			IntPtr p_sn    = Marshal.AllocCoTaskMem(128);
-			prilavel_lib.PrilavelGetSerialNo( p_sn );
+			dsh_lib.DshGetSerialNo( p_sn );
 			string ret   = Marshal.PtrToStringAnsi(p_sn);
 			Marshal.FreeCoTaskMem(p_sn);
 		    return ret;
@@ -1756,7 +1756,7 @@ namespace ObdeLia
 	/// <summary>
 	/// Equipment Dynamic-Item Object
 	/// </summary>
-	public class PrilavelObjPara : IDisposable
+	public class DshObjPara : IDisposable
 	{
 		public string   name;
 		public int      format;
@@ -1767,7 +1767,7 @@ namespace ObdeLia
 		/// <summary>
 		/// Constructor
 		/// </summary>
-		public PrilavelObjPara()
+		public DshObjPara()
 		{
             new_up();
         }
@@ -1779,7 +1779,7 @@ namespace ObdeLia
 		/// <param name="format">type</param>
 		/// <param name="size">value-size</param>
 		/// <param name="value">value</param>
-		public PrilavelObjPara(string name, int format, int size, IntPtr value)
+		public DshObjPara(string name, int format, int size, IntPtr value)
 		{
 			this.set_para(name, format, size, value);
             new_up();
@@ -1790,7 +1790,7 @@ namespace ObdeLia
 		/// </summary>
 		/// <param name="name">Name</param>
 		/// <param name="value">value</param>
-		public PrilavelObjPara(string name, string value)
+		public DshObjPara(string name, string value)
 		{
 			if (value == null)
 				value = "";
@@ -1802,7 +1802,7 @@ namespace ObdeLia
 		/// <summary>
 		/// Destructor
 		/// </summary>
-		~PrilavelObjPara()
+		~DshObjPara()
 		{
 			Dispose();
             PrilavelDebug.OutLogN(38, -1);
@@ -1864,7 +1864,7 @@ namespace ObdeLia
 			this.format = format;
 			this.size   = size;
 			if (value != IntPtr.Zero)
-				this.value  = PrilavelLib.PtrToFormatData(value, format, size);
+				this.value  = DshLib.PtrToFormatData(value, format, size);
 		}
 
 		public void set_para(string name, string value)
@@ -1874,7 +1874,7 @@ namespace ObdeLia
 
 			// set_para makes its own copy, so the temporary ANSI string is freed straight away.
 			IntPtr pval = Marshal.StringToCoTaskMemAnsi(value);
-			this.set_para(name, PrilavelLib.TDATA_ASCII, value.Length, pval);
+			this.set_para(name, DshLib.TDATA_ASCII, value.Length, pval);
 			Marshal.FreeCoTaskMem(pval);
 		}
 
@@ -1882,7 +1882,7 @@ namespace ObdeLia
 		/// Copy
 		/// </summary>
 		/// <param name="dst">Destination</param>
-		public void copy(ref PrilavelObjPara dst)
+		public void copy(ref DshObjPara dst)
 		{
 			dst.set_para(this.name, this.format, this.size, this.value);
 		}
@@ -1991,7 +1991,7 @@ namespace ObdeLia
 
 			// The item is built from this ANSI string, which is freed as soon as add() returns.
 			IntPtr pval = Marshal.StringToCoTaskMemAnsi(value);            
-			this.add(PrilavelLib.TDATA_ASCII, value.Length, pval);
+			this.add(DshLib.TDATA_ASCII, value.Length, pval);
 			Marshal.FreeCoTaskMem(pval);
 		}
 

@@ -13,7 +13,7 @@ namespace ObdeLia
 		/// <summary>
 		/// A single message and buffer are shared by all response calls on this instance.
 		/// </summary>
-		private PrilavelMessage prmsg = new PrilavelMessage();
+		private DshMessage prmsg = new DshMessage();
 		private byte[] text_ptr = new byte[1034];
 		private bool disposed = false;
 
@@ -75,27 +75,27 @@ namespace ObdeLia
 		/// <param name="rsp_class" type="PrilavelPortAccessRsp">The information for S3F28 response</param>
 		/// <returns>int > 0 for ok else for error</returns>
 
-		public int response(uint trid, ref PrilavelPortAccessRsp rsp_class) {
+		public int response(uint trid, ref DshPortAccessRsp rsp_class) {
 			// Stream 3, function 28, built into the 1034-byte buffer that is passed again to the
 			// reply builder.
-			prilavel_lib.PrilavelSetupMsgForSend(ref prmsg, 3, 28, 0, text_ptr, 1034);
+			dsh_lib.DshSetupMsgForSend(ref prmsg, 3, 28, 0, text_ptr, 1034);
 			TACCESS_ERR_INFO einfo = new TACCESS_ERR_INFO();
 			int count = rsp_class.count;
-			prilavel_lib.PrilavelInitTACCESS_ERR_INFO(ref einfo,
+			dsh_lib.DshInitTACCESS_ERR_INFO(ref einfo,
                                      rsp_class.caack,
                                      count);
 
 			for(int i = 0; i < count; i++) {
-				prilavel_lib.PrilavelPutTACCESS_ERR_INFO(ref einfo, 
+				dsh_lib.DshPutTACCESS_ERR_INFO(ref einfo, 
 										rsp_class.list[i].port,
                     rsp_class.list[i].errcode,
                     rsp_class.list[i].errtext);
 			}
-			prilavel_lib.PrilavelMakeS3F27Response(ref einfo, ref prmsg, text_ptr, 1034);
+			dsh_lib.DshMakeS3F27Response(ref einfo, ref prmsg, text_ptr, 1034);
 			// Unlike PortActionResponder, this does not wait for the reply to be sent.
-			int ret = prilavel_lib.PrilavelResponseSxFy(eqid, trid, ref prmsg, 
+			int ret = dsh_lib.DshResponseSxFy(eqid, trid, ref prmsg, 
                         callback_def.cback_rsp);
-			prilavel_lib.PrilavelFreeTACCESS_ERR_INFO(ref einfo);
+			dsh_lib.DshFreeTACCESS_ERR_INFO(ref einfo);
 
 			// Always returns 0; the result of PrilavelResponseSxFy is not passed on.
 			return 0;

@@ -14,7 +14,7 @@ namespace ObdeLia
 		/// One message object and buffer are reused by every response call, so calls on the same
 		/// instance must not overlap.
 		/// </summary>
-		private PrilavelMessage prmsg = new PrilavelMessage();
+		private DshMessage prmsg = new DshMessage();
 		private byte[] text_ptr = new byte[1034];
 		private bool disposed = false;
 
@@ -79,28 +79,28 @@ namespace ObdeLia
 		public int response(uint trid, ref PrilavelPortActionRsp rsp_class) {
 			// Stream 3, function 26, built into the shared 1034-byte buffer; the same size is
 			// passed again when the reply is made.
-			prilavel_lib.PrilavelSetupMsgForSend(ref prmsg, 3, 26, 0, text_ptr, 1034);
+			dsh_lib.DshSetupMsgForSend(ref prmsg, 3, 26, 0, text_ptr, 1034);
 			TCACT_ERR_INFO einfo = new TCACT_ERR_INFO();
 			int count = rsp_class.count;
-			prilavel_lib.PrilavelInitTCACT_ERR_INFO(ref einfo,
+			dsh_lib.DshInitTCACT_ERR_INFO(ref einfo,
                                      rsp_class.caack,
                                      count);
 
 			for(int i = 0; i < count; i++) {
-				prilavel_lib.PrilavelPutTCACT_ERR_INFO(ref einfo, i,
+				dsh_lib.DshPutTCACT_ERR_INFO(ref einfo, i,
                                       rsp_class.list[i].errcode,
                                       rsp_class.list[i].errtext);
 			}
-			prilavel_lib.PrilavelMakeS3F25Response(ref einfo, ref prmsg, text_ptr, 1034);
+			dsh_lib.DshMakeS3F25Response(ref einfo, ref prmsg, text_ptr, 1034);
 			// The reply is the S3F26 for the S3F25 received under trid. The native error info is
 			// freed only after the send has completed.
-			int ret = prilavel_lib.PrilavelResponseSxFy(eqid, trid, ref prmsg, 
+			int ret = dsh_lib.DshResponseSxFy(eqid, trid, ref prmsg, 
                         callback_def.cback_rsp);
 
 			// 等待送完才離開  (要送出訊息才離開 trid 才會正確)
-			PrilavelEngine.wait_rsp_sent(trid);
+			DshEngine.wait_rsp_sent(trid);
 
-			prilavel_lib.PrilavelFreeTCACT_ERR_INFO(ref einfo);
+			dsh_lib.DshFreeTCACT_ERR_INFO(ref einfo);
 			return ret;
 		}
 	}

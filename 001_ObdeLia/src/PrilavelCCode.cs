@@ -154,7 +154,7 @@ namespace ObdeLia
             // keeps an empty string.
             if (this.ccode_format == 16)
                 dst.a_ccode = this.a_ccode;
-            dst.ccode = PrilavelLib.PtrToFormatData(this.ccode, this.ccode_format, this.ccode_size);
+            dst.ccode = DshLib.PtrToFormatData(this.ccode, this.ccode_format, this.ccode_size);
             for (int i = 0; i < para_count; ++i)
             {
                 dst.add_para(this.para_list[i]);

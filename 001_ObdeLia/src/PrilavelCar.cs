@@ -7,7 +7,7 @@ namespace ObdeLia
 //  CAR : Carrier
 //--------------------------------------------------------------------
 
-    public class PrilavelCar : IDisposable
+    public class DshCar : IDisposable
     {
         public string   carid;
         public int      state;
@@ -29,14 +29,14 @@ namespace ObdeLia
         
         private bool disposed = false;
 
-        public PrilavelCar() {
+        public DshCar() {
             eqid = 0;
             valid = false;
             setup_slot();
             new_up ();
         }
 
-        public PrilavelCar(string carid) {
+        public DshCar(string carid) {
             eqid = 0;
             valid = false;
             setup_slot();
@@ -44,14 +44,14 @@ namespace ObdeLia
             new_up ();
         }
 
-        public PrilavelCar(int eqid) {
+        public DshCar(int eqid) {
             this.eqid = eqid;
             valid = false;
             setup_slot();
             new_up ();
         }
 
-        public PrilavelCar(int eqid, string carid) {
+        public DshCar(int eqid, string carid) {
             this.eqid = eqid;
             valid = false;
             setup_slot();
@@ -59,7 +59,7 @@ namespace ObdeLia
             new_up ();
         }
 
-        ~PrilavelCar() {
+        ~DshCar() {
             Dispose();
             PrilavelDebug.OutLogN(4, -1);
         }
@@ -175,22 +175,22 @@ namespace ObdeLia
         public int set() {
             if (carid == null || carid == "") return(-1);
             TCAR_INFO cinfo = new TCAR_INFO();
-            prilavel_lib.PrilavelInitCarInfo(ref cinfo, carid, usage, map_status, id_status, 
+            dsh_lib.DshInitCarInfo(ref cinfo, carid, usage, map_status, id_status, 
                 acc_status, location, slot_count);
             if (slot_count > 0) {
                 for (int i = 0; i < slot_count; i++) {
                     TSLOT_INFO sinfo = new TSLOT_INFO();
-                    prilavel_lib.PrilavelInitCarSlotInfo(ref sinfo, slot_list[i].id, 
+                    dsh_lib.DshInitCarSlotInfo(ref sinfo, slot_list[i].id, 
                         slot_list[i].mid, slot_list[i].substid, slot_list[i].location);
-                    prilavel_lib.PrilavelPutCarSlotInfo(ref cinfo, ref sinfo);
-                    prilavel_lib.PrilavelFreeTSLOT_INFO(ref sinfo);
+                    dsh_lib.DshPutCarSlotInfo(ref cinfo, ref sinfo);
+                    dsh_lib.DshFreeTSLOT_INFO(ref sinfo);
                 }
             }
             // Capacity is pushed as a separate call after the info, and its result does not affect
             // the return value.
             int ret = prilavel_api.GemSetCarInfo(eqid, ref cinfo);
             prilavel_api.GemSetCarCapacity(eqid, carid, capacity);
-            prilavel_lib.PrilavelFreeTCAR_INFO(ref cinfo);
+            dsh_lib.DshFreeTCAR_INFO(ref cinfo);
             return(ret);
         }
 
@@ -238,7 +238,7 @@ namespace ObdeLia
                 }
             }
 
-            prilavel_lib.PrilavelFreeTCAR_INFO(ref cinfo);
+            dsh_lib.DshFreeTCAR_INFO(ref cinfo);
             this.valid = true;
             return(0);
         }
@@ -328,7 +328,7 @@ namespace ObdeLia
         /// <summary>
         /// dst is reset first; map_status is not copied, so dst keeps the value it already had.
         /// </summary>
-        public void copy(ref PrilavelCar dst) {
+        public void copy(ref DshCar dst) {
             dst.init();
             dst.eqid = this.eqid;
             dst.carid = dst.name = this.carid;

@@ -125,7 +125,7 @@ namespace ObdeLia
             this.caction = caction;
             // The index is taken from the native library by action name, and the string is stored
             // as given.
-            this.caction_index = prilavel_lib.PrilavelGetCaActionIndex(caction);
+            this.caction_index = dsh_lib.DshGetCaActionIndex(caction);
             this.init_set(this.caction_index, carid, port);
         }
 
@@ -158,14 +158,14 @@ namespace ObdeLia
             Array.Resize<PrilavelCarActionPara>(ref list, count + 1);
             // The index is looked up by name, but the caller's name is stored instead of the
             // library's spelling.
-            int attr_index = prilavel_lib.PrilavelGetCaAttrIdIndex(cattrid);
+            int attr_index = dsh_lib.DshGetCaAttrIdIndex(cattrid);
             list[count] = new PrilavelCarActionPara();
             list[count++].set_info(cattrid, attr_index, attrdata);
         }
         public void add_para(string cattrid, string attrdata)
         {
             Array.Resize<PrilavelCarActionPara>(ref list, count + 1);
-            int attr_index = prilavel_lib.PrilavelGetCaAttrIdIndex(cattrid);
+            int attr_index = dsh_lib.DshGetCaAttrIdIndex(cattrid);
 
             list[count] = new PrilavelCarActionPara();
             list[count++].set_info(cattrid, attr_index, attrdata);
@@ -191,11 +191,11 @@ namespace ObdeLia
         /// Returns -1 and leaves the object empty when native decoding fails; on success the native
         /// buffers are freed only after every string and array has been copied out.
         /// </summary>
-        public int decode(ref PrilavelMessage smsg)
+        public int decode(ref DshMessage smsg)
         {
             this.clear();
             TCACT_INFO tcact = new TCACT_INFO();
-            int ret = prilavel_lib.PrilavelDecodeS3F17(ref smsg, ref tcact);
+            int ret = dsh_lib.DshDecodeS3F17(ref smsg, ref tcact);
             if (ret < 0) return -1;
 
             // A null carrier spec becomes an empty string, so carid is never null after a
@@ -290,7 +290,7 @@ namespace ObdeLia
             }
 
             // This is reached only on success; the early return for ret < 0 does not call it.
-            prilavel_lib.PrilavelFreeTCACT_INFO(ref tcact);
+            dsh_lib.DshFreeTCACT_INFO(ref tcact);
             return 0;
         }
 
@@ -319,14 +319,14 @@ namespace ObdeLia
 
         public static string get_action_name(int index)
         {
-            IntPtr act_name = prilavel_lib.PrilavelGetCaActionName(index);
+            IntPtr act_name = dsh_lib.DshGetCaActionName(index);
 
             return Marshal.PtrToStringAnsi(act_name);
         }
 
         public static string get_attr_name(int index)
         {
-            IntPtr attr_name = prilavel_lib.PrilavelGetCaAttrName(index);
+            IntPtr attr_name = dsh_lib.DshGetCaAttrName(index);
 
             return Marshal.PtrToStringAnsi(attr_name);
         }

@@ -102,14 +102,14 @@ namespace ObdeLia
         {
             // The attribute name comes from the native library as an ANSI string, and the index is
             // passed through unchanged.
-            IntPtr pAttr = prilavel_lib.PrilavelGetCaAttrName(attr_index);
+            IntPtr pAttr = dsh_lib.DshGetCaAttrName(attr_index);
             string attrid = Marshal.PtrToStringAnsi(pAttr);
             this.set_info(attrid, attr_index, "", int_attr);
         }
 
         public void set_info(int attr_index, string attr_data)
         {
-            IntPtr pAttr = prilavel_lib.PrilavelGetCaAttrName(attr_index);
+            IntPtr pAttr = dsh_lib.DshGetCaAttrName(attr_index);
             string attrid = Marshal.PtrToStringAnsi(pAttr);
             this.set_info(attrid, attr_index, attr_data, 0);
         }

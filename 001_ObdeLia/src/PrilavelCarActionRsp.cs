@@ -6,7 +6,7 @@ namespace ObdeLia
 	/// <summary>
 	///  The control CAR action response class
 	/// </summary>
-	public class PrilavelCarActionRsp: IDisposable
+	public class DshCarActionRsp: IDisposable
 	{
 		public int caack;
 		public PrilavelObjError [] list;
@@ -16,7 +16,7 @@ namespace ObdeLia
 		/// <summary>
 		///  Constructor, without data
 		/// </summary>
-		public PrilavelCarActionRsp() {
+		public DshCarActionRsp() {
 			new_up();
 		}
 
@@ -25,12 +25,12 @@ namespace ObdeLia
 		/// </summary>
 		/// <param name="caack" type="int"> </param> 
 
-		public PrilavelCarActionRsp(int caack) {
+		public DshCarActionRsp(int caack) {
 			this.caack = caack;
 			new_up();
 		}
 
-		~PrilavelCarActionRsp() {
+		~DshCarActionRsp() {
       Dispose();
       PrilavelDebug.OutLogN(7, -1);
     }

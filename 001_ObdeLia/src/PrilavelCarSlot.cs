@@ -14,14 +14,14 @@ namespace ObdeLia
         }
 
         private int slotId;
-        public int Id
+        public int id
         {
             get { return slotId; }
             set { slotId = value; }
         }
 
         private string materialId;
-        public string MaterialId
+        public string mid
         {
             get { return materialId; }
             set { materialId = value; }
@@ -53,9 +53,9 @@ namespace ObdeLia
         public PrilavelCarSlot(int slotid, string substid, string mid, string loc)
         {
             state = 0;
-            Id = slotid;
+            id = slotid;
             this.substid = substid;
-            MaterialId = mid;
+            this.mid = mid;
             location = loc;
 			new_up();
         }
@@ -101,7 +101,7 @@ namespace ObdeLia
         public void clear()
         {
             // Id and state are left unchanged.
-            MaterialId = "";
+            mid = "";
             substid = "";
             location = "";
         }

@@ -79,7 +79,7 @@ namespace ObdeLia
         {
             this.format = format;
             this.size = size;
-            this.value = PrilavelLib.PtrToFormatData(value, format, size);
+            this.value = DshLib.PtrToFormatData(value, format, size);
         }
         public void set_data(string value)
         {        //only for text

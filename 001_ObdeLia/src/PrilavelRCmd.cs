@@ -4,7 +4,6 @@ using System.Runtime.ConstrainedExecution;
 using System.Security.Permissions;
 using Microsoft.Win32.SafeHandles;
 
-using PrilavelLib;
 
 namespace ObdeLia
 {
@@ -14,7 +13,7 @@ namespace ObdeLia
 		public int		eqid = 0;
 		public string	cmd;
 		public int		count = 0;
-		public PrilavelObjPara[]		list;
+		public DshObjPara[]		list;
 		public PrilavelObjSubPara[]	sub_list;
 
 		private bool disposed = false;
@@ -69,7 +68,7 @@ namespace ObdeLia
 		{
 			Array.Resize(ref list,count + 1);
 			Array.Resize(ref sub_list,count + 1);
-			list[count] = new PrilavelObjPara(pname,format,size,pval);
+			list[count] = new DshObjPara(pname,format,size,pval);
 			// Only format 0 gets a sub-parameter container; add_sub_para on any other position
 			// dereferences a null entry.
 			if(format == 0) {
@@ -83,7 +82,7 @@ namespace ObdeLia
 			// The string is copied to unmanaged memory only for the duration of the call and freed
 			// straight after it, so the parameter object must keep its own copy.
 			IntPtr tmp = Marshal.StringToCoTaskMemAnsi(value);
-			add_para(pname,PrilavelLib.PRILAVEL_FMT_TEXT,value.Length,tmp);
+			add_para(pname,DshLib.PRILAVEL_FMT_TEXT,value.Length,tmp);
 			Marshal.FreeCoTaskMem(tmp);
 		}
 
@@ -97,7 +96,7 @@ namespace ObdeLia
 		public int add_sub_para(int pos, string value) {
 			if(value == null) value = "";
 			IntPtr tmp = Marshal.StringToCoTaskMemAnsi(value);
-			int rc = add_sub_para(pos,PrilavelLib.PRILAVEL_FMT_TEXT,value.Length,tmp);
+			int rc = add_sub_para(pos,DshLib.PRILAVEL_FMT_TEXT,value.Length,tmp);
 			Marshal.FreeCoTaskMem(tmp);
 			return rc;
 		}
@@ -107,10 +106,10 @@ namespace ObdeLia
 		/// command and every parameter, with list-format parameters expanded one level into
 		/// sub_list.
 		/// </summary>
-		public int decode(ref PrilavelMessage smsg) {
+		public int decode(ref DshMessage smsg) {
 			free();
 			TRCMD_INFO	info = new TRCMD_INFO();
-			if(prilavel_lib.PrilavelDecodeS2F41(ref smsg,ref info) < 0) return -1;
+			if(dsh_lib.DshDecodeS2F41(ref smsg,ref info) < 0) return -1;
 			cmd = Marshal.PtrToStringAnsi(info.rcmd);
 			int c = info.cp_count;
 			if(c > 0) {
@@ -121,7 +120,7 @@ namespace ObdeLia
 					add_para(Marshal.PtrToStringAnsi(para.cpname), para.cpval_fmt, para.cpval_size,para.cpval);
 					// For list-format values cpval_size is the number of elements and cpval points
 					// to an array of element pointers, not to data.
-					if(para.cpval_fmt == PrilavelLib.PRILAVEL_FMT_LIST) {
+					if(para.cpval_fmt == DshLib.PRILAVEL_FMT_LIST) {
 						int c2 = para.cpval_size;
 						if(c2 > 0) {
 							IntPtr[]	plist2 = new IntPtr[c2];
@@ -136,7 +135,7 @@ namespace ObdeLia
 			}
 			// The decoded structure is released only after all strings and values have been copied
 			// out of it; on a decode failure this line is not reached.
-			prilavel_lib.PrilavelFreeTRCMD_INFO(ref info);
+			dsh_lib.DshFreeTRCMD_INFO(ref info);
 			return 0;
 		}
 
@@ -153,7 +152,7 @@ namespace ObdeLia
 				Array.Resize(ref dst.list,count);
 				Array.Resize(ref dst.sub_list,count);
 				for(int i = 0;i < count;i++) {
-					dst.list[i] = new PrilavelObjPara(list[i].name,list[i].format,list[i].size,list[i].value);
+					dst.list[i] = new DshObjPara(list[i].name,list[i].format,list[i].size,list[i].value);
 					if(sub_list[i] != null) {
 						dst.sub_list[i] = new PrilavelObjSubPara();
 						sub_list[i].copy(ref dst.sub_list[i]);

@@ -4,12 +4,11 @@ using System.Runtime.ConstrainedExecution;
 using System.Security.Permissions;
 using Microsoft.Win32.SafeHandles;
 
-using PrilavelLib;
 
 namespace ObdeLia
 {
 	///	<summary> Recipe management class. </SUMMARY>
-	public class PrilavelRecipe : IDisposable
+	public class DshRecipe : IDisposable
 	{
 		public int		eqid = 0;
 		public string	rcpid = "";
@@ -18,18 +17,18 @@ namespace ObdeLia
 		public string	name = "";
 
 		public int		attr_count = 0;
-		public PrilavelObjPara[]	attr_list;
+		public DshObjPara[]	attr_list;
 
 		public string	rcpbody = "";
 		public int		updt_flag = 0;
 
 		private bool			disposed = false;
 
-		public PrilavelRecipe() { new_up(); }
-		public PrilavelRecipe(string rcpid) { this.rcpid = rcpid; new_up(); }
-		public PrilavelRecipe(int eqid) { this.eqid = eqid; new_up(); }
-		public PrilavelRecipe(int eqid, string rcpid) { this.eqid = eqid; this.rcpid = rcpid; new_up(); }
-		~PrilavelRecipe() { Dispose(); PrilavelDebug.OutLogN(0x3D,-1); }
+		public DshRecipe() { new_up(); }
+		public DshRecipe(string rcpid) { this.rcpid = rcpid; new_up(); }
+		public DshRecipe(int eqid) { this.eqid = eqid; new_up(); }
+		public DshRecipe(int eqid, string rcpid) { this.eqid = eqid; this.rcpid = rcpid; new_up(); }
+		~DshRecipe() { Dispose(); PrilavelDebug.OutLogN(0x3D,-1); }
 		public void	Dispose() {
 			if(!disposed) {
 				for(int i = 0;i < attr_count;i++) {
@@ -84,7 +83,7 @@ namespace ObdeLia
 			if(prepare_set(ref info) < 0) return -1;
 			// The info structure is freed whatever the library returns.
 			r = prilavel_api.GemSetRcpInfo(eqid,ref info);
-			prilavel_lib.PrilavelFreeTRCP_INFO(ref info);
+			dsh_lib.DshFreeTRCP_INFO(ref info);
 			return r;
 		}
 		/// <summary>
@@ -93,9 +92,9 @@ namespace ObdeLia
 		/// </summary>
 		public int prepare_set(ref TRCP_INFO info) {
 			int r = 0;
-			prilavel_lib.PrilavelInitRcpInfo(ref info,rcpid,rcpbody,attr_count);
+			dsh_lib.DshInitRcpInfo(ref info,rcpid,rcpbody,attr_count);
 			for(int i = 0;i < attr_count;i++) {
-				r = prilavel_lib.PrilavelPutRcpPara(ref info,attr_list[i].name,attr_list[i].format,attr_list[i].size,attr_list[i].value);
+				r = dsh_lib.DshPutRcpPara(ref info,attr_list[i].name,attr_list[i].format,attr_list[i].size,attr_list[i].value);
 				if(r < 0) { r = -7; break; }
 			}
 			return r;
@@ -103,12 +102,12 @@ namespace ObdeLia
 		public void set_rcpbody(string body) { rcpbody = body; }
 		public void add_attr(string name, int format, int size, IntPtr value) {
 			Array.Resize(ref attr_list,attr_count + 1);
-			attr_list[attr_count++] = new PrilavelObjPara(name,format,size,value);
+			attr_list[attr_count++] = new DshObjPara(name,format,size,value);
 		}
 		public void add_attr(string name, string value) {
 			if(value == null) value = "";
 			IntPtr tmp = Marshal.StringToCoTaskMemAnsi(value);
-			add_attr(name,PrilavelLib.PRILAVEL_FMT_TEXT,value.Length,tmp);
+			add_attr(name,DshLib.PRILAVEL_FMT_TEXT,value.Length,tmp);
 			Marshal.FreeCoTaskMem(tmp);
 		}
 		public int get() { return get_info(rcpid); }
@@ -131,7 +130,7 @@ namespace ObdeLia
 				if(c > 0) {
 					// This array is replaced at once by add_attr, which resizes it from
 					// attr_count, which init left at 0.
-					attr_list = new PrilavelObjPara[c];
+					attr_list = new DshObjPara[c];
 					IntPtr[]	plist = new IntPtr[c];
 					Marshal.Copy(info.para_list,plist,0,c);
 					for(int i = 0;i < c;i++) {
@@ -139,7 +138,7 @@ namespace ObdeLia
 						add_attr(Marshal.PtrToStringAnsi(para.rcpparnm),para.par_fmt,para.par_size,para.rcpparval);
 					}
 				}
-				prilavel_lib.PrilavelFreeTRCP_INFO(ref info);
+				dsh_lib.DshFreeTRCP_INFO(ref info);
 				valid = true;
 			}
 			else valid = false;
@@ -154,7 +153,7 @@ namespace ObdeLia
 			name    = attr_list[index].name;
 			format  = attr_list[index].format;
 			size    = attr_list[index].size;
-			value   = PrilavelLib.PtrToFormatData(attr_list[index].value,format,size);
+			value   = DshLib.PtrToFormatData(attr_list[index].value,format,size);
 			return 0;
 		}
 		public int delete() { return delete(rcpid); }
@@ -173,7 +172,7 @@ namespace ObdeLia
 			}
 			return rc;
 		}
-		public void copy(ref PrilavelRecipe dst) {
+		public void copy(ref DshRecipe dst) {
 			dst.free();
 			dst.eqid = eqid;
 			dst.rcpid = rcpid;
@@ -193,12 +192,12 @@ namespace ObdeLia
 			return rn;
 		}
 
-		public int decode(ref PrilavelMessage smsg) {
+		public int decode(ref DshMessage smsg) {
 			updt_flag = 0;
 			free();
 			TRCP_INFO info = new TRCP_INFO();
 			// updt_flag is reset first, so it reads 0 after a failed decode.
-			int r = prilavel_lib.PrilavelDecodeS15F13(ref smsg,ref info,ref updt_flag);
+			int r = dsh_lib.DshDecodeS15F13(ref smsg,ref info,ref updt_flag);
 			if(r < 0) return -1;
 			// A missing recipe spec becomes an empty id instead of a null string.
 			if(info.rcpspec == IntPtr.Zero) set_id(""); else set_id(Marshal.PtrToStringAnsi(info.rcpspec));
@@ -212,7 +211,7 @@ namespace ObdeLia
 					add_attr(Marshal.PtrToStringAnsi(para.rcpparnm),para.par_fmt,para.par_size,para.rcpparval);
 				}
 			}
-			prilavel_lib.PrilavelFreeTRCP_INFO(ref info);
+			dsh_lib.DshFreeTRCP_INFO(ref info);
 			return 0;
 		}
 	} // public class PrilavelRecipe

@@ -4,21 +4,20 @@ using System.Runtime.ConstrainedExecution;
 using System.Security.Permissions;
 using Microsoft.Win32.SafeHandles;
 
-using PrilavelLib;
 
 namespace ObdeLia
 {
 	///	<summary> Recipe Name Action class. </SUMMARY>
-	public class PrilavelRecipeNameAction : IDisposable
+	public class DshRecipeNameAction : IDisposable
 	{
 		public string	rcpid;
 		public int		cmd;
 
 		private bool			disposed = false;
 
-		public PrilavelRecipeNameAction() { new_up(); }
-		public PrilavelRecipeNameAction(string rcpid, int cmd) { this.rcpid = rcpid; this.cmd = cmd; new_up(); }
-		~PrilavelRecipeNameAction() { Dispose(); PrilavelDebug.OutLogN(0x3E,-1); }
+		public DshRecipeNameAction() { new_up(); }
+		public DshRecipeNameAction(string rcpid, int cmd) { this.rcpid = rcpid; this.cmd = cmd; new_up(); }
+		~DshRecipeNameAction() { Dispose(); PrilavelDebug.OutLogN(0x3E,-1); }
 		public void	Dispose() {
 			if(!disposed) {
 				GC.SuppressFinalize(this);
@@ -33,13 +32,13 @@ namespace ObdeLia
 		/// <summary>
 		/// Returns -1 on decode failure, leaving rcpid and cmd as they were.
 		/// </summary>
-		public int decode(ref PrilavelMessage smsg) {
+		public int decode(ref DshMessage smsg) {
 			TRCP_ACT_INFO info = new TRCP_ACT_INFO();
-			int r = prilavel_lib.PrilavelDecodeS15F3(ref smsg,ref info);
+			int r = dsh_lib.DshDecodeS15F3(ref smsg,ref info);
 			if(r < 0) return -1;
 			rcpid = Marshal.PtrToStringAnsi(info.rmnsspec);
 			cmd = info.rmnscmd;
-			prilavel_lib.PrilavelFreeTRCP_ACT_INFO(ref info);
+			dsh_lib.DshFreeTRCP_ACT_INFO(ref info);
 			return 0;
 		}
 	} // public class PrilavelRecipeNameAction

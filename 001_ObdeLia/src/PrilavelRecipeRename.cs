@@ -4,7 +4,6 @@ using System.Runtime.ConstrainedExecution;
 using System.Security.Permissions;
 using Microsoft.Win32.SafeHandles;
 
-using PrilavelLib;
 
 namespace ObdeLia
 {
@@ -48,15 +47,15 @@ namespace ObdeLia
 		/// Decodes a rename request into rcpid and new_rcpid, returning -1 and leaving both
 		/// unchanged when decoding fails.
 		/// </summary>
-		public int decode(ref PrilavelMessage smsg) {
+		public int decode(ref DshMessage smsg) {
 			TRCP_RENAME_INFO info = new TRCP_RENAME_INFO();
-			int r = prilavel_lib.PrilavelDecodeS15F5(ref smsg,ref info);
+			int r = dsh_lib.DshDecodeS15F5(ref smsg,ref info);
 			if(r < 0) return -1;
 			rcpid		= Marshal.PtrToStringAnsi(info.rmnsspec);
 			new_rcpid	= Marshal.PtrToStringAnsi(info.rmnewns);
 			// The unmanaged info is freed only after both strings have been copied into managed
 			// memory.
-			prilavel_lib.PrilavelFreeTRCP_RENAME_INFO(ref info);
+			dsh_lib.DshFreeTRCP_RENAME_INFO(ref info);
 			return 0;
 		}
 	} // public class PrilavelRecipeRename

@@ -4,21 +4,20 @@ using System.Runtime.ConstrainedExecution;
 using System.Security.Permissions;
 using Microsoft.Win32.SafeHandles;
 
-using PrilavelLib;
 
 namespace ObdeLia
 {
 	///	<summary> Recipe Retrieve class </SUMMARY>
-	public class PrilavelRecipeRetrieve : IDisposable
+	public class DshRecipeRetrieve : IDisposable
 	{
 		public string	rcpid;
 		public int		seccode;
 
 		private bool	disposed = false;
 
-		public PrilavelRecipeRetrieve() { new_up(); }
-		public PrilavelRecipeRetrieve(string rcpid, int seccode) { this.rcpid = rcpid; this.seccode = seccode; new_up(); }
-		~PrilavelRecipeRetrieve() { Dispose(); PrilavelDebug.OutLogN(0x40,-1); }
+		public DshRecipeRetrieve() { new_up(); }
+		public DshRecipeRetrieve(string rcpid, int seccode) { this.rcpid = rcpid; this.seccode = seccode; new_up(); }
+		~DshRecipeRetrieve() { Dispose(); PrilavelDebug.OutLogN(0x40,-1); }
 		public void	Dispose() {
 			if(!disposed) {
 				GC.SuppressFinalize(this);
@@ -34,14 +33,14 @@ namespace ObdeLia
 		/// Decodes a retrieve request into rcpid and seccode; on failure -1 is returned and the
 		/// fields are untouched.
 		/// </summary>
-		public int decode(ref PrilavelMessage smsg) {
+		public int decode(ref DshMessage smsg) {
 			TRCP_RETRIEVE_INFO info = new TRCP_RETRIEVE_INFO();
-			int r = prilavel_lib.PrilavelDecodeS15F17(ref smsg,ref info);
+			int r = dsh_lib.DshDecodeS15F17(ref smsg,ref info);
 			if(r < 0) return -1;
 			rcpid = Marshal.PtrToStringAnsi(info.rcpspec);
 			seccode = info.seccode;
 			// The strings are copied out before this free, so rcpid stays valid afterwards.
-			prilavel_lib.PrilavelFreeTRCP_RETRIEVE_INFO(ref info);
+			dsh_lib.DshFreeTRCP_RETRIEVE_INFO(ref info);
 			return 0;
 		}
 	} // public class PrilavelRecipeRetrieve

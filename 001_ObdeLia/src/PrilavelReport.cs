@@ -4,12 +4,11 @@ using System.Runtime.ConstrainedExecution;
 using System.Security.Permissions;
 using Microsoft.Win32.SafeHandles;
 
-using PrilavelLib;
 
 namespace ObdeLia
 {
 	///	<summary> Report management class. </SUMMARY>
-	public class PrilavelReport : IDisposable
+	public class DshReport : IDisposable
 	{
 		public int		eqid = 0;
 		public uint		rpid = 0;
@@ -20,14 +19,14 @@ namespace ObdeLia
 		public bool		valid = false;
 
 		private bool disposed = false;
-		public PrilavelReport() { new_up(); }
+		public DshReport() { new_up(); }
 		/// <summary>
 		/// The constructor queries the library immediately; check valid afterwards because a failed
 		/// lookup is not reported any other way.
 		/// </summary>
-		public PrilavelReport(uint rpid) { init_info(rpid); new_up(); }
-		public PrilavelReport(int eqid, uint rpid) { this.eqid = eqid; init_info(rpid); new_up(); }
-		~PrilavelReport() { Dispose(); PrilavelDebug.OutLogN(0x41,-1); }
+		public DshReport(uint rpid) { init_info(rpid); new_up(); }
+		public DshReport(int eqid, uint rpid) { this.eqid = eqid; init_info(rpid); new_up(); }
+		~DshReport() { Dispose(); PrilavelDebug.OutLogN(0x41,-1); }
 		public void Dispose() {
 			if(!disposed) {
 				clear();
@@ -65,7 +64,7 @@ namespace ObdeLia
 						vname_list[i] = Marshal.PtrToStringAnsi(t2[i]);
 					}
 				}
-				prilavel_lib.PrilavelFreeTRP_INFO(ref info);
+				dsh_lib.DshFreeTRP_INFO(ref info);
 				valid = true;
 			}
 			else valid = false;
@@ -82,10 +81,10 @@ namespace ObdeLia
 			rinfo.vid_list = new uint[v_count];
 			rinfo.vid_count = v_count;
 			for(int i = 0;i < v_count;i++) {
-				PrilavelV	vinfo = new PrilavelV(eqid,vid_list[i]);
+				DshV	vinfo = new DshV(eqid,vid_list[i]);
 				rinfo.vid_list[i] = vinfo.id;
 				int r2idx = rinfo.add_v_value(vinfo.format,vinfo.size,vinfo.value);
-				if(vinfo.format == PrilavelLib.PRILAVEL_FMT_LIST) {
+				if(vinfo.format == DshLib.PRILAVEL_FMT_LIST) {
 					if(vinfo.size > 0) {
 						// A list variable with elements is expanded recursively into the value
 						// just added, and a failure there ends the whole read with -1.
@@ -105,16 +104,16 @@ namespace ObdeLia
 		/// The element count is read from the first int at nominal; nested lists recurse, and the
 		/// first failure stops the loop.
 		/// </summary>
-		public static int setup_v_L_list(int eqid, ref PrilavelV vinfo, ref PrilavelV_Value v) {
+		public static int setup_v_L_list(int eqid, ref DshV vinfo, ref PrilavelV_Value v) {
 			int ret = 0;
 			int[] t = new int[2];
 			Marshal.Copy(vinfo.nominal,t,0,1);
 			int count2 = t[0];
 			v.resize_v_L_list(count2);
 			for(int i = 0;i < count2;i++) {
-				PrilavelV	vinfo2 = new PrilavelV(eqid,vinfo.list_vid_list[i]);
+				DshV	vinfo2 = new DshV(eqid,vinfo.list_vid_list[i]);
 				v.v_L_list.list[i] = new PrilavelV_Value(vinfo2.id,vinfo2.format,vinfo2.size,vinfo2.value);
-				if(vinfo2.format == PrilavelLib.PRILAVEL_FMT_LIST) {
+				if(vinfo2.format == DshLib.PRILAVEL_FMT_LIST) {
 					if(vinfo2.size > 0) {
 						ret = setup_v_L_list(eqid,ref vinfo2,ref v.v_L_list.list[i]);
 						vinfo2.Dispose();

@@ -98,16 +98,16 @@ namespace ObdeLia
         public void set_rpid(uint rpid) {
             clear();
             this.rpid = rpid;
-            PrilavelReport drp = new PrilavelReport(eqid, rpid);
+            DshReport drp = new DshReport(eqid, rpid);
             vid_count = drp.v_count;
             if (vid_count > 0) {
                 vid_list = new uint [vid_count];
                 for (int i = 0; i < vid_count; i++) {
                     vid_list[i] = drp.vid_list[i];
-                    PrilavelV dv = new PrilavelV(vid_list[i]);
+                    DshV dv = new DshV(vid_list[i]);
                     int vcount = add_v_value(dv.format, dv.size, dv.value);
                     if ((dv.format == 0) && (dv.size > 0)) {
-                        int ret = PrilavelReport.setup_v_L_list(eqid, ref dv, ref v_list[vcount]);
+                        int ret = DshReport.setup_v_L_list(eqid, ref dv, ref v_list[vcount]);
                         // A failed nested load returns here, leaving dv and drp undisposed and
                         // v_list only partly filled.
                         if (ret < 0) return;

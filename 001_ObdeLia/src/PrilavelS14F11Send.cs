@@ -4,7 +4,6 @@ using System.Runtime.ConstrainedExecution;
 using System.Security.Permissions;
 using Microsoft.Win32.SafeHandles;
 
-using PrilavelLib;
 
 namespace ObdeLia
 {
@@ -79,7 +78,7 @@ namespace ObdeLia
 			IntPtr		tmp = Marshal.AllocCoTaskMem(Marshal.SizeOf(tsave));
 			Marshal.StructureToPtr(tsave,tmp,false);
 			int rc = prilavel_api.GemSendS14F11(eqid,ref info,tsave.erptr,cback_s14f11,tmp);
-			prilavel_lib.PrilavelFreeTOBJ_INFO(ref info);
+			dsh_lib.DshFreeTOBJ_INFO(ref info);
 			// On send failure the callback never runs, so both blocks are released here; on
 			// success the callback owns them.
 			if(rc < 0) {
@@ -101,7 +100,7 @@ namespace ObdeLia
 			}
 			para.callback(eqid, end_status, ref para.rsp_info, para.upara);
 			// The library-owned error data is freed only when the end status is exactly 0.
-			if(end_status == 0) prilavel_lib.PrilavelFreeTOBJ_S14_ERR_INFO(ref einfo);
+			if(end_status == 0) dsh_lib.DshFreeTOBJ_S14_ERR_INFO(ref einfo);
 			// Both blocks allocated in send_S14F11 are released here, after the user callback
 			// returns.
 			Marshal.FreeCoTaskMem(para.erptr);
@@ -121,13 +120,13 @@ namespace ObdeLia
 			if(cj_class.prepare_set(ref pinfo) < 0) return -1;
 			TOBJ_S14_ERR_INFO	info = new TOBJ_S14_ERR_INFO();
 			int rc = prilavel_api.GemSendS14F11(eqid,ref pinfo,ref info,null,0);
-			prilavel_lib.PrilavelFreeTOBJ_INFO(ref pinfo);
+			dsh_lib.DshFreeTOBJ_INFO(ref pinfo);
 			if(rc == 0) {
 				rsp_info.init_set("",info.objack);
 				rsp_info.cj_class.setup_attr_list(info.attr_list,info.attr_count);
 				rsp_info.count = info.err_count;
 				PrilavelObjError.copy_err_list(info.err_list,ref rsp_info.list,info.err_count);
-				prilavel_lib.PrilavelFreeTOBJ_S14_ERR_INFO(ref info);
+				dsh_lib.DshFreeTOBJ_S14_ERR_INFO(ref info);
 			}
 			return rc;
 		}

@@ -246,7 +246,7 @@ namespace ObdeLia
 
 				// The native copy of the job info is freed right after every send, so pinfo must
 				// be prepared again before the next send.
-				prilavel_lib.PrilavelFreeTOBJ_INFO(ref info);
+				dsh_lib.DshFreeTOBJ_INFO(ref info);
 
 			}
 			finally
@@ -311,7 +311,7 @@ namespace ObdeLia
 
 			// The native reply data is released only when end_status is exactly 0, and only after
 			// the user callback has read rsp_info.
-			if ( end_status == 0 ) prilavel_lib.PrilavelFreeTOBJ_S14_ERR_INFO( ref einfo );
+			if ( end_status == 0 ) dsh_lib.DshFreeTOBJ_S14_ERR_INFO( ref einfo );
 
 			// Both blocks are freed after every callback, so each save_in pointer serves one reply
 			// only.
@@ -357,7 +357,7 @@ namespace ObdeLia
 			// is written into info_err.
 			int rtn = prilavel_api.GemSendS14F9(eqid, ref pinfo , ref info_err , null , 0 );
 
-			prilavel_lib.PrilavelFreeTOBJ_INFO(ref pinfo);
+			dsh_lib.DshFreeTOBJ_INFO(ref pinfo);
 
 			// Only a return of exactly 0 fills rsp_info. objspec is set to an empty string in this
 			// path.
@@ -368,7 +368,7 @@ namespace ObdeLia
 				rsp_info.count = info_err.err_count;
 
 				PrilavelObjError.copy_err_list( info_err.err_list , ref rsp_info.list , info_err.err_count );
-				prilavel_lib.PrilavelFreeTOBJ_S14_ERR_INFO(ref info_err);
+				dsh_lib.DshFreeTOBJ_S14_ERR_INFO(ref info_err);
 			}
 			return rtn;
 		}

@@ -12,7 +12,7 @@ namespace ObdeLia
 	public class PrilavelS15F13Send : IDisposable
 	{
 		/*! 레시피 정보에 대한 값 */
-        public PrilavelRecipe rcp_class;
+        public DshRecipe rcp_class;
 		/*! 명령을 수행할 설비 식별명 */
         public int eqid = 0;
 		/*! 레시피 등록 구분 플래그 */
@@ -71,11 +71,11 @@ namespace ObdeLia
 		 * \brief 파라메터 생성자 
 		 * \param update_flag I_TMP(등록) S_ACT(활성화) C_CRT || I_TMP_ S_ _ C_CRT  
 		 */
-        public PrilavelS15F13Send( int update_flag , ref PrilavelRecipe rclass )
+        public PrilavelS15F13Send( int update_flag , ref DshRecipe rclass )
         {
             // update_flag is passed to GemSendS15F13 as given, without any check here.
             this.update_flag = update_flag;
-            rcp_class = new PrilavelRecipe();
+            rcp_class = new DshRecipe();
             rclass.copy( ref rcp_class );
 
             new_up( );
@@ -94,12 +94,12 @@ namespace ObdeLia
 		/*!
 		 * \brief 각 항목별 생성자 
 		 */
-        public PrilavelS15F13Send( int eqid , int update_flag , ref PrilavelRecipe rclass )
+        public PrilavelS15F13Send( int eqid , int update_flag , ref DshRecipe rclass )
         {
             this.eqid = eqid;
             this.update_flag = update_flag;
 
-            rcp_class = new PrilavelRecipe(); 
+            rcp_class = new DshRecipe(); 
             rclass.copy( ref rcp_class );
 
             new_up( );
@@ -116,10 +116,10 @@ namespace ObdeLia
 		/*!
 		 * \brief 전송 정보를 설정하는 루틴 
 		 */
-        public void set_recipe( ref PrilavelRecipe rclass )
+        public void set_recipe( ref DshRecipe rclass )
         {
             if ( rcp_class == null ) 
-                rcp_class = new PrilavelRecipe(); 
+                rcp_class = new DshRecipe(); 
             rclass.copy( ref rcp_class );
         }
         #endregion
@@ -178,7 +178,7 @@ namespace ObdeLia
 
 			// The native recipe copy is freed after every send, so prepare_set must run again
 			// before the next one.
-			prilavel_lib.PrilavelFreeTRCP_INFO(ref pinfo);
+			dsh_lib.DshFreeTRCP_INFO(ref pinfo);
 
 			// rtn이 -1인경우 할당된 메모리를 해제해준다.
 			if ( rtn < 0 ) 
@@ -221,7 +221,7 @@ namespace ObdeLia
 
 				PrilavelObjError.copy_err_list( einfo.err_list , ref save.rsp_info.list , einfo.err_count );
 
-				prilavel_lib.PrilavelFreeTRCP_ERR_INFO(ref einfo);
+				dsh_lib.DshFreeTRCP_ERR_INFO(ref einfo);
 			}
 
 			// The user callback runs even on a negative end_status, with rsp_info left empty.
@@ -252,7 +252,7 @@ namespace ObdeLia
 			rtn = prilavel_api.GemSendS15F13(eqid, ref pinfo, update_flag , 
 				ref info_err , null , IntPtr.Zero );
 
-			prilavel_lib.PrilavelFreeTRCP_INFO(ref pinfo);
+			dsh_lib.DshFreeTRCP_INFO(ref pinfo);
 
 			// Any non-negative return fills rsp_info and frees the native error info.
 			if ( rtn >= 0 )
@@ -260,7 +260,7 @@ namespace ObdeLia
 				rsp_info.rmack = info_err.rmack;
                 rsp_info.set_count( info_err.err_count );
 				PrilavelObjError.copy_err_list( info_err.err_list , ref rsp_info.list , info_err.err_count );
-				prilavel_lib.PrilavelFreeTRCP_ERR_INFO(ref info_err);
+				dsh_lib.DshFreeTRCP_ERR_INFO(ref info_err);
 			}
 
 			return rtn;

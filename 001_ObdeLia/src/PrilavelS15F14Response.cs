@@ -81,7 +81,7 @@ namespace ObdeLia
     public class PrilavelS15F14Response : System.IDisposable
     {
         public int eqid;    /* PrilavelDevice class's list index number */
-        private PrilavelMessage prmsg = new PrilavelMessage(); /* send item */
+        private DshMessage prmsg = new DshMessage(); /* send item */
         private byte[] text_ptr = new byte[1024];
         private bool disposed = false;
 
@@ -155,7 +155,7 @@ namespace ObdeLia
         public int response(UINT trid, ref RecipeResponse rsp_class)
         {
             /* Request message setting */
-            prilavel_lib.PrilavelSetupMsgForSend(
+            dsh_lib.DshSetupMsgForSend(
                 ref this.prmsg, 15, 14, 0,
                 this.text_ptr, 1024);
 
@@ -164,7 +164,7 @@ namespace ObdeLia
 
             // rsp_class.count sets how many error entries the structure holds; the loop below must
             // add exactly that many.
-            prilavel_lib.PrilavelInitTRCP_ERR_INFO(
+            dsh_lib.DshInitTRCP_ERR_INFO(
                 ref trcp_err_info,
                 (int)rsp_class.rmack, rsp_class.count);
             int Nouse;
@@ -172,25 +172,25 @@ namespace ObdeLia
             // indexing throws.
             for (Nouse = 0; Nouse < rsp_class.count; Nouse++)
             {
-                prilavel_lib.PrilavelPutTRCP_ERR_INFO(
+                dsh_lib.DshPutTRCP_ERR_INFO(
                     ref trcp_err_info,
                     (int)rsp_class.list[Nouse].errcode,
                     (string)(rsp_class.list[Nouse].errtext));
             }
              
             /* Request message making (S15F14 message) */
-            prilavel_lib.PrilavelMakeS15F13Response(
+            dsh_lib.DshMakeS15F13Response(
                 ref trcp_err_info, ref this.prmsg, this.text_ptr, 1024);
 
             /* S15F14 send (from device to EqInterface) */
-            int rtn = prilavel_lib.PrilavelResponseSxFy(
+            int rtn = dsh_lib.DshResponseSxFy(
                 this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
 
             /** S15F14送信完了待ち **/
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 
             /* Data dispose */
-            prilavel_lib.PrilavelFreeTRCP_ERR_INFO(ref trcp_err_info);
+            dsh_lib.DshFreeTRCP_ERR_INFO(ref trcp_err_info);
 
             // The wait and the free above run even when rtn reports a failure, so the structure is
             // always released.

@@ -213,7 +213,7 @@ namespace ObdeLia
 		/// </summary>
 		public static void setup_rsp_info(ref RecipeSectionResponse rsp_info, ref TRCP_S15F18_INFO info)
 		{
-			rsp_info.RecipeBody = Marshal.PtrToStringAnsi(info.rcpbody);
+			rsp_info.rcpbody = Marshal.PtrToStringAnsi(info.rcpbody);
 			// The body string is read a second time for set_init_info, alongside q_count and
 			// rmack.
 			rsp_info.set_init_info(info.q_count, Marshal.PtrToStringAnsi(info.rcpbody), info.rmack);
@@ -293,7 +293,7 @@ namespace ObdeLia
 			}
 
 			// Releases the native reply after every field has been copied into managed strings.
-			prilavel_lib.PrilavelFreeTRCP_S15F18_INFO(ref info);
+			dsh_lib.DshFreeTRCP_S15F18_INFO(ref info);
 		}
 	}
 }

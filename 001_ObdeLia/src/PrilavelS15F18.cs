@@ -6,14 +6,14 @@ namespace ObdeLia{
 /// number of filled entries.
 /// </summary>
 public class RecipeSection: IDisposable {
-    public PrilavelObjPara[] attr_list;
-    public string SectionName = "";
+    public DshObjPara[] attr_list;
+    public string secnm = "";
     public int attr_count = 0;
 
     private bool disposed = false;
     public RecipeSection() {new_up();}
     public RecipeSection(string rcpsecnm)
-        {SectionName = rcpsecnm; new_up();}
+        {secnm = rcpsecnm; new_up();}
     ~RecipeSection() {Dispose();PrilavelDebug.OutLogN(60, -1);}
     public void Dispose() {
         if(!disposed) {
@@ -47,7 +47,7 @@ public class RecipeSection: IDisposable {
     }
     public void add_attr(string name, int fmt, int size, IntPtr value) {
         Array.Resize(ref attr_list, attr_count+1);
-        attr_list[attr_count++] = new PrilavelObjPara(name, fmt, size,
+        attr_list[attr_count++] = new DshObjPara(name, fmt, size,
             value);
     }
 }
@@ -61,8 +61,8 @@ public class RecipeSectionResponse : IDisposable {
     public int q_count;
     public int s_count = 0;
     public int r_count;
-    public RecipeSection MainSection;
-    public string RecipeBody;
+    public RecipeSection m_secnm;
+    public string rcpbody;
     public RecipeSection[] secnm_list;
     public int err_count = 0;
     public PrilavelObjError[] err_list;
@@ -73,8 +73,8 @@ public class RecipeSectionResponse : IDisposable {
     ~RecipeSectionResponse() {Dispose();PrilavelDebug.OutLogN(59, -1);}
     public void Dispose() {
         if(!disposed) {
-            // MainSection exists only after set_m_secnm has been called, so it is null-checked.
-            if(MainSection != null) MainSection.Dispose();
+            // m_secnm exists only after set_m_secnm has been called, so it is null-checked.
+            if(m_secnm != null) m_secnm.Dispose();
             int i;
 
             // Only s_count entries are disposed; secnm_list is resized together with s_count in
@@ -94,16 +94,16 @@ public class RecipeSectionResponse : IDisposable {
 
     public void clear() {
         int i;
-        if(MainSection != null) MainSection.clear();
+        if(m_secnm != null) m_secnm.clear();
         for(i = 0; i < s_count; i++)
             secnm_list[i].clear();
-        // MainSection is cleared but kept, so set_m_secnm must be called again before r_count lets
+        // m_secnm is cleared but kept, so set_m_secnm must be called again before r_count lets
         // attributes be added.
         q_count = 0; r_count = 0; s_count = 0;
         Array.Resize(ref secnm_list, 0);
         err_count = 0;
         Array.Resize(ref err_list, 0);
-        RecipeBody = ""; rmack = 0;
+        rcpbody = ""; rmack = 0;
     }
     /// <summary>
     /// q_count outside 1..3 returns -1 and changes nothing; the accepted value goes into q_countx,
@@ -112,20 +112,20 @@ public class RecipeSectionResponse : IDisposable {
     public int set_init_info(int q_count, string rcpbody, int rmack) {
         if(q_count < 1 || q_count > 3) return -1;
         q_countx = q_count;
-        this.RecipeBody = rcpbody;
+        this.rcpbody = rcpbody;
         this.rmack = rmack;
         return 0;
     }
     public void set_m_secnm(string secname) {
         r_count = 1;
-        MainSection = new RecipeSection(secname);
+        m_secnm = new RecipeSection(secname);
     }
     public int add_m_secnm_attr(string name, int fmt, int size, IntPtr value) {
-        // Rejects attributes until set_m_secnm has created MainSection (r_count becomes 1).
+        // Rejects attributes until set_m_secnm has created m_secnm (r_count becomes 1).
         if(r_count == 0) return -1;
         // The main section takes at most two attributes; a third call returns -1.
-        if(MainSection.attr_count >= 2) return -1;
-        MainSection.add_attr(name, fmt,size, value);
+        if(m_secnm.attr_count >= 2) return -1;
+        m_secnm.add_attr(name, fmt,size, value);
         return 0;
     }
     public void add_secnm(string secname) {

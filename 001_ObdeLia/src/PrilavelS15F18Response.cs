@@ -85,7 +85,7 @@ namespace ObdeLia
         /// </summary>
         private int i;		/* sequence cordinate(1) */
         private int j;		/* sequence cordinate(2) */
-        private PrilavelMessage prmsg = new PrilavelMessage(); /* send item */
+        private DshMessage prmsg = new DshMessage(); /* send item */
         private byte[] text_ptr = new byte[4096];
         private bool disposed = false;
         /** Constructor **/
@@ -138,7 +138,7 @@ namespace ObdeLia
         public int response(UINT trid, ref RecipeSectionResponse rsp_class)
         {
             /* Request message setting */
-            prilavel_lib.PrilavelSetupMsgForSend(
+            dsh_lib.DshSetupMsgForSend(
                 ref this.prmsg, 15, 18, 0,
                 this.text_ptr, 4096);
 
@@ -147,66 +147,66 @@ namespace ObdeLia
 
             // The counts given here size the structure; the Put calls below have to match them in
             // number.
-            prilavel_lib.PrilavelInitTRCP_S15F18_INFO(ref trcp_info,
+            dsh_lib.DshInitTRCP_S15F18_INFO(ref trcp_info,
                 (int)rsp_class.q_count,(int)rsp_class.r_count,
-                (string)rsp_class.RecipeBody,(int)rsp_class.s_count,
+                (string)rsp_class.rcpbody,(int)rsp_class.s_count,
                 (int)rsp_class.rmack,(int)rsp_class.err_count);
-            // The main section is added only when r_count is above zero; with zero, MainSection is
+            // The main section is added only when r_count is above zero; with zero, m_secnm is
             // never read.
             if (rsp_class.r_count > 0)
             {
-            prilavel_lib.PrilavelPutTRCP_S15F18_M_SECNM_INFO(
-                ref trcp_info,(string)rsp_class.MainSection.secnm,
-                (int)rsp_class.MainSection.attr_count);
-            // The attribute loop reads MainSection.attr_count, which is the same value passed to
+            dsh_lib.DshPutTRCP_S15F18_M_SECNM_INFO(
+                ref trcp_info,(string)rsp_class.m_secnm.secnm,
+                (int)rsp_class.m_secnm.attr_count);
+            // The attribute loop reads m_secnm.attr_count, which is the same value passed to
             // the section call just above.
-            for (j = 0; j < rsp_class.MainSection.attr_count; j++)
+            for (j = 0; j < rsp_class.m_secnm.attr_count; j++)
             {
-                prilavel_lib.PrilavelPutTRCP_M_SECNM_ATTR(
-                    ref trcp_info, (string)rsp_class.MainSection.attr_list[j].name,
-                    (STATUS)rsp_class.MainSection.attr_list[j].format,
-                    (int)rsp_class.MainSection.attr_list[j].size,
-                    (int)rsp_class.MainSection.attr_list[j].value);
+                dsh_lib.DshPutTRCP_M_SECNM_ATTR(
+                    ref trcp_info, (string)rsp_class.m_secnm.attr_list[j].name,
+                    (STATUS)rsp_class.m_secnm.attr_list[j].format,
+                    (int)rsp_class.m_secnm.attr_list[j].size,
+                    rsp_class.m_secnm.attr_list[j].value);
             }
             }
             // Each section gets its own attributes right after it, and the section index i is
             // passed so each attribute lands under the right section.
             for (i = 0; i < rsp_class.s_count; i++)
             {
-                prilavel_lib.PrilavelPutTRCP_S15F18_SECNM_INFO(
+                dsh_lib.DshPutTRCP_S15F18_SECNM_INFO(
                     ref trcp_info,
                     (string)rsp_class.secnm_list[i].secnm,
                     (int)rsp_class.secnm_list[i].attr_count);
                 for (j = 0; j < rsp_class.secnm_list[i].attr_count; j++)
                 {
-                    prilavel_lib.PrilavelPutTRCP_SECNM_ATTR(
+                    dsh_lib.DshPutTRCP_SECNM_ATTR(
                         ref trcp_info, i, (string)rsp_class.secnm_list[i].attr_list[j].name,
                         (STATUS)rsp_class.secnm_list[i].attr_list[j].format,
                         (int)rsp_class.secnm_list[i].attr_list[j].size,
-                        (int)rsp_class.secnm_list[i].attr_list[j].value);
+                        rsp_class.secnm_list[i].attr_list[j].value);
                 }
             }
             // This loop is bounded by trcp_info.err_count, read back from the structure, not by
             // rsp_class.err_count; err_list must still hold that many entries.
             for (i = 0; i < trcp_info.err_count; i++)
             {
-                prilavel_lib.PrilavelPutTRCP_S15F18_ERR(
+                dsh_lib.DshPutTRCP_S15F18_ERR(
                     ref trcp_info,
                     (int)rsp_class.err_list[i].errcode, (string)rsp_class.err_list[i].errtext);
             }
 
             /* Request message making (S15F18 message) */
-            prilavel_lib.PrilavelMakeS15F17Response(ref trcp_info, ref this.prmsg, this.text_ptr, 4096);
+            dsh_lib.DshMakeS15F17Response(ref trcp_info, ref this.prmsg, this.text_ptr, 4096);
 
             /* S15F18 send (from device to EqInterface) */
-            int rtn = prilavel_lib.PrilavelResponseSxFy(
+            int rtn = dsh_lib.DshResponseSxFy(
                 this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
 
             /** S15F18送信完了待ち **/
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 
             /* Data dispose */
-            prilavel_lib.PrilavelFreeTRCP_S15F18_INFO(ref trcp_info);
+            dsh_lib.DshFreeTRCP_S15F18_INFO(ref trcp_info);
 
             // The structure is freed before this returns, whatever status rtn holds.
             return rtn;

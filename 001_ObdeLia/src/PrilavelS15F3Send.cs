@@ -175,7 +175,7 @@ namespace ObdeLia
 
 			// The native error info is freed only when end_status is exactly 0, and only after the
 			// user callback has used rspinfo.
-			if ( end_status == 0 ) prilavel_lib.PrilavelFreeTRCP_ERR_INFO( ref einfo );
+			if ( end_status == 0 ) dsh_lib.DshFreeTRCP_ERR_INFO( ref einfo );
 
 			// Both blocks are freed after every reply, so each save_in pointer is used once.
 			Marshal.FreeCoTaskMem( save.erptr );
@@ -212,7 +212,7 @@ namespace ObdeLia
 				rspinfo.rmack = info_err.rmack;
 				rspinfo.set_count( info_err.err_count );
 				PrilavelObjError.copy_err_list( info_err.err_list , ref rspinfo.list , info_err.err_count );
-				prilavel_lib.PrilavelFreeTRCP_ERR_INFO( ref info_err );
+				dsh_lib.DshFreeTRCP_ERR_INFO( ref info_err );
 			}
 			return rtn;
 		}

@@ -118,7 +118,7 @@ public class PrilavelS15F5Send : IDisposable {
             sv.rsp_info.rmack = einfo.rmack;
             sv.rsp_info.set_count(einfo.err_count);
             PrilavelObjError.copy_err_list(einfo.err_list, ref sv.rsp_info.list, einfo.err_count);
-            prilavel_lib.PrilavelFreeTRCP_ERR_INFO(ref einfo);
+            dsh_lib.DshFreeTRCP_ERR_INFO(ref einfo);
         }
         sv.callback(eqid, end_status, ref sv.rsp_info, sv.upara);
         Marshal.FreeCoTaskMem(sv.erptr);
@@ -142,7 +142,7 @@ public class PrilavelS15F5Send : IDisposable {
             rspinfo.rmack = einfo.rmack;
             rspinfo.set_count(einfo.err_count);
             PrilavelObjError.copy_err_list(einfo.err_list, ref rspinfo.list, einfo.err_count);
-            prilavel_lib.PrilavelFreeTRCP_ERR_INFO(ref einfo);
+            dsh_lib.DshFreeTRCP_ERR_INFO(ref einfo);
         }
         return ret;
     }

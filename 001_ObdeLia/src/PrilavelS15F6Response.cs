@@ -79,7 +79,7 @@ namespace ObdeLia
     public class PrilavelS15F6Response : System.IDisposable
     {
         public int eqid;    /* PrilavelDevice class's list index number */
-        private PrilavelMessage prmsg = new PrilavelMessage(); /* send item */
+        private DshMessage prmsg = new DshMessage(); /* send item */
         private byte[] text_ptr = new byte[1026];
         private bool disposed = false;
         /** Constructor **/
@@ -146,7 +146,7 @@ namespace ObdeLia
         public int response(UINT trid, ref RecipeResponse rsp_class)
         {
             /* Request message setting */
-            prilavel_lib.PrilavelSetupMsgForSend(
+            dsh_lib.DshSetupMsgForSend(
                 ref this.prmsg, 15, 6, 0,
                 this.text_ptr, 1026);
 
@@ -154,32 +154,32 @@ namespace ObdeLia
             TRCP_ERR_INFO trcp_err_info = new TRCP_ERR_INFO();
 
             // count sizes the error list; exactly that many Put calls must follow.
-            prilavel_lib.PrilavelInitTRCP_ERR_INFO(
+            dsh_lib.DshInitTRCP_ERR_INFO(
                 ref trcp_err_info,
                 (int)rsp_class.rmack, rsp_class.count);
             int Nouse;
             // Entries are added in list order, and list must hold at least count of them.
             for (Nouse = 0; Nouse < rsp_class.count; Nouse++)
             {
-                prilavel_lib.PrilavelPutTRCP_ERR_INFO(
+                dsh_lib.DshPutTRCP_ERR_INFO(
                     ref trcp_err_info,
                     (int)rsp_class.list[Nouse].errcode,
                     (string)(rsp_class.list[Nouse].errtext));
             }
              
             /* Request message making (S15F6 message) */
-            prilavel_lib.PrilavelMakeS15F5Response(
+            dsh_lib.DshMakeS15F5Response(
                 ref trcp_err_info, ref this.prmsg, this.text_ptr, 1026);
 
             /* S15F6 send (from device to EqInterface) */
-            int rtn = prilavel_lib.PrilavelResponseSxFy(
+            int rtn = dsh_lib.DshResponseSxFy(
                 this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
 
             /** S15F6送信完了待ち **/
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 
             /* Data dispose */
-            prilavel_lib.PrilavelFreeTRCP_ERR_INFO(ref trcp_err_info);
+            dsh_lib.DshFreeTRCP_ERR_INFO(ref trcp_err_info);
 
             // Freed before this returns, even when the send failed.
             return rtn;

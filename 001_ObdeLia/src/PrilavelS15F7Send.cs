@@ -100,7 +100,7 @@ public class PrilavelS15F7Send : IDisposable {
                 einfo.err_count);
             // rmspace is copied before the native info is freed, and only on success.
             sv.rsp_info.set_space(einfo.rmspace);
-            prilavel_lib.PrilavelFreeTRCP_S15F8_INFO(ref einfo);
+            dsh_lib.DshFreeTRCP_S15F8_INFO(ref einfo);
         }
         sv.callback(eqid, end_status, ref sv.rsp_info, sv.upara);
         // Both blocks are released after the user callback, so the callback must finish with the
@@ -128,7 +128,7 @@ public class PrilavelS15F7Send : IDisposable {
             rspinfo.set_space(einfo.rmspace);
             // Frees the buffers that native code allocated inside einfo, after their values have
             // been copied into rspinfo.
-            prilavel_lib.PrilavelFreeTRCP_S15F8_INFO(ref einfo);
+            dsh_lib.DshFreeTRCP_S15F8_INFO(ref einfo);
         }
         return ret;
     }

@@ -98,7 +98,7 @@ public class PrilavelS15F9Send : IDisposable {
             // the native buffer it points into.
             sv.rsp_info.set_state_version(einfo.rcpstat,
                 Marshal.PtrToStringAnsi(einfo.rcpver));
-            prilavel_lib.PrilavelFreeTRCP_S15F10_INFO(ref einfo);
+            dsh_lib.DshFreeTRCP_S15F10_INFO(ref einfo);
         }
         sv.callback(eqid, end_status, ref sv.rsp_info, sv.upara);
         Marshal.FreeCoTaskMem(sv.erptr);
@@ -125,7 +125,7 @@ public class PrilavelS15F9Send : IDisposable {
             // released memory.
             rspinfo.set_state_version(einfo.rcpstat,
                 Marshal.PtrToStringAnsi(einfo.rcpver));
-            prilavel_lib.PrilavelFreeTRCP_S15F10_INFO(ref einfo);
+            dsh_lib.DshFreeTRCP_S15F10_INFO(ref einfo);
         }
         return ret;
     }

@@ -12,7 +12,7 @@ public class PrilavelS16F11Send : IDisposable {
     /// </summary>
     private static prilavel_api.CallbackS16F11Ptr cback_s16f11 = new prilavel_api.CallbackS16F11Ptr(callback_S16F11);
     public int eqid = 0;
-    public Project prj_class;
+    public DshPrj prj_class;
     /// <summary>
     /// Native project info is reused across sends and is freed after each GemSendS16F11 call.
     /// </summary>
@@ -20,8 +20,8 @@ public class PrilavelS16F11Send : IDisposable {
 
     private bool disposed = false;
     public PrilavelS16F11Send() {new_up();}
-    public PrilavelS16F11Send(ref Project prj_class) {
-        this.prj_class = new Project();
+    public PrilavelS16F11Send(ref DshPrj prj_class) {
+        this.prj_class = new DshPrj();
         // Copies into a new Project so the sender keeps its own copy, apart from the caller's.
         prj_class.copy(ref this.prj_class);
         new_up();
@@ -30,9 +30,9 @@ public class PrilavelS16F11Send : IDisposable {
         this.eqid = eqid;
         new_up();
     }
-    public PrilavelS16F11Send(int eqid, ref Project prj_class) {
+    public PrilavelS16F11Send(int eqid, ref DshPrj prj_class) {
         this.eqid = eqid;
-        this.prj_class = new Project();
+        this.prj_class = new DshPrj();
         prj_class.copy(ref this.prj_class);
         new_up();
     }
@@ -53,19 +53,19 @@ public class PrilavelS16F11Send : IDisposable {
     static public int get_trace_count(ref int nc, ref int dc, ref int fc) 
         {return PrilavelDebug.get_trace_count(90, ref nc, ref dc, ref fc);}
 
-    public void set_info(ref Project prj_class) {
+    public void set_info(ref DshPrj prj_class) {
         // A null argument is replaced with a fresh Project before it is copied, so a null becomes
         // an empty project.
-        if(prj_class == null) prj_class = new Project();
+        if(prj_class == null) prj_class = new DshPrj();
         prj_class.copy(ref this.prj_class);
     }
     public int send(string prjid, 
-        ref ProjectResponse rsp_info, 
+        ref DshS16Rsp rsp_info, 
         PrilavelCallback.callback_s16f11 callback, uint upara) {
         return send_s16f11(prjid, ref rsp_info, callback, upara);
     }
     public int send_s16f11(string prjid, 
-        ref ProjectResponse rsp_info, 
+        ref DshS16Rsp rsp_info, 
         PrilavelCallback.callback_s16f11 callback, uint upara) {
         int ret;
         ret = prilavel_api.GemGetPrjInfo(eqid, prjid, ref pinfo);
@@ -75,17 +75,17 @@ public class PrilavelS16F11Send : IDisposable {
         return send_s16f11(ref pinfo, rsp_info, 
             callback, upara);
     }
-    public int send(ref Project prj_class, 
-        ref ProjectResponse rsp_info, 
+    public int send(ref DshPrj prj_class, 
+        ref DshS16Rsp rsp_info, 
         PrilavelCallback.callback_s16f11 callback, uint upara) {
         return send_s16f11(ref prj_class, ref rsp_info, 
             callback, upara);
     }
-    public int send_s16f11(ref Project prj_class, 
-        ref ProjectResponse rsp_info, 
+    public int send_s16f11(ref DshPrj prj_class, 
+        ref DshS16Rsp rsp_info, 
         PrilavelCallback.callback_s16f11 callback, uint upara) {
         int ret;
-        if(this.prj_class == null) this.prj_class = new Project();
+        if(this.prj_class == null) this.prj_class = new DshPrj();
         prj_class.copy(ref this.prj_class);
         // prepare_set reads the caller's prj_class parameter, not the copy stored just above.
         ret = prj_class.prepare_set(ref pinfo);
@@ -93,22 +93,22 @@ public class PrilavelS16F11Send : IDisposable {
         return send_s16f11(ref pinfo, rsp_info, 
             callback, upara);
     }
-    public int send(ref ProjectResponse rsp_info, 
+    public int send(ref DshS16Rsp rsp_info, 
         PrilavelCallback.callback_s16f11 callback, uint upara) {
         return send_s16f11(ref rsp_info, 
             callback, upara);
     }
-    public int send_s16f11(ref ProjectResponse rsp_info, 
+    public int send_s16f11(ref DshS16Rsp rsp_info, 
           PrilavelCallback.callback_s16f11 callback, uint upara) {
         int ret;
-        if(prj_class == null) prj_class = new Project();
+        if(prj_class == null) prj_class = new DshPrj();
         ret = prj_class.prepare_set(ref pinfo);
         if(ret < 0) return -1;
         return send_s16f11(ref pinfo, rsp_info, 
             callback, upara);
     }
     int send_s16f11(ref TPRJ_INFO pinfo, 
-        ProjectResponse rsp_info, 
+        DshS16Rsp rsp_info, 
         PrilavelCallback.callback_s16f11 callback, uint upara) {
         TS16F11_attr_save sv = new TS16F11_attr_save();
         IntPtr ptr, erptr;
@@ -130,7 +130,7 @@ public class PrilavelS16F11Send : IDisposable {
         ret = prilavel_api.GemSendS16F11(eqid, ref pinfo, erptr, cback_s16f11, ptr);
         // pinfo is freed right after the native call, whatever it returned, since the native side
         // needs it only during the call.
-        prilavel_lib.PrilavelFreeTPRJ_INFO(ref pinfo);
+        dsh_lib.DshFreeTPRJ_INFO(ref pinfo);
         // A failed send means no callback, so this method frees the blocks itself.
         if(ret < 0) {
             Marshal.FreeCoTaskMem(sv.erptr);
@@ -140,7 +140,7 @@ public class PrilavelS16F11Send : IDisposable {
     }
     
     public struct TS16F11_attr_save {
-        public ProjectResponse rsp_info;
+        public DshS16Rsp rsp_info;
         public uint upara;
         public IntPtr erptr;
         public PrilavelCallback.callback_s16f11 callback;
@@ -162,7 +162,7 @@ public class PrilavelS16F11Send : IDisposable {
             sv.rsp_info.set_count(einfo.err_count);
             PrilavelObjError.copy_err_list(einfo.err_list, ref sv.rsp_info.list,
                 err_count);
-            prilavel_lib.PrilavelFreeTPRJ_ERR_INFO(ref einfo);
+            dsh_lib.DshFreeTPRJ_ERR_INFO(ref einfo);
         }
         sv.callback(eqid, end_status, ref sv.rsp_info, sv.upara);
         Marshal.FreeCoTaskMem(sv.erptr);
@@ -171,24 +171,24 @@ public class PrilavelS16F11Send : IDisposable {
         Marshal.FreeCoTaskMem(save_ptr);
         return 0;
     }
-    public int send_wait(ref ProjectResponse rsp_info) {
+    public int send_wait(ref DshS16Rsp rsp_info) {
         int ret;
         // Creates an empty Project when none is set, so prepare_set always has an object to work
         // on.
-        if(prj_class == null) prj_class = new Project();
+        if(prj_class == null) prj_class = new DshPrj();
         ret = prj_class.prepare_set(ref pinfo);
         if(ret < 0) return -1;
         return send_wait(ref pinfo, rsp_info);
     }
-    public int send_wait(string prjid, ref ProjectResponse rsp_info) {
+    public int send_wait(string prjid, ref DshS16Rsp rsp_info) {
         int ret;
         ret = prilavel_api.GemGetPrjInfo(eqid, prjid, ref pinfo);
         if(ret < 0) return -1;
         return send_wait(ref pinfo, rsp_info);
     }
-    public int send_wait(ref Project prj_class, ref ProjectResponse rsp_info) {
+    public int send_wait(ref DshPrj prj_class, ref DshS16Rsp rsp_info) {
         int ret;
-        if(this.prj_class == null) this.prj_class = new Project();
+        if(this.prj_class == null) this.prj_class = new DshPrj();
         prj_class.copy(ref this.prj_class);
         ret = prj_class.prepare_set(ref pinfo);
         if(ret < 0) return -1;
@@ -197,7 +197,7 @@ public class PrilavelS16F11Send : IDisposable {
     /// <summary>
     /// The blocking core: einfo is filled in place, and pinfo is freed however the call ends.
     /// </summary>
-    int send_wait(ref TPRJ_INFO pinfo, ProjectResponse rsp_info) {
+    int send_wait(ref TPRJ_INFO pinfo, DshS16Rsp rsp_info) {
         int ret;
         TPRJ_ERR_INFO einfo = new TPRJ_ERR_INFO();
 
@@ -205,7 +205,7 @@ public class PrilavelS16F11Send : IDisposable {
         if(rsp_info == null) return -1;
         rsp_info.clear();
         ret = prilavel_api.GemSendS16F11(eqid, ref pinfo, ref einfo, null, IntPtr.Zero);
-        prilavel_lib.PrilavelFreeTPRJ_INFO(ref pinfo);
+        dsh_lib.DshFreeTPRJ_INFO(ref pinfo);
         if(ret >= 0) {
             IntPtr[] list;
             list = new IntPtr[einfo.prj_count];
@@ -216,7 +216,7 @@ public class PrilavelS16F11Send : IDisposable {
             rsp_info.set_count(einfo.err_count);
             PrilavelObjError.copy_err_list(einfo.err_list, ref rsp_info.list,
                 err_count);
-            prilavel_lib.PrilavelFreeTPRJ_ERR_INFO(ref einfo);
+            dsh_lib.DshFreeTPRJ_ERR_INFO(ref einfo);
         }
         return ret;
     }

@@ -8,7 +8,7 @@ namespace ObdeLia
     public class PrilavelS16F12Response : System.IDisposable
     {
         public int eqid;    /* PrilavelDevice class's list index number */
-        private PrilavelMessage prmsg = new PrilavelMessage(); /* send item */
+        private DshMessage prmsg = new DshMessage(); /* send item */
         private byte[] text_ptr = new byte[4096];
         private bool disposed = false;
         /** Constructor **/
@@ -61,10 +61,10 @@ namespace ObdeLia
         /// <summary>
         /// Waits for the send to finish and returns the PrilavelResponseSxFy status.
         /// </summary>
-        public int response(uint trid, ref ProjectResponse rsp_class)
+        public int response(uint trid, ref DshS16Rsp rsp_class)
         {
             /* Request message setting */
-            prilavel_lib.PrilavelSetupMsgForSend(
+            dsh_lib.DshSetupMsgForSend(
                 ref this.prmsg, 16, 12, 0,
                 this.text_ptr, 4096);
 
@@ -73,34 +73,34 @@ namespace ObdeLia
 
             // The project count is fixed at 1, matching the single PutTPRJ_ERR_PRJID call that
             // follows.
-            prilavel_lib.PrilavelInitTPRJ_ERR_INFO(
+            dsh_lib.DshInitTPRJ_ERR_INFO(
                 ref tprj_err_info,
                 (int)1, (int)rsp_class.acka, (int)rsp_class.count);
             // The project id goes in before the error entries.
-            prilavel_lib.PrilavelPutTPRJ_ERR_PRJID(ref tprj_err_info, (string)rsp_class.prjid);
+            dsh_lib.DshPutTPRJ_ERR_PRJID(ref tprj_err_info, (string)rsp_class.prjid);
             int Nouse;
             // list must hold at least count entries.
             for (Nouse = 0; Nouse < rsp_class.count; Nouse++)
             {
-                prilavel_lib.PrilavelPutTPRJ_ERR_INFO(
+                dsh_lib.DshPutTPRJ_ERR_INFO(
                     ref tprj_err_info,
                     (int)rsp_class.list[Nouse].errcode,
                     (string)(rsp_class.list[Nouse].errtext));
             }
              
             /* Request message making (S16F12 message) */
-            prilavel_lib.PrilavelMakeS16F11Response(
+            dsh_lib.DshMakeS16F11Response(
                 ref tprj_err_info, ref this.prmsg, this.text_ptr, 4096);
 
             /* S16F12 send (from device to EqInterface) */
-            int rtn = prilavel_lib.PrilavelResponseSxFy(
+            int rtn = dsh_lib.DshResponseSxFy(
                 this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
 
             /** S16F12送信完了待ち **/
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 
             /* Data dispose */
-            prilavel_lib.PrilavelFreeTPRJ_ERR_INFO(ref tprj_err_info);
+            dsh_lib.DshFreeTPRJ_ERR_INFO(ref tprj_err_info);
 
             // The structure is freed whatever the send status.
             return rtn;

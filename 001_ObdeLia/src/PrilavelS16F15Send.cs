@@ -17,7 +17,7 @@ namespace ObdeLia
 		/// </summary>
 		public struct TS16F15_attr_save
 		{
-			public PrilavelS16MultiPrjRsp rsp_info;
+			public DshS16MultiPrjRsp rsp_info;
 			public UInt32 upara;
 			public IntPtr erptr;
 			public PrilavelCallback.callback_s16f15 callback;
@@ -106,13 +106,13 @@ namespace ObdeLia
         }
 
         /* Project 목록 전송하기 */
-        public int send(ref PrilavelS16MultiPrjRsp rsp_info, PrilavelCallback.callback_s16f15 callback, UInt32 upara)
+        public int send(ref DshS16MultiPrjRsp rsp_info, PrilavelCallback.callback_s16f15 callback, UInt32 upara)
 		{
             return send_S16F15(ref rsp_info, callback, upara);
         }
 
         /* Project 생성(목록) ACK를 전송하기 */
-        public int send_S16F15(ref PrilavelS16MultiPrjRsp rsp_info, PrilavelCallback.callback_s16f15 callback, UInt32 upara)
+        public int send_S16F15(ref DshS16MultiPrjRsp rsp_info, PrilavelCallback.callback_s16f15 callback, UInt32 upara)
         {
             rsp_info.clear();
 
@@ -120,7 +120,7 @@ namespace ObdeLia
             TPRJ_LIST prj_list = new TPRJ_LIST();
             // The list is initialised with room for count entries. With count 0 an empty list is
             // still sent.
-            prilavel_lib.PrilavelInitTPRJ_LIST(ref prj_list, count);
+            dsh_lib.DshInitTPRJ_LIST(ref prj_list, count);
 
             for (int i = 0; i < count; i++)
             {
@@ -131,10 +131,10 @@ namespace ObdeLia
                     break;
                 }
 
-                ret = prilavel_lib.PrilavelAddTPRJ_LIST(ref prj_list, ref prj_info);
+                ret = dsh_lib.DshAddTPRJ_LIST(ref prj_list, ref prj_info);
                 // The per-project info is freed right after it is added, whether or not the add
                 // succeeded, so nothing leaks when the loop breaks.
-                prilavel_lib.PrilavelFreeTPRJ_INFO(ref prj_info);
+                dsh_lib.DshFreeTPRJ_INFO(ref prj_info);
                 if (ret < 0)
                 {
                     break;
@@ -145,7 +145,7 @@ namespace ObdeLia
             // and nothing has been sent.
             if (ret < 0)
             {
-                prilavel_lib.PrilavelFreeTPRJ_LIST(ref prj_list);
+                dsh_lib.DshFreeTPRJ_LIST(ref prj_list);
                 return -1;
             }
 
@@ -168,7 +168,7 @@ namespace ObdeLia
             ret = prilavel_api.GemSendS16F15(eqid, ref prj_list, attr_save.erptr, cback_s16f15, attr_ptr);
             // The project list is freed right after the send call, so the native send must not
             // keep a reference to it.
-            prilavel_lib.PrilavelFreeTPRJ_LIST(ref prj_list);
+            dsh_lib.DshFreeTPRJ_LIST(ref prj_list);
             // Only a failed send frees these blocks here. On success, ownership passes to the
             // callback, and freeing them here would let the callback read freed memory.
             if (ret < 0)
@@ -210,7 +210,7 @@ namespace ObdeLia
                 PrilavelObjError.copy_err_list(einfo.err_list, ref attr_save.rsp_info.err_list, prj_count);
 
                 /* TPRJ_ERR_INFO 구조체 해제하기 */
-                prilavel_lib.PrilavelFreeTPRJ_ERR_INFO(ref einfo);
+                dsh_lib.DshFreeTPRJ_ERR_INFO(ref einfo);
             }
 
             attr_save.callback(eqid, end_status, ref attr_save.rsp_info, attr_save.upara);
@@ -223,13 +223,13 @@ namespace ObdeLia
         }
 
         /* Project 목록 전송하기(대기) */
-        public int send_wait(ref PrilavelS16MultiPrjRsp rsp_info)
+        public int send_wait(ref DshS16MultiPrjRsp rsp_info)
         {
             rsp_info.clear();
 
             int ret = 0;
             TPRJ_LIST prj_list = new TPRJ_LIST();
-            prilavel_lib.PrilavelInitTPRJ_LIST(ref prj_list, count);
+            dsh_lib.DshInitTPRJ_LIST(ref prj_list, count);
 
             for (int i = 0; i < count; i++)
             {
@@ -240,8 +240,8 @@ namespace ObdeLia
                     break;
                 }
 
-                ret = prilavel_lib.PrilavelAddTPRJ_LIST(ref prj_list, ref prj_info);
-                prilavel_lib.PrilavelFreeTPRJ_INFO(ref prj_info);
+                ret = dsh_lib.DshAddTPRJ_LIST(ref prj_list, ref prj_info);
+                dsh_lib.DshFreeTPRJ_INFO(ref prj_info);
                 if (ret < 0)
                 {
                     break;
@@ -250,7 +250,7 @@ namespace ObdeLia
 
             if (ret < 0)
             {
-                prilavel_lib.PrilavelFreeTPRJ_LIST(ref prj_list);
+                dsh_lib.DshFreeTPRJ_LIST(ref prj_list);
                 return -1;
             }
 
@@ -259,7 +259,7 @@ namespace ObdeLia
 
             /* Project 생성(목록) ACK 전송 */
             ret = prilavel_api.GemSendS16F15(eqid, ref prj_list, ref err_info, (prilavel_api.CallbackS16F15Ptr)null, IntPtr.Zero);
-            prilavel_lib.PrilavelFreeTPRJ_LIST(ref prj_list);
+            dsh_lib.DshFreeTPRJ_LIST(ref prj_list);
             // On send failure the negative code is returned as is, and rsp_info stays cleared.
             if (ret < 0)
             {
@@ -285,7 +285,7 @@ namespace ObdeLia
             PrilavelObjError.copy_err_list(err_info.err_list, ref rsp_info.err_list, prj_count);
 
             /* TPRJ_ERR_INFO 구조체 해제하기 */
-            prilavel_lib.PrilavelFreeTPRJ_ERR_INFO(ref err_info);
+            dsh_lib.DshFreeTPRJ_ERR_INFO(ref err_info);
 
             return ret;
         }

@@ -16,13 +16,13 @@ namespace ObdeLia
 		/// </summary>
 		public struct TS16F17_attr_save
 		{
-			public PrilavelS16MultiPrjRsp rsp_info;
+			public DshS16MultiPrjRsp rsp_info;
 			public UInt32 upara;
 			public IntPtr erptr;
 			public PrilavelCallback.callback_s16f17 callback;
 		}
 
-		public PrilavelPrjIdList list;
+		public DshPrjIdList list;
 
 		/* GEM 인스턴스번호 */
 		public int eqid = 0;
@@ -31,13 +31,13 @@ namespace ObdeLia
 		public PrilavelS16F17Send()
 		{
 			new_up();
-			list = new PrilavelPrjIdList();
+			list = new DshPrjIdList();
 		}
 
 		public PrilavelS16F17Send(int eqid)
 		{
 			this.eqid = eqid;
-			list = new PrilavelPrjIdList();
+			list = new DshPrjIdList();
 			new_up();
 		}
 
@@ -78,13 +78,13 @@ namespace ObdeLia
 		}
 
         /* Project 제거 목록 전송하기 */
-		public int send(ref PrilavelS16MultiPrjRsp rsp_info, PrilavelCallback.callback_s16f17 callback, UInt32 upara)
+		public int send(ref DshS16MultiPrjRsp rsp_info, PrilavelCallback.callback_s16f17 callback, UInt32 upara)
 		{
 			return send_S16F17(ref rsp_info, callback, upara);
 		}
 
         /* Project 제거 ACK를 전송하기 */
-		public int send_S16F17(ref PrilavelS16MultiPrjRsp rsp_info, PrilavelCallback.callback_s16f17 callback, UInt32 upara)
+		public int send_S16F17(ref DshS16MultiPrjRsp rsp_info, PrilavelCallback.callback_s16f17 callback, UInt32 upara)
 		{
             rsp_info.clear();
 
@@ -92,11 +92,11 @@ namespace ObdeLia
             TPRJ_DEQ_INFO prj_info = new TPRJ_DEQ_INFO();
             // The dequeue info is sized for list.count IDs. An empty list still sends a request
             // with no IDs.
-            prilavel_lib.PrilavelInitTPRJ_DEQ_INFO(ref prj_info, list.count);
+            dsh_lib.DshInitTPRJ_DEQ_INFO(ref prj_info, list.count);
 
             for (int i = 0; i < list.count; i++)
             {
-                ret = prilavel_lib.PrilavelAddTPRJ_DEQ_INFO(ref prj_info, list.list[i]);
+                ret = dsh_lib.DshAddTPRJ_DEQ_INFO(ref prj_info, list.list[i]);
                 if (ret < 0)
                 {
                     break;
@@ -106,7 +106,7 @@ namespace ObdeLia
             // An add failure is reported as -1, and nothing is sent.
             if (ret < 0)
             {
-                prilavel_lib.PrilavelFreeTPRJ_DEQ_INFO(ref prj_info);
+                dsh_lib.DshFreeTPRJ_DEQ_INFO(ref prj_info);
                 return -1;
             }
 
@@ -129,7 +129,7 @@ namespace ObdeLia
             ret = prilavel_api.GemSendS16F17(eqid, ref prj_info, attr_save.erptr, cback_s16f17, attr_ptr);
             // The dequeue info is freed right after the send call, so the native send must not
             // keep it.
-            prilavel_lib.PrilavelFreeTPRJ_DEQ_INFO(ref prj_info);
+            dsh_lib.DshFreeTPRJ_DEQ_INFO(ref prj_info);
             // Only failure frees these blocks here. On success the callback owns them and frees
             // them after use.
             if (ret < 0)
@@ -169,7 +169,7 @@ namespace ObdeLia
                 PrilavelObjError.copy_err_list(einfo.err_list, ref attr_save.rsp_info.err_list, prj_count);
 
                 /* TPRJ_ERR_INFO 구조체 해제하기 */
-                prilavel_lib.PrilavelFreeTPRJ_ERR_INFO(ref einfo);
+                dsh_lib.DshFreeTPRJ_ERR_INFO(ref einfo);
             }
 
             attr_save.callback(eqid, end_status, ref attr_save.rsp_info, attr_save.upara);
@@ -182,17 +182,17 @@ namespace ObdeLia
 		}
 
 		/* Project 제거 목록 전송하기(대기) */
-		public int send_wait(ref PrilavelS16MultiPrjRsp rsp_info)
+		public int send_wait(ref DshS16MultiPrjRsp rsp_info)
 		{
             rsp_info.clear();
 
             int ret = 0;
             TPRJ_DEQ_INFO prj_info = new TPRJ_DEQ_INFO();
-            prilavel_lib.PrilavelInitTPRJ_DEQ_INFO(ref prj_info, list.count);
+            dsh_lib.DshInitTPRJ_DEQ_INFO(ref prj_info, list.count);
 
             for (int i = 0; i < list.count; i++)
             {
-                ret = prilavel_lib.PrilavelAddTPRJ_DEQ_INFO(ref prj_info, list.list[i]);
+                ret = dsh_lib.DshAddTPRJ_DEQ_INFO(ref prj_info, list.list[i]);
                 if (ret < 0)
                 {
                     break;
@@ -201,7 +201,7 @@ namespace ObdeLia
 
             if (ret < 0)
             {
-                prilavel_lib.PrilavelFreeTPRJ_DEQ_INFO(ref prj_info);
+                dsh_lib.DshFreeTPRJ_DEQ_INFO(ref prj_info);
                 return -1;
             }
 
@@ -210,7 +210,7 @@ namespace ObdeLia
 
             /* Project 제거 ACK 전송 */
             ret = prilavel_api.GemSendS16F17(eqid, ref prj_info, ref err_info, (prilavel_api.CallbackS16F17Ptr)null, IntPtr.Zero);
-            prilavel_lib.PrilavelFreeTPRJ_DEQ_INFO(ref prj_info);
+            dsh_lib.DshFreeTPRJ_DEQ_INFO(ref prj_info);
             // A negative send result is returned unchanged, and rsp_info stays cleared.
             if (ret < 0)
             {
@@ -236,7 +236,7 @@ namespace ObdeLia
             PrilavelObjError.copy_err_list(err_info.err_list, ref rsp_info.err_list, prj_count);
 
             /* TPRJ_ERR_INFO 구조체 해제하기 */
-            prilavel_lib.PrilavelFreeTPRJ_ERR_INFO(ref err_info);
+            dsh_lib.DshFreeTPRJ_ERR_INFO(ref err_info);
 
             return ret;
         }

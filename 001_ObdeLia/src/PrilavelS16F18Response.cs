@@ -8,7 +8,7 @@ namespace ObdeLia
     public class PrilavelS16F18Response : System.IDisposable
     {
         public int eqid;    /* PrilavelDevice class's list index number */
-        private PrilavelMessage prmsg = new PrilavelMessage(); /* send item */
+        private DshMessage prmsg = new DshMessage(); /* send item */
         private byte[] text_ptr = new byte[4096];
         private bool disposed = false;
         /** Constructor **/
@@ -61,10 +61,10 @@ namespace ObdeLia
         /// <summary>
         /// rsp_class is taken by value, not by ref as in the other replies.
         /// </summary>
-        public int response(uint trid, PrilavelS16MultiPrjRsp rsp_class)
+        public int response(uint trid, DshS16MultiPrjRsp rsp_class)
         {
             /* Request message setting */
-            prilavel_lib.PrilavelSetupMsgForSend(
+            dsh_lib.DshSetupMsgForSend(
                 ref this.prmsg, 16, 18, 0,
                 this.text_ptr, 4096);
 
@@ -73,38 +73,38 @@ namespace ObdeLia
 
             // prj_count and err_count size the structure; the loops must add exactly that many of
             // each.
-            prilavel_lib.PrilavelInitTPRJ_ERR_INFO(
+            dsh_lib.DshInitTPRJ_ERR_INFO(
                 ref tprj_err_info,
                 (int)rsp_class.prj_count, (int)rsp_class.acka, (int)rsp_class.err_count);
             int Nouse;
             // All project ids are added before any error entry.
             for (Nouse = 0; Nouse < rsp_class.prj_count; Nouse++)
             {
-                prilavel_lib.PrilavelPutTPRJ_ERR_PRJID(
+                dsh_lib.DshPutTPRJ_ERR_PRJID(
                     ref tprj_err_info, rsp_class.prj_list[Nouse]);
             }
             // err_list must hold at least err_count entries.
             for (Nouse = 0; Nouse < rsp_class.err_count; Nouse++)
             {
-                prilavel_lib.PrilavelPutTPRJ_ERR_INFO(
+                dsh_lib.DshPutTPRJ_ERR_INFO(
                     ref tprj_err_info,
                     (int)rsp_class.err_list[Nouse].errcode,
                     (string)(rsp_class.err_list[Nouse].errtext));
             }
              
             /* Request message making (S16F18 message) */
-            prilavel_lib.PrilavelMakeS16F17Response(
+            dsh_lib.DshMakeS16F17Response(
                 ref tprj_err_info, ref this.prmsg, this.text_ptr, 4096);
 
             /* S16F18 send (from device to EqInterface) */
-            prilavel_lib.PrilavelResponseSxFy(
+            dsh_lib.DshResponseSxFy(
                 this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
 
             /** S16F18送信完了待ち **/
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 
             /* Data dispose */
-            prilavel_lib.PrilavelFreeTPRJ_ERR_INFO(ref tprj_err_info);
+            dsh_lib.DshFreeTPRJ_ERR_INFO(ref tprj_err_info);
             // Always returns 0; the send status is dropped, so a failed send looks the same to the
             // caller.
             return 0;

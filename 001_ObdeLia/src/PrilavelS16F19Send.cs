@@ -12,7 +12,7 @@ namespace ObdeLia
 		private static prilavel_api.CallbackS16F19Ptr cback_s16f19 = new prilavel_api.CallbackS16F19Ptr(callback_S16F19);
 		public struct TS16F19_attr_save
 		{
-			public PrilavelPrjStateList rsp_info;
+			public DshPrjStateList rsp_info;
 			public UInt32 upara;
 			public IntPtr erptr;
 			public PrilavelCallback.callback_s16f19 callback;
@@ -65,13 +65,13 @@ namespace ObdeLia
 		}
 
         /* Project 상태 전송하기 */
-		public int send(ref PrilavelPrjStateList rsp_info, PrilavelCallback.callback_s16f19 callback, UInt32 upara)
+		public int send(ref DshPrjStateList rsp_info, PrilavelCallback.callback_s16f19 callback, UInt32 upara)
 		{
 			return send_S16F19(ref rsp_info, callback, upara);
 		}
 
 		/* Project 상태 파악하기 */
-		public int send_S16F19(ref PrilavelPrjStateList rsp_info, PrilavelCallback.callback_s16f19 callback, UInt32 upara)
+		public int send_S16F19(ref DshPrjStateList rsp_info, PrilavelCallback.callback_s16f19 callback, UInt32 upara)
 		{
             rsp_info.clear();
 
@@ -129,7 +129,7 @@ namespace ObdeLia
                 }
 
                 /* TPRJ_STATE_LIST 구조체 해제하기 */
-                prilavel_lib.PrilavelFreeTPRJ_STATE_LIST(ref einfo);
+                dsh_lib.DshFreeTPRJ_STATE_LIST(ref einfo);
             }
 
             attr_save.callback(eqid, end_status, ref attr_save.rsp_info, attr_save.upara);
@@ -142,7 +142,7 @@ namespace ObdeLia
         }
 
         /* Project 상태 파악하기(대기) */
-        public int send_wait(ref PrilavelPrjStateList rsp_info)
+        public int send_wait(ref DshPrjStateList rsp_info)
 		{
             rsp_info.clear();
 
@@ -169,7 +169,7 @@ namespace ObdeLia
                 }
 
                 /* TPRJ_STATE_LIST 구조체 해제하기 */
-                prilavel_lib.PrilavelFreeTPRJ_STATE_LIST(ref state_info);
+                dsh_lib.DshFreeTPRJ_STATE_LIST(ref state_info);
             }
 
             return ret;

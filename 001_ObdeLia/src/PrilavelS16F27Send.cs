@@ -11,7 +11,7 @@ namespace ObdeLia
 		private static prilavel_api.CallbackS16F27Ptr cback_s16f27 = new prilavel_api.CallbackS16F27Ptr(callback_S16F27);
 		public struct TS16F27_attr_save
 		{
-			public PrilavelS16F27Rsp rsp_info;
+			public DshS16F27Rsp rsp_info;
 			public UInt32 upara;
 			public IntPtr erptr;
 			public PrilavelCallback.callback_s16f27 callback;
@@ -109,31 +109,31 @@ namespace ObdeLia
 		}
 
 		/* Project PR동작 */
-		public int send(ref PrilavelS16F27Rsp rsp_info, PrilavelCallback.callback_s16f27 callback, UInt32 upara)
+		public int send(ref DshS16F27Rsp rsp_info, PrilavelCallback.callback_s16f27 callback, UInt32 upara)
 		{
 			return send_S16F27(ref rsp_info, callback, upara);
 		}
 
         /* Project PR동작 */
-		public int send_S16F27(ref PrilavelS16F27Rsp rsp_info, PrilavelCallback.callback_s16f27 callback, UInt32 upara)
+		public int send_S16F27(ref DshS16F27Rsp rsp_info, PrilavelCallback.callback_s16f27 callback, UInt32 upara)
 		{
             if (cjcmd == null) return -1;
             if (rsp_info == null) return -1;
 
             int ret = 0;
             TCJ_CMD_INFO cmd_info = new TCJ_CMD_INFO();
-            prilavel_lib.PrilavelInitTCJ_CMD_INFO(ref cmd_info, this.cjcmd.cjid, this.cjcmd.cmd);
+            dsh_lib.DshInitTCJ_CMD_INFO(ref cmd_info, this.cjcmd.cjid, this.cjcmd.cmd);
             // A parameter is added only when para_flag is set. In that case obj_para must be
             // non-null.
             if (cjcmd.para_flag)
             {
-                ret = prilavel_lib.PrilavelAddTCJ_CMD_INFO(ref cmd_info, cjcmd.obj_para.name, cjcmd.obj_para.format, cjcmd.obj_para.size,
+                ret = dsh_lib.DshAddTCJ_CMD_INFO(ref cmd_info, cjcmd.obj_para.name, cjcmd.obj_para.format, cjcmd.obj_para.size,
                     cjcmd.obj_para.value);
             }
             // A failed parameter add frees the command info and returns -1 without sending.
             if (ret < 0)
             {
-                prilavel_lib.PrilavelFreeTCJ_CMD_INFO(ref cmd_info);
+                dsh_lib.DshFreeTCJ_CMD_INFO(ref cmd_info);
             }
             if (ret < 0) return -1;
 
@@ -154,7 +154,7 @@ namespace ObdeLia
             Marshal.StructureToPtr(attr_save, attr_ptr, false);
 
             ret = prilavel_api.GemSendS16F27(eqid, ref cmd_info, attr_save.erptr, cback_s16f27, attr_ptr);
-            prilavel_lib.PrilavelFreeTCJ_CMD_INFO(ref cmd_info);
+            dsh_lib.DshFreeTCJ_CMD_INFO(ref cmd_info);
             // Only failure frees these blocks here. On success callback_S16F27 owns them.
             if (ret < 0)
             {
@@ -182,7 +182,7 @@ namespace ObdeLia
                 }
 
                 /* TCJ_CMD_ERR_INFO 구조체 해제하기 */
-                prilavel_lib.PrilavelFreeTCJ_CMD_ERR_INFO(ref einfo);
+                dsh_lib.DshFreeTCJ_CMD_ERR_INFO(ref einfo);
             }
 
             // The user callback runs for every status, including failures where nothing was
@@ -200,22 +200,22 @@ namespace ObdeLia
         /// This is the blocking variant. It returns -1 if cjcmd or rsp_info is missing. rsp_info is
         /// filled only when the send returns 0.
         /// </summary>
-        public int send_wait(ref PrilavelS16F27Rsp rsp_info)
+        public int send_wait(ref DshS16F27Rsp rsp_info)
 		{
 			if (cjcmd == null) return -1;
 			if (rsp_info == null) return -1;
 
             int ret = 0;
             TCJ_CMD_INFO cmd_info = new TCJ_CMD_INFO();
-            prilavel_lib.PrilavelInitTCJ_CMD_INFO(ref cmd_info, this.cjcmd.cjid, this.cjcmd.cmd);
+            dsh_lib.DshInitTCJ_CMD_INFO(ref cmd_info, this.cjcmd.cjid, this.cjcmd.cmd);
             if (cjcmd.para_flag)
             {
-                ret = prilavel_lib.PrilavelAddTCJ_CMD_INFO(ref cmd_info, cjcmd.obj_para.name, cjcmd.obj_para.format, cjcmd.obj_para.size,
+                ret = dsh_lib.DshAddTCJ_CMD_INFO(ref cmd_info, cjcmd.obj_para.name, cjcmd.obj_para.format, cjcmd.obj_para.size,
                     cjcmd.obj_para.value);
             }
             if (ret < 0)
             {
-                prilavel_lib.PrilavelFreeTCJ_CMD_INFO(ref cmd_info);
+                dsh_lib.DshFreeTCJ_CMD_INFO(ref cmd_info);
             }
             if (ret < 0) return -1;
 
@@ -223,7 +223,7 @@ namespace ObdeLia
             TCJ_CMD_ERR_INFO err_info = new TCJ_CMD_ERR_INFO();
 
             ret = prilavel_api.GemSendS16F27(eqid, ref cmd_info, ref err_info, (prilavel_api.CallbackS16F27Ptr)null, IntPtr.Zero);
-            prilavel_lib.PrilavelFreeTCJ_CMD_INFO(ref cmd_info);
+            dsh_lib.DshFreeTCJ_CMD_INFO(ref cmd_info);
             if (ret == 0)
             {
                 rsp_info.acka = err_info.acka;
@@ -236,7 +236,7 @@ namespace ObdeLia
                 }
 
                 /* TCJ_CMD_ERR_INFO 구조체 해제하기 */
-                prilavel_lib.PrilavelFreeTCJ_CMD_ERR_INFO(ref err_info);
+                dsh_lib.DshFreeTCJ_CMD_ERR_INFO(ref err_info);
             }
             return ret;
         }

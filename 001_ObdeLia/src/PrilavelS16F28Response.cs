@@ -9,7 +9,7 @@ namespace ObdeLia
     public class PrilavelS16F28Response : System.IDisposable
     {
         public int eqid;    /* PrilavelDevice class's list index number */
-        private PrilavelMessage prmsg = new PrilavelMessage(); /* send item */
+        private DshMessage prmsg = new DshMessage(); /* send item */
         private byte[] text_ptr = new byte[4096];
         private bool disposed = false;
         /** Constructor **/
@@ -62,10 +62,10 @@ namespace ObdeLia
         /// <summary>
         /// Waits for the send to finish and returns the PrilavelResponseSxFy status.
         /// </summary>
-        public int response(uint trid, ref PrilavelS16F27Rsp rsp_class)
+        public int response(uint trid, ref DshS16F27Rsp rsp_class)
         {
             /* Request message setting */
-            prilavel_lib.PrilavelSetupMsgForSend(
+            dsh_lib.DshSetupMsgForSend(
                 ref this.prmsg, 16, 28, 0,
                 this.text_ptr, 4096);
 
@@ -73,24 +73,24 @@ namespace ObdeLia
             TCJ_CMD_ERR_INFO tcj_cmd_err_info = new TCJ_CMD_ERR_INFO();
 
             // There is no list here, so no Put calls follow; every field goes in at init.
-            prilavel_lib.PrilavelInitTCJ_CMD_ERR_INFO(
+            dsh_lib.DshInitTCJ_CMD_ERR_INFO(
                 ref tcj_cmd_err_info,
-                (int)rsp_class.acka, (int)rsp_class.err_flag, (int)rsp_class.errcode,
+                (int)rsp_class.acka, rsp_class.err_flag, (int)rsp_class.errcode,
                 (string)rsp_class.errtext);
              
             /* Request message making (S16F28 message) */
-            prilavel_lib.PrilavelMakeS16F27Response(
+            dsh_lib.DshMakeS16F27Response(
                 ref tcj_cmd_err_info, ref this.prmsg, this.text_ptr, 4096);
 
             /* S16F28 send (from device to EqInterface) */
-            int rtn = prilavel_lib.PrilavelResponseSxFy(
+            int rtn = dsh_lib.DshResponseSxFy(
                 this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
 
             /** S16F28送信完了待ち **/
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 
             /* Data dispose */
-            prilavel_lib.PrilavelFreeTCJ_CMD_ERR_INFO(ref tcj_cmd_err_info);
+            dsh_lib.DshFreeTCJ_CMD_ERR_INFO(ref tcj_cmd_err_info);
 
             // The structure is freed before this returns.
             return rtn;

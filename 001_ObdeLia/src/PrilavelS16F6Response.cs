@@ -8,7 +8,7 @@ namespace ObdeLia
     public class PrilavelS16F6Response : System.IDisposable
     {
         public int eqid;    /* PrilavelDevice class's list index number */
-        private PrilavelMessage prmsg = new PrilavelMessage(); /* send item */
+        private DshMessage prmsg = new DshMessage(); /* send item */
         private byte[] text_ptr = new byte[4096];
         private bool disposed = false;
         /** Constructor **/
@@ -61,10 +61,10 @@ namespace ObdeLia
         /// <summary>
         /// Waits for the send to finish and returns the send status.
         /// </summary>
-        public int response(uint trid, ref ProjectResponse rsp_class)
+        public int response(uint trid, ref DshS16Rsp rsp_class)
         {
             /* Request message setting */
-            prilavel_lib.PrilavelSetupMsgForSend(
+            dsh_lib.DshSetupMsgForSend(
                 ref this.prmsg, 16, 6, 0,
                 this.text_ptr, 4096);
 
@@ -72,32 +72,32 @@ namespace ObdeLia
             TPRJ_CMD_ERR_INFO tprj_cmd_err_info = new TPRJ_CMD_ERR_INFO();
 
             // Here the project id goes in at init, while S16F12 adds it with a separate Put call.
-            prilavel_lib.PrilavelInitTPRJ_CMD_ERR_INFO(
+            dsh_lib.DshInitTPRJ_CMD_ERR_INFO(
                 ref tprj_cmd_err_info,
                 (string)rsp_class.prjid, (int)rsp_class.acka, (int)rsp_class.count);
             int Nouse;
             // list must hold at least count entries.
             for (Nouse = 0; Nouse < rsp_class.count; Nouse++)
             {
-                prilavel_lib.PrilavelPutTPRJ_CMD_ERR_INFO(
+                dsh_lib.DshPutTPRJ_CMD_ERR_INFO(
                     ref tprj_cmd_err_info,
                     (int)rsp_class.list[Nouse].errcode,
                     (string)(rsp_class.list[Nouse].errtext));
             }
              
             /* Request message making (S16F6 message) */
-            prilavel_lib.PrilavelMakeS16F5Response(
+            dsh_lib.DshMakeS16F5Response(
                 ref tprj_cmd_err_info, ref this.prmsg, this.text_ptr, 4096);
 
             /* S16F6 send (from device to EqInterface) */
-            int rtn = prilavel_lib.PrilavelResponseSxFy(
+            int rtn = dsh_lib.DshResponseSxFy(
                 this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
 
             /** S16F6送信完了待ち **/
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 
             /* Data dispose */
-            prilavel_lib.PrilavelFreeTPRJ_CMD_ERR_INFO(ref tprj_cmd_err_info);
+            dsh_lib.DshFreeTPRJ_CMD_ERR_INFO(ref tprj_cmd_err_info);
 
             // The structure is freed whatever the send status.
             return rtn;

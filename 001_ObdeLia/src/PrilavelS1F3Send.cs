@@ -138,7 +138,7 @@ public class PrilavelS1F3Send : IDisposable
 		if(count == 0)
 		{
 			// SVID未指定時は全SVIDを対象とする
-			PrilavelSV sv = new PrilavelSV(eqid);
+			DshSV sv = new DshSV(eqid);
 			int sv_count = sv.get_id_count();
 			uint[] id_list = new uint[sv_count];
 			string[] name_list = new string[sv_count];
@@ -225,7 +225,7 @@ public class PrilavelS1F3Send : IDisposable
 		if(count == 0)
 		{
 			// SVID未指定時は全SVIDを対象とする
-			PrilavelSV sv = new PrilavelSV(eqid);
+			DshSV sv = new DshSV(eqid);
 			int sv_count = sv.get_id_count();
 			uint[] id_list = new uint[sv_count];
 			string[] name_list = new string[sv_count];
@@ -284,7 +284,7 @@ public class PrilavelS1F3Send : IDisposable
 					if(my_vv.format == 0)
 					{
 						// リスト形式は入れ子の値を展開する
-						IntPtr data = PrilavelLib.DataToPtr(my_vv.asize);
+						IntPtr data = DshLib.DataToPtr(my_vv.asize);
 						int pos = rsp_info.add_v_info(vid, my_vv.format, my_vv.asize, data);
 						Marshal.FreeCoTaskMem(data);
 						TV_VALUE_LIST nest = (TV_VALUE_LIST)Marshal.PtrToStructure(my_vv.value, typeof(TV_VALUE_LIST));
@@ -303,7 +303,7 @@ public class PrilavelS1F3Send : IDisposable
 		}
 		// Frees the native reply in every path, including mismatch, so callers must not free it
 		// again.
-		prilavel_lib.PrilavelFreeTV_VALUE_LIST(ref vlist);
+		dsh_lib.DshFreeTV_VALUE_LIST(ref vlist);
 		return res;
 	}
 
@@ -316,7 +316,7 @@ public class PrilavelS1F3Send : IDisposable
 	/// <param name="val_list">格納先の値リスト</param>
 	private static void setup_nest_value(int eqid, uint vid, ref TV_VALUE_LIST vlist, ref PrilavelV_ValueList val_list)
 	{
-		PrilavelV v_info = new PrilavelV(eqid, vid);
+		DshV v_info = new DshV(eqid, vid);
 		// Nested values are dropped silently when the VID is not defined or its declared element
 		// count differs from the received one.
 		if(!v_info.valid) return;
@@ -333,7 +333,7 @@ public class PrilavelS1F3Send : IDisposable
 			if(vlist.count > 0) my_vid = v_info.list_vid_list[icnt];
 			if(my_vv.format == 0)
 			{
-				IntPtr data = PrilavelLib.DataToPtr(my_vv.asize);
+				IntPtr data = DshLib.DataToPtr(my_vv.asize);
 				int pos = val_list.add_v_info(my_vid, my_vv.format, my_vv.asize, data);
 				Marshal.FreeCoTaskMem(data);
 				TV_VALUE_LIST nest = (TV_VALUE_LIST)Marshal.PtrToStructure(my_vv.value, typeof(TV_VALUE_LIST));

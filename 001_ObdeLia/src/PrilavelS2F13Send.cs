@@ -140,7 +140,7 @@ public class PrilavelS2F13Send : IDisposable
 		if(count == 0)
 		{
 			// ECID未指定時は全ECIDを対象とする
-			EquipmentConstant ec = new EquipmentConstant(eqid);
+			DshEC ec = new DshEC(eqid);
 			int ec_count = ec.get_id_count();
 			uint[] id_list = new uint[ec_count];
 			string[] name_list = new string[ec_count];
@@ -205,7 +205,7 @@ public class PrilavelS2F13Send : IDisposable
 			// with ECIDs.
 			if(ec_count == 0)
 			{
-				EquipmentConstant ec = new EquipmentConstant(eqid);
+				DshEC ec = new DshEC(eqid);
 				ec_count = ec.get_id_count();
 				my_data.ecid_list = new uint[ec_count];
 				string[] name_list = new string[ec_count];
@@ -217,7 +217,7 @@ public class PrilavelS2F13Send : IDisposable
 
 		// This setup_val_list does not free the native list, so it is freed here, after the user
 		// callback, only on normal completion.
-		if(end_status == 0) prilavel_lib.PrilavelFreeTV_VALUE_LIST(ref vlist);
+		if(end_status == 0) dsh_lib.DshFreeTV_VALUE_LIST(ref vlist);
 		Marshal.FreeCoTaskMem(my_data.erptr);
 		Marshal.FreeCoTaskMem(save_ptr);
 
@@ -240,7 +240,7 @@ public class PrilavelS2F13Send : IDisposable
 			int ec_count = count;
 			if(ec_count == 0)
 			{
-				EquipmentConstant ec = new EquipmentConstant(eqid);
+				DshEC ec = new DshEC(eqid);
 				ec_count = ec.get_id_count();
 				vid_list = new uint[ec_count];
 				string[] name_list = new string[ec_count];
@@ -248,7 +248,7 @@ public class PrilavelS2F13Send : IDisposable
 			}
 			res = setup_val_list(eqid, ref rsp_info, ref list, ec_count, vid_list);
 			// Freed only when the send succeeded.
-			prilavel_lib.PrilavelFreeTV_VALUE_LIST(ref list);
+			dsh_lib.DshFreeTV_VALUE_LIST(ref list);
 		}
 		return res;
 	}
@@ -284,7 +284,7 @@ public class PrilavelS2F13Send : IDisposable
 					if(my_vv.format == 0)
 					{
 						// リスト形式は入れ子の値を展開する
-						IntPtr data = PrilavelLib.DataToPtr(my_vv.asize);
+						IntPtr data = DshLib.DataToPtr(my_vv.asize);
 						int pos = rsp_info.add_v_info(vid, my_vv.format, my_vv.asize, data);
 						Marshal.FreeCoTaskMem(data);
 						TV_VALUE_LIST nest = (TV_VALUE_LIST)Marshal.PtrToStructure(my_vv.value, typeof(TV_VALUE_LIST));
@@ -313,7 +313,7 @@ public class PrilavelS2F13Send : IDisposable
 	/// <param name="val_list">格納先の値リスト</param>
 	private static void setup_nest_value(int eqid, uint vid, ref TV_VALUE_LIST vlist, ref PrilavelV_ValueList val_list)
 	{
-		PrilavelV v_info = new PrilavelV(eqid, vid);
+		DshV v_info = new DshV(eqid, vid);
 		// Nested values are skipped when the VID is undefined or its element count does not match
 		// the reply.
 		if(!v_info.valid) return;
@@ -329,7 +329,7 @@ public class PrilavelS2F13Send : IDisposable
 			if(vlist.count > 0) my_vid = v_info.list_vid_list[icnt];
 			if(my_vv.format == 0)
 			{
-				IntPtr data = PrilavelLib.DataToPtr(my_vv.asize);
+				IntPtr data = DshLib.DataToPtr(my_vv.asize);
 				int pos = val_list.add_v_info(my_vid, my_vv.format, my_vv.asize, data);
 				Marshal.FreeCoTaskMem(data);
 				TV_VALUE_LIST nest = (TV_VALUE_LIST)Marshal.PtrToStructure(my_vv.value, typeof(TV_VALUE_LIST));

@@ -154,10 +154,10 @@ public class PrilavelS2F15Send : IDisposable
 		int cnt = v_list.count;
 		// Copies every managed value into the native list; a failed add stops copying but the send
 		// still goes ahead with what was added.
-		prilavel_lib.PrilavelInitTV_VALUE_LIST(ref val_list, cnt);
+		dsh_lib.DshInitTV_VALUE_LIST(ref val_list, cnt);
 		for(int icnt=0; icnt<cnt; icnt++)
 		{
-			res = prilavel_lib.PrilavelAddTV_VALUE_LIST(ref val_list, v_list.list[icnt].vid, v_list.list[icnt].format, v_list.list[icnt].size, v_list.list[icnt].value);
+			res = dsh_lib.DshAddTV_VALUE_LIST(ref val_list, v_list.list[icnt].vid, v_list.list[icnt].format, v_list.list[icnt].size, v_list.list[icnt].value);
 			if(res < 0)
 			{
 				break;
@@ -170,7 +170,7 @@ public class PrilavelS2F15Send : IDisposable
 			Marshal.FreeCoTaskMem(ptr);
 		}
 		// The native list is freed right after the call in the callback form, whatever the result.
-		prilavel_lib.PrilavelFreeTV_VALUE_LIST(ref val_list);
+		dsh_lib.DshFreeTV_VALUE_LIST(ref val_list);
 		return res;
 	}
 	
@@ -214,10 +214,10 @@ public class PrilavelS2F15Send : IDisposable
 	{
 		int res = 0;
 		int cnt = v_list.count;
-		prilavel_lib.PrilavelInitTV_VALUE_LIST(ref val_list, cnt);
+		dsh_lib.DshInitTV_VALUE_LIST(ref val_list, cnt);
 		for(int icnt=0; icnt<cnt; icnt++)
 		{
-			res = prilavel_lib.PrilavelAddTV_VALUE_LIST(ref val_list, v_list.list[icnt].vid, v_list.list[icnt].format, v_list.list[icnt].size, v_list.list[icnt].value);
+			res = dsh_lib.DshAddTV_VALUE_LIST(ref val_list, v_list.list[icnt].vid, v_list.list[icnt].format, v_list.list[icnt].size, v_list.list[icnt].value);
 			if(res < 0)
 			{
 				break;
@@ -227,7 +227,7 @@ public class PrilavelS2F15Send : IDisposable
 		// In the waiting form the native list is freed only when the send returned 0.
 		if(res == 0)
 		{
-			prilavel_lib.PrilavelFreeTV_VALUE_LIST(ref val_list);
+			dsh_lib.DshFreeTV_VALUE_LIST(ref val_list);
 		}
 		return res;
 	}

@@ -139,11 +139,11 @@ public class PrilavelS2F23Send : IDisposable
 		IntPtr ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(my_data));  
 		Marshal.StructureToPtr(my_data, ptr, false); 
 		TTRACE_INFO info = new TTRACE_INFO();
-		int res = prilavel_lib.PrilavelInitTTRACE_INFO(ref info, tr_info.traceid, tr_info.dsper, tr_info.total_sample, tr_info.group_size, tr_info.svid_count);
+		int res = dsh_lib.DshInitTTRACE_INFO(ref info, tr_info.traceid, tr_info.dsper, tr_info.total_sample, tr_info.group_size, tr_info.svid_count);
 		// Puts each SVID into its slot; the first failure stops the loop and skips the send.
 		for(int icnt=0; icnt<tr_info.svid_count; icnt++)
 		{
-			res = prilavel_lib.PrilavelPutTTRACE_INFO(ref info, icnt, tr_info.svid_list[icnt]);
+			res = dsh_lib.DshPutTTRACE_INFO(ref info, icnt, tr_info.svid_list[icnt]);
 			if(res < 0)
 			{
 				break;
@@ -159,7 +159,7 @@ public class PrilavelS2F23Send : IDisposable
 			Marshal.FreeCoTaskMem(ptr);
 		}
 		// The native trace info is freed right after the call, whatever the result.
-		prilavel_lib.PrilavelFreeTTRACE_INFO(ref info);
+		dsh_lib.DshFreeTTRACE_INFO(ref info);
 		return res;
 	}
 	
@@ -202,10 +202,10 @@ public class PrilavelS2F23Send : IDisposable
 	{
 		if(tr_info == null) return -1;
 		TTRACE_INFO info = new TTRACE_INFO();
-		int res = prilavel_lib.PrilavelInitTTRACE_INFO(ref info, tr_info.traceid, tr_info.dsper, tr_info.total_sample, tr_info.group_size, tr_info.svid_count);
+		int res = dsh_lib.DshInitTTRACE_INFO(ref info, tr_info.traceid, tr_info.dsper, tr_info.total_sample, tr_info.group_size, tr_info.svid_count);
 		for(int icnt=0; icnt<tr_info.svid_count; icnt++)
 		{
-			res = prilavel_lib.PrilavelPutTTRACE_INFO(ref info, icnt, tr_info.svid_list[icnt]);
+			res = dsh_lib.DshPutTTRACE_INFO(ref info, icnt, tr_info.svid_list[icnt]);
 			if(res < 0)
 			{
 				break;
@@ -216,7 +216,7 @@ public class PrilavelS2F23Send : IDisposable
 		{
 			res = prilavel_api.GemSendS2F23(eqid, ref info, ref tiaack, null, (IntPtr)0);
 		}
-		prilavel_lib.PrilavelFreeTTRACE_INFO(ref info);
+		dsh_lib.DshFreeTTRACE_INFO(ref info);
 		return res;
 	}
 

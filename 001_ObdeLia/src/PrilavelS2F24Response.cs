@@ -8,7 +8,7 @@ namespace ObdeLia
     public class PrilavelS2F24Response : System.IDisposable
     {
         public int eqid;    /* PrilavelDevice class's list index number */
-        private PrilavelMessage prmsg = new PrilavelMessage(); /* send item */
+        private DshMessage prmsg = new DshMessage(); /* send item */
         private byte[] text_ptr = new byte[32];
         private bool disposed = false;
         /** Constructor **/
@@ -64,7 +64,7 @@ namespace ObdeLia
         public int response(uint trid, int tiaack)
         {
             /* Request message setting */
-            prilavel_lib.PrilavelSetupMsgForSend(
+            dsh_lib.DshSetupMsgForSend(
                 ref this.prmsg, 2, 24, 0,
                 this.text_ptr, 32);
 
@@ -72,11 +72,11 @@ namespace ObdeLia
         HSMS.D_PutItem(ref prmsg, 8, ref tiaack, 1);
              
             /* S2F24 send (from device to EqInterface) */
-            int rtn = prilavel_lib.PrilavelResponseSxFy(
+            int rtn = dsh_lib.DshResponseSxFy(
                 this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
 
             /** S2F24送信完了待ち **/
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 
             // The status comes straight from PrilavelResponseSxFy.
             return rtn;

@@ -125,7 +125,7 @@ public class PrilavelS2F29Send : IDisposable
 	/// <param name="rsp_list">返信のEC属性リスト</param>
 	/// <param name="callback">コールバック関数</param>
 	/// <param name="upara">ユーザー設定パラメータ</param>
-	public int send(ref PrilavelEC_NameList rsp_list, PrilavelCallback.callback_s2f29 callback, uint upara)
+	public int send(ref DshEC_NameList rsp_list, PrilavelCallback.callback_s2f29 callback, uint upara)
 	{
 		return send_s2f29(ref rsp_list, callback, upara);
 	}
@@ -136,7 +136,7 @@ public class PrilavelS2F29Send : IDisposable
 	/// <param name="rsp_list">返信のEC属性リスト</param>
 	/// <param name="callback">コールバック関数</param>
 	/// <param name="upara">ユーザー設定パラメータ</param>
-	public int send_s2f29(ref PrilavelEC_NameList rsp_list, PrilavelCallback.callback_s2f29 callback, uint upara)
+	public int send_s2f29(ref DshEC_NameList rsp_list, PrilavelCallback.callback_s2f29 callback, uint upara)
 	{
 		// Unlike S1F3 and S2F13, an empty ECID list is passed to the native call as is; no local
 		// filling is done.
@@ -202,7 +202,7 @@ public class PrilavelS2F29Send : IDisposable
 		
 		// The native name list is freed after the user callback, only on normal completion, so the
 		// callback must not keep its pointers.
-		if(end_status == 0) prilavel_lib.PrilavelFreeTEC_NAME_LIST(ref list);
+		if(end_status == 0) dsh_lib.DshFreeTEC_NAME_LIST(ref list);
 		Marshal.FreeCoTaskMem(my_data.erptr);  
 		Marshal.FreeCoTaskMem(save_ptr);  
 		
@@ -211,7 +211,7 @@ public class PrilavelS2F29Send : IDisposable
 
 	public struct TS2F29_attr_save
 	{
-		public PrilavelEC_NameList name_list;
+		public DshEC_NameList name_list;
 		public uint upara;
 		public IntPtr erptr;
 		public PrilavelCallback.callback_s2f29 callback;
@@ -222,7 +222,7 @@ public class PrilavelS2F29Send : IDisposable
 	/// </summary>
 	/// <param name="rsp_list">返信のEC属性リスト</param>
 	/// <returns>0=正常</returns>
-	public int send_wait(ref PrilavelEC_NameList rsp_list)
+	public int send_wait(ref DshEC_NameList rsp_list)
 	{
 		rsp_list.clear();
 		TEC_NAME_LIST list = new TEC_NAME_LIST();
@@ -243,7 +243,7 @@ public class PrilavelS2F29Send : IDisposable
 				}
 			}
 			// Freed only when the request succeeded, after all strings have been copied.
-			prilavel_lib.PrilavelFreeTEC_NAME_LIST(ref list);
+			dsh_lib.DshFreeTEC_NAME_LIST(ref list);
 		}
 		return end_status;
 	}

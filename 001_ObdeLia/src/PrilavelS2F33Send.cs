@@ -7,7 +7,7 @@ namespace ObdeLia
 //  PrilavelS2F33Send
 //--------------------------------------------------------------------
 
-    public class PrilavelS2F33Send : IDisposable
+    public class DshS2F33Send : IDisposable
     {
         /// <summary>
         /// Report definitions in order; count is the number of used entries in list.
@@ -19,16 +19,16 @@ namespace ObdeLia
         private TRP_LIST trp_list = new TRP_LIST();
         private bool disposed = false;
         
-        public PrilavelS2F33Send() {
+        public DshS2F33Send() {
             new_up();
         }
 
-        public PrilavelS2F33Send(int eqid) {
+        public DshS2F33Send(int eqid) {
             this.eqid = eqid;
             new_up();
         }
 
-        ~PrilavelS2F33Send() {
+        ~DshS2F33Send() {
             Dispose();
             PrilavelDebug.OutLogN(117, -1);
         }
@@ -109,13 +109,13 @@ namespace ObdeLia
             IntPtr save_ptr = Marshal.AllocCoTaskMem (Marshal.SizeOf(save));
             Marshal.StructureToPtr(save, save_ptr, false);
 
-            prilavel_lib.PrilavelInitTRP_LIST (ref trp_list, count);
+            dsh_lib.DshInitTRP_LIST (ref trp_list, count);
             if (count > 0) {
                 for (int i = 0; i < count; i++) {
-                    prilavel_lib.PrilavelInitTRP_LINK (ref trp_list, i, 
+                    dsh_lib.DshInitTRP_LINK (ref trp_list, i, 
                                     list[i].rpid, list[i].count);
                     for (int j = 0; j < list[i].count; j++) {
-                        prilavel_lib.PrilavelAddTRP_LINK (ref trp_list, i, (uint)list[i].v_list[j]);
+                        dsh_lib.DshAddTRP_LINK (ref trp_list, i, (uint)list[i].v_list[j]);
                     }
                 }
             }
@@ -124,7 +124,7 @@ namespace ObdeLia
 
             // No callback follows a failed send, so the block is freed here.
             if (ret < 0) Marshal.FreeCoTaskMem (save_ptr);
-            prilavel_lib.PrilavelFreeTRP_LIST(ref trp_list);
+            dsh_lib.DshFreeTRP_LIST(ref trp_list);
             return ret;            
         }
 
@@ -154,19 +154,19 @@ namespace ObdeLia
         /// Blocking form: drack is filled in before returning and no unmanaged state is allocated.
         /// </summary>
         public int send_wait(ref int drack) {
-            prilavel_lib.PrilavelInitTRP_LIST (ref trp_list, count);
+            dsh_lib.DshInitTRP_LIST (ref trp_list, count);
             if (count > 0) {
                 for (int i = 0; i < count; i++) {
-                    prilavel_lib.PrilavelInitTRP_LINK (ref trp_list, i, 
+                    dsh_lib.DshInitTRP_LINK (ref trp_list, i, 
                                     list[i].rpid, list[i].count);
                     for (int j = 0; j < list[i].count; j++) {
-                        prilavel_lib.PrilavelAddTRP_LINK (ref trp_list, i, (uint)list[i].v_list[j]);
+                        dsh_lib.DshAddTRP_LINK (ref trp_list, i, (uint)list[i].v_list[j]);
                     }
                 }
             }
             int ret = prilavel_api.GemSendS2F33(eqid, ref trp_list, ref drack, null, 
                                             IntPtr.Zero);
-            prilavel_lib.PrilavelFreeTRP_LIST(ref trp_list);
+            dsh_lib.DshFreeTRP_LIST(ref trp_list);
             return ret;            
         }
     }

@@ -93,15 +93,15 @@ namespace ObdeLia
             Marshal.StructureToPtr(attr, sptr, false);
 
             #region Initialize and create structures needed for function.
-            prilavel_lib.PrilavelInitTCE_LIST(ref tce_list, count);
+            dsh_lib.DshInitTCE_LIST(ref tce_list, count);
             if (count > 0)
             {
                 for (int i = 0; i < count; i++)
                 {
-                    prilavel_lib.PrilavelInitTCE_LINK(ref tce_list, i, list[i].ceid, list[i].count);
+                    dsh_lib.DshInitTCE_LINK(ref tce_list, i, list[i].ceid, list[i].count);
                     for (int j = 0; j < list[i].count; j++)
                     {
-                        prilavel_lib.PrilavelAddTCE_LINK(ref tce_list, i, list[i].rp_list[j]);
+                        dsh_lib.DshAddTCE_LINK(ref tce_list, i, list[i].rp_list[j]);
                     }
                 }
             }
@@ -113,7 +113,7 @@ namespace ObdeLia
 
             #region Free structures
             // The native list is freed right after the call returns, whatever the result.
-            prilavel_lib.PrilavelFreeTCE_LIST(ref tce_list);
+            dsh_lib.DshFreeTCE_LIST(ref tce_list);
             #endregion
             return errcode;
         }
@@ -142,15 +142,15 @@ namespace ObdeLia
         public int send_wait(ref int lrack)
         {
             #region Initialize and create structures needed for function.
-            prilavel_lib.PrilavelInitTCE_LIST(ref tce_list, count);
+            dsh_lib.DshInitTCE_LIST(ref tce_list, count);
             if (count > 0)
             {
                 for (int i = 0; i < count; i++)
                 {
-                    prilavel_lib.PrilavelInitTCE_LINK(ref tce_list, i, list[i].ceid, list[i].count);
+                    dsh_lib.DshInitTCE_LINK(ref tce_list, i, list[i].ceid, list[i].count);
                     for (int j = 0; j < list[i].count; j++)
                     {
-                        prilavel_lib.PrilavelAddTCE_LINK(ref tce_list, i, list[i].rp_list[j]);
+                        dsh_lib.DshAddTCE_LINK(ref tce_list, i, list[i].rp_list[j]);
                     }
                 }
             }
@@ -158,7 +158,7 @@ namespace ObdeLia
             int errcode = prilavel_api.GemSendS2F35(eqid, ref tce_list, ref lrack, null, IntPtr.Zero);
 
             #region Free structures
-            prilavel_lib.PrilavelFreeTCE_LIST(ref tce_list);
+            dsh_lib.DshFreeTCE_LIST(ref tce_list);
             #endregion
             return errcode;
         }

@@ -97,7 +97,7 @@ namespace ObdeLia
                 if (errcode < 0) { Marshal.FreeCoTaskMem(attr.erptr); Marshal.FreeCoTaskMem(sptr); }
             }
             // rinfo is freed on every path, including when setup_cmd_info fails part way.
-            prilavel_lib.PrilavelFreeTRCMD_INFO(ref rinfo);
+            dsh_lib.DshFreeTRCMD_INFO(ref rinfo);
             #endregion
             return errcode;
         }
@@ -141,7 +141,7 @@ namespace ObdeLia
                 // In the blocking form erpools is filled directly; the response is parsed only
                 // when the result is exactly 0.
                 errcode = prilavel_api.GemSendS2F41(eqid, ref rinfo, ref erpools, null, IntPtr.Zero);
-                prilavel_lib.PrilavelFreeTRCMD_INFO(ref rinfo);
+                dsh_lib.DshFreeTRCMD_INFO(ref rinfo);
                 if (errcode == 0)
                 {
                     setup_rsp_info(ref rsp_info, ref erpools);
@@ -159,11 +159,11 @@ namespace ObdeLia
             int errcode = 0;
 
             #region Initialize and create structures needed for function.
-            prilavel_lib.PrilavelInitTRCMD_INFO(ref rinfo, cmd_info.cmd, cmd_info.count);
+            dsh_lib.DshInitTRCMD_INFO(ref rinfo, cmd_info.cmd, cmd_info.count);
 
             for (int i = 0; i < cmd_info.count; i++)
             {
-                errcode = prilavel_lib.PrilavelAddTRCMD_INFO(ref rinfo,
+                errcode = dsh_lib.DshAddTRCMD_INFO(ref rinfo,
                     cmd_info.list[i].name,
                     cmd_info.list[i].format,
                     cmd_info.list[i].size,
@@ -177,7 +177,7 @@ namespace ObdeLia
                     int sub_count = cmd_info.sub_list[i].count;
                     for (int j = 0; j < sub_count; j++)
                     {
-                        errcode = prilavel_lib.PrilavelAddTRCMD_PARA(ref rinfo, i,
+                        errcode = dsh_lib.DshAddTRCMD_PARA(ref rinfo, i,
                             cmd_info.sub_list[i].list[j].format,
                             cmd_info.sub_list[i].list[j].size,
                             cmd_info.sub_list[i].list[j].value);
@@ -220,7 +220,7 @@ namespace ObdeLia
             }
             // The native response is always freed here, so erlist must not be read after this
             // call.
-            prilavel_lib.PrilavelFreeTRCMD_HERR_INFO(ref erlist);
+            dsh_lib.DshFreeTRCMD_HERR_INFO(ref erlist);
         }
     }
 }

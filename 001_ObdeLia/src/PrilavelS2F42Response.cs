@@ -9,7 +9,7 @@ namespace ObdeLia
     public class PrilavelS2F42Response : System.IDisposable
     {
         public int eqid;    /* PrilavelDevice class's list index number */
-        private PrilavelMessage prmsg = new PrilavelMessage(); /* send item */
+        private DshMessage prmsg = new DshMessage(); /* send item */
         private byte[] text_ptr = new byte[1024];
         private bool disposed = false;
         /** Constructor **/
@@ -65,7 +65,7 @@ namespace ObdeLia
         public int response(uint trid, ref PrilavelRCmdRsp rsp_class)
         {
             /* Request message setting */
-            prilavel_lib.PrilavelSetupMsgForSend(
+            dsh_lib.DshSetupMsgForSend(
                 ref this.prmsg, 2, 42, 0,
                 this.text_ptr, 1024);
 
@@ -73,7 +73,7 @@ namespace ObdeLia
             TRCMD_HERR_INFO trcmd_herr_info = new TRCMD_HERR_INFO();
 
             // count sizes the parameter list; the loop must add exactly that many entries.
-            prilavel_lib.PrilavelInitTRCMD_HERR_INFO(
+            dsh_lib.DshInitTRCMD_HERR_INFO(
                 ref trcmd_herr_info,
                 (int)rsp_class.hcack, rsp_class.count);
             int Nouse;
@@ -81,25 +81,25 @@ namespace ObdeLia
             // entries.
             for (Nouse = 0; Nouse < rsp_class.count; Nouse++)
             {
-                prilavel_lib.PrilavelPutTRCMD_HERR_PARA(
+                dsh_lib.DshPutTRCMD_HERR_PARA(
                     ref trcmd_herr_info, Nouse,
                     (string)(rsp_class.list[Nouse].cp_name),
                     (int)rsp_class.list[Nouse].cp_ack);
             }
              
             /* Request message making (S2F42 message) */
-            prilavel_lib.PrilavelMakeS2F41HResponse(
+            dsh_lib.DshMakeS2F41HResponse(
                 ref trcmd_herr_info, ref this.prmsg, this.text_ptr, 1024);
 
             /* S2F42 send (from device to EqInterface) */
-            int rtn = prilavel_lib.PrilavelResponseSxFy(
+            int rtn = dsh_lib.DshResponseSxFy(
                 this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
 
             /** S2F42送信完了待ち **/
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 
             /* Data dispose */
-            prilavel_lib.PrilavelFreeTRCMD_HERR_INFO(ref trcmd_herr_info);
+            dsh_lib.DshFreeTRCMD_HERR_INFO(ref trcmd_herr_info);
 
             // The structure is freed before this returns, whatever the send status.
             return rtn;

@@ -17,7 +17,7 @@ namespace ObdeLia
             public uint                     upara;
             public PrilavelCallback.callback_s2f43 callback;
 
-            public PrilavelSpoolRsp              rsp_info;
+            public DshSpoolRsp              rsp_info;
             public System.IntPtr            erptr;
         }
 
@@ -108,7 +108,7 @@ namespace ObdeLia
             sp_info = info;
         }
 
-        public int send(ref PrilavelSpoolRsp rsp_info, PrilavelCallback.callback_s2f43 callback, uint upara)
+        public int send(ref DshSpoolRsp rsp_info, PrilavelCallback.callback_s2f43 callback, uint upara)
         {
             return send_s2f43(ref rsp_info, callback, upara);
         }
@@ -124,7 +124,7 @@ namespace ObdeLia
         /// built, or when the send fails; a non-negative value means the callback will be invoked
         /// later.
         /// </summary>
-        public int send_s2f43(ref PrilavelSpoolRsp rsp_info, PrilavelCallback.callback_s2f43 callback, uint upara)
+        public int send_s2f43(ref DshSpoolRsp rsp_info, PrilavelCallback.callback_s2f43 callback, uint upara)
         {
             if (rsp_info == null)
                 return -1;
@@ -175,7 +175,7 @@ namespace ObdeLia
 
             // The native spool list is released in both cases, so GemSendS2F43 must not keep sp
             // after it returns.
-            prilavel_lib.PrilavelFreeTSPOOL_INFO(ref sp);
+            dsh_lib.DshFreeTSPOOL_INFO(ref sp);
 
             return ret;
         }
@@ -210,7 +210,7 @@ namespace ObdeLia
         /// <summary>
         /// Blocks until the reply arrives; rsp_info is filled only when the send returns 0.
         /// </summary>
-        public int send_wait(ref PrilavelSpoolRsp rsp_info)
+        public int send_wait(ref DshSpoolRsp rsp_info)
         {
             if (rsp_info == null)
                 return -1;
@@ -233,7 +233,7 @@ namespace ObdeLia
                 ret = prilavel_api.GemSendS2F43(eqid, ref sp,
                                           ref erinfo,
                                           null, System.IntPtr.Zero);
-                prilavel_lib.PrilavelFreeTSPOOL_INFO(ref sp);
+                dsh_lib.DshFreeTSPOOL_INFO(ref sp);
 
                 if (ret == 0)
                 {
@@ -251,25 +251,25 @@ namespace ObdeLia
         private int setup_spool_info(ref TSPOOL_INFO rinfo, ref PrilavelSpoolSend sp_info )
         {
             int ret = 0;
-            prilavel_lib.PrilavelInitTSPOOL_INFO(ref rinfo, sp_info.count);
+            dsh_lib.DshInitTSPOOL_INFO(ref rinfo, sp_info.count);
             for (int i=0; i<sp_info.count; i++)
             {
                 TSTRE_INFO  sp_stre = new TSTRE_INFO();
                 int fcount = sp_info.list[i].count;
-                prilavel_lib.PrilavelInitTSTRE_INFO( ref sp_stre, sp_info.list[i].stream, fcount);
+                dsh_lib.DshInitTSTRE_INFO( ref sp_stre, sp_info.list[i].stream, fcount);
                 for (int j=0; j<fcount; j++)
                 {
-                    ret = prilavel_lib.PrilavelPutTSTRE_INFO(ref sp_stre, sp_info.list[i].func_list[j]);
+                    ret = dsh_lib.DshPutTSTRE_INFO(ref sp_stre, sp_info.list[i].func_list[j]);
                     // A failed function add only ends that inner loop; the stream is still added,
                     // and the outer loop continues unless adding the stream itself fails.
                     if (ret < 0)
                         break;
                 }
 
-                ret = prilavel_lib.PrilavelPutTSPOOL_INFO(ref rinfo, ref sp_stre);
+                ret = dsh_lib.DshPutTSPOOL_INFO(ref rinfo, ref sp_stre);
                 // The stream block is freed right after it is added, so PrilavelPutTSPOOL_INFO
                 // must keep its own copy.
-                prilavel_lib.PrilavelFreeTSTRE_INFO(ref sp_stre);
+                dsh_lib.DshFreeTSTRE_INFO(ref sp_stre);
                 if (ret < 0)
                     break;
 
@@ -282,7 +282,7 @@ namespace ObdeLia
         /// Converts the native error list into managed objects and then frees einfo, so einfo must
         /// not be used after this call.
         /// </summary>
-        private static void setup_rsp_info(ref PrilavelSpoolRsp rsp_info, ref TSPOOL_ERR_INFO einfo)
+        private static void setup_rsp_info(ref DshSpoolRsp rsp_info, ref TSPOOL_ERR_INFO einfo)
         {
             rsp_info.rsack = einfo.rsack;
             if (einfo.err_count > 0)
@@ -314,7 +314,7 @@ namespace ObdeLia
                 }
             }
 
-            prilavel_lib.PrilavelFreeTSPOOL_ERR_INFO(ref einfo);
+            dsh_lib.DshFreeTSPOOL_ERR_INFO(ref einfo);
         }
     }
 }

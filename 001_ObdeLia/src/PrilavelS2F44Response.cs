@@ -8,7 +8,7 @@ namespace ObdeLia
     public class PrilavelS2F44Response : IDisposable
     {
         public int                  eqid;
-        private PrilavelMessage          prmsg = new PrilavelMessage();
+        private DshMessage          prmsg = new DshMessage();
         /// <summary>
         /// Fixed 1024-byte text buffer; the encoded reply must fit in it.
         /// </summary>
@@ -63,19 +63,19 @@ namespace ObdeLia
         /// rsp_class.count must not exceed the length of list, and each unit's count must not
         /// exceed its func_list, or indexing throws.
         /// </summary>
-        public int response(uint trid, ref PrilavelSpoolRsp rsp_class)
+        public int response(uint trid, ref DshSpoolRsp rsp_class)
         {
-            prilavel_lib.PrilavelSetupMsgForSend( ref prmsg, 2, 44, 0, text_ptr, 1024);
+            dsh_lib.DshSetupMsgForSend( ref prmsg, 2, 44, 0, text_ptr, 1024);
 
             TSPOOL_ERR_INFO spinfo = new TSPOOL_ERR_INFO();
-            prilavel_lib.PrilavelInitTSPOOL_ERR_INFO(ref spinfo, rsp_class.rsack, rsp_class.count);
+            dsh_lib.DshInitTSPOOL_ERR_INFO(ref spinfo, rsp_class.rsack, rsp_class.count);
 
             TSTRE_ERR_INFO stre;
 
             for (int i = 0; i < rsp_class.count; i++)
             {
                 stre = new TSTRE_ERR_INFO();
-                prilavel_lib.PrilavelInitTSTRE_ERR_INFO(ref stre,
+                dsh_lib.DshInitTSTRE_ERR_INFO(ref stre,
                                               rsp_class.list[i].strack,
                                               rsp_class.list[i].stream,
                                               rsp_class.list[i].count);
@@ -83,25 +83,25 @@ namespace ObdeLia
                 for (int j = 0; j < rsp_class.list[i].count; j++)
                 {
                     // Each function is added with the fixed value 1 as its third argument.
-                    prilavel_lib.PrilavelPutTSTRE_ERR_INFO(ref stre,
+                    dsh_lib.DshPutTSTRE_ERR_INFO(ref stre,
                                                  rsp_class.list[i].func_list[j], 1);
                 }
 
-                prilavel_lib.PrilavelPutTSPOOL_ERR_INFO(ref spinfo, ref stre);
-                prilavel_lib.PrilavelFreeTSTRE_ERR_INFO(ref stre);
+                dsh_lib.DshPutTSPOOL_ERR_INFO(ref spinfo, ref stre);
+                dsh_lib.DshFreeTSTRE_ERR_INFO(ref stre);
             }
 
-            prilavel_lib.PrilavelMakeS2F43Response(ref spinfo, ref prmsg, text_ptr, 1024);
+            dsh_lib.DshMakeS2F43Response(ref spinfo, ref prmsg, text_ptr, 1024);
 
-            int rart = prilavel_lib.PrilavelResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
+            int rart = dsh_lib.DshResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
 
             // Waits until the reply has gone out, so spinfo and text_ptr stay valid while the
             // native side sends them.
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 
             // Freed only after the send completes; freeing earlier could release data still in
             // use.
-            prilavel_lib.PrilavelFreeTSPOOL_ERR_INFO(ref spinfo);
+            dsh_lib.DshFreeTSPOOL_ERR_INFO(ref spinfo);
 
             return rart;
         }

@@ -84,7 +84,7 @@ namespace ObdeLia
             // Covers both a failed setup and a failed send; in either case no callback will free
             // these blocks.
             if (errcode < 0) { Marshal.FreeCoTaskMem(attr.erptr); Marshal.FreeCoTaskMem(sptr); }
-            prilavel_lib.PrilavelFreeTLIMIT_LIST(ref limit_list);
+            dsh_lib.DshFreeTLIMIT_LIST(ref limit_list);
             #endregion
             return errcode;
         }
@@ -122,7 +122,7 @@ namespace ObdeLia
                 errcode = prilavel_api.GemSendS2F45(eqid, ref limit_list, ref erpools, null, IntPtr.Zero);
                 // Freed only inside the success branch; if setup fails, the partly built list is
                 // not freed here.
-                prilavel_lib.PrilavelFreeTLIMIT_LIST(ref limit_list);
+                dsh_lib.DshFreeTLIMIT_LIST(ref limit_list);
                 if (errcode == 0)
                 {
                     setup_rsp_info(ref rsplist, ref erpools);
@@ -134,15 +134,15 @@ namespace ObdeLia
         private int setup_limit_info(ref TLIMIT_LIST list, ref PrilavelLimitList limit_list)
         {
             int errcode = 0;
-            prilavel_lib.PrilavelInitTLIMIT_LIST(ref list, limit_list.count);
+            dsh_lib.DshInitTLIMIT_LIST(ref list, limit_list.count);
             for (int i = 0; i < limit_list.count; i++)
             {
                 TLIMIT_INFO tmplist = new TLIMIT_INFO();
                 limit_list.list[i].set_prepare(ref tmplist);
-                errcode = prilavel_lib.PrilavelAddTLIMIT_LIST(ref list, ref tmplist);
+                errcode = dsh_lib.DshAddTLIMIT_LIST(ref list, ref tmplist);
                 // Each temporary item is freed right after it is appended, whether the append
                 // worked or not.
-                prilavel_lib.PrilavelFreeTLIMIT_INFO(ref tmplist);
+                dsh_lib.DshFreeTLIMIT_INFO(ref tmplist);
                 if (errcode < 0) break;
             }
             return errcode;
@@ -181,7 +181,7 @@ namespace ObdeLia
                 }
             }
             // The native error list is always freed, so einfo must not be used after this.
-            prilavel_lib.PrilavelFreeTLIMIT_ERR_LIST(ref einfo);
+            dsh_lib.DshFreeTLIMIT_ERR_LIST(ref einfo);
         }
     }
 }

@@ -8,7 +8,7 @@ namespace ObdeLia
     public class PrilavelS2F46Response : IDisposable
     {
         public int                  eqid;
-        private PrilavelMessage          prmsg = new PrilavelMessage();
+        private DshMessage          prmsg = new DshMessage();
         private byte[]              text_ptr = new byte[1024];
         private bool                disposed = false;
 
@@ -62,42 +62,42 @@ namespace ObdeLia
         /// </summary>
         public int response(uint trid, ref PrilavelLimitRspList rsp_class)
         {
-            prilavel_lib.PrilavelSetupMsgForSend( ref prmsg, 2, 46, 0, text_ptr, 1024);
+            dsh_lib.DshSetupMsgForSend( ref prmsg, 2, 46, 0, text_ptr, 1024);
 
             TLIMIT_ERR_LIST erlist = new TLIMIT_ERR_LIST();
-            prilavel_lib.PrilavelInitTLIMIT_ERR_LIST(ref erlist, rsp_class.vlaack, rsp_class.count);
+            dsh_lib.DshInitTLIMIT_ERR_LIST(ref erlist, rsp_class.vlaack, rsp_class.count);
 
             TLIMIT_ERR_INFO limit_err;
 
             for (int i = 0; i < rsp_class.count; i++)
             {
                 limit_err = new TLIMIT_ERR_INFO();
-                prilavel_lib.PrilavelInitTLIMIT_ERR_INFO(ref limit_err,
+                dsh_lib.DshInitTLIMIT_ERR_INFO(ref limit_err,
                                               rsp_class.list[i].vid,
                                               rsp_class.list[i].lvack,
                                               rsp_class.list[i].count);
 
                 for (int j = 0; j < rsp_class.list[i].count; j++)
                 {
-                    prilavel_lib.PrilavelPutTLIMIT_ERR_ID(ref limit_err,
+                    dsh_lib.DshPutTLIMIT_ERR_ID(ref limit_err,
                                                 rsp_class.list[i].limit_id[j],
                                                 rsp_class.list[i].limitack[j]);
                 }
 
                 // Unlike the S2F44 reply, each limit_err is not freed after it is added; only
                 // erlist is freed at the end.
-                prilavel_lib.PrilavelPutTLIMIT_ERR_LIST(ref erlist, ref limit_err);
+                dsh_lib.DshPutTLIMIT_ERR_LIST(ref erlist, ref limit_err);
             }
 
-            prilavel_lib.PrilavelMakeS2F45Response(ref erlist, ref prmsg, text_ptr, 1024);
+            dsh_lib.DshMakeS2F45Response(ref erlist, ref prmsg, text_ptr, 1024);
 
-            int rart = prilavel_lib.PrilavelResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
+            int rart = dsh_lib.DshResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
 
             // Waits for the send so erlist and text_ptr stay valid until the native side has used
             // them.
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 
-            prilavel_lib.PrilavelFreeTLIMIT_ERR_LIST(ref erlist);
+            dsh_lib.DshFreeTLIMIT_ERR_LIST(ref erlist);
 
             return rart;
         }

@@ -55,19 +55,19 @@ namespace ObdeLia
             this.vid_list = new UInt32[count];
             for (int i = 0; i < count; i++) this.vid_list[i] = vid_list[i];
         }
-        public int send(ref PrilavelS2F48LimitRspList rsp_info, PrilavelCallback.callback_s2f47 callback, uint upara)
+        public int send(ref DshS2F48LimitRspList rsp_info, PrilavelCallback.callback_s2f47 callback, uint upara)
         {
             return send_s2f47(ref rsp_info, callback, upara);
         }
         public struct TS2F47_attr_save
         {
-            public PrilavelS2F48LimitRspList limit_rsp_list;
+            public DshS2F48LimitRspList limit_rsp_list;
             public uint upara;
             public PrilavelCallback.callback_s2f47 callback;
             public System.IntPtr erptr;
         }
         private static prilavel_api.CallbackS2F47Ptr cback_s2f47 = new prilavel_api.CallbackS2F47Ptr(callback_S2F47);
-        public int send_s2f47(ref PrilavelS2F48LimitRspList rsp_info, PrilavelCallback.callback_s2f47 callback, uint upara)
+        public int send_s2f47(ref DshS2F48LimitRspList rsp_info, PrilavelCallback.callback_s2f47 callback, uint upara)
         {
             TS2F47_attr_save attr = new TS2F47_attr_save();
 
@@ -101,13 +101,13 @@ namespace ObdeLia
             attr.callback(eqid, end_status, ref attr.limit_rsp_list, attr.upara);
             // The native reply is freed only after a successful transaction, once the user
             // callback has used it.
-            if (end_status == 0) prilavel_lib.PrilavelFreeTLIMIT_RSP_LIST(ref rsp_info);
+            if (end_status == 0) dsh_lib.DshFreeTLIMIT_RSP_LIST(ref rsp_info);
 
             Marshal.FreeCoTaskMem(attr.erptr);
             Marshal.FreeCoTaskMem(save_ptr);
             return 0;
         }
-        public int send_wait(ref PrilavelS2F48LimitRspList limit_rsp_list)
+        public int send_wait(ref DshS2F48LimitRspList limit_rsp_list)
         {
             // Cleared here but not in the callback form, so an async send reuses whatever rsp_info
             // already held.
@@ -120,21 +120,21 @@ namespace ObdeLia
             }
             return errcode;
         }
-        static private void setup_rsp_info(int eqid, ref PrilavelS2F48LimitRspList limit_rsp_list, ref TLIMIT_RSP_LIST einfo)
+        static private void setup_rsp_info(int eqid, ref DshS2F48LimitRspList limit_rsp_list, ref TLIMIT_RSP_LIST einfo)
         {
             // The array is replaced, not appended to, so earlier results are dropped; for example,
             // 3 ids returned give 3 new entries.
             limit_rsp_list.count = einfo.vid_count;
             if (einfo.vid_count > 0)
             {
-                limit_rsp_list.list = new PrilavelLimit[einfo.vid_count];
+                limit_rsp_list.list = new DshLimit[einfo.vid_count];
                 IntPtr[] limit_list_ptr = new IntPtr[einfo.vid_count];
                 Marshal.Copy(einfo.limit_list, limit_list_ptr, 0, einfo.vid_count);
 
                 for (int i = 0; i < einfo.vid_count; i++)
                 {
                     TLIMIT_RSP_INFO ltmp = (TLIMIT_RSP_INFO)Marshal.PtrToStructure(limit_list_ptr[i], typeof(TLIMIT_RSP_INFO));
-                    limit_rsp_list.list[i] = new PrilavelLimit(eqid, ltmp.vid);
+                    limit_rsp_list.list[i] = new DshLimit(eqid, ltmp.vid);
                     limit_rsp_list.list[i].set_min_max(ltmp.limit_min, ltmp.limit_max);
                     // The units string is copied before the native reply is freed below.
                     limit_rsp_list.list[i].units = Marshal.PtrToStringAnsi(ltmp.units);
@@ -155,7 +155,7 @@ namespace ObdeLia
                 }
             }
             // Also runs for the blocking form, so its erpools is freed here and not by send_wait.
-            prilavel_lib.PrilavelFreeTLIMIT_RSP_LIST(ref einfo);
+            dsh_lib.DshFreeTLIMIT_RSP_LIST(ref einfo);
         }
     }
 }

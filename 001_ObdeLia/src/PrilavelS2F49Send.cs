@@ -186,7 +186,7 @@ namespace ObdeLia
 
 			// The request structure is freed on every path, since the driver only needs it during
 			// the send call.
-			prilavel_lib.PrilavelFreeTERCMD_INFO(ref stinfo);
+			dsh_lib.DshFreeTERCMD_INFO(ref stinfo);
 			return ret;
     }
 
@@ -249,7 +249,7 @@ namespace ObdeLia
 				// With a null callback and a zero user pointer the driver fills rinfo before
 				// returning, so no unmanaged save block is needed.
 				ret = prilavel_api.GemSendS2F49(eqid, ref stinfo, ref rinfo, (prilavel_api.S2F49CallbackPtr)null, IntPtr.Zero);
-				prilavel_lib.PrilavelFreeTERCMD_INFO(ref stinfo);
+				dsh_lib.DshFreeTERCMD_INFO(ref stinfo);
 				// Only a return of exactly 0 fills rsp_info; positive returns come back with an
 				// empty response.
 				if (ret == 0) { 
@@ -270,7 +270,7 @@ namespace ObdeLia
 		private int setup_cmd_info(ref TERCMD_INFO rinfo, ref PrilavelERCmd cmd_info) 
 		{
 			int ret = 0;
-			prilavel_lib.PrilavelInitTERCMD_INFO(ref rinfo, 
+			dsh_lib.DshInitTERCMD_INFO(ref rinfo, 
 																cmd_info.objspec,
                                  cmd_info.cmd,
                                  cmd_info.count);
@@ -280,7 +280,7 @@ namespace ObdeLia
 			// each entry is added by position k.
 			for(int i = 0; i < cmd_info.count; i++) {
 				if(cmd_info.list[i].count == 1) {
-					ret = prilavel_lib.PrilavelAddTERCMD_INFO_PARA(ref rinfo,
+					ret = dsh_lib.DshAddTERCMD_INFO_PARA(ref rinfo,
                                          cmd_info.list[i].para_list[0].name,
                                          cmd_info.list[i].para_list[0].format,
                                          cmd_info.list[i].para_list[0].size,
@@ -291,7 +291,7 @@ namespace ObdeLia
 					if(cmd_info.list[i].para_list[0].format == 0) {
 						int j = cmd_info.sub_list[i].count;
 						for(int k = 0; k < j; k++) {
-							 ret = prilavel_lib.PrilavelAddTERCMD_PARA_VAL(ref rinfo,
+							 ret = dsh_lib.DshAddTERCMD_PARA_VAL(ref rinfo,
                                          i,
                                          k,
                                          cmd_info.sub_list[i].data_list[k].format,
@@ -307,14 +307,14 @@ namespace ObdeLia
 				else {
 					int j = cmd_info.list[i].count;
 
-					ret = prilavel_lib.PrilavelAddTERCMD_INFO_PARA(ref rinfo,
+					ret = dsh_lib.DshAddTERCMD_INFO_PARA(ref rinfo,
                                        cmd_info.list[i].cp_name,
                                        0,
                                        j, 
                                        IntPtr.Zero);
 					if(ret < 0) break;
 					for(int k = 0; k < j; k++) {
-						ret = prilavel_lib.PrilavelAddTERCMD_PARA_EXT(ref rinfo,
+						ret = dsh_lib.DshAddTERCMD_PARA_EXT(ref rinfo,
                                        cmd_info.list[i].para_list[k].name,
                                        k,
                                        cmd_info.list[i].para_list[k].format,
@@ -356,7 +356,7 @@ namespace ObdeLia
 
 			// Frees the native reply after copying, so every caller must pass a reply that came
 			// from the driver.
-			prilavel_lib.PrilavelFreeTERCMD_HERR_INFO(ref einfo);
+			dsh_lib.DshFreeTERCMD_HERR_INFO(ref einfo);
 		}
 	}
 }

@@ -8,7 +8,7 @@ namespace ObdeLia
     public class PrilavelS2F50Response : IDisposable
     {
         public int                  eqid;
-        private PrilavelMessage          prmsg = new PrilavelMessage();
+        private DshMessage          prmsg = new DshMessage();
         private byte[]              text_ptr = new byte[1024];
         private bool                disposed = false;
 
@@ -62,28 +62,28 @@ namespace ObdeLia
         /// </summary>
         public int response(uint trid, ref PrilavelRCmdRsp rsp_class)
         {
-            prilavel_lib.PrilavelSetupMsgForSend( ref prmsg, 2, 50, 0, text_ptr, 1024);
+            dsh_lib.DshSetupMsgForSend( ref prmsg, 2, 50, 0, text_ptr, 1024);
 
             TERCMD_HERR_INFO spinfo = new TERCMD_HERR_INFO();
-            prilavel_lib.PrilavelInitTERCMD_HERR_INFO(ref spinfo, rsp_class.hcack, rsp_class.count);
+            dsh_lib.DshInitTERCMD_HERR_INFO(ref spinfo, rsp_class.hcack, rsp_class.count);
 
             for (int i = 0; i < rsp_class.count; i++)
             {
                 // Parameters are set by index i rather than appended, so slot i must already exist
                 // from the init call with count.
-                prilavel_lib.PrilavelPutTERCMD_HERR_PARA(ref spinfo, i,
+                dsh_lib.DshPutTERCMD_HERR_PARA(ref spinfo, i,
                                                rsp_class.list[i].cp_name,
                                                rsp_class.list[i].cp_ack);
             }
 
-            prilavel_lib.PrilavelMakeS2F49Response(ref spinfo, ref prmsg, text_ptr, 1024);
+            dsh_lib.DshMakeS2F49Response(ref spinfo, ref prmsg, text_ptr, 1024);
 
-            int rart = prilavel_lib.PrilavelResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
+            int rart = dsh_lib.DshResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
 
             // Waits for the send so spinfo and text_ptr stay valid until the message has gone out.
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 
-            prilavel_lib.PrilavelFreeTERCMD_HERR_INFO(ref spinfo);
+            dsh_lib.DshFreeTERCMD_HERR_INFO(ref spinfo);
 
             return rart;
         }

@@ -7,7 +7,7 @@ namespace ObdeLia
 //  PrilavelS3F17Send
 //--------------------------------------------------------------------
 
-    public class PrilavelS3F17Send : IDisposable
+    public class DshS3F17Send : IDisposable
     {
         /// <summary>
         /// Carrier action request built by the send methods; set_info and the info constructors
@@ -18,31 +18,31 @@ namespace ObdeLia
         
         private bool disposed = false;
         
-        public PrilavelS3F17Send() {
+        public DshS3F17Send() {
             ca_info = new PrilavelCarAction();
             new_up();
         }
 
-        public PrilavelS3F17Send(ref PrilavelCarAction info) {
+        public DshS3F17Send(ref PrilavelCarAction info) {
             ca_info = new PrilavelCarAction();
             info.copy(ref ca_info);
             new_up();
         }
 
-        public PrilavelS3F17Send(int eqid) {
+        public DshS3F17Send(int eqid) {
             this.eqid = eqid;
             ca_info = new PrilavelCarAction();
             new_up();
         }
         
-        public PrilavelS3F17Send(int eqid, ref PrilavelCarAction info) {
+        public DshS3F17Send(int eqid, ref PrilavelCarAction info) {
             this.eqid = eqid;
             ca_info = new PrilavelCarAction();
             info.copy(ref ca_info);
             new_up();
         }
 
-        ~PrilavelS3F17Send() {
+        ~DshS3F17Send() {
             Dispose();
             PrilavelDebug.OutLogN(130, -1);
         }
@@ -90,7 +90,7 @@ namespace ObdeLia
         }
 
         public int send(
-            ref PrilavelCarActionRsp rsp_info, 
+            ref DshCarActionRsp rsp_info, 
             PrilavelCallback.callback_s3f17 callback, 
             uint upara) {
             return send_s3f17(ref rsp_info, callback, upara);
@@ -101,7 +101,7 @@ namespace ObdeLia
         /// null; rsp_info is cleared first so results from an earlier reply do not mix in.
         /// </summary>
         public int send_s3f17(
-            ref PrilavelCarActionRsp rsp_info, 
+            ref DshCarActionRsp rsp_info, 
             PrilavelCallback.callback_s3f17 callback, 
             uint upara) {
             if (ca_info == null) return(-1);
@@ -143,7 +143,7 @@ namespace ObdeLia
             }
             // The native request copy is freed in every path, since GemSendS3F17 has already
             // consumed it by the time it returns.
-            prilavel_lib.PrilavelFreeTCACT_INFO (ref cact_info);
+            dsh_lib.DshFreeTCACT_INFO (ref cact_info);
             return ret;            
         }
 
@@ -151,7 +151,7 @@ namespace ObdeLia
         {
             public uint upara;
             public PrilavelCallback.callback_s3f17 callback;
-            public PrilavelCarActionRsp rsp_info;
+            public DshCarActionRsp rsp_info;
             public IntPtr erptr;
         }
 
@@ -193,7 +193,7 @@ namespace ObdeLia
                                     save.upara);
             // The native error list is released only for a normal end (status 0); the unmanaged
             // blocks from send_s3f17 are freed in every case.
-            if (end_status == 0) prilavel_lib.PrilavelFreeTCACT_ERR_INFO (ref rsp);
+            if (end_status == 0) dsh_lib.DshFreeTCACT_ERR_INFO (ref rsp);
             Marshal.FreeCoTaskMem (save.erptr);
             Marshal.FreeCoTaskMem (save_ptr);
             return 0;
@@ -203,7 +203,7 @@ namespace ObdeLia
         /// Blocking send: no callback and no saved state, and the reply is written straight into
         /// er_info.
         /// </summary>
-        public int send_wait(ref PrilavelCarActionRsp rsp_info) {
+        public int send_wait(ref DshCarActionRsp rsp_info) {
             if (ca_info == null) return(-1);
             if (rsp_info == null) return(-1);
 
@@ -217,7 +217,7 @@ namespace ObdeLia
             if (ret >= 0) {
                 ret = prilavel_api.GemSendS3F17(eqid, ref cact_info, ref er_info, 
                                             null, IntPtr.Zero);
-                prilavel_lib.PrilavelFreeTCACT_INFO (ref cact_info);
+                dsh_lib.DshFreeTCACT_INFO (ref cact_info);
                 // Errors are read and the native error info freed only when the send returned 0.
                 if (ret == 0) {
                     int n = er_info.err_count;
@@ -231,7 +231,7 @@ namespace ObdeLia
                                             Marshal.PtrToStringAnsi(cinfo.errtext));
                         }
                     }
-                    prilavel_lib.PrilavelFreeTCACT_ERR_INFO (ref er_info);
+                    dsh_lib.DshFreeTCACT_ERR_INFO (ref er_info);
                 } 
             }
             return ret;            
@@ -243,63 +243,63 @@ namespace ObdeLia
         /// </summary>
         private int setup_action_info(ref TCACT_INFO cinfo) {
             int ret = 0;
-            prilavel_lib.PrilavelInitTCACT_INFO (ref cinfo, ca_info.caction_index, 
+            dsh_lib.DshInitTCACT_INFO (ref cinfo, ca_info.caction_index, 
                         ca_info.carid, ca_info.port, ca_info.count);
             TCACT_PARA para = new TCACT_PARA();
             // Assumes list holds at least count entries.
             for (int i = 0; i < ca_info.count; i++) {
                 switch (ca_info.list[i].attr_index) {
                 case 0:             // ATTR_CST_TYPE
-                    prilavel_lib.PrilavelMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
+                    dsh_lib.DshMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
                             ca_info.list[i].objtype);
                     break;
                 case 1:             // ATTR_CST_ID
-                    prilavel_lib.PrilavelMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
+                    dsh_lib.DshMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
                             ca_info.list[i].objid);
                     break;
                 case 2:             // ATTR_TOTAL_CAPACITY
-                    prilavel_lib.PrilavelMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
+                    dsh_lib.DshMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
                             ca_info.list[i].capacity);
                     break;
                 case 3:             // ATTR_ACCESSING_STATUS
-                    prilavel_lib.PrilavelMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
+                    dsh_lib.DshMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
                             ca_info.list[i].access_status);
                     break;
                 case 4:             // ATTR_ID_READ
-                    prilavel_lib.PrilavelMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
+                    dsh_lib.DshMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
                             ca_info.list[i].id_status);
                     break;
                 case 5:             // ATTR_CONTENT_MAP
-                    prilavel_lib.PrilavelMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
+                    dsh_lib.DshMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
                             ca_info.list[i].content_map.count);
                     for (int j = 0; j < ca_info.list[i].content_map.count; j++) {
-                        ret = prilavel_lib.PrilavelPutTCACT_CONTENT (ref para, j, 
+                        ret = dsh_lib.DshPutTCACT_CONTENT (ref para, j, 
                                     ca_info.list[i].content_map.lotid_list[j], 
                                     ca_info.list[i].content_map.subst_list[j]);
                     }
                     break;
                 case 6:             // ATTR_CURRENT_ZONE
-                    prilavel_lib.PrilavelMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
+                    dsh_lib.DshMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
                             ca_info.list[i].location);
                     break;
                 case 7:             // PRILAVEL_ATTR_SUBSTRATE_LIST
-                    prilavel_lib.PrilavelMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
+                    dsh_lib.DshMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
                             ca_info.list[i].slot_map.count);
                     for (int j = 0; j < ca_info.list[i].slot_map.count; j++) {
-                        ret = prilavel_lib.PrilavelPutTCACT_SLOT_INFO (ref para, j,
+                        ret = dsh_lib.DshPutTCACT_SLOT_INFO (ref para, j,
                             ca_info.list[i].slot_map.slotid_list[j]);
                     }
                     break;
                 case 8:             // ATTR_MAP_STATUS
-                    prilavel_lib.PrilavelMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
+                    dsh_lib.DshMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
                             ca_info.list[i].map_status);
                     break;
                 case 9:             // ATTR_NUM_SUBSTRS
-                    prilavel_lib.PrilavelMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
+                    dsh_lib.DshMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
                             ca_info.list[i].subst_count);
                     break;
                 case 10:            // ATTR_USAGE
-                    prilavel_lib.PrilavelMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
+                    dsh_lib.DshMakeTCACT_PARA (ref para, ca_info.list[i].attr_index,
                             ca_info.list[i].usage);
                     break;
                 // An unknown attr_index builds nothing, yet para is still appended below with
@@ -310,7 +310,7 @@ namespace ObdeLia
                 // Only the content and slot put calls set ret, so only a failed put stops the loop
                 // before the entry is added.
                 if (ret < 0) break;
-                prilavel_lib.PrilavelAddTCACT_INFO (ref cinfo, ref para);
+                dsh_lib.DshAddTCACT_INFO (ref cinfo, ref para);
                 
             }
             return ret;

@@ -26,7 +26,7 @@ namespace ObdeLia
 		/// </summary>
 		private static prilavel_api.S3F23CallbackPtr cback_s3f23 = new prilavel_api.S3F23CallbackPtr(callback_S3F23);
 
-		public PrilavelPortGroupAction action_info;
+		public DshPortGroupAction action_info;
 		public int eqid = 0;
 		private bool disposed = false;
 
@@ -35,7 +35,7 @@ namespace ObdeLia
 		/// </summary>
 
 		public PrilavelS3F23Send() {
-			action_info = new PrilavelPortGroupAction();
+			action_info = new DshPortGroupAction();
 			new_up();
 		}
 		/// <summary>
@@ -43,23 +43,23 @@ namespace ObdeLia
 		/// </summary>
 		/// <param name="info" type="PrilavelPortGroupAction">The information for sending action service request</param> 
 
-		public PrilavelS3F23Send(ref PrilavelPortGroupAction info) 
+		public PrilavelS3F23Send(ref DshPortGroupAction info) 
 		{
-			action_info = new PrilavelPortGroupAction();
+			action_info = new DshPortGroupAction();
 			info.copy(ref action_info);
 			new_up();
 		}
 
 		public PrilavelS3F23Send(int eqid) {
 			this.eqid = eqid;
-			action_info = new PrilavelPortGroupAction();
+			action_info = new DshPortGroupAction();
 			new_up();
 		}
 
-		public PrilavelS3F23Send(int eqid, ref PrilavelPortGroupAction info) 
+		public PrilavelS3F23Send(int eqid, ref DshPortGroupAction info) 
 		{
 			this.eqid = eqid;
-			action_info = new PrilavelPortGroupAction();
+			action_info = new DshPortGroupAction();
 			info.copy(ref action_info);
 			new_up();
 		}
@@ -106,8 +106,8 @@ namespace ObdeLia
 		/// <param name="info" type="PrilavelPortGroupAction">The information for sending action service request</param> 
 		/// <returns>void</returns>
 
-		public void set_info(ref PrilavelPortGroupAction info) {
-			if(action_info == null) action_info = new PrilavelPortGroupAction();
+		public void set_info(ref DshPortGroupAction info) {
+			if(action_info == null) action_info = new DshPortGroupAction();
 			info.copy(ref action_info);
 		}
 
@@ -162,7 +162,7 @@ namespace ObdeLia
 				Marshal.FreeCoTaskMem(atts_ptr);
 			}
 
-			prilavel_lib.PrilavelFreeTPORTG_INFO(ref stinfo);
+			dsh_lib.DshFreeTPORTG_INFO(ref stinfo);
 			return ret;
     }
 
@@ -199,7 +199,7 @@ namespace ObdeLia
 			// 因為先做 callback , 免得 free atts_save 太早
 			atts_save.callback(eqid, end_status, ref atts_save.rsp_info, atts_save.upara);
 
-			prilavel_lib.PrilavelFreeTCACT_ERR_INFO(ref rsp);
+			dsh_lib.DshFreeTCACT_ERR_INFO(ref rsp);
 			Marshal.FreeCoTaskMem(atts_save.erptr);
 			Marshal.FreeCoTaskMem(save_ptr);
 			return 0;
@@ -227,7 +227,7 @@ namespace ObdeLia
 		  ret = setup_action_info(ref stinfo);
 			if(ret >= 0) {
 				ret = prilavel_api.GemSendS3F23(eqid, ref stinfo, ref rinfo, (prilavel_api.S3F23CallbackPtr)null, IntPtr.Zero);
-				prilavel_lib.PrilavelFreeTPORTG_INFO(ref stinfo);
+				dsh_lib.DshFreeTPORTG_INFO(ref stinfo);
 				if (ret == 0) { 
 					setup_err_info(ref rsp_info, ref rinfo);
 				}
@@ -245,14 +245,14 @@ namespace ObdeLia
 
 		private int setup_action_info(ref TPORTG_INFO rinfo) {
 			int ret = 0;
-			prilavel_lib.PrilavelInitTPORTG_INFO(ref rinfo, 
+			dsh_lib.DshInitTPORTG_INFO(ref rinfo, 
 																action_info.action, 
                                  action_info.group_name, 
                                  action_info.count); 
 			for(int i = 0; i < action_info.count; i++) {	
 				// Results are OR-ed together, so any negative result sets the sign bit and gives a
 				// negative total, but that total does not keep any single error code.
-				ret |= prilavel_lib.PrilavelAddTPORTG_INFO(ref rinfo, 
+				ret |= dsh_lib.DshAddTPORTG_INFO(ref rinfo, 
                                        action_info.list[i].name,
                                        action_info.list[i].format,
                                        action_info.list[i].size,
@@ -281,7 +281,7 @@ namespace ObdeLia
 					rsp_info.add_error(rinfo.errcode, Marshal.PtrToStringAnsi(rinfo.errtext));
 			  }
   		}
-		  prilavel_lib.PrilavelFreeTCACT_ERR_INFO(ref einfo);
+		  dsh_lib.DshFreeTCACT_ERR_INFO(ref einfo);
 		}
 	}
 }

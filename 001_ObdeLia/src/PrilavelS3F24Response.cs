@@ -9,7 +9,7 @@ namespace ObdeLia
     public class PrilavelS3F24Response : IDisposable
     {
         public int                  eqid;
-        private PrilavelMessage          prmsg = new PrilavelMessage();
+        private DshMessage          prmsg = new DshMessage();
         /// <summary>
         /// 1024+10 bytes; the same size is passed to setup and to encoding, so both must change
         /// together.
@@ -63,27 +63,27 @@ namespace ObdeLia
 
         public int response(uint trid, ref PrilavelPortActionRsp rsp_class)
         {
-            prilavel_lib.PrilavelSetupMsgForSend( ref prmsg, 3, 24, 0, text_ptr, 1024+10);
+            dsh_lib.DshSetupMsgForSend( ref prmsg, 3, 24, 0, text_ptr, 1024+10);
 
             TCACT_ERR_INFO spinfo = new TCACT_ERR_INFO();
             int count = rsp_class.count;
-            prilavel_lib.PrilavelInitTCACT_ERR_INFO(ref spinfo, rsp_class.caack, count);
+            dsh_lib.DshInitTCACT_ERR_INFO(ref spinfo, rsp_class.caack, count);
             // count is read once, so list must hold at least that many entries.
             for (int i = 0; i < count; i++)
             {
-                prilavel_lib.PrilavelPutTCACT_ERR_INFO(ref spinfo, i,
+                dsh_lib.DshPutTCACT_ERR_INFO(ref spinfo, i,
                                                rsp_class.list[i].errcode,
                                                rsp_class.list[i].errtext);
             }
 
-            prilavel_lib.PrilavelMakeS3F23Response(ref spinfo, ref prmsg, text_ptr, 1024+10);
+            dsh_lib.DshMakeS3F23Response(ref spinfo, ref prmsg, text_ptr, 1024+10);
 
-            int rart = prilavel_lib.PrilavelResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
+            int rart = dsh_lib.DshResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
 
             // Waits for the send so spinfo and text_ptr stay valid until the message has gone out.
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 
-            prilavel_lib.PrilavelFreeTCACT_ERR_INFO(ref spinfo);
+            dsh_lib.DshFreeTCACT_ERR_INFO(ref spinfo);
 
             return rart;
         }

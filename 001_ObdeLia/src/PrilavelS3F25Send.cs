@@ -8,7 +8,7 @@ namespace ObdeLia
     /// </summary>
     public class PrilavelS3F25Send : IDisposable
     {
-        public PrilavelPortAction        action_info;
+        public DshPortAction        action_info;
         public int                  eqid = 0;
         private bool                disposed = false;
 
@@ -22,7 +22,7 @@ namespace ObdeLia
 
         public PrilavelS3F25Send()
         {
-            action_info = new PrilavelPortAction();
+            action_info = new DshPortAction();
             new_up();
         }
 
@@ -30,9 +30,9 @@ namespace ObdeLia
         /// Unlike the S2F43 sender, info is copied, so later changes by the caller do not affect
         /// what is sent.
         /// </summary>
-        public PrilavelS3F25Send(ref PrilavelPortAction info)
+        public PrilavelS3F25Send(ref DshPortAction info)
         {
-            action_info = new PrilavelPortAction();
+            action_info = new DshPortAction();
             info.copy(ref action_info);
             new_up();
         }
@@ -40,14 +40,14 @@ namespace ObdeLia
         public PrilavelS3F25Send(int eqid)
         {
             this.eqid = eqid;
-            action_info = new PrilavelPortAction();
+            action_info = new DshPortAction();
             new_up();
         }
 
-        public PrilavelS3F25Send(int eqid, ref PrilavelPortAction info)
+        public PrilavelS3F25Send(int eqid, ref DshPortAction info)
         {
             this.eqid = eqid;
-            action_info = new PrilavelPortAction();
+            action_info = new DshPortAction();
             info.copy(ref action_info);
             new_up();
         }
@@ -90,10 +90,10 @@ namespace ObdeLia
             return PrilavelDebug.get_trace_count(134, ref nc, ref dc, ref fc);
         }
 
-        public void set_info(ref PrilavelPortAction info)
+        public void set_info(ref DshPortAction info)
         {
             if (action_info == null)
-                action_info = new PrilavelPortAction();
+                action_info = new DshPortAction();
 
             info.copy(ref action_info);
         }
@@ -137,12 +137,12 @@ namespace ObdeLia
             TPORT_INFO act = new TPORT_INFO();
             int ret = 0;
 
-            prilavel_lib.PrilavelInitTPORT_INFO(ref act, action_info.action, action_info.port, action_info.count);
+            dsh_lib.DshInitTPORT_INFO(ref act, action_info.action, action_info.port, action_info.count);
             for (int i=0; i<action_info.count; i++)
             {
                 // Results are ORed, so any negative result makes ret negative and stops the send.
                 // For example, 0 | -1 gives -1.
-                ret |= prilavel_lib.PrilavelAddTPORT_INFO(ref act,
+                ret |= dsh_lib.DshAddTPORT_INFO(ref act,
                                                 action_info.list[i].name,
                                                 action_info.list[i].format,
                                                 action_info.list[i].size,
@@ -164,7 +164,7 @@ namespace ObdeLia
                 System.Runtime.InteropServices.Marshal.FreeCoTaskMem(savePtr);
             }
 
-            prilavel_lib.PrilavelFreeTPORT_INFO(ref act);
+            dsh_lib.DshFreeTPORT_INFO(ref act);
 
             return ret;
         }
@@ -207,10 +207,10 @@ namespace ObdeLia
             TPORT_INFO act = new TPORT_INFO();
             int ret = 0;
 
-            prilavel_lib.PrilavelInitTPORT_INFO(ref act, action_info.action, action_info.port, action_info.count);
+            dsh_lib.DshInitTPORT_INFO(ref act, action_info.action, action_info.port, action_info.count);
             for (int i=0; i<action_info.count; i++)
             {
-                ret |= prilavel_lib.PrilavelAddTPORT_INFO(ref act,
+                ret |= dsh_lib.DshAddTPORT_INFO(ref act,
                                                 action_info.list[i].name,
                                                 action_info.list[i].format,
                                                 action_info.list[i].size,
@@ -220,7 +220,7 @@ namespace ObdeLia
             if (ret >= 0)
             {
                 ret = prilavel_api.GemSendS3F25(eqid, ref act, ref erinfo, null, System.IntPtr.Zero);
-                prilavel_lib.PrilavelFreeTPORT_INFO(ref act);
+                dsh_lib.DshFreeTPORT_INFO(ref act);
 
                 if (ret == 0)
                 {
@@ -251,7 +251,7 @@ namespace ObdeLia
                 }
             }
 
-            prilavel_lib.PrilavelFreeTCACT_ERR_INFO(ref einfo);
+            dsh_lib.DshFreeTCACT_ERR_INFO(ref einfo);
         }
 
     }

@@ -15,7 +15,7 @@ namespace ObdeLia
 		public struct TS3F27_attr_save { 
 		public uint upara;
 		public PrilavelCallback.callback_s3f27 callback; 
-		public PrilavelPortAccessRsp rsp_info;
+		public DshPortAccessRsp rsp_info;
 		public IntPtr erptr;
 		}
 
@@ -111,11 +111,11 @@ namespace ObdeLia
 		/// <param name="upara" type="uint">The user defined argument to callback function</param> 
 		/// <returns>int > 0 for ok else for error</returns>
 
-		public int send(ref PrilavelPortAccessRsp rsp_info, PrilavelCallback.callback_s3f27 callback, uint upara) {
+		public int send(ref DshPortAccessRsp rsp_info, PrilavelCallback.callback_s3f27 callback, uint upara) {
 			return send_s3f27(ref rsp_info, callback, upara);
 		}
 
-		public int send_s3f27(ref PrilavelPortAccessRsp rsp_info, PrilavelCallback.callback_s3f27 callback, uint upara) 
+		public int send_s3f27(ref DshPortAccessRsp rsp_info, PrilavelCallback.callback_s3f27 callback, uint upara) 
 		{
 			if(access_info == null) return -1;
 			if(rsp_info == null) return -1;
@@ -140,12 +140,12 @@ namespace ObdeLia
 			Marshal.StructureToPtr(atts_send, atts_ptr, false);
 
 			TACCESS_INFO stinfo = new TACCESS_INFO();
-			prilavel_lib.PrilavelInitTACCESS_INFO(ref stinfo, 
+			dsh_lib.DshInitTACCESS_INFO(ref stinfo, 
 																access_info.mode,
                                  access_info.count);
 			// Each port is added to the request; the OR-ed results go negative if any add failed.
 			for(int i = 0; i < access_info.count; i++) {
-				ret |= prilavel_lib.PrilavelAddTACCESS_INFO(ref stinfo,
+				ret |= dsh_lib.DshAddTACCESS_INFO(ref stinfo,
                                        access_info.port_list[i]);
 			}
 
@@ -159,7 +159,7 @@ namespace ObdeLia
 				Marshal.FreeCoTaskMem(atts_ptr);
 			}
 
-			prilavel_lib.PrilavelFreeTACCESS_INFO(ref stinfo);
+			dsh_lib.DshFreeTACCESS_INFO(ref stinfo);
 			return ret;
     }
 
@@ -195,7 +195,7 @@ namespace ObdeLia
 		/// </summary>
 		/// <param name="rsp_info" type="PrilavelPortAccessRsp">The response message of S3F27 message</param> 
 		/// <returns>int > 0 for ok else for error</returns> 
-		public int send_wait(ref PrilavelPortAccessRsp rsp_info) 
+		public int send_wait(ref DshPortAccessRsp rsp_info) 
 		{
 			if(access_info == null) return -1;
 			if(rsp_info == null) return -1;
@@ -208,17 +208,17 @@ namespace ObdeLia
 
 			TACCESS_INFO stinfo = new TACCESS_INFO();
 
-			prilavel_lib.PrilavelInitTACCESS_INFO(ref stinfo, 
+			dsh_lib.DshInitTACCESS_INFO(ref stinfo, 
 																access_info.mode,
                                  access_info.count);
 			for(int i = 0; i < access_info.count; i++) {
-				ret |= prilavel_lib.PrilavelAddTACCESS_INFO(ref stinfo,
+				ret |= dsh_lib.DshAddTACCESS_INFO(ref stinfo,
                                        access_info.port_list[i]);
 			}
 
 		  if(ret >= 0) {
 				ret = prilavel_api.GemSendS3F27(eqid, ref stinfo, ref rinfo, (prilavel_api.S3F27CallbackPtr)null, IntPtr.Zero);
-				prilavel_lib.PrilavelFreeTACCESS_INFO(ref stinfo);
+				dsh_lib.DshFreeTACCESS_INFO(ref stinfo);
 				// Only an exact 0 parses the reply and frees it.
 				if (ret == 0) { 
 					setup_err_info(ref rsp_info, ref rinfo);
@@ -234,7 +234,7 @@ namespace ObdeLia
 		/// <param name="rsp_info" type="PrilavelPortAccessRsp">The information for S3F27 response</param> 
 		/// <param name="einfo" type="TACCESS_ERR_INFO">The information for S3F27 response</param> 
 		/// <returns>void</returns> 
-		private static void setup_err_info(ref PrilavelPortAccessRsp rsp_info, ref TACCESS_ERR_INFO einfo) {
+		private static void setup_err_info(ref DshPortAccessRsp rsp_info, ref TACCESS_ERR_INFO einfo) {
 			rsp_info.caack = einfo.caack;
 			int cnt = einfo.err_count;
 			if(cnt > 0) {
@@ -247,7 +247,7 @@ namespace ObdeLia
 					rsp_info.add_error(rinfo.port, rinfo.errcode, Marshal.PtrToStringAnsi(rinfo.errtext));
 				}
 			}
-			prilavel_lib.PrilavelFreeTACCESS_ERR_INFO(ref einfo);
+			dsh_lib.DshFreeTACCESS_ERR_INFO(ref einfo);
 		}
 	}
 }

@@ -13,7 +13,7 @@ namespace ObdeLia
         //  attribute
         public int eqid;
 
-        private PrilavelMessage prmsg = new PrilavelMessage();
+        private DshMessage prmsg = new DshMessage();
         private byte[] text_ptr = new byte[32];
 
         private bool disposed = false;
@@ -67,15 +67,15 @@ namespace ObdeLia
         public int response(UInt32 trid, int ackc5)
         {
             // The 32-byte text_ptr buffer is the message body, so the reply must fit in 32 bytes.
-            prilavel_lib.PrilavelSetupMsgForSend(ref prmsg, 5, 2, 0, text_ptr, 32);
+            dsh_lib.DshSetupMsgForSend(ref prmsg, 5, 2, 0, text_ptr, 32);
             HSMS.D_PutItem(ref this.prmsg, 8, ref ackc5, 1);
 
-            int rt = prilavel_lib.PrilavelResponseSxFy(this.eqid, trid, ref this.prmsg,
+            int rt = dsh_lib.DshResponseSxFy(this.eqid, trid, ref this.prmsg,
                         callback_def.cback_rsp);
 
             // Blocks until the reply for trid has been sent, so the shared prmsg buffer is not
             // rebuilt while still in use.
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
             return rt;
         }
     }

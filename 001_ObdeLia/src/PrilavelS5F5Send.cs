@@ -167,7 +167,7 @@ namespace ObdeLia
                     }
                 }
 
-                prilavel_lib.PrilavelFreeTAL_S5F6_LIST(ref allist);
+                dsh_lib.DshFreeTAL_S5F6_LIST(ref allist);
             }
 
             // The user callback runs before the two blocks are freed, so it must not keep save_ptr
@@ -214,7 +214,7 @@ namespace ObdeLia
 
                 // Releases the list the native side allocated, after every entry has been copied
                 // into managed strings.
-                prilavel_lib.PrilavelFreeTAL_S5F6_LIST(ref erinfo);
+                dsh_lib.DshFreeTAL_S5F6_LIST(ref erinfo);
             }
             return rt;
         }

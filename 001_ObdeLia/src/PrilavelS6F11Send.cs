@@ -9,7 +9,7 @@ namespace ObdeLia
     /// <summary>
     /// The C# version of DSHAX_S6F11_SEND.
     /// </summary>
-    public class PrilavelS6F11Send : IDisposable
+    public class DshS6F11Send : IDisposable
     {
         // save_callback
         public struct TS6F11_attr_save
@@ -29,31 +29,31 @@ namespace ObdeLia
 
         private bool disposed = false;
 
-        public PrilavelS6F11Send()
+        public DshS6F11Send()
         {
             new_up();
         }
 
-        public PrilavelS6F11Send(UInt32 ceid)
+        public DshS6F11Send(UInt32 ceid)
         {
             this.ceid = ceid;
             new_up();
         }
 
-        public PrilavelS6F11Send(int eqid)
+        public DshS6F11Send(int eqid)
         {
             this.eqid = eqid;
             new_up();
         }
 
-        public PrilavelS6F11Send(int eqid, UInt32 ceid)
+        public DshS6F11Send(int eqid, UInt32 ceid)
         {
             this.eqid = eqid;
             this.ceid = ceid;
             new_up();
         }
 
-        ~PrilavelS6F11Send()
+        ~DshS6F11Send()
         {
             Dispose();
             PrilavelDebug.OutLogN(142, -1);

@@ -13,7 +13,7 @@ namespace ObdeLia
         //  attribute
         public int eqid;
 
-        private PrilavelMessage prmsg = new PrilavelMessage();
+        private DshMessage prmsg = new DshMessage();
         private byte[] text_ptr = new byte[32];
 
         private bool disposed = false;
@@ -66,14 +66,14 @@ namespace ObdeLia
         public int response(UInt32 trid, int ackc6)
         {
             // The message body lives in the 32-byte text_ptr buffer owned by this instance.
-            prilavel_lib.PrilavelSetupMsgForSend(ref prmsg, 6, 12, 0, text_ptr, 32);
+            dsh_lib.DshSetupMsgForSend(ref prmsg, 6, 12, 0, text_ptr, 32);
             HSMS.D_PutItem(ref this.prmsg, 8, ref ackc6, 1);
 
-            int rt = prilavel_lib.PrilavelResponseSxFy(this.eqid, trid, ref this.prmsg,
+            int rt = dsh_lib.DshResponseSxFy(this.eqid, trid, ref this.prmsg,
                         callback_def.cback_rsp);
 
             // Waits until the reply has gone out so prmsg and text_ptr can be reused safely.
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
             return rt;
         }
     }

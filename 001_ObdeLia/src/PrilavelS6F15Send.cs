@@ -162,7 +162,7 @@ namespace ObdeLia
 
             // callback
             save.callback(eqid, end_status, ref save.erinfo, save.upara);
-            if (end_status == (int)0) prilavel_lib.PrilavelFreeTCE_CONTENT(ref einfo);
+            if (end_status == (int)0) dsh_lib.DshFreeTCE_CONTENT(ref einfo);
             // Freed after the user callback returns, so the callback must not keep these pointers.
             Marshal.FreeCoTaskMem(save.erptr);
             Marshal.FreeCoTaskMem(save_ptr);
@@ -197,7 +197,7 @@ namespace ObdeLia
             if (rt == (int)0)
             {
                 rspinfo.decode_TCE_CONTENT(ref erinfo);
-                prilavel_lib.PrilavelFreeTCE_CONTENT(ref erinfo);
+                dsh_lib.DshFreeTCE_CONTENT(ref erinfo);
             }
             return rt;
         }

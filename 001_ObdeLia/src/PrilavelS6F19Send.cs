@@ -168,7 +168,7 @@ namespace ObdeLia
             save.callback(eqid, end_status, ref save.erinfo, save.upara);
             // setup_err_info has already freed the content when it ran, so this second free runs
             // only for status 0.
-            if (end_status == (int)0) prilavel_lib.PrilavelFreeTRP_CONTENT(ref einfo);
+            if (end_status == (int)0) dsh_lib.DshFreeTRP_CONTENT(ref einfo);
             Marshal.FreeCoTaskMem(save.erptr);
             Marshal.FreeCoTaskMem(save_ptr);
             return 0;
@@ -259,7 +259,7 @@ namespace ObdeLia
                         }
                     }
             }
-            prilavel_lib.PrilavelFreeTRP_CONTENT(ref einfo);
+            dsh_lib.DshFreeTRP_CONTENT(ref einfo);
             return (rt);
         }
     }

@@ -116,7 +116,7 @@ namespace ObdeLia
 		/* **********************************************************
 		 * Ｓ７Ｆ１７送信、オーバロード
 		 * **********************************************************/
-        public int Send(ref int ackc7, PrilavelCallback.callback_s7f17 callback, uint upara)
+        public int send(ref int ackc7, PrilavelCallback.callback_s7f17 callback, uint upara)
 		{
 			return send_s7f17(ref ackc7, callback, upara);
 		}

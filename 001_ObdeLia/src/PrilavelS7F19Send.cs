@@ -90,7 +90,7 @@ namespace ObdeLia
 		/* **********************************************************
 		 * Ｓ７Ｆ１９　ＥＱのＰＰＩＤインデックスを要求する、オーバロード
 		 * **********************************************************/
-        public int Send(ref PrilavelStrList id_list, PrilavelCallback.callback_s7f19 callback, uint upara)
+        public int send(ref PrilavelStrList id_list, PrilavelCallback.callback_s7f19 callback, uint upara)
 		{
 			return send_s7f19(ref id_list, callback, upara);
 		}
@@ -158,7 +158,7 @@ namespace ObdeLia
                 }
                 // The native strings are released only after every name has been copied into
                 // managed strings.
-                prilavel_lib.PrilavelFreeTPPID_LIST(ref einfo);
+                dsh_lib.DshFreeTPPID_LIST(ref einfo);
             }
 
             save.callback(eqid, end_status, ref save.list, save.upara);
@@ -188,7 +188,7 @@ namespace ObdeLia
                     {
                         id_list.add(Marshal.PtrToStringAnsi(wk[i]));
                     }
-                    prilavel_lib.PrilavelFreeTPPID_LIST(ref einfo);
+                    dsh_lib.DshFreeTPPID_LIST(ref einfo);
                 }
             }
 			return status;

@@ -90,7 +90,7 @@ namespace ObdeLia
 		/* **********************************************************
 		 * Ｓ７Ｆ１　レシピ転送要求、オーバロード
 		 * **********************************************************/
-        public int Send(string ppid, uint length, ref int ppgnt, PrilavelCallback.callback_s7f1 callback, uint upara)
+        public int send(string ppid, uint length, ref int ppgnt, PrilavelCallback.callback_s7f1 callback, uint upara)
 		{
 			return send_S7F1(ppid, length, ref ppgnt, callback, upara);
 		}

@@ -169,7 +169,7 @@ namespace ObdeLia
 			status = prilavel_api.GemSendS7F23(eqid, ref info, ref ackc7, cback_s7f23, save_ptr);
             // info is released right after the call whatever the status, so the native send must
             // have copied it.
-            prilavel_lib.PrilavelFreeTFPP_INFO(ref info);
+            dsh_lib.DshFreeTFPP_INFO(ref info);
             // On success save_ptr is freed by callback_S7F23 instead.
             if (status < 0) Marshal.FreeCoTaskMem(save_ptr);
             return status;
@@ -210,7 +210,7 @@ namespace ObdeLia
             if (status < 0) return status;
             
 			status = prilavel_api.GemSendS7F23(eqid, ref info, ref ackc7, null, IntPtr.Zero);
-            prilavel_lib.PrilavelFreeTFPP_INFO(ref info);
+            dsh_lib.DshFreeTFPP_INFO(ref info);
 
 			return status;
         }

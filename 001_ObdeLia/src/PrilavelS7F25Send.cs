@@ -169,7 +169,7 @@ namespace ObdeLia
             }
 
             save.callback(eqid, end_status, ref save.erinfo, save.upara);
-			if (end_status == 0) prilavel_lib.PrilavelFreeTFPP_INFO(ref einfo);
+			if (end_status == 0) dsh_lib.DshFreeTFPP_INFO(ref einfo);
 			
             // Both blocks are freed after the user callback, which must not keep them.
             Marshal.FreeCoTaskMem(save.erptr);
@@ -198,7 +198,7 @@ namespace ObdeLia
 			if (status == 0)
 			{
                 fpp_class.setup_info(ref einfo);
-				prilavel_lib.PrilavelFreeTFPP_INFO(ref einfo);
+				dsh_lib.DshFreeTFPP_INFO(ref einfo);
             }
 			return status;
 		}

@@ -96,7 +96,7 @@ namespace ObdeLia
 		/* **********************************************************
 		 * リモートコントロールを実施する、オーバロード
 		 * **********************************************************/
-        public int Send(ref PrilavelPVSList pvs_class, ref int dummy, PrilavelCallback.callback_s7f27 callback, uint upara)
+        public int send(ref PrilavelPVSList pvs_class, ref int dummy, PrilavelCallback.callback_s7f27 callback, uint upara)
 		{
 			return send_s7f27(ref pvs_class, ref dummy, callback, upara);
 		}
@@ -119,16 +119,16 @@ namespace ObdeLia
 		    TPP_PVS_LIST list = new TPP_PVS_LIST();
             // The native list is sized from count first, then one entry is added per element, so
             // count must not exceed the length of list.
-            prilavel_lib.PrilavelInitTPP_PVS_LIST(ref list, pvs_class.id, pvs_class.count);
+            dsh_lib.DshInitTPP_PVS_LIST(ref list, pvs_class.id, pvs_class.count);
 			for(int i = 0; i < pvs_class.count; i++){
-                prilavel_lib.PrilavelAddTPP_PVS_LIST(ref list, pvs_class.list[i].ackc7a, pvs_class.list[i].seqnum, pvs_class.list[i].errw7);
+                dsh_lib.DshAddTPP_PVS_LIST(ref list, pvs_class.list[i].ackc7a, pvs_class.list[i].seqnum, pvs_class.list[i].errw7);
 			}
 			
 			/* いよいよ送出 */
 			int status = prilavel_api.GemSendS7F27(eqid, ref list, cback_s7f27, save_ptr);
             // The native list is freed right after the call whatever the status, so the send must
             // have copied it.
-            prilavel_lib.PrilavelFreeTPP_PVS_LIST(ref list);
+            dsh_lib.DshFreeTPP_PVS_LIST(ref list);
             // On success save_ptr is freed by callback_S7F27 after the reply.
             if (status < 0) Marshal.FreeCoTaskMem(save_ptr);
 
@@ -158,15 +158,15 @@ namespace ObdeLia
         {
 			/* ＰＶＳリストを作る */
 		    TPP_PVS_LIST list = new TPP_PVS_LIST();
-            prilavel_lib.PrilavelInitTPP_PVS_LIST(ref list, pvs_class.id, pvs_class.count);
+            dsh_lib.DshInitTPP_PVS_LIST(ref list, pvs_class.id, pvs_class.count);
 			for(int i = 0; i < pvs_class.count; i++){
-                prilavel_lib.PrilavelAddTPP_PVS_LIST(ref list, pvs_class.list[i].ackc7a, pvs_class.list[i].seqnum, pvs_class.list[i].errw7);
+                dsh_lib.DshAddTPP_PVS_LIST(ref list, pvs_class.list[i].ackc7a, pvs_class.list[i].seqnum, pvs_class.list[i].errw7);
 			}
 			
 			/* いよいよ送出 */
 			int status = prilavel_api.GemSendS7F27(eqid, ref list, null, IntPtr.Zero);
             // Blocking form: the list is built the same way and freed after the call returns.
-            prilavel_lib.PrilavelFreeTPP_PVS_LIST(ref list);
+            dsh_lib.DshFreeTPP_PVS_LIST(ref list);
 			
 			return status;
         }

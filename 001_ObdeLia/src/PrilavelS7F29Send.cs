@@ -97,7 +97,7 @@ namespace ObdeLia
         //
         // コールバック関数あり
         //
-        public int Send(uint length,ref int ppgnt, PrilavelCallback.callback_s7f29 callback, uint upara)
+        public int send(uint length,ref int ppgnt, PrilavelCallback.callback_s7f29 callback, uint upara)
         {
             return(send_S7F29(length,ref ppgnt, callback, upara));
         }

@@ -18,7 +18,7 @@ namespace ObdeLia
     public class PrilavelS7F2Response : IDisposable
     {
         public int eqid;
-        private PrilavelMessage prmsg = new PrilavelMessage();
+        private DshMessage prmsg = new DshMessage();
         /// <summary>
         /// Fixed 32 byte buffer reused for each reply; the size passed below must match its length.
         /// </summary>
@@ -84,15 +84,15 @@ namespace ObdeLia
 		 * **********************************************************/
         public int response(uint trid, int ppgnt)
         {
-            prilavel_lib.PrilavelSetupMsgForSend(ref prmsg, 7, 2,
+            dsh_lib.DshSetupMsgForSend(ref prmsg, 7, 2,
 				       0, text_ptr, 32);
             
 		    // ppgnt is written as one item of type 8 taking a single element.
 		    HSMS.D_PutItem(ref prmsg, 8, ref ppgnt, 1);
-		    int status = prilavel_lib.PrilavelResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
+		    int status = dsh_lib.DshResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
             // Waits until the reply for trid has been sent, so prmsg and text_ptr are not reused
             // while still in flight.
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
 		    return status;
         }
     }

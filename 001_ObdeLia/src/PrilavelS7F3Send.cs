@@ -147,7 +147,7 @@ namespace ObdeLia
         //
         // コールバック関数あり
         //
-        public int Send(ref int ackc7, PrilavelCallback.callback_s7f3 callback, uint upara)
+        public int send(ref int ackc7, PrilavelCallback.callback_s7f3 callback, uint upara)
         {
             return(send_S7F3(ref ackc7, callback, upara));
         }
@@ -181,7 +181,7 @@ namespace ObdeLia
             // 送信
             status=prilavel_api.GemSendS7F3(eqid,ref ppptr, ref ackc7, cback_s7f3, save_ptr);
             // 確保されたunmanagedメモリを開放する
-            prilavel_lib.PrilavelFreeTPP_INFO(ref ppptr);
+            dsh_lib.DshFreeTPP_INFO(ref ppptr);
             
             // A negative status means the callback will never run, so its block is freed here;
             // ppptr was already freed above whatever the status.
@@ -232,7 +232,7 @@ namespace ObdeLia
             // 送信
             status=prilavel_api.GemSendS7F3(eqid,ref ppptr, ref ackc7,(prilavel_api.CallbackS7F3Ptr)null,IntPtr.Zero);
             // 確保されたunmanagedメモリを開放する
-            prilavel_lib.PrilavelFreeTPP_INFO(ref ppptr);
+            dsh_lib.DshFreeTPP_INFO(ref ppptr);
             
             // ppptr is released before returning whatever the send status, so the reply does not
             // depend on it.

@@ -25,7 +25,7 @@ namespace ObdeLia
         //----------------------------------------
         // private
         //----------------------------------------
-        private PrilavelMessage prmsg=new PrilavelMessage();
+        private DshMessage prmsg=new DshMessage();
         /// <summary>
         /// 34 bytes of text leave room for the header plus the single ACKC7 item.
         /// </summary>
@@ -108,16 +108,16 @@ namespace ObdeLia
             // レスポンスメッセージを作る
 
             // <B ACKC7>
-            prilavel_lib.PrilavelSetupMsgForSend(ref prmsg, 7, 4, 0, text_ptr, 34);
+            dsh_lib.DshSetupMsgForSend(ref prmsg, 7, 4, 0, text_ptr, 34);
             // Format code 8 with a count of 1 writes ACKC7 as a single item, matching the <B
             // ACKC7> layout noted above.
             HSMS.D_PutItem(ref prmsg,8, ref ackc7,1);
 
             // レスポンスルーチンを呼ぶ
-            int ret = prilavel_lib.PrilavelResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
+            int ret = dsh_lib.DshResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
 
             // Wait For Msg Send Complete
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
             
             // The send has completed by the time this value is returned.
             return ret;

@@ -140,7 +140,7 @@ namespace ObdeLia
         /// The overloads that take a ppid store it in the field before sending, so a later send
         /// without ppid reuses it.
         /// </summary>
-        public int Send(string ppid,ref ProcessProgram rspinfo, PrilavelCallback.callback_s7f5 callback, uint upara)
+        public int send(string ppid,ref ProcessProgram rspinfo, PrilavelCallback.callback_s7f5 callback, uint upara)
         {
             return(send_S7F5(ppid,ref rspinfo, callback, upara));
         }
@@ -153,7 +153,7 @@ namespace ObdeLia
         }
 
         // コールバック関数あり
-        public int Send(ref ProcessProgram rspinfo, PrilavelCallback.callback_s7f5 callback, uint upara)
+        public int send(ref ProcessProgram rspinfo, PrilavelCallback.callback_s7f5 callback, uint upara)
         {
             return(send_S7F5(ref rspinfo, callback, upara));
         }
@@ -211,7 +211,7 @@ namespace ObdeLia
                 // 結果情報を格納
                 save.erinfo.ppid=Marshal.PtrToStringAnsi(einfo.ppid);
                 save.erinfo.ppbody=Marshal.PtrToStringAnsi(einfo.ppbody);
-                prilavel_lib.PrilavelFreeTPP_INFO(ref einfo);
+                dsh_lib.DshFreeTPP_INFO(ref einfo);
             }
         
             // コールバック関数を呼ぶ
@@ -257,7 +257,7 @@ namespace ObdeLia
                 // class copy used prilavel_api
                 rspinfo.ppid=Marshal.PtrToStringAnsi(rsp.ppid);
                 rspinfo.ppbody=Marshal.PtrToStringAnsi(rsp.ppbody);
-                prilavel_lib.PrilavelFreeTPP_INFO(ref rsp);
+                dsh_lib.DshFreeTPP_INFO(ref rsp);
             }
             return(status);
         }

@@ -31,7 +31,7 @@ namespace ObdeLia
         //----------------------------------------
         // private
         //----------------------------------------
-        private PrilavelMessage prmsg=new PrilavelMessage();
+        private DshMessage prmsg=new DshMessage();
         /// <summary>
         /// The 64 KiB text buffer limits how much ppid plus ppbody can be encoded; it matches the
         /// length passed to the setup call.
@@ -114,21 +114,21 @@ namespace ObdeLia
             //     <A'ID'>
             //     <A'PPBODY'>
             // >
-            prilavel_lib.PrilavelSetupMsgForSend(ref prmsg, 7, 6, 0, text_ptr, 65536);
+            dsh_lib.DshSetupMsgForSend(ref prmsg, 7, 6, 0, text_ptr, 65536);
 
             // Format code 0 with count 2 opens a list of two items; the next two puts must follow
             // it in this order.
             HSMS.D_PutItem(ref prmsg,0, IntPtr.Zero,2);
             // Format code 16 writes an ASCII item, and its length is the string's byte length, not
             // its character count.
-            HSMS.D_PutItem(ref prmsg,16, this.ppid,PrilavelLib.GetStrByteLength(this.ppid));
-            HSMS.D_PutItem(ref prmsg,16, this.ppbody,PrilavelLib.GetStrByteLength(this.ppbody));
+            HSMS.D_PutItem(ref prmsg,16, this.ppid,DshLib.GetStrByteLength(this.ppid));
+            HSMS.D_PutItem(ref prmsg,16, this.ppbody,DshLib.GetStrByteLength(this.ppbody));
 
             // レスポンスルーチンを呼ぶ
-            int ret = prilavel_lib.PrilavelResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
+            int ret = dsh_lib.DshResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
 
             // Wait For Msg Send Complete
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
             
             // This returns after the send-complete wait.
             return ret;

@@ -9,7 +9,7 @@ namespace ObdeLia
     \note
       - [TraceNo: 158]
     */
-    public class PrilavelSpool:IDisposable
+    public class DshSpool:IDisposable
     {
         // スプール上限
         private const int MAX_S=128;
@@ -27,7 +27,7 @@ namespace ObdeLia
         private bool disposed=false;
 
         // constructor
-        public PrilavelSpool()
+        public DshSpool()
         {
             // 領域初期化
             clear_all();
@@ -36,7 +36,7 @@ namespace ObdeLia
             new_up();
         }
         // constructor
-        public PrilavelSpool(int eqid)
+        public DshSpool(int eqid)
         {
             this.eqid=eqid;
             // 領域初期化
@@ -44,7 +44,7 @@ namespace ObdeLia
             new_up();
         }
         // destructor
-        ~PrilavelSpool()
+        ~DshSpool()
         {
             Dispose();
             PrilavelDebug.OutLogN(158,-1);

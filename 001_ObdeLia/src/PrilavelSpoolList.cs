@@ -103,13 +103,13 @@ namespace ObdeLia
         /*****************************************************************************/
         // デコード
         //
-        public int decode(ref PrilavelMessage smsg)
+        public int decode(ref DshMessage smsg)
         {
             TSPOOL_INFO spl;
             spl=new TSPOOL_INFO();
 
             // FMTデコード
-            int stat=prilavel_lib.PrilavelDecodeS2F43(ref smsg,ref spl);
+            int stat=dsh_lib.DshDecodeS2F43(ref smsg,ref spl);
             // A decode failure returns -1 without touching the members, and spl has nothing to
             // free in that case.
             if(stat<0) return(-1);
@@ -143,7 +143,7 @@ namespace ObdeLia
                 }
             }
             // FMTを捨てる
-            prilavel_lib.PrilavelFreeTSPOOL_INFO(ref spl);
+            dsh_lib.DshFreeTSPOOL_INFO(ref spl);
             // The native structure is freed only after every value has been copied into managed
             // arrays.
             return(0);

@@ -8,7 +8,7 @@ namespace ObdeLia
     \note
       - [TraceNo: 160]
     */
-    public class PrilavelSpoolRsp:IDisposable
+    public class DshSpoolRsp:IDisposable
     {
         //--------------------------------------
         //          public
@@ -28,19 +28,19 @@ namespace ObdeLia
         private bool disposed=false;
 
         // constructor
-        public PrilavelSpoolRsp()
+        public DshSpoolRsp()
         {
             // Logs a creation count under trace 160.
             new_up();
         }
         // constructor 
-        public PrilavelSpoolRsp(int rsack)
+        public DshSpoolRsp(int rsack)
         {
             this.rsack=rsack;
             new_up();
         }
         // destructor
-        ~PrilavelSpoolRsp()
+        ~DshSpoolRsp()
         {
             Dispose();
             PrilavelDebug.OutLogN(160,-1);

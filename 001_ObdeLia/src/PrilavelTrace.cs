@@ -104,7 +104,7 @@ namespace ObdeLia
         {
             this.dsper = dsper;
             // dsper_time is always derived from the string so the two fields stay in step.
-            this.dsper_time = prilavel_lib.PrilavelDsperToBin(dsper);
+            this.dsper_time = dsh_lib.DshDsperToBin(dsper);
             this.total_sample = total_sample;
             this.group_size = group_size;
         }
@@ -143,7 +143,7 @@ namespace ObdeLia
             ret = prilavel_api.GemSetTrInfo(eqid, ref info);
             // The native buffers filled by set_prepare are released whether or not the engine
             // accepted the trace.
-            prilavel_lib.PrilavelFreeTTRACE_INFO(ref info);
+            dsh_lib.DshFreeTTRACE_INFO(ref info);
             if (ret < 0) return ret;
             return 0;
         }
@@ -154,13 +154,13 @@ namespace ObdeLia
             // counts; a blank ID counts as missing.
             if (traceid.Trim() == "" || svid_count == 0 || total_sample == 0 || group_size == 0)
                 return -1;
-            prilavel_lib.PrilavelInitTTRACE_INFO(ref info, traceid, dsper, total_sample, group_size, svid_count);
+            dsh_lib.DshInitTTRACE_INFO(ref info, traceid, dsper, total_sample, group_size, svid_count);
             for (int i = 0; i < svid_count; i++)
             {
-                if (prilavel_lib.PrilavelPutTTRACE_INFO(ref info, i, svid_list[i]) < 0) return -1;
+                if (dsh_lib.DshPutTTRACE_INFO(ref info, i, svid_list[i]) < 0) return -1;
             }
             // dsper_time is set after Init so the value converted from the string is what is sent.
-            info.dsper_time = prilavel_lib.PrilavelDsperToBin(dsper);
+            info.dsper_time = dsh_lib.DshDsperToBin(dsper);
 
             return 0;
         }
@@ -196,7 +196,7 @@ namespace ObdeLia
             ret = set_info(ref info);
 
             /* Trace Info 해제 */
-            prilavel_lib.PrilavelFreeTTRACE_INFO(ref info);
+            dsh_lib.DshFreeTTRACE_INFO(ref info);
 
             return ret;
         }
@@ -243,12 +243,12 @@ namespace ObdeLia
         {
             return prilavel_api.GemDelTrInfo(eqid, traceid);
         }
-        public int decode(ref PrilavelMessage smsg)
+        public int decode(ref DshMessage smsg)
         {
             TTRACE_INFO info = new TTRACE_INFO();
-            if (prilavel_lib.PrilavelDecodeS2F23(ref smsg, ref info) < 0) return -1;
+            if (dsh_lib.DshDecodeS2F23(ref smsg, ref info) < 0) return -1;
             int ret = set_info(ref info);
-            prilavel_lib.PrilavelFreeTTRACE_INFO(ref info);
+            dsh_lib.DshFreeTTRACE_INFO(ref info);
             return ret;
         }
         public int get_id_count(int eqid)
@@ -296,7 +296,7 @@ namespace ObdeLia
     }
 
 
-    public class PrilavelTraceData : IDisposable
+    public class DshTraceData : IDisposable
     {
         public int eqid = 0;
 
@@ -312,7 +312,7 @@ namespace ObdeLia
 
         private bool disposed = false;
 
-        ~PrilavelTraceData()
+        ~DshTraceData()
         {
             Dispose();
             PrilavelDebug.OutLogN(175, -1);
@@ -338,9 +338,9 @@ namespace ObdeLia
 
         }
 
-        public PrilavelTraceData() {trace_class = new PrilavelTrace(); new_up(); }
-        public PrilavelTraceData(int eqid) { this.eqid = eqid; trace_class = new PrilavelTrace(); new_up(); }
-        public PrilavelTraceData(string trace_id, int sample_no, string sample_time) { trace_class = new PrilavelTrace(); set_trace_info(trace_id, sample_no, sample_time); new_up(); }
+        public DshTraceData() {trace_class = new PrilavelTrace(); new_up(); }
+        public DshTraceData(int eqid) { this.eqid = eqid; trace_class = new PrilavelTrace(); new_up(); }
+        public DshTraceData(string trace_id, int sample_no, string sample_time) { trace_class = new PrilavelTrace(); set_trace_info(trace_id, sample_no, sample_time); new_up(); }
 
         void new_up()
         {
@@ -394,13 +394,13 @@ namespace ObdeLia
             list[count++] = class_sv;
         }
 
-        public int decode(ref PrilavelMessage smsg)
+        public int decode(ref DshMessage smsg)
         {
             // Value buffers from an earlier decode are released before the new report is read.
             free();
 
             TTRACE_DATA sinfo = new TTRACE_DATA();
-            int sysrc = prilavel_lib.PrilavelDecodeS6F1(ref smsg, ref sinfo);
+            int sysrc = dsh_lib.DshDecodeS6F1(ref smsg, ref sinfo);
 
             /* Check Result */
             if (sysrc == 0)
@@ -478,7 +478,7 @@ namespace ObdeLia
                     }
                 }
                 /* Free */
-                prilavel_lib.PrilavelFreeTTRACE_DATA(ref sinfo);
+                dsh_lib.DshFreeTTRACE_DATA(ref sinfo);
 
                 // On any failure the whole object is disposed, including trace_class, so the same
                 // instance holds no values afterwards and its finalizer bookkeeping is done.
@@ -499,7 +499,7 @@ namespace ObdeLia
             int sysrc = 0;
             class_vval.vid = vid;
 
-            PrilavelSV class_sv = new PrilavelSV(vid);
+            DshSV class_sv = new DshSV(vid);
             // A definition that is not list-format sets -1, but the list is still decoded below
             // and a later nested call can replace the result.
             if (class_sv.format != PRILAVEL_FMT.MESSAGE)
@@ -560,7 +560,7 @@ namespace ObdeLia
 
     }
 
-    public class PrilavelV : IDisposable
+    public class DshV : IDisposable
     {
         public int eqid = 0;
 
@@ -578,7 +578,7 @@ namespace ObdeLia
         public IntPtr min_value = IntPtr.Zero;
         public string units = "";
 
-        public PrilavelLimit limit;
+        public DshLimit limit;
 
         public int ce_count;
         public string[] cename_list;
@@ -596,7 +596,7 @@ namespace ObdeLia
 
         private bool disposed = false;
 
-        ~PrilavelV()
+        ~DshV()
         {
             Dispose();
             PrilavelDebug.OutLogN(176, -1);
@@ -616,10 +616,10 @@ namespace ObdeLia
         }
         
 
-        public PrilavelV() { new_up(); }
-        public PrilavelV(UInt32 vid) { init_info(vid); new_up(); }
-        public PrilavelV(int eqid) { this.eqid = eqid; new_up(); }
-        public PrilavelV(int eqid, UInt32 vid) { this.eqid = eqid; init_info(vid); new_up(); }
+        public DshV() { new_up(); }
+        public DshV(UInt32 vid) { init_info(vid); new_up(); }
+        public DshV(int eqid) { this.eqid = eqid; new_up(); }
+        public DshV(int eqid, UInt32 vid) { this.eqid = eqid; init_info(vid); new_up(); }
 
         void new_up()
         {
@@ -658,17 +658,17 @@ namespace ObdeLia
                 size = info.asize;
                 max_size = info.max_asize;
                 min_size = info.min_asize;
-                value = PrilavelLib.PtrToFormatData(info.val, format, size); 
-                nominal = PrilavelLib.PtrToFormatData(info.nominal, format, size);
-                max_value = PrilavelLib.PtrToFormatData(info.max, format, size);
-                min_value = PrilavelLib.PtrToFormatData(info.min, format, size);
+                value = DshLib.PtrToFormatData(info.val, format, size); 
+                nominal = DshLib.PtrToFormatData(info.nominal, format, size);
+                max_value = DshLib.PtrToFormatData(info.max, format, size);
+                min_value = DshLib.PtrToFormatData(info.min, format, size);
 
 
                 if (format != PRILAVEL_FMT.MESSAGE)
                 {
                     if (info.limitid_count > 0)
                     {
-                        limit = new PrilavelLimit(eqid, this.id);
+                        limit = new DshLimit(eqid, this.id);
                     }
                     else
                     {
@@ -717,7 +717,7 @@ namespace ObdeLia
                 this.units = Marshal.PtrToStringAnsi(info.units);
 
                 // The native info is freed only on success, after every field has been copied out.
-                prilavel_lib.PrilavelFreeTV_INFO(ref info);
+                dsh_lib.DshFreeTV_INFO(ref info);
 
                 valid = true;
             }
@@ -798,21 +798,21 @@ namespace ObdeLia
                 }
             }
 
-            return set_value(PrilavelLib.PtrToFormatData(val, this.format, size), size);
+            return set_value(DshLib.PtrToFormatData(val, this.format, size), size);
         }
 
         public int set_value(SByte val)
         {
-            if (PrilavelLib.num_format_check(this.format, 1) != 0) return -1;
+            if (DshLib.num_format_check(this.format, 1) != 0) return -1;
             // An SByte is widened to Int16 before conversion to a pointer.
-            return set_value(PrilavelLib.DataToPtr((Int16)val), 1);
+            return set_value(DshLib.DataToPtr((Int16)val), 1);
         }
 
 
         public int set_value(Byte val)
         {
-            if (PrilavelLib.num_format_check(this.format, 1) != 0) return -1;
-            return set_value(PrilavelLib.DataToPtr(val), 1);
+            if (DshLib.num_format_check(this.format, 1) != 0) return -1;
+            return set_value(DshLib.DataToPtr(val), 1);
         }
 
         public int set_value(bool val)
@@ -825,52 +825,52 @@ namespace ObdeLia
 
         public int set_value(Int16 val)
         {
-            if (PrilavelLib.num_format_check(this.format, 2) != 0) return -1;
-            return set_value(PrilavelLib.DataToPtr(val), 1);
+            if (DshLib.num_format_check(this.format, 2) != 0) return -1;
+            return set_value(DshLib.DataToPtr(val), 1);
         }
 
         public int set_value(UInt16 val)
         {
-            if (PrilavelLib.num_format_check(this.format, 2) != 0) return -1;
-            return set_value(PrilavelLib.DataToPtr(val), 1);
+            if (DshLib.num_format_check(this.format, 2) != 0) return -1;
+            return set_value(DshLib.DataToPtr(val), 1);
         }
 
         public int set_value(Int32 val)
         {
-            if (PrilavelLib.num_format_check(this.format, 4) != 0) return -1;
-            return set_value(PrilavelLib.DataToPtr(val), 1);
+            if (DshLib.num_format_check(this.format, 4) != 0) return -1;
+            return set_value(DshLib.DataToPtr(val), 1);
         }
 
         public int set_value(UInt32 val)
         {
-            if (PrilavelLib.num_format_check(this.format, 4) != 0) return -1;
-            return set_value(PrilavelLib.DataToPtr(val), 1);
+            if (DshLib.num_format_check(this.format, 4) != 0) return -1;
+            return set_value(DshLib.DataToPtr(val), 1);
         }
 
         public int set_value(Int64 val)
         {
-            if (PrilavelLib.num_format_check(this.format, 8) != 0) return -1;
-            return set_value(PrilavelLib.DataToPtr(val), 1);
+            if (DshLib.num_format_check(this.format, 8) != 0) return -1;
+            return set_value(DshLib.DataToPtr(val), 1);
         }
 
         public int set_value(UInt64 val)
         {
-            if (PrilavelLib.num_format_check(this.format, 8) != 0) return -1;
+            if (DshLib.num_format_check(this.format, 8) != 0) return -1;
             // The unsigned value is reinterpreted as Int64, keeping its bits, because that is what
             // DataToPtr accepts here.
-            return set_value(PrilavelLib.DataToPtr(unchecked((Int64)val)), 1);
+            return set_value(DshLib.DataToPtr(unchecked((Int64)val)), 1);
         }
 
         public int set_value(Single val)
         {
             if (!valid || this.format != PRILAVEL_FMT.F4) return -1;
-            return set_value(PrilavelLib.DataToPtr(val), 1);
+            return set_value(DshLib.DataToPtr(val), 1);
         }
 
         public int set_value(Double val)
         {
             if (!valid || this.format != PRILAVEL_FMT.F8) return -1;
-            return set_value(PrilavelLib.DataToPtr(val), 1);
+            return set_value(DshLib.DataToPtr(val), 1);
         }
 
         public int set_value(string val)
@@ -939,13 +939,13 @@ namespace ObdeLia
         {
             int sysrc;
             int ret_size = 0;
-            int unit_size = PrilavelLib.GetFormatUnitSize(this.format);
+            int unit_size = DshLib.GetFormatUnitSize(this.format);
 
             if (valid)
             {
                 if (this.format != PRILAVEL_FMT.TEXT)
                 {
-                    if (PrilavelLib.num_format_check(this.format, unit_size) != 0) return -1;
+                    if (DshLib.num_format_check(this.format, unit_size) != 0) return -1;
                 }
 
                 IntPtr data = Marshal.AllocCoTaskMem(size * unit_size);
@@ -992,7 +992,7 @@ namespace ObdeLia
             int sysrc = get_value(size);
             // Zero or a negative result copies nothing into the caller's buffer.
             if (sysrc <= 0) return sysrc;
-            PrilavelLib.CopyMemory(val, value, (uint)sysrc);
+            DshLib.CopyMemory(val, value, (uint)sysrc);
             return sysrc;
         }
 
@@ -1178,13 +1178,13 @@ namespace ObdeLia
         public int check_value(SByte val)
         {
             if (!valid || this.format != PRILAVEL_FMT.I1) return -1;
-            return do_check_value(PrilavelLib.DataToPtr((Int16)val));
+            return do_check_value(DshLib.DataToPtr((Int16)val));
         }
 
         public int check_value(Byte val)
         {
             if (!valid || this.format != PRILAVEL_FMT.U1) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(val));
+            return do_check_value(DshLib.DataToPtr(val));
         }
 
         public int check_value(bool val)
@@ -1198,49 +1198,49 @@ namespace ObdeLia
         public int check_value(Int16 val)
         {
             if (!valid || this.format != PRILAVEL_FMT.I2) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(val));
+            return do_check_value(DshLib.DataToPtr(val));
         }
 
         public int check_value(UInt16 val)
         {
             if (!valid || (this.format != PRILAVEL_FMT.U2 && this.format !=PRILAVEL_FMT.I2)) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(val));
+            return do_check_value(DshLib.DataToPtr(val));
         }
 
         public int check_value(Int32 val)
         {
             if (!valid || this.format != PRILAVEL_FMT.I4) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(val));
+            return do_check_value(DshLib.DataToPtr(val));
         }
 
         public int check_value(UInt32 val)
         {
             if (!valid || this.format != PRILAVEL_FMT.U4) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(val));
+            return do_check_value(DshLib.DataToPtr(val));
         }
 
         public int check_value(Int64 val)
         {
             if (!valid || this.format != PRILAVEL_FMT.I8) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(val));
+            return do_check_value(DshLib.DataToPtr(val));
         }
 
         public int check_value(UInt64 val)
         {
             if (!valid || this.format != PRILAVEL_FMT.U8) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(unchecked((Int64)val)));
+            return do_check_value(DshLib.DataToPtr(unchecked((Int64)val)));
         }
 
         public int check_value(Single val)
         {
             if (!valid || this.format != PRILAVEL_FMT.F4) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(val));
+            return do_check_value(DshLib.DataToPtr(val));
         }
 
         public int check_value(Double val)
         {
             if (!valid || this.format != PRILAVEL_FMT.F8) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(val));
+            return do_check_value(DshLib.DataToPtr(val));
         }
 
         public int check_value(string val)
@@ -1348,12 +1348,12 @@ namespace ObdeLia
             this.size = size;
             // The value is copied into a new buffer, so the caller keeps ownership of the pointer
             // it passed.
-            this.value = PrilavelLib.PtrToFormatData(value, format, size);   /* Create Buffer and Copy */
+            this.value = DshLib.PtrToFormatData(value, format, size);   /* Create Buffer and Copy */
         }
         void set_v_info(UInt32 vid, string value)
         {
             if (value == null) value = "";
-            IntPtr data = PrilavelLib.m_alostr(value);
+            IntPtr data = DshLib.m_alostr(value);
             this.vid = vid;
             this.format = PRILAVEL_FMT.TEXT;
             this.size = value.Length;

@@ -44,7 +44,7 @@ namespace ObdeLia
         ~ProcessProgram()
         {
             this.Dispose();
-            DshDebug.OutLogN(0x30, -1);
+            PrilavelDebug.OutLogN(0x30, -1);
         }
 
         public void Dispose()
@@ -56,7 +56,7 @@ namespace ObdeLia
                 this.init();
                 GC.SuppressFinalize(this);
                 this.disposed = true;
-                DshDebug.OutLogN(0x30, 0);
+                PrilavelDebug.OutLogN(0x30, 0);
             }
         }
 
@@ -68,17 +68,17 @@ namespace ObdeLia
 
         private void new_up()
         {
-            DshDebug.OutLogN(0x30, 1);
+            PrilavelDebug.OutLogN(0x30, 1);
         }
 
         public static void reset_count()
         {
-            DshDebug.reset_trace_count(0x30);
+            PrilavelDebug.reset_trace_count(0x30);
         }
 
         public static int get_trace_count(ref int nc, ref int dc, ref int fc)
         {
-            return DshDebug.get_trace_count(0x30, ref nc, ref dc, ref fc);
+            return PrilavelDebug.get_trace_count(0x30, ref nc, ref dc, ref fc);
         }
 
         /// <summary>
@@ -109,7 +109,7 @@ namespace ObdeLia
         {
             int num = 0;
             this.init();
-            int num2 = dsh_api.GemAllocPpInfo(this.eqid, ppid, ref num);
+            int num2 = prilavel_api.GemAllocPpInfo(this.eqid, ppid, ref num);
             if (num2 >= 0)
             {
                 this.ppid = ppid;
@@ -135,7 +135,7 @@ namespace ObdeLia
             {
                 return -1;
             }
-            num = dsh_api.GemSetPpInfo(this.eqid, ref info);
+            num = prilavel_api.GemSetPpInfo(this.eqid, ref info);
             dsh_lib.DshFreeTPP_INFO(ref info);
             return num;
         }
@@ -165,7 +165,7 @@ namespace ObdeLia
             this.ppid = ppid;
             this.name = ppid;
             TPP_INFO info = new TPP_INFO();
-            int num = dsh_api.GemGetPpInfo(this.eqid, ppid, ref info);
+            int num = prilavel_api.GemGetPpInfo(this.eqid, ppid, ref info);
             if (num < 0)
             {
                 this.valid = false;
@@ -188,7 +188,7 @@ namespace ObdeLia
 
         public int delete(string ppid)
         {
-            return dsh_api.GemDelPpInfo(this.eqid, ppid);
+            return prilavel_api.GemDelPpInfo(this.eqid, ppid);
         }
 
         /// <summary>
@@ -251,7 +251,7 @@ namespace ObdeLia
         /// </summary>
         public int get_id_count()
         {
-            int num = dsh_api.GemGetPpCount(this.eqid);
+            int num = prilavel_api.GemGetPpCount(this.eqid);
             if (num < 0)
             {
                 num = 0;
@@ -267,10 +267,10 @@ namespace ObdeLia
         {
             int num = 0;
             IntPtr menu = new IntPtr();
-            num = dsh_api.GemGetPpList(this.eqid, ref menu);
+            num = prilavel_api.GemGetPpList(this.eqid, ref menu);
             if (num == 0)
             {
-                num = DshIdList.StoreText_DLIST(menu, id_list, name_list, list_size);
+                num = PrilavelIdList.StoreText_DLIST(menu, id_list, name_list, list_size);
             }
             return num;
         }

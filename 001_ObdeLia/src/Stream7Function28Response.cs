@@ -25,7 +25,7 @@ namespace ObdeLia
         //----------------------------------------
         // private
         //----------------------------------------
-        private PrilavelMessage prmsg=new PrilavelMessage();
+        private DshMessage prmsg=new DshMessage();
         /// <summary>
         /// The 32-byte buffer is the message text area handed to the setup call with the same
         /// length; the reply carries only a header, so nothing is written into it here.
@@ -112,14 +112,14 @@ namespace ObdeLia
         public int response(uint trid)
         {
             // レスポンスメッセージを作る
-            prilavel_lib.PrilavelSetupMsgForSend(ref prmsg, 7, 28, 0, text_ptr, 32);
+            dsh_lib.DshSetupMsgForSend(ref prmsg, 7, 28, 0, text_ptr, 32);
 
             // レスポンスルーチンを呼ぶ
-            int ret = prilavel_lib.PrilavelResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
+            int ret = dsh_lib.DshResponseSxFy(eqid, trid, ref prmsg, callback_def.cback_rsp);
             
             // The method blocks until the response on this trid has been sent, so the buffer and
             // message stay in use until that point.
-            PrilavelEngine.wait_rsp_sent(trid);
+            DshEngine.wait_rsp_sent(trid);
             
             // The result comes from the response call; the wait above does not change it.
             return ret;

@@ -88,7 +88,7 @@ namespace ObdeLia
 	/// <summary>
 	///  Port access error response class
 	/// </summary>
-	public class PrilavelPortAccessRsp: IDisposable
+	public class DshPortAccessRsp: IDisposable
 	{
 		public int caack;
 		public PrilavelAccessError [] list;
@@ -98,7 +98,7 @@ namespace ObdeLia
 		/// <summary>
 		///  Constructor, without data
 		/// </summary>
-		public PrilavelPortAccessRsp() {
+		public DshPortAccessRsp() {
 			new_up();
 		}
 
@@ -107,12 +107,12 @@ namespace ObdeLia
 		/// </summary>
 		/// <param name="caack" type="int"> </param> 
 		/// <param name="count" type="int"> </param> 
-		public PrilavelPortAccessRsp(int caack, int count) {
+		public DshPortAccessRsp(int caack, int count) {
 			this.caack = caack;
 			new_up();
 		}
 
-		~PrilavelPortAccessRsp() {
+		~DshPortAccessRsp() {
       Dispose();
       PrilavelDebug.OutLogN(44, -1);
     }

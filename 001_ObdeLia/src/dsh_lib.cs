@@ -3982,7 +3982,7 @@ namespace ObdeLia
 		[DllImport("dshgemlib64.dll")]
 		public static extern
 		int DshResponseSxFy(int eqix, UInt32 trid, ref DshMessage prmsg,
-			dsh_api.CallbackSendResponse callback);
+			prilavel_api.CallbackSendResponse callback);
 
 		[DllImport("dshgemlib64.dll")]
 		public static extern void DshGetSerialNo(IntPtr bb);

@@ -9,7 +9,7 @@ namespace ObdeLia
     /// </summary>
     public class callback_def
     {
-        public static dsh_api.CallbackSendResponse cback_rsp = new dsh_api.CallbackSendResponse(callback_def.callback);
+        public static prilavel_api.CallbackSendResponse cback_rsp = new prilavel_api.CallbackSendResponse(callback_def.callback);
 
         /// <summary>
         /// After a reply is sent, the engine hands the message back here, and its buffers are
@@ -31,7 +31,7 @@ namespace ObdeLia
         /// The static delegate is passed to native code for every asynchronous S10F1 send. Keeping
         /// it in a static field stops it from being collected while a reply is pending.
         /// </summary>
-        private static dsh_api.CallbackS10F1Ptr cback_s10f1 = new dsh_api.CallbackS10F1Ptr(DshS10F1Send.callback_S10F1);
+        private static prilavel_api.CallbackS10F1Ptr cback_s10f1 = new prilavel_api.CallbackS10F1Ptr(DshS10F1Send.callback_S10F1);
 
         public DshS10F1Send()
         {
@@ -64,7 +64,7 @@ namespace ObdeLia
         ~DshS10F1Send()
         {
             this.Dispose();
-            DshDebug.OutLogN(0x44, -1);
+            PrilavelDebug.OutLogN(0x44, -1);
         }
 
         public void Dispose()
@@ -73,26 +73,26 @@ namespace ObdeLia
             {
                 GC.SuppressFinalize(this);
                 this.disposed = true;
-                DshDebug.OutLogN(0x44, 0);
+                PrilavelDebug.OutLogN(0x44, 0);
             }
         }
 
         private void new_up()
         {
-            DshDebug.OutLogN(0x44, 1);
+            PrilavelDebug.OutLogN(0x44, 1);
         }
 
         public static void reset_count()
         {
-            DshDebug.reset_trace_count(0x44);
+            PrilavelDebug.reset_trace_count(0x44);
         }
 
         public static int get_trace_count(ref int nc, ref int dc, ref int fc)
         {
-            return DshDebug.get_trace_count(0x44, ref nc, ref dc, ref fc);
+            return PrilavelDebug.get_trace_count(0x44, ref nc, ref dc, ref fc);
         }
 
-        public int send(ref int ackc10, DshCallback.callback_s10f1 callback, uint upara)
+        public int send(ref int ackc10, PrilavelCallback.callback_s10f1 callback, uint upara)
         {
             return this.send_s10f1(ref ackc10, callback, upara);
         }
@@ -102,7 +102,7 @@ namespace ObdeLia
         /// that pointer back to callback_S10F1. The memory is freed there on completion, or here
         /// when the send fails at once.
         /// </summary>
-        public int send_s10f1(ref int ackc10, DshCallback.callback_s10f1 callback, uint upara)
+        public int send_s10f1(ref int ackc10, PrilavelCallback.callback_s10f1 callback, uint upara)
         {
             TS10F1_attr_save save;
             save = new TS10F1_attr_save();
@@ -113,7 +113,7 @@ namespace ObdeLia
             // Marshaling a delegate field this way stores a function pointer, not a GC reference.
             // The managed callback must stay reachable elsewhere until the reply arrives.
             Marshal.StructureToPtr(save, destination, false);
-            num = dsh_api.GemSendS10F1(this.eqid, this.t_info.tid, this.t_info.text, ref ackc10, cback_s10f1, destination);
+            num = prilavel_api.GemSendS10F1(this.eqid, this.t_info.tid, this.t_info.text, ref ackc10, cback_s10f1, destination);
             // A negative result means no callback will fire, so the save block must be freed here
             // or it leaks. On success, ownership passes to callback_S10F1.
             if (num < 0)
@@ -140,18 +140,18 @@ namespace ObdeLia
         /// </summary>
         public int send_wait(int tid, string text, ref int ackc10)
         {
-            return dsh_api.GemSendS10F1(this.eqid, tid, text, ref ackc10, null, IntPtr.Zero);
+            return prilavel_api.GemSendS10F1(this.eqid, tid, text, ref ackc10, null, IntPtr.Zero);
         }
 
         public int send_wait(ref int ackc10)
         {
-            return dsh_api.GemSendS10F1(this.eqid, this.t_info.tid, this.t_info.text, ref ackc10, null, IntPtr.Zero);
+            return prilavel_api.GemSendS10F1(this.eqid, this.t_info.tid, this.t_info.text, ref ackc10, null, IntPtr.Zero);
         }
 
         public struct TS10F1_attr_save
         {
             public uint upara;
-            public DshCallback.callback_s10f1 callback;
+            public PrilavelCallback.callback_s10f1 callback;
         }
     }
 
@@ -182,7 +182,7 @@ namespace ObdeLia
         ~DshS10F2Response()
         {
             this.Dispose();
-            DshDebug.OutLogN(0x45, -1);
+            PrilavelDebug.OutLogN(0x45, -1);
         }
 
         public void Dispose()
@@ -191,23 +191,23 @@ namespace ObdeLia
             {
                 GC.SuppressFinalize(this);
                 this.disposed = true;
-                DshDebug.OutLogN(0x45, 0);
+                PrilavelDebug.OutLogN(0x45, 0);
             }
         }
 
         private void new_up()
         {
-            DshDebug.OutLogN(0x45, 1);
+            PrilavelDebug.OutLogN(0x45, 1);
         }
 
         public static void reset_count()
         {
-            DshDebug.reset_trace_count(0x45);
+            PrilavelDebug.reset_trace_count(0x45);
         }
 
         public static int get_trace_count(ref int nc, ref int dc, ref int fc)
         {
-            return DshDebug.get_trace_count(0x45, ref nc, ref dc, ref fc);
+            return PrilavelDebug.get_trace_count(0x45, ref nc, ref dc, ref fc);
         }
 
         public int response(uint trid, int ackc10)
@@ -233,7 +233,7 @@ namespace ObdeLia
         /// Same lifetime rule as in DshS10F1Send: the static delegate outlives every pending S10F3
         /// callback.
         /// </summary>
-        private static dsh_api.CallbackS10F3Ptr cback_s10f3 = new dsh_api.CallbackS10F3Ptr(DshS10F3Send.callback_S10F3);
+        private static prilavel_api.CallbackS10F3Ptr cback_s10f3 = new prilavel_api.CallbackS10F3Ptr(DshS10F3Send.callback_S10F3);
 
         public DshS10F3Send()
         {
@@ -262,7 +262,7 @@ namespace ObdeLia
         ~DshS10F3Send()
         {
             this.Dispose();
-            DshDebug.OutLogN(70, -1);
+            PrilavelDebug.OutLogN(70, -1);
         }
 
         public void Dispose()
@@ -271,26 +271,26 @@ namespace ObdeLia
             {
                 GC.SuppressFinalize(this);
                 this.disposed = true;
-                DshDebug.OutLogN(70, 0);
+                PrilavelDebug.OutLogN(70, 0);
             }
         }
 
         private void new_up()
         {
-            DshDebug.OutLogN(70, 1);
+            PrilavelDebug.OutLogN(70, 1);
         }
 
         public static void reset_count()
         {
-            DshDebug.reset_trace_count(70);
+            PrilavelDebug.reset_trace_count(70);
         }
 
         public static int get_trace_count(ref int nc, ref int dc, ref int fc)
         {
-            return DshDebug.get_trace_count(70, ref nc, ref dc, ref fc);
+            return PrilavelDebug.get_trace_count(70, ref nc, ref dc, ref fc);
         }
 
-        public int send(ref int ackc10, DshCallback.callback_s10f3 callback, uint upara)
+        public int send(ref int ackc10, PrilavelCallback.callback_s10f3 callback, uint upara)
         {
             return this.send_s10f3(ref ackc10, callback, upara);
         }
@@ -299,7 +299,7 @@ namespace ObdeLia
         /// Same ownership rule as send_s10f1: save is freed here on a negative result, otherwise by
         /// callback_S10F3 after the user callback returns.
         /// </summary>
-        public int send_s10f3(ref int ackc10, DshCallback.callback_s10f3 callback, uint upara)
+        public int send_s10f3(ref int ackc10, PrilavelCallback.callback_s10f3 callback, uint upara)
         {
             TS10F3_attr_save save = new TS10F3_attr_save();
             int num = 0;
@@ -307,7 +307,7 @@ namespace ObdeLia
             save.upara = upara;
             IntPtr destination = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
             Marshal.StructureToPtr(save, destination, false);
-            num = dsh_api.GemSendS10F3(this.eqid, this.t_info.tid, this.t_info.text, ref ackc10, cback_s10f3, destination);
+            num = prilavel_api.GemSendS10F3(this.eqid, this.t_info.tid, this.t_info.text, ref ackc10, cback_s10f3, destination);
             if (num < 0)
             {
                 Marshal.FreeCoTaskMem(destination);
@@ -325,18 +325,18 @@ namespace ObdeLia
 
         public int send_wait(int tid, string text, ref int ackc10)
         {
-            return dsh_api.GemSendS10F3(this.eqid, tid, text, ref ackc10, null, IntPtr.Zero);
+            return prilavel_api.GemSendS10F3(this.eqid, tid, text, ref ackc10, null, IntPtr.Zero);
         }
 
         public int send_wait(ref int ackc10)
         {
-            return dsh_api.GemSendS10F3(this.eqid, this.t_info.tid, this.t_info.text, ref ackc10, null, IntPtr.Zero);
+            return prilavel_api.GemSendS10F3(this.eqid, this.t_info.tid, this.t_info.text, ref ackc10, null, IntPtr.Zero);
         }
 
         public struct TS10F3_attr_save
         {
             public uint upara;
-            public DshCallback.callback_s10f3 callback;
+            public PrilavelCallback.callback_s10f3 callback;
         }
     }
 
@@ -365,7 +365,7 @@ namespace ObdeLia
         ~DshS10F4Response()
         {
             this.Dispose();
-            DshDebug.OutLogN(0x47, -1);
+            PrilavelDebug.OutLogN(0x47, -1);
         }
 
         public void Dispose()
@@ -374,23 +374,23 @@ namespace ObdeLia
             {
                 GC.SuppressFinalize(this);
                 this.disposed = true;
-                DshDebug.OutLogN(0x47, 0);
+                PrilavelDebug.OutLogN(0x47, 0);
             }
         }
 
         private void new_up()
         {
-            DshDebug.OutLogN(0x47, 1);
+            PrilavelDebug.OutLogN(0x47, 1);
         }
 
         public static void reset_count()
         {
-            DshDebug.reset_trace_count(0x47);
+            PrilavelDebug.reset_trace_count(0x47);
         }
 
         public static int get_trace_count(ref int nc, ref int dc, ref int fc)
         {
-            return DshDebug.get_trace_count(0x47, ref nc, ref dc, ref fc);
+            return PrilavelDebug.get_trace_count(0x47, ref nc, ref dc, ref fc);
         }
 
         public int response(uint trid, int ackc10)
@@ -408,7 +408,7 @@ namespace ObdeLia
         public DshTermMultiMsg t_info;
         public int eqid = 0;
         private bool disposed = false;
-        private static dsh_api.CallbackS10F5Ptr cback_s10f5 = new dsh_api.CallbackS10F5Ptr(DshS10F5Send.callback_S10F5);
+        private static prilavel_api.CallbackS10F5Ptr cback_s10f5 = new prilavel_api.CallbackS10F5Ptr(DshS10F5Send.callback_S10F5);
 
         public DshS10F5Send()
         {
@@ -443,7 +443,7 @@ namespace ObdeLia
         ~DshS10F5Send()
         {
             this.Dispose();
-            DshDebug.OutLogN(0x48, -1);
+            PrilavelDebug.OutLogN(0x48, -1);
         }
 
         public void Dispose()
@@ -452,26 +452,26 @@ namespace ObdeLia
             {
                 GC.SuppressFinalize(this);
                 this.disposed = true;
-                DshDebug.OutLogN(0x48, 0);
+                PrilavelDebug.OutLogN(0x48, 0);
             }
         }
 
         private void new_up()
         {
-            DshDebug.OutLogN(0x48, 1);
+            PrilavelDebug.OutLogN(0x48, 1);
         }
 
         public static void reset_count()
         {
-            DshDebug.reset_trace_count(0x48);
+            PrilavelDebug.reset_trace_count(0x48);
         }
 
         public static int get_trace_count(ref int nc, ref int dc, ref int fc)
         {
-            return DshDebug.get_trace_count(0x48, ref nc, ref dc, ref fc);
+            return PrilavelDebug.get_trace_count(0x48, ref nc, ref dc, ref fc);
         }
 
-        public int send(ref int ackc10, DshCallback.callback_s10f5 callback, uint upara)
+        public int send(ref int ackc10, PrilavelCallback.callback_s10f5 callback, uint upara)
         {
             return this.send_s10f5(ref ackc10, callback, upara);
         }
@@ -480,7 +480,7 @@ namespace ObdeLia
         /// The line list is rebuilt into an unmanaged TTERMTEXT_INFO, sized from count, on each
         /// send. It is freed right after GemSendS10F5 returns, even for asynchronous sends.
         /// </summary>
-        public int send_s10f5(ref int ackc10, DshCallback.callback_s10f5 callback, uint upara)
+        public int send_s10f5(ref int ackc10, PrilavelCallback.callback_s10f5 callback, uint upara)
         {
             int num2;
             TS10F5_attr_save save;
@@ -498,7 +498,7 @@ namespace ObdeLia
             }
             // The save block follows the same rule as the other sends: freed here only when the
             // call fails at once, and otherwise by callback_S10F5.
-            num = dsh_api.GemSendS10F5(this.eqid, ref ttermtext_info, ref ackc10, cback_s10f5, destination);
+            num = prilavel_api.GemSendS10F5(this.eqid, ref ttermtext_info, ref ackc10, cback_s10f5, destination);
             dsh_lib.DshFreeTTERMTEXT_INFO(ref ttermtext_info);
             if (num < 0)
             {
@@ -524,7 +524,7 @@ namespace ObdeLia
             {
                 dsh_lib.DshAddTTERMTEXT_INFO(ref ttermtext_info, this.t_info.list[num]);
             }
-            int num2 = dsh_api.GemSendS10F5(this.eqid, ref ttermtext_info, ref ackc10, null, IntPtr.Zero);
+            int num2 = prilavel_api.GemSendS10F5(this.eqid, ref ttermtext_info, ref ackc10, null, IntPtr.Zero);
             dsh_lib.DshFreeTTERMTEXT_INFO(ref ttermtext_info);
             return num2;
         }
@@ -532,7 +532,7 @@ namespace ObdeLia
         public struct TS10F5_attr_save
         {
             public uint upara;
-            public DshCallback.callback_s10f5 callback;
+            public PrilavelCallback.callback_s10f5 callback;
         }
     }
 
@@ -559,7 +559,7 @@ namespace ObdeLia
         ~DshS10F6Response()
         {
             this.Dispose();
-            DshDebug.OutLogN(0x49, -1);
+            PrilavelDebug.OutLogN(0x49, -1);
         }
 
         public void Dispose()
@@ -568,23 +568,23 @@ namespace ObdeLia
             {
                 GC.SuppressFinalize(this);
                 this.disposed = true;
-                DshDebug.OutLogN(0x49, 0);
+                PrilavelDebug.OutLogN(0x49, 0);
             }
         }
 
         private void new_up()
         {
-            DshDebug.OutLogN(0x49, 1);
+            PrilavelDebug.OutLogN(0x49, 1);
         }
 
         public static void reset_count()
         {
-            DshDebug.reset_trace_count(0x49);
+            PrilavelDebug.reset_trace_count(0x49);
         }
 
         public static int get_trace_count(ref int nc, ref int dc, ref int fc)
         {
-            return DshDebug.get_trace_count(0x49, ref nc, ref dc, ref fc);
+            return PrilavelDebug.get_trace_count(0x49, ref nc, ref dc, ref fc);
         }
 
         public int response(uint trid, int ackc10)
@@ -625,7 +625,7 @@ namespace ObdeLia
         ~DshS14F10Response()
         {
             this.Dispose();
-            DshDebug.OutLogN(0x4a, -1);
+            PrilavelDebug.OutLogN(0x4a, -1);
         }
 
         public void Dispose()
@@ -634,23 +634,23 @@ namespace ObdeLia
             {
                 GC.SuppressFinalize(this);
                 this.disposed = true;
-                DshDebug.OutLogN(0x4a, 0);
+                PrilavelDebug.OutLogN(0x4a, 0);
             }
         }
 
         private void new_up()
         {
-            DshDebug.OutLogN(0x4a, 1);
+            PrilavelDebug.OutLogN(0x4a, 1);
         }
 
         public static void reset_count()
         {
-            DshDebug.reset_trace_count(0x4a);
+            PrilavelDebug.reset_trace_count(0x4a);
         }
 
         public static int get_trace_count(ref int nc, ref int dc, ref int fc)
         {
-            return DshDebug.get_trace_count(0x4a, ref nc, ref dc, ref fc);
+            return PrilavelDebug.get_trace_count(0x4a, ref nc, ref dc, ref fc);
         }
 
         public int response(uint trid, ref ControlJobResponse rsp_class)
@@ -701,7 +701,7 @@ namespace ObdeLia
         ~DshS14F12Response()
         {
             this.Dispose();
-            DshDebug.OutLogN(0x4c, -1);
+            PrilavelDebug.OutLogN(0x4c, -1);
         }
 
         public void Dispose()
@@ -710,23 +710,23 @@ namespace ObdeLia
             {
                 GC.SuppressFinalize(this);
                 this.disposed = true;
-                DshDebug.OutLogN(0x4c, 0);
+                PrilavelDebug.OutLogN(0x4c, 0);
             }
         }
 
         private void new_up()
         {
-            DshDebug.OutLogN(0x4c, 1);
+            PrilavelDebug.OutLogN(0x4c, 1);
         }
 
         public static void reset_count()
         {
-            DshDebug.reset_trace_count(0x4c);
+            PrilavelDebug.reset_trace_count(0x4c);
         }
 
         public static int get_trace_count(ref int nc, ref int dc, ref int fc)
         {
-            return DshDebug.get_trace_count(0x4c, ref nc, ref dc, ref fc);
+            return PrilavelDebug.get_trace_count(0x4c, ref nc, ref dc, ref fc);
         }
 
         /// <summary>

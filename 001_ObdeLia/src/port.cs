@@ -49,7 +49,7 @@ namespace ObdeLia
         ~DshPortAction()
         {
             this.Dispose();
-            DshDebug.OutLogN(0x2d, -1);
+            PrilavelDebug.OutLogN(0x2d, -1);
         }
 
         /// <summary>
@@ -69,7 +69,7 @@ namespace ObdeLia
                 // from logging a finalize for an object already disposed by hand.
                 GC.SuppressFinalize(this);
                 this.disposed = true;
-                DshDebug.OutLogN(0x2d, 0);
+                PrilavelDebug.OutLogN(0x2d, 0);
             }
         }
 
@@ -79,17 +79,17 @@ namespace ObdeLia
         /// </summary>
         private void new_up()
         {
-            DshDebug.OutLogN(0x2d, 1);
+            PrilavelDebug.OutLogN(0x2d, 1);
         }
 
         public static void reset_count()
         {
-            DshDebug.reset_trace_count(0x2d);
+            PrilavelDebug.reset_trace_count(0x2d);
         }
 
         public static int get_trace_count(ref int nc, ref int dc, ref int fc)
         {
-            return DshDebug.get_trace_count(0x2d, ref nc, ref dc, ref fc);
+            return PrilavelDebug.get_trace_count(0x2d, ref nc, ref dc, ref fc);
         }
 
         /// <summary>
@@ -256,7 +256,7 @@ namespace ObdeLia
         ~DshPortGroupAction()
         {
             this.Dispose();
-            DshDebug.OutLogN(0x2f, -1);
+            PrilavelDebug.OutLogN(0x2f, -1);
         }
 
         public void Dispose()
@@ -270,23 +270,23 @@ namespace ObdeLia
                 this.count = 0;
                 GC.SuppressFinalize(this);
                 this.disposed = true;
-                DshDebug.OutLogN(0x2f, 0);
+                PrilavelDebug.OutLogN(0x2f, 0);
             }
         }
 
         private void new_up()
         {
-            DshDebug.OutLogN(0x2f, 1);
+            PrilavelDebug.OutLogN(0x2f, 1);
         }
 
         public static void reset_count()
         {
-            DshDebug.reset_trace_count(0x2f);
+            PrilavelDebug.reset_trace_count(0x2f);
         }
 
         public static int get_trace_count(ref int nc, ref int dc, ref int fc)
         {
-            return DshDebug.get_trace_count(0x2f, ref nc, ref dc, ref fc);
+            return PrilavelDebug.get_trace_count(0x2f, ref nc, ref dc, ref fc);
         }
 
         public void copy(ref DshPortGroupAction dst)

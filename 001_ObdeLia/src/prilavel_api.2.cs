@@ -129,21 +129,21 @@ namespace ObdeLia
 		/// </summary>
 		public delegate int CallbackSendPrimary( int eqid, int end_status, IntPtr rmsg, uint upara ) ;
 		public delegate int CallbackSendPrimaryPtr( int eqid, int end_status, IntPtr rmsg, IntPtr upara ) ;
-		public delegate int CallbackSendPrimaryPtrA( int eqid, int end_status, ref PrilavelMessage rmsg, IntPtr upara ) ;
+		public delegate int CallbackSendPrimaryPtrA( int eqid, int end_status, ref DshMessage rmsg, IntPtr upara ) ;
 		/// <summary>
 		/// SendResponsePtr and SendResponse have the same signature and carry neither end_status
 		/// nor upara. The ...A forms add both, with upara as IntPtr and uint respectively.
 		/// </summary>
-		public delegate int CallbackSendResponsePtr( int eqid, ref PrilavelMessage rmsg ) ;
-		public delegate int CallbackSendResponsePtrA( int eqid, int end_status, ref PrilavelMessage rmsg, IntPtr upara ) ;
-		public delegate int CallbackSendResponse( int eqid, ref PrilavelMessage rmsg ) ;
-		public delegate int CallbackSendResponseA( int eqid, int end_status, ref PrilavelMessage rmsg, uint upara ) ;
+		public delegate int CallbackSendResponsePtr( int eqid, ref DshMessage rmsg ) ;
+		public delegate int CallbackSendResponsePtrA( int eqid, int end_status, ref DshMessage rmsg, IntPtr upara ) ;
+		public delegate int CallbackSendResponse( int eqid, ref DshMessage rmsg ) ;
+		public delegate int CallbackSendResponseA( int eqid, int end_status, ref DshMessage rmsg, uint upara ) ;
 
 		/// <summary>
 		/// The return type is void, so this handler reports no status back. trid is an unsigned
 		/// 32-bit id.
 		/// </summary>
-		public delegate void PrilavelMsgPollEventHandler ( int eqid, UInt32 trid, ref PrilavelMessage smsg ) ;
+		public delegate void PrilavelMsgPollEventHandler ( int eqid, UInt32 trid, ref DshMessage smsg ) ;
 
 		/// <summary>
 		/// Event and alarm notifications have the same shape: a uint id plus upara. They remain

@@ -99,20 +99,20 @@ namespace ObdeLia
         ------------------------------------------------------*/
 
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
-        public static extern int GemSendPrimary(int eqid, ref PrilavelMessage smsg, ref IntPtr rmsg, CallbackSendPrimary callback, uint upara);
+        public static extern int GemSendPrimary(int eqid, ref DshMessage smsg, ref IntPtr rmsg, CallbackSendPrimary callback, uint upara);
         /// <summary>
         /// Each GemSendPrimary overload is bound to the same native export. The overloads differ
         /// only in how the reply and the user parameter are marshaled, so choose one whose callback
         /// delegate type matches the upara type.
         /// </summary>
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
-        public static extern int GemSendPrimary(int eqid, ref PrilavelMessage smsg, ref PrilavelMessage rmsg, CallbackSendPrimary callback, uint upara);
+        public static extern int GemSendPrimary(int eqid, ref DshMessage smsg, ref DshMessage rmsg, CallbackSendPrimary callback, uint upara);
         /// <summary>
         /// Passes upara as IntPtr, which is pointer-sized in a 64-bit process, instead of the
         /// 32-bit uint used by the first overload.
         /// </summary>
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
-        public static extern int GemSendPrimary(int eqid, ref PrilavelMessage smsg, ref IntPtr rmsg, CallbackSendPrimaryPtr callback, IntPtr upara);
+        public static extern int GemSendPrimary(int eqid, ref DshMessage smsg, ref IntPtr rmsg, CallbackSendPrimaryPtr callback, IntPtr upara);
         /// <summary>
         /// Same export as the overload above, but with the CallbackSendPrimaryPtrA delegate. The
         /// delegate passed in must stay referenced on the managed side for as long as native code
@@ -120,26 +120,26 @@ namespace ObdeLia
         /// pending.
         /// </summary>
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
-        public static extern int GemSendPrimary(int eqid, ref PrilavelMessage smsg, ref IntPtr rmsg, CallbackSendPrimaryPtrA callback, IntPtr upara);
+        public static extern int GemSendPrimary(int eqid, ref DshMessage smsg, ref IntPtr rmsg, CallbackSendPrimaryPtrA callback, IntPtr upara);
         /// <summary>
         /// Here the reply is filled straight into a managed PrilavelMessage passed by ref, instead
         /// of being returned as an IntPtr.
         /// </summary>
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
-        public static extern int GemSendPrimary(int eqid, ref PrilavelMessage smsg, ref PrilavelMessage rmsg, CallbackSendPrimaryPtrA callback, IntPtr upara);
+        public static extern int GemSendPrimary(int eqid, ref DshMessage smsg, ref DshMessage rmsg, CallbackSendPrimaryPtrA callback, IntPtr upara);
 
         /// <summary>
         /// The buffer goes out as the address of the managed byte[]. trid is passed unchanged as a
         /// 32-bit unsigned value.
         /// </summary>
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
-        public static extern int GemSendResponse(int eqid, ref PrilavelMessage rmsg, byte[] buff, uint trid, CallbackSendResponseA callback, int para);
+        public static extern int GemSendResponse(int eqid, ref DshMessage rmsg, byte[] buff, uint trid, CallbackSendResponseA callback, int para);
         /// <summary>
         /// IntPtr variant: buff points to unmanaged memory that the caller owns, and para is
         /// pointer-sized.
         /// </summary>
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
-        public static extern int GemSendResponse(int eqid, ref PrilavelMessage rmsg, IntPtr buff, uint trid, CallbackSendResponsePtrA callback, IntPtr para);
+        public static extern int GemSendResponse(int eqid, ref DshMessage rmsg, IntPtr buff, uint trid, CallbackSendResponsePtrA callback, IntPtr para);
 
 
         /*--------------------------------------------------

@@ -9,10 +9,10 @@ namespace ObdeLia
     /// </summary>
     public class PrilavelCallback
     {
-        public delegate int callback_send_request(int eqid, int end_status, ref PrilavelMessage rmsg, uint upara);
+        public delegate int callback_send_request(int eqid, int end_status, ref DshMessage rmsg, uint upara);
         public delegate int callback_s2f15(int eqid, int end_status, ref int eac, uint upara);
         public delegate int callback_s2f41(int eqid, int end_status, ref PrilavelRCmdRsp rspinfo, uint upara);
-        public delegate int callback_s2f43(int eqid, int end_status, ref PrilavelSpoolRsp rspinfo, uint upara);
+        public delegate int callback_s2f43(int eqid, int end_status, ref DshSpoolRsp rspinfo, uint upara);
         public delegate int callback_s10f1(int eqid, int end_status, ref int ackc10, uint upara);
         public delegate int callback_s10f3(int eqid, int end_status, ref int ackc10, uint upara);
         public delegate int callback_s10f5(int eqid, int end_status, ref int ackc10, uint upara);
@@ -24,31 +24,31 @@ namespace ObdeLia
         public delegate int callback_s15f5(int eqid, int end_status, ref RecipeResponse erinfo, uint upara);
         public delegate int callback_s15f7(int eqid, int end_status, ref RecipeResponse erinfo, uint upara);
         public delegate int callback_s15f9(int eqid, int end_status, ref RecipeResponse erinfo, uint upara);
-        public delegate int callback_s16f11(int eqid, int end_status, ref ProjectResponse erinfo, uint upara);
-        public delegate int callback_s16f15(int eqid, int end_status, ref PrilavelS16MultiPrjRsp erinfo, uint upara);
-        public delegate int callback_s16f17(int eqid, int end_status, ref PrilavelS16MultiPrjRsp erinfo, uint upara);
-        public delegate int callback_s16f19(int eqid, int end_status, ref PrilavelPrjStateList erinfo, uint upara);
+        public delegate int callback_s16f11(int eqid, int end_status, ref DshS16Rsp erinfo, uint upara);
+        public delegate int callback_s16f15(int eqid, int end_status, ref DshS16MultiPrjRsp erinfo, uint upara);
+        public delegate int callback_s16f17(int eqid, int end_status, ref DshS16MultiPrjRsp erinfo, uint upara);
+        public delegate int callback_s16f19(int eqid, int end_status, ref DshPrjStateList erinfo, uint upara);
         public delegate int callback_s16f21(int eqid, int end_status, ref int prjspace, uint upara);
-        public delegate int callback_s16f27(int eqid, int end_status, ref PrilavelS16F27Rsp erinfo, uint upara);
-        public delegate int callback_s16f5(int eqid, int end_status, ref ProjectResponse erinfo, uint upara);
-        public delegate int callback_s1f11(int eqid, int end_status, ref PrilavelSV_NameList vlist, uint upara);
+        public delegate int callback_s16f27(int eqid, int end_status, ref DshS16F27Rsp erinfo, uint upara);
+        public delegate int callback_s16f5(int eqid, int end_status, ref DshS16Rsp erinfo, uint upara);
+        public delegate int callback_s1f11(int eqid, int end_status, ref DshSV_NameList vlist, uint upara);
         public delegate int callback_s1f15(int eqid, int end_status, ref int oflack, uint upara);
         public delegate int callback_s1f17(int eqid, int end_status, ref int onlack, uint upara);
         public delegate int callback_s1f3(int eqid, int end_status, ref PrilavelV_ValueList vlist, uint upara);
         public delegate int callback_s2f13(int eqid, int end_status, ref PrilavelV_ValueList vlist, uint upara);
         public delegate int callback_s2f23(int eqid, int end_status, ref int tiaack, uint upara);
-        public delegate int callback_s2f29(int eqid, int end_status, ref PrilavelEC_NameList name_list, uint upara);
+        public delegate int callback_s2f29(int eqid, int end_status, ref DshEC_NameList name_list, uint upara);
         public delegate int callback_s2f31(int eqid, int end_status, ref int tiack, uint upara);
         public delegate int callback_s2f33(int eqid, int end_status, ref int drack, uint upara);
         public delegate int callback_s2f35(int eqid, int end_status, ref int lrack, uint upara);
         public delegate int callback_s2f37(int eqid, int end_status, ref int erack, uint upara);
         public delegate int callback_s2f45(int eqid, int end_status, ref PrilavelLimitRspList rspinfo, uint upara);
-        public delegate int callback_s2f47(int eqid, int end_status, ref PrilavelS2F48LimitRspList rspinfo, uint upara);
+        public delegate int callback_s2f47(int eqid, int end_status, ref DshS2F48LimitRspList rspinfo, uint upara);
         public delegate int callback_s2f49(int eqid, int end_status, ref PrilavelRCmdRsp rspinfo, uint upara);
-        public delegate int callback_s3f17(int eqid, int end_status, ref PrilavelCarActionRsp rspinfo, uint upara);
+        public delegate int callback_s3f17(int eqid, int end_status, ref DshCarActionRsp rspinfo, uint upara);
         public delegate int callback_s3f23(int eqid, int end_status, ref PrilavelPortActionRsp rspinfo, uint upara);
         public delegate int callback_s3f25(int eqid, int end_status, ref PrilavelPortActionRsp rspinfo, uint upara);
-        public delegate int callback_s3f27(int eqid, int end_status, ref PrilavelPortAccessRsp rspinfo, uint upara);
+        public delegate int callback_s3f27(int eqid, int end_status, ref DshPortAccessRsp rspinfo, uint upara);
         public delegate int callback_s5f1(int eqid, int end_status, uint id, uint upara);
         public delegate int callback_s5f3(int eqid, int end_status, ref int ackc5, uint upara);
         public delegate int callback_s5f5(int eqid, int end_status, ref PrilavelAlarmList rsinfo, uint upara);
@@ -66,17 +66,17 @@ namespace ObdeLia
         public delegate int callback_s7f3(int eqid, int end_status, ref int ack7, uint upara);
         public delegate int callback_s7f5(int eqid, int end_status, ref ProcessProgram rspinfo, uint upara);
         public delegate int callback_send_request_ptr(int eqid, int end_status, System.IntPtr rmsg, uint upara);
-        public delegate int callback_send_response(int eqid, int end_status, ref PrilavelMessage rmsg, uint upara);
+        public delegate int callback_send_response(int eqid, int end_status, ref DshMessage rmsg, uint upara);
         public delegate int callback_disable(int eqid, int end_status, uint upara);
         public delegate int callback_prilavel(int eqid, int end_status, int ack, uint upara);
         public delegate int callback_enable(int eqid, int end_status, uint upara);
         public delegate void PrilavelLimitEventHandle(int eqid, uint vid, System.IntPtr value, int direction);
-        public delegate void PrilavelMsgPollEventHandler(int eqid, uint trid, ref PrilavelMessage smsg);
+        public delegate void PrilavelMsgPollEventHandler(int eqid, uint trid, ref DshMessage smsg);
     }
 
     // DSHCLASS Data Value Class
 
-    public class PrilavelDV : System.IDisposable
+    public class DshDV : System.IDisposable
     {
         // Public field data
 
@@ -94,7 +94,7 @@ namespace ObdeLia
         public System.IntPtr min_value = System.IntPtr.Zero;  // The data value minimum value.
         public string units = ""; // The units string of data value.
         public int lmt_state = 0;            // The data value limit state.
-        private PrilavelLimit limit;                 // The limit of the data value, null if none exists.
+        private DshLimit limit;                 // The limit of the data value, null if none exists.
         public int ce_count = 0;                 // The count of linked CEID.
         public string[] cename_list;            // The name of each linked CEID in list.
         public uint[] ceid_list;               // The list of linked CEID.
@@ -108,25 +108,25 @@ namespace ObdeLia
 
         // Constructors and Destructor
 
-        public PrilavelDV() { new_up(); } //'default constructor
+        public DshDV() { new_up(); } //'default constructor
         /// <summary>
         /// eqid stays at its default of 0 here, so the definition is looked up on equipment 0.
         /// </summary>
-        public PrilavelDV(uint vid) { init_info(vid); new_up(); }    //'constructor that with specifized id. 
+        public DshDV(uint vid) { init_info(vid); new_up(); }    //'constructor that with specifized id. 
         /// <summary>
         /// No definition is fetched, so valid stays false until set_id or refresh succeeds.
         /// </summary>
-        public PrilavelDV(int eqid) { this.eqid = eqid; new_up(); }  //'constructor that with specifized equipment id. 
+        public DshDV(int eqid) { this.eqid = eqid; new_up(); }  //'constructor that with specifized equipment id. 
         /// <summary>
         /// eqid must be assigned before init_info, because the native lookup uses it.
         /// </summary>
-        public PrilavelDV(int eqid, uint vid) { this.eqid = eqid; init_info(vid); new_up(); } //'constructor that with specifized equipment id. and id. 
+        public DshDV(int eqid, uint vid) { this.eqid = eqid; init_info(vid); new_up(); } //'constructor that with specifized equipment id. and id. 
 
         /// <summary>
         /// The finalizer goes through Dispose, so the native buffers are released even when Dispose
         /// was never called.
         /// </summary>
-        ~PrilavelDV()
+        ~DshDV()
         {
             Dispose();
             PrilavelDebug.OutLogN(22, -1);
@@ -209,21 +209,21 @@ namespace ObdeLia
                 // Each of the four buffers becomes a separate allocation owned by this object and
                 // released in free(). Each is sized from format and the element count, for example
                 // 3 INT32 elements take 12 bytes.
-                value = PrilavelLib.PtrToFormatData(vinfo.val, format, size);
-                nominal = PrilavelLib.PtrToFormatData(vinfo.nominal, format, size);
-                max_value = PrilavelLib.PtrToFormatData(vinfo.max, format, size);
-                min_value = PrilavelLib.PtrToFormatData(vinfo.min, format, size);
+                value = DshLib.PtrToFormatData(vinfo.val, format, size);
+                nominal = DshLib.PtrToFormatData(vinfo.nominal, format, size);
+                max_value = DshLib.PtrToFormatData(vinfo.max, format, size);
+                min_value = DshLib.PtrToFormatData(vinfo.min, format, size);
 
                 // Fetching the L_vid list for list data value
 
-                if (format != PrilavelLib.FMT_LIST)
+                if (format != DshLib.FMT_LIST)
                 {
 
                     // A limit object is built only for non-list formats that have at least one
                     // limit id.
                     if (vinfo.limitid_count > 0)
                     {
-                        limit = new PrilavelLimit(eqid, id);
+                        limit = new DshLimit(eqid, id);
                     }
                     else
                     {
@@ -279,7 +279,7 @@ namespace ObdeLia
                 units = Marshal.PtrToStringAnsi(vinfo.units);
 
                 // From here on vinfo's pointers must not be used.
-                prilavel_lib.PrilavelFreeTV_INFO(ref vinfo);
+                dsh_lib.DshFreeTV_INFO(ref vinfo);
 
                 valid = true;
             }
@@ -320,7 +320,7 @@ namespace ObdeLia
             if (data == System.IntPtr.Zero)
                 return data;
 
-            lock (PrilavelLib.syncObjFree)
+            lock (DshLib.syncObjFree)
             {
                 Marshal.FreeCoTaskMem(data);
             }
@@ -342,7 +342,7 @@ namespace ObdeLia
 
             // The lock keeps the native set and the swap of the cached buffer together as one
             // step.
-            lock (PrilavelLib.syncObjAcc)
+            lock (DshLib.syncObjAcc)
             {
                 if (valid)
                 {
@@ -381,7 +381,7 @@ namespace ObdeLia
             }
             else
             {
-                if (format == PrilavelLib.FMT_STR)
+                if (format == DshLib.FMT_STR)
                 {
                     string temp = Marshal.PtrToStringAnsi(val);
                     vsize = temp.Length;
@@ -390,19 +390,19 @@ namespace ObdeLia
 
             // The pointer handed over is the one returned by PtrToFormatData, not val itself, and
             // that returned pointer is what the private overload takes ownership of.
-            return set_value(PrilavelLib.PtrToFormatData(val, format, vsize), vsize);
+            return set_value(DshLib.PtrToFormatData(val, format, vsize), vsize);
         }
 
         public int set_value(sbyte val)
         {
-            if (PrilavelLib.num_format_check(format, 1) != 0) return -1;
-            return set_value(PrilavelLib.DataToPtr((short)val), 1);
+            if (DshLib.num_format_check(format, 1) != 0) return -1;
+            return set_value(DshLib.DataToPtr((short)val), 1);
         }
 
         public int set_value(byte val)
         {
-            if (PrilavelLib.num_format_check(format, 1) != 0) return -1;
-            return set_value(PrilavelLib.DataToPtr(val), 1);
+            if (DshLib.num_format_check(format, 1) != 0) return -1;
+            return set_value(DshLib.DataToPtr(val), 1);
         }
 
         /// <summary>
@@ -410,7 +410,7 @@ namespace ObdeLia
         /// </summary>
         public int set_value(bool val)
         {
-            if (!valid || format != PrilavelLib.FMT_BOOL) return -1;
+            if (!valid || format != DshLib.FMT_BOOL) return -1;
             byte temp = 0;
             if (val)
                 temp = 1;
@@ -419,52 +419,52 @@ namespace ObdeLia
 
         public int set_value(short val)
         {
-            if (PrilavelLib.num_format_check(format, 2) != 0) return -1;
-            return set_value(PrilavelLib.DataToPtr(val), 1);
+            if (DshLib.num_format_check(format, 2) != 0) return -1;
+            return set_value(DshLib.DataToPtr(val), 1);
         }
 
         public int set_value(ushort val)
         {
-            if (PrilavelLib.num_format_check(format, 2) != 0) return -1;
-            return set_value(PrilavelLib.DataToPtr((int)val), 1);
+            if (DshLib.num_format_check(format, 2) != 0) return -1;
+            return set_value(DshLib.DataToPtr((int)val), 1);
         }
 
         public int set_value(int val)
         {
-            if (PrilavelLib.num_format_check(format, 4) != 0) return -1;
-            return set_value(PrilavelLib.DataToPtr(val), 1);
+            if (DshLib.num_format_check(format, 4) != 0) return -1;
+            return set_value(DshLib.DataToPtr(val), 1);
         }
 
         public int set_value(uint val)
         {
-            if (PrilavelLib.num_format_check(format, 4) != 0) return -1;
-            return set_value(PrilavelLib.DataToPtr((long)val), 1);
+            if (DshLib.num_format_check(format, 4) != 0) return -1;
+            return set_value(DshLib.DataToPtr((long)val), 1);
         }
 
         public int set_value(long val)
         {
-            if (PrilavelLib.num_format_check(format, 8) != 0) return -1;
-            return set_value(PrilavelLib.DataToPtr(val), 1);
+            if (DshLib.num_format_check(format, 8) != 0) return -1;
+            return set_value(DshLib.DataToPtr(val), 1);
         }
 
         public int set_value(ulong val)
         {
-            if (PrilavelLib.num_format_check(format, 8) != 0) return -1;
-            return set_value(PrilavelLib.DataToPtr((float)val), 1);
+            if (DshLib.num_format_check(format, 8) != 0) return -1;
+            return set_value(DshLib.DataToPtr((float)val), 1);
         }
 
         public int set_value(float val)
         {
-            if (format != PrilavelLib.FMT_FLOAT) return -1;
+            if (format != DshLib.FMT_FLOAT) return -1;
             value = free_value(value);
-            return set_value(PrilavelLib.DataToPtr(val), 1);
+            return set_value(DshLib.DataToPtr(val), 1);
         }
 
         public int set_value(double val)
         {
-            if (format != PrilavelLib.FMT_DOUBLE) return -1;
+            if (format != DshLib.FMT_DOUBLE) return -1;
             value = free_value(value);
-            return set_value(PrilavelLib.DataToPtr(val), 1);
+            return set_value(DshLib.DataToPtr(val), 1);
         }
 
         /// <summary>
@@ -473,7 +473,7 @@ namespace ObdeLia
         /// </summary>
         public int set_value(string val)
         {
-            if (format != PrilavelLib.FMT_STR && format != 17) return -1;
+            if (format != DshLib.FMT_STR && format != 17) return -1;
 
             if (val == null) val = "";
 
@@ -562,13 +562,13 @@ namespace ObdeLia
         {
             int vsize;
             int ret = 0;
-            int unit_size = PrilavelLib.GetFormatUnitSize(format);
+            int unit_size = DshLib.GetFormatUnitSize(format);
 
             if (valid)
             {
-                if (format != PrilavelLib.FMT_STR)
+                if (format != DshLib.FMT_STR)
                 {
-                    if (PrilavelLib.num_format_check(format, unit_size) != 0) return -1;
+                    if (DshLib.num_format_check(format, unit_size) != 0) return -1;
                 }
 
                 System.IntPtr v = Marshal.AllocCoTaskMem(size * unit_size);
@@ -580,7 +580,7 @@ namespace ObdeLia
                     value = free_value(value);
                     value = v;
                     this.size = ret;
-                    if (format == PrilavelLib.FMT_STR)
+                    if (format == DshLib.FMT_STR)
                     {
                         vsize = ret + 1; // Append null.
                     }
@@ -616,13 +616,13 @@ namespace ObdeLia
             if (value == System.IntPtr.Zero) return 0;
 
             int vsize = size;
-            if (format == PrilavelLib.FMT_STR) vsize = max_size + 1;
+            if (format == DshLib.FMT_STR) vsize = max_size + 1;
 
             int ret = get_value(vsize);
             // A zero or negative size means nothing is copied.
             if (ret <= 0) return ret;
 
-            PrilavelLib.CopyMemory(val, value, (uint)ret);
+            DshLib.CopyMemory(val, value, (uint)ret);
             return ret;
         }
 
@@ -804,7 +804,7 @@ namespace ObdeLia
         {
             int ret = 0;
 
-            if (format != PrilavelLib.FMT_STR) return -1;
+            if (format != DshLib.FMT_STR) return -1;
 
             int vsize = max_size + 1;
 
@@ -841,14 +841,14 @@ namespace ObdeLia
 
         public int check_value(sbyte val)
         {
-            if (!valid || format != PrilavelLib.FMT_INT8) return -1;
-            return do_check_value(PrilavelLib.DataToPtr((short)val));
+            if (!valid || format != DshLib.FMT_INT8) return -1;
+            return do_check_value(DshLib.DataToPtr((short)val));
         }
 
         public int check_value(byte val)
         {
-            if (!valid || format != PrilavelLib.FMT_UINT8) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(val));
+            if (!valid || format != DshLib.FMT_UINT8) return -1;
+            return do_check_value(DshLib.DataToPtr(val));
         }
 
         /// <summary>
@@ -856,7 +856,7 @@ namespace ObdeLia
         /// </summary>
         public int check_value(bool val)
         {
-            if (!valid || format != PrilavelLib.FMT_BOOL) return -1;
+            if (!valid || format != DshLib.FMT_BOOL) return -1;
             byte temp = 0;
             if (val) temp = 1;
             return check_value(temp);
@@ -864,50 +864,50 @@ namespace ObdeLia
 
         public int check_value(short val)
         {
-            if (!valid || format != PrilavelLib.FMT_INT16) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(val));
+            if (!valid || format != DshLib.FMT_INT16) return -1;
+            return do_check_value(DshLib.DataToPtr(val));
         }
 
         public int check_value(ushort val)
         {
-            if (!valid || (format != PrilavelLib.FMT_UINT16 && format != PrilavelLib.FMT_INT16)) return -1;
-            return do_check_value(PrilavelLib.DataToPtr((int)val));
+            if (!valid || (format != DshLib.FMT_UINT16 && format != DshLib.FMT_INT16)) return -1;
+            return do_check_value(DshLib.DataToPtr((int)val));
         }
 
         public int check_value(int val)
         {
-            if (!valid || format != PrilavelLib.FMT_INT32) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(val));
+            if (!valid || format != DshLib.FMT_INT32) return -1;
+            return do_check_value(DshLib.DataToPtr(val));
         }
 
         public int check_value(uint val)
         {
-            if (!valid || format != PrilavelLib.FMT_UINT32) return -1;
-            return do_check_value(PrilavelLib.DataToPtr((long)val));
+            if (!valid || format != DshLib.FMT_UINT32) return -1;
+            return do_check_value(DshLib.DataToPtr((long)val));
         }
 
         public int check_value(long val)
         {
-            if (!valid || format != PrilavelLib.FMT_INT64) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(val));
+            if (!valid || format != DshLib.FMT_INT64) return -1;
+            return do_check_value(DshLib.DataToPtr(val));
         }
 
         public int check_value(ulong val)
         {
-            if (!valid || format != PrilavelLib.FMT_UINT64) return -1;
-            return do_check_value(PrilavelLib.DataToPtr((float)val));
+            if (!valid || format != DshLib.FMT_UINT64) return -1;
+            return do_check_value(DshLib.DataToPtr((float)val));
         }
 
         public int check_value(float val)
         {
-            if (!valid || format != PrilavelLib.FMT_FLOAT) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(val));
+            if (!valid || format != DshLib.FMT_FLOAT) return -1;
+            return do_check_value(DshLib.DataToPtr(val));
         }
 
         public int check_value(double val)
         {
-            if (!valid || format != PrilavelLib.FMT_DOUBLE) return -1;
-            return do_check_value(PrilavelLib.DataToPtr(val));
+            if (!valid || format != DshLib.FMT_DOUBLE) return -1;
+            return do_check_value(DshLib.DataToPtr(val));
         }
 
         /// <summary>
@@ -916,7 +916,7 @@ namespace ObdeLia
         /// </summary>
         public int check_value(string val)
         {
-            if (!valid || (format != PrilavelLib.FMT_STR && format != 17)) return -1;
+            if (!valid || (format != DshLib.FMT_STR && format != 17)) return -1;
             if (val == null) val = "";
 
             System.IntPtr ptr = Marshal.StringToCoTaskMemAnsi(val);

@@ -21,7 +21,7 @@ namespace PrinoRix
         /// Prints the header fields, then each attribute by attr_index; an index with no case below
         /// prints only its attrid line.
         /// </summary>
-        static public void disp_DshCj(int eqid, DshCj info)
+        static public void disp_DshCj(int eqid, ControlJob info)
         {
             OutLog("----- DshCj - Control Job Class Information");
             OutLog("    objspec    = " + info.objspec);
@@ -217,7 +217,7 @@ namespace PrinoRix
         /// func only labels the header, e.g. 14 prints "S14F14"; the body is the same for every
         /// function number.
         /// </summary>
-        static public void disp_DshS14Rsp(int func, DshS14Rsp info)
+        static public void disp_DshS14Rsp(int func, ControlJobResponse info)
         {
             OutLog("----- Class DshS14Rsp - S14F" + func.ToString() + " -----");
             OutLog("    objack    = " + info.objack.ToString());
@@ -234,7 +234,7 @@ namespace PrinoRix
             OutLog(""); 
         }
 
-        static public void disp_DshCjCmd(DshCjCmd info)
+        static public void disp_DshCjCmd(PrilavelCjCmd info)
         {
             OutLog("----- Class DshCjCmd - S16F27 Information");
             OutLog("    cjid    = " + info.cjid);

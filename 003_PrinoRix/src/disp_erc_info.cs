@@ -13,7 +13,7 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        static public void disp_DshERCmd(DshERCmd info)
+        static public void disp_DshERCmd(PrilavelERCmd info)
         {
             OutLog ("----- DshERCmd Class Information -----");
             OutLog ("    objspec    = " + info.objspec);

@@ -15,7 +15,7 @@ namespace PrinoRix
         /// Dumps a formatted process program: header fields, then each command code with its
         /// process parameters.
         /// </summary>
-        static public void disp_DshFPP(DshFPP info)
+        static public void disp_DshFPP(PrilavelFPP info)
         {
             OutLog("----- Class DshFPP - FPP_info() -----");
             OutLog("    id         = " + info.fppid);

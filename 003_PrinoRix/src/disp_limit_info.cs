@@ -14,7 +14,7 @@ namespace PrinoRix
         /// <summary>
         /// Prints each variable's limit entry in turn; count must not exceed list's length.
         /// </summary>
-        static public void disp_DshLimitList(DshLimitList info)
+        static public void disp_DshLimitList(PrilavelLimitList info)
         {
             OutLog("===== DshLimitList Information =====");
             OutLog("    vid count  = " + info.count.ToString ());
@@ -56,7 +56,7 @@ namespace PrinoRix
         /// Looks up each vid's name through a DshV built for the given equipment, so the printed
         /// name depends on eqid.
         /// </summary>
-        static public void disp_DshLimitRspList(int eqid, DshLimitRspList info)
+        static public void disp_DshLimitRspList(int eqid, PrilavelLimitRspList info)
         {
             OutLog("----- DshLimitRspList Class Information -----");
             OutLog("    vlaack   = " + info.vlaack.ToString());

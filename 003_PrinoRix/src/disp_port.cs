@@ -56,7 +56,7 @@ namespace PrinoRix
         /// Lists every port whose access mode is being set; the count must not exceed port_list's
         /// length.
         /// </summary>
-        static public void disp_DshPortAccess(DshPortAccess info)
+        static public void disp_DshPortAccess(PrilavelPortAccess info)
         {
             OutLog ("----- DshPortAccess Class -----");
             OutLog ("    mode       = " + info.mode);
@@ -90,7 +90,7 @@ namespace PrinoRix
         /// This reply has the same fields as the carrier action reply but a different header, so
         /// logs show which message arrived.
         /// </summary>
-        static public void disp_DshPortActionRsp(DshPortActionRsp info)
+        static public void disp_DshPortActionRsp(PrilavelPortActionRsp info)
         {
             OutLog ("----- DshPortActionRsp Class (S3F23,F25)-----");
             OutLog ("    caack    = " + info.caack.ToString());

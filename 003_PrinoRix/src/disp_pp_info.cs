@@ -13,7 +13,7 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        static public void disp_DshPP(DshPP info)
+        static public void disp_DshPP(ProcessProgram info)
         {
             OutLog("----- DshPP Class Infromation -----");
             OutLog("    ppid    = " + info.ppid);
@@ -31,7 +31,7 @@ namespace PrinoRix
             OutLog("");
         }
 
-        static public void disp_DshStrList(DshStrList info)
+        static public void disp_DshStrList(PrilavelStrList info)
         {
             OutLog("----- DshStrList Class Infromation -----");
             OutLog("    count   = " + info.count.ToString());
@@ -45,7 +45,7 @@ namespace PrinoRix
         /// <summary>
         /// Each entry is one verification result; seqnum points to the program line it refers to.
         /// </summary>
-        static public void disp_DshPVSList(DshPVSList list)
+        static public void disp_DshPVSList(PrilavelPVSList list)
         {
             // The header reads PSV while the method and type say PVS; a search of the logs must
             // use PSV.

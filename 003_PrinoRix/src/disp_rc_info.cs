@@ -12,7 +12,7 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        static public void disp_DshRCmd(DshRCmd info)
+        static public void disp_DshRCmd(PrilavelRCmd info)
         {
             OutLog ("----- DshRCmd Class Information -----");
             OutLog ("    rcmd       = " + info.cmd);
@@ -41,7 +41,7 @@ namespace PrinoRix
         /// Each reply entry pairs a parameter name with its ack code, so the log shows which
         /// parameter was rejected.
         /// </summary>
-        static public void disp_DshRCmdRsp(DshRCmdRsp info)
+        static public void disp_DshRCmdRsp(PrilavelRCmdRsp info)
         {
             OutLog ("----- DshRCmdRsp Class Information -----");
             OutLog ("    hcack  = " + info.hcack.ToString());

@@ -45,7 +45,7 @@ namespace PrinoRix
         /// The header reads RecipenameAction like the name action dump, so the log tells a rename
         /// only by its "new id" line.
         /// </summary>
-        static public void disp_DshRecipeRename(DshRecipeRename info)
+        static public void disp_DshRecipeRename(PrilavelRecipeRename info)
         {
             OutLog("----- Class DshRecipenameAction -----");
             OutLog("    id        = " + info.rcpid);
@@ -57,7 +57,7 @@ namespace PrinoRix
         /// Which extra fields print depends on func: 8 adds rmspace and 10 adds the recipe state
         /// and version; the rest print only rmack and errors.
         /// </summary>
-        static public void disp_DshS15Rsp(int func, DshS15Rsp info)
+        static public void disp_DshS15Rsp(int func, RecipeResponse info)
         {
             OutLog("----- Class DshS15Rsp - S15F" + func.ToString() + " -----");
             if (func == 8)
@@ -95,7 +95,7 @@ namespace PrinoRix
         /// The recipe section name is optional; when m_secnm is null the line prints "(none)" and
         /// no attributes are shown.
         /// </summary>
-        static public void disp_DshRcpS15F18Rsp(DshRcpS15F18Rsp info)
+        static public void disp_DshRcpS15F18Rsp(RecipeSectionResponse info)
         {
             OutLog("----- Class DshRcpS15F18Rsp -----");
             if (info.m_secnm != null)

@@ -41,7 +41,7 @@ namespace PrinoRix
         /// <summary>
         /// Unlike the spool table, this list is dense, so only the first count entries are walked.
         /// </summary>
-        public static void disp_DshSpoolSend(DshSpoolSend info)
+        public static void disp_DshSpoolSend(PrilavelSpoolSend info)
         {
             OutLog("----- DshSpoolSend Class Information -----");
 
@@ -76,13 +76,13 @@ namespace PrinoRix
             OutLog("    count   = " + info.count.ToString());
             for (int i = 0; i < info.count; i++)
             {
-                int stream = ((DshSpoolUnit)info.list[i]).stream;
+                int stream = ((PrilavelSpoolUnit)info.list[i]).stream;
                 OutLog("      stream  = S" + stream.ToString());
                 OutLog("      strack  = " + info.list[i].strack.ToString());
-                OutLog("      f count = " + ((DshSpoolUnit)info.list[i]).count.ToString());
-                for (int j = 0; j < ((DshSpoolUnit)info.list[i]).count; j++)
+                OutLog("      f count = " + ((PrilavelSpoolUnit)info.list[i]).count.ToString());
+                for (int j = 0; j < ((PrilavelSpoolUnit)info.list[i]).count; j++)
                 {
-                    OutLog("      " + j.ToString() + "  S" + stream.ToString() + "F" + ((DshSpoolUnit)info.list[i]).func_list[j].ToString());
+                    OutLog("      " + j.ToString() + "  S" + stream.ToString() + "F" + ((PrilavelSpoolUnit)info.list[i]).func_list[j].ToString());
                 }
             }
             OutLog("");

@@ -13,7 +13,7 @@ namespace PrinoRix
         /// Logs the trace setup; each SVID is looked up on eqid to show its name, with the id
         /// left-padded to 5 characters.
         /// </summary>
-        public static void disp_DshTrace(int eqid, DshTrace info)
+        public static void disp_DshTrace(int eqid, PrilavelTrace info)
         {
             OutLog("----- DshTrace Class Information -----");
 
@@ -43,7 +43,7 @@ namespace PrinoRix
         /// Logs one sample value recursively; each nesting level adds two spaces before the fixed
         /// indent.
         /// </summary>
-        public static void disp_a_trace_data(int eqid, DshTraceData info, DshV_Value vinfo, int lvl)
+        public static void disp_a_trace_data(int eqid, DshTraceData info, PrilavelV_Value vinfo, int lvl)
         {
             // The SV is built from the vid alone, without eqid, and sv is not used afterwards.
             DshSV sv = new DshSV(vinfo.vid);

@@ -144,7 +144,7 @@ namespace PrinoRix
         /// Logs a value list; list-format items are expanded starting at level 1, so they indent
         /// below their parent.
         /// </summary>
-        public static void disp_DshV_ValueList(int eqid, string title, ref DshV_ValueList rsp_info)
+        public static void disp_DshV_ValueList(int eqid, string title, ref PrilavelV_ValueList rsp_info)
         {
             OutLog(title);
             OutLog("    vid count = " + rsp_info.count.ToString());
@@ -171,7 +171,7 @@ namespace PrinoRix
         /// Recurses through nested list values. The indent is 6 spaces plus 2 per level, so level 2
         /// gives 10 spaces.
         /// </summary>
-        public static void disp_L_list_value(int eqid, ref DshV_Value vinfo, int lvl)
+        public static void disp_L_list_value(int eqid, ref PrilavelV_Value vinfo, int lvl)
         {
             string txt;
             string pad = "      ";  // pre-pad 6 spaces
@@ -179,10 +179,10 @@ namespace PrinoRix
             {
                 pad = pad + "  ";
             }
-            DshV_ValueList list = vinfo.v_L_list;
+            PrilavelV_ValueList list = vinfo.v_L_list;
             for (int i = 0; i < list.count; i++)
             {
-                DshV_Value child = new DshV_Value();
+                PrilavelV_Value child = new PrilavelV_Value();
                 child = list.list[i];
                 DshV dv = new DshV(eqid, (int)child.vid);
                 if (child.format == (int)FMT_CODE.FMT_L)
@@ -206,7 +206,7 @@ namespace PrinoRix
             }
         }
 
-        public static void disp_DshV_Value(DshV_Value info)
+        public static void disp_DshV_Value(PrilavelV_Value info)
         {
             OutLog("----- DshV_Value Class -----");
             OutLog("         id     = " + info.vid.ToString());

@@ -140,7 +140,7 @@ namespace PrinoRix {
 
         private void btnGetAll_Click(object sender, EventArgs e) {
             uint dvid = get_id();
-            disp_v_info.disp_DshDV(dv_class);
+            disp_v_info.disp_DshDV(ref dv_class);
         }
 
         private void btnGetName_Click(object sender, EventArgs e) {

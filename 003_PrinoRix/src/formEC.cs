@@ -225,7 +225,7 @@ namespace PrinoRix
 		{
 			uint ecid = get_id();		// get [ malker name ] -> ecid
 
-			disp_v_info.disp_DshEC(ec_class);
+			disp_v_info.disp_DshEC(ref ec_class);
 		}
 
 //********************************************************
@@ -535,16 +535,16 @@ namespace PrinoRix
 //**********************************
 		private static int vid_count = 0;
 		private static uint[] vid_list = new uint[MAX_ID];
-		private static DshV_ValueList rsp_info213 = new DshV_ValueList();
+		private static PrilavelV_ValueList rsp_info213 = new PrilavelV_ValueList();
 
-		private static DshS2F13Send send_class         = new DshS2F13Send();
+		private static PrilavelS2F13Send send_class         = new PrilavelS2F13Send();
 		/// <summary>
 		/// Kept in a static field so the delegate handed to the native library stays reachable for
 		/// as long as a callback can arrive; a local delegate could be collected before it is
 		/// called.
 		/// </summary>
-		private static	DshCallback.callback_s2f13   cback_s2f13 =
-						new DshCallback.callback_s2f13(callback_S2F13);
+		private static	PrilavelCallback.callback_s2f13   cback_s2f13 =
+						new PrilavelCallback.callback_s2f13(callback_S2F13);
 
 		private void btnS2F13_Click(object sender, System.EventArgs e)
 		{
@@ -558,10 +558,10 @@ namespace PrinoRix
 			for(int i=0;i<vid_count;i++) {
 				// The += operator on vid appends one ID per call after clear(); with vid_count 0
 				// the request carries no IDs.
-				send_class.vid += vid_list[i];
+				send_class.add_vid(vid_list[i]);
 			}
 
-			rsp_info213 = new DshV_ValueList();
+			rsp_info213 = new PrilavelV_ValueList();
 
 			int ei;
 			if( fm.get_send_mode() == 0 ) {
@@ -590,7 +590,7 @@ namespace PrinoRix
 		// -------- S2F13 用 Callback 関数 -------
 		private static int callback_S2F13(int eqid,		// eqid
 			int end_status,									// end status 0:normal, -1:abort
-			ref DshV_ValueList rsp_info,			// response info. 
+			ref PrilavelV_ValueList rsp_info,			// response info. 
 			UInt32 upara)									// user para REVERSE 213
 		{													// [        EC         ]
 			DshLog.log("  ! send_class send_S2F13 Callback() end_status = "
@@ -615,12 +615,12 @@ namespace PrinoRix
 // S2F15 Send
 //**********************************
 		private static int eac =0;
-		private static DshCallback.callback_s2f15   cback_s2f15 =
-					   new DshCallback.callback_s2f15(callback_S2F15);
+		private static PrilavelCallback.callback_s2f15   cback_s2f15 =
+					   new PrilavelCallback.callback_s2f15(callback_S2F15);
 
 		private void btnS2F15_Click(object sender, System.EventArgs e)
 		{
-			DshS2F15Send s15 = new DshS2F15Send( eqid );
+			PrilavelS2F15Send s15 = new PrilavelS2F15Send( eqid );
 
 			if( vid_count == 0 ) {
 				OutLog("  !! no ID setting");
@@ -678,17 +678,17 @@ namespace PrinoRix
 //********************************************************
 //    S2F29   ECID 名称一覧送信
 //********************************************************
-		private static DshCallback.callback_s2f29   cback_s2f29 =
-					   new DshCallback.callback_s2f29(callback_S2F29);
+		private static PrilavelCallback.callback_s2f29   cback_s2f29 =
+					   new PrilavelCallback.callback_s2f29(callback_S2F29);
 		private DshEC_NameList v_list;
 
 		private void btnS2F29_Click(object sender, System.EventArgs e)
 		{
 			v_list = new DshEC_NameList();
 
-			DshS2F29Send s29 = new DshS2F29Send(eqid);
+			PrilavelS2F29Send s29 = new PrilavelS2F29Send(eqid);
 			for(int i=0;i<vid_count;i++) {
-				s29.vid += vid_list[i];
+				s29.add_vid(vid_list[i]);
 			}
 
 			int ei;
@@ -704,7 +704,7 @@ namespace PrinoRix
 				ei = s29.send_wait(ref v_list);
 				OutLog("  S2F29 send_wait() ei = " + ei);
 				if( ei == 0 ) {
-					disp_v_info.disp_DshEC_NameList(v_list);
+					disp_v_info.disp_DshEC_NameList(ref v_list);
 					// In wait mode the name list is disposed here only on success; in callback
 					// mode the callback disposes it.
 					v_list.Dispose();
@@ -724,7 +724,7 @@ namespace PrinoRix
 				+ end_status + "\n");
 			DshLog.log("    upara = " + upara + "\n");
 			if( end_status == 0 ) {
-				disp_v_info.disp_DshEC_NameList(v_list);
+				disp_v_info.disp_DshEC_NameList(ref v_list);
 			}
 			v_list.Dispose();
 			// Clears only the callback's ref parameter.

@@ -116,23 +116,23 @@ namespace PrinoRix {
         /// send and stays reachable while a reply is pending. The callbacks are static, so they
         /// reach only static state, the log and disp_prj_info.
         /// </summary>
-        private static ObdeLia.DshCallback.callback_s16f5 cback_s16f5 = new ObdeLia.DshCallback.callback_s16f5(
+        private static ObdeLia.PrilavelCallback.callback_s16f5 cback_s16f5 = new ObdeLia.PrilavelCallback.callback_s16f5(
             callback_S16F5
             );
-        private static ObdeLia.DshCallback.callback_s16f11 cback_s16f11 = new ObdeLia.DshCallback.callback_s16f11(
+        private static ObdeLia.PrilavelCallback.callback_s16f11 cback_s16f11 = new ObdeLia.PrilavelCallback.callback_s16f11(
             callback_S16F11
             );
 
-        private static ObdeLia.DshCallback.callback_s16f15 cback_s16f15 = new ObdeLia.DshCallback.callback_s16f15(
+        private static ObdeLia.PrilavelCallback.callback_s16f15 cback_s16f15 = new ObdeLia.PrilavelCallback.callback_s16f15(
             callback_S16F15
             );
-        private static ObdeLia.DshCallback.callback_s16f17 cback_s16f17 = new ObdeLia.DshCallback.callback_s16f17(
+        private static ObdeLia.PrilavelCallback.callback_s16f17 cback_s16f17 = new ObdeLia.PrilavelCallback.callback_s16f17(
             callback_S16F17
             );
-        private static ObdeLia.DshCallback.callback_s16f19 cback_s16f19 = new ObdeLia.DshCallback.callback_s16f19(
+        private static ObdeLia.PrilavelCallback.callback_s16f19 cback_s16f19 = new ObdeLia.PrilavelCallback.callback_s16f19(
             callback_S16F19
             );
-        private static ObdeLia.DshCallback.callback_s16f21 cback_s16f21 = new ObdeLia.DshCallback.callback_s16f21(
+        private static ObdeLia.PrilavelCallback.callback_s16f21 cback_s16f21 = new ObdeLia.PrilavelCallback.callback_s16f21(
             callback_S16F21
             );
 
@@ -247,7 +247,7 @@ namespace PrinoRix {
 
         private void disp_obj_info() {
 
-            disp_prj_info.disp_DshPrj(this.obj_info);
+            disp_prj_info.disp_DshPrj(ref this.obj_info);
 
             this.OutLog("");
         }
@@ -448,7 +448,7 @@ namespace PrinoRix {
                 }
 
                 for (i = 0; i < ceid_count; i++) {
-                    obj_info.ceid = obj_info.ceid + ceid_list[cbCeid.SelectedIndex];
+                    obj_info.add_ceid(ceid_list[cbCeid.SelectedIndex]);
                 }
 
                 return 0;
@@ -543,7 +543,7 @@ namespace PrinoRix {
                 ei = obj.send_wait(ref erinfo5);
                 OutLog("  S16F5 send_wait() ei = " + ei.ToString());
                 if (ei == 0) {
-                    disp_prj_info.disp_DshS16Rsp(6, erinfo5);
+                    disp_prj_info.disp_DshS16Rsp(6, ref erinfo5);
                 }
             }
         }
@@ -557,7 +557,7 @@ namespace PrinoRix {
 
             DshLog.log("  ! send_class send_S16F5 Callback() end_status = " + end_status.ToString() + "\n");
             if (end_status == 0) {
-                disp_prj_info.disp_DshS16Rsp(6, errinfo);
+                disp_prj_info.disp_DshS16Rsp(6, ref errinfo);
             }
             errinfo.Dispose();
             return 0;
@@ -578,8 +578,8 @@ namespace PrinoRix {
 
             erinfo11 = new ObdeLia.DshS16Rsp();
 
-            ObdeLia.DshS16F11Send obj =
-                new ObdeLia.DshS16F11Send(this.eqid, ref pj);
+            ObdeLia.PrilavelS16F11Send obj =
+                new ObdeLia.PrilavelS16F11Send(this.eqid, ref pj);
 
             int ei;
             if (formMain.fm.get_send_mode() == 0) {
@@ -590,7 +590,7 @@ namespace PrinoRix {
                 ei = obj.send_wait(ref erinfo11);
                 OutLog("  S16F11 send_wait() ei = " + ei.ToString());
                 if (ei == 0) {
-                    disp_prj_info.disp_DshS16Rsp(12, erinfo11);
+                    disp_prj_info.disp_DshS16Rsp(12, ref erinfo11);
                 }
             }
         }
@@ -598,7 +598,7 @@ namespace PrinoRix {
         private static int callback_S16F11(int eqid, int end_status, ref ObdeLia.DshS16Rsp errinfo, uint upara) {
             DshLog.log("  ! send_class send_S16F11 Callback() end_status = " + end_status.ToString() + "\n");
             if (end_status == 0) {
-                disp_prj_info.disp_DshS16Rsp(12, errinfo);
+                disp_prj_info.disp_DshS16Rsp(12, ref errinfo);
             }
             errinfo.Dispose();
             // Lets the timer send the next S16F11.
@@ -609,7 +609,7 @@ namespace PrinoRix {
         private void btnS16F15_Click(object sender, System.EventArgs e) {
             if (id_count == 0) return;
 
-            ObdeLia.DshS16F15Send obj = new ObdeLia.DshS16F15Send(this.eqid);
+            ObdeLia.PrilavelS16F15Send obj = new ObdeLia.PrilavelS16F15Send(this.eqid);
 
             erinfo15 = new ObdeLia.DshS16MultiPrjRsp();
 
@@ -624,7 +624,7 @@ namespace PrinoRix {
                 ei = obj.send_wait(ref erinfo15);
                 OutLog("  S16F15 send_wait() ei = " + ei.ToString());
                 if (ei == 0) {
-                    disp_prj_info.disp_DshS16MultiPrjRsp(16, erinfo15);
+                    disp_prj_info.disp_DshS16MultiPrjRsp(16, ref erinfo15);
                 }
             }
         }
@@ -632,7 +632,7 @@ namespace PrinoRix {
         private static int callback_S16F15(int eqid, int end_status, ref ObdeLia.DshS16MultiPrjRsp errinfo, uint upara) {
             DshLog.log("  ! send_class send_S16F15 Callback() end_status = " + end_status.ToString() + "\n");
             if (end_status == 0) {
-                disp_prj_info.disp_DshS16MultiPrjRsp(16, errinfo);
+                disp_prj_info.disp_DshS16MultiPrjRsp(16, ref errinfo);
             }
             errinfo.Dispose();
             return 0;
@@ -641,7 +641,7 @@ namespace PrinoRix {
         private void btnS16F17_Click(object sender, System.EventArgs e) {
             if (id_count == 0) return;
 
-            ObdeLia.DshS16F17Send obj = new ObdeLia.DshS16F17Send(this.eqid);
+            ObdeLia.PrilavelS16F17Send obj = new ObdeLia.PrilavelS16F17Send(this.eqid);
 
             erinfo17 = new ObdeLia.DshS16MultiPrjRsp();
 
@@ -659,7 +659,7 @@ namespace PrinoRix {
                 OutLog("  S16F17 send_wait() ei = " + ei.ToString());
                 if (ei == 0) {
 
-                    disp_prj_info.disp_DshS16MultiPrjRsp(18, erinfo17);
+                    disp_prj_info.disp_DshS16MultiPrjRsp(18, ref erinfo17);
 
                 }
             }
@@ -669,7 +669,7 @@ namespace PrinoRix {
 
             DshLog.log("  ! send_class send_S16F17 Callback() end_status = " + end_status.ToString() + "\n");
             if (end_status == 0) {
-                disp_prj_info.disp_DshS16MultiPrjRsp(18, errinfo);
+                disp_prj_info.disp_DshS16MultiPrjRsp(18, ref errinfo);
             }
             errinfo.Dispose();
             return 0;
@@ -678,7 +678,7 @@ namespace PrinoRix {
 
         private void btnS16F19_Click(object sender, System.EventArgs e) {
 
-            ObdeLia.DshS16F19Send obj = new ObdeLia.DshS16F19Send(this.eqid);
+            ObdeLia.PrilavelS16F19Send obj = new ObdeLia.PrilavelS16F19Send(this.eqid);
 
             list19 = new ObdeLia.DshPrjStateList();
 
@@ -694,7 +694,7 @@ namespace PrinoRix {
                 OutLog("  S16F19 send_wait() ei = " + ei.ToString());
                 if (ei == 0) {
 
-                    disp_prj_info.disp_DshPrjStateList(list19);
+                    disp_prj_info.disp_DshPrjStateList(ref list19);
 
                 }               
             }
@@ -704,7 +704,7 @@ namespace PrinoRix {
 
             DshLog.log("  ! send_class send_S16F19 Callback() end_status = " + end_status.ToString() + "\n");
             if (end_status == 0) {
-                disp_prj_info.disp_DshPrjStateList(list);
+                disp_prj_info.disp_DshPrjStateList(ref list);
             }
             list.Dispose();
 
@@ -713,7 +713,7 @@ namespace PrinoRix {
 
         private void btnS16F21_Click(object sender, System.EventArgs e) {
 
-            ObdeLia.DshS16F21Send obj = new ObdeLia.DshS16F21Send(this.eqid);
+            ObdeLia.PrilavelS16F21Send obj = new ObdeLia.PrilavelS16F21Send(this.eqid);
 
             int ei;
             if (formMain.fm.get_send_mode() == 0) {

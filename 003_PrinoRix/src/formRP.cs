@@ -27,7 +27,7 @@ namespace PrinoRix
 		int vid_count;
 		//
 		DshReport obj_info;
-		DshRpContent rspinfo;
+		PrilavelRpContent rspinfo;
 		DshS2F33Send s2f33_info;
 		//
 		uint cur_rpid = 0;
@@ -90,8 +90,8 @@ namespace PrinoRix
         /// These delegates live in static fields so every asynchronous send reuses the same
         /// instances, and they stay referenced for the whole run.
         /// </summary>
-        private static ObdeLia.DshCallback.callback_s6f19 cback_s6f19 = new ObdeLia.DshCallback.callback_s6f19(formRP.callback_S6F19);
-        private static ObdeLia.DshCallback.callback_s2f33 cback_s2f33 = new ObdeLia.DshCallback.callback_s2f33(formRP.callback_S2F33);
+        private static ObdeLia.PrilavelCallback.callback_s6f19 cback_s6f19 = new ObdeLia.PrilavelCallback.callback_s6f19(formRP.callback_S6F19);
+        private static ObdeLia.PrilavelCallback.callback_s2f33 cback_s2f33 = new ObdeLia.PrilavelCallback.callback_s2f33(formRP.callback_S2F33);
 
 		public formRP()
 		{
@@ -190,10 +190,10 @@ namespace PrinoRix
 		{
 			uint id = get_id();
 			//
-			DshRpContent content  = new DshRpContent(eqid,id);
+			PrilavelRpContent content  = new PrilavelRpContent(eqid,id);
 			int ei = obj_info.get_content(ref content);
 			if (ei >= 0){
-				disp_ce_info.disp_DshRpContent(eqid,content);
+				disp_ce_info.disp_DshRpContent(eqid,ref content);
 			}else{
 				OutLog("  !! get_content error");
 			}
@@ -232,8 +232,8 @@ namespace PrinoRix
 		private void btnS6F19_Click(object sender, System.EventArgs e)
 		{
 			int ei;
-			rspinfo = new DshRpContent(eqid);
-			DshS6F19Send s6f19_info = new DshS6F19Send(eqid);
+			rspinfo = new PrilavelRpContent(eqid);
+			PrilavelS6F19Send s6f19_info = new PrilavelS6F19Send(eqid);
 			uint id = id_list[cbId.SelectedIndex];
 			if (formMain.fm.get_send_mode() == 0){
 				// The last argument is a user value that is handed back to the callback as upara,
@@ -248,17 +248,17 @@ namespace PrinoRix
 				OutLog("  S6F19 send_wait() ei = " + ei);
 				// In wait mode the reply is shown and disposed only on success.
 				if (ei == 0){
-					disp_ce_info.disp_DshRpContent(eqid,rspinfo);
+					disp_ce_info.disp_DshRpContent(eqid,ref rspinfo);
 					rspinfo.Dispose();
 				}
 			}
   		}
-		private static int callback_S6F19(int eqid,int end_status,ref DshRpContent rspinfo,uint upara)
+		private static int callback_S6F19(int eqid,int end_status,ref PrilavelRpContent rspinfo,uint upara)
 		{
 			DshLog.log("  ! send_class send_S6F19 Callback() end_status = " + end_status +"\n");
 			DshLog.log("    upara = " + upara +"\n");
 			if (end_status == 0){
-				disp_ce_info.disp_DshRpContent(eqid,rspinfo);
+				disp_ce_info.disp_DshRpContent(eqid,ref rspinfo);
 			}
 			// Disposed whatever end_status is, because the callback is the last holder of the
 			// reply.
@@ -298,7 +298,7 @@ namespace PrinoRix
 				v_count = Convert.ToInt32(txtVidCount.Text);
 				// += appends cur_rpid as the next report entry. Entries keep the order of these
 				// calls, and add_vid refers to them by that position.
-				s2f33_info.rpid += cur_rpid;
+				s2f33_info.add_rpid(cur_rpid);
 				set_flag = 2;
 				cv_count = 0;
 				cbOrderP.SelectedIndex = 0;
@@ -399,7 +399,7 @@ namespace PrinoRix
 				// Each report's own index is used as its order in the request, so the VIDs line up
 				// with the RPID appended just before them.
 				DshReport obj = new DshReport(id_list[id]);
-				s2f33_info.rpid += id_list[id];
+				s2f33_info.add_rpid(id_list[id]);
 				for (int v=0;v<obj.v_count;v++){
 					s2f33_info.add_vid(id,obj.vid_list[v]);
 				}

@@ -4,7 +4,6 @@ using System.Threading;
 
 using ObdeLia;
 using DshDgvLib;
-using PrinoRixCs;
 
 namespace PrinoRix {
     public partial class formS10F1 : Form {
@@ -23,13 +22,13 @@ namespace PrinoRix {
         // 親Formのインスタンス参照
         private formMain fm;
         // callback
-        static DshCallback.callback_s10f1 cback_s10f1 = new DshCallback.callback_s10f1(callback_s10f1);
-        static DshCallback.callback_s10f3 cback_s10f3 = new DshCallback.callback_s10f3(callback_s10f3);
+        static PrilavelCallback.callback_s10f1 cback_s10f1 = new PrilavelCallback.callback_s10f1(callback_s10f1);
+        static PrilavelCallback.callback_s10f3 cback_s10f3 = new PrilavelCallback.callback_s10f3(callback_s10f3);
         /// <summary>
         /// Delegates are held in static fields so the native library never calls a collected
         /// delegate after this form is gone.
         /// </summary>
-        static DshCallback.callback_s10f5 cback_s10f5 = new DshCallback.callback_s10f5(callback_s10f5);
+        static PrilavelCallback.callback_s10f5 cback_s10f5 = new PrilavelCallback.callback_s10f5(callback_s10f5);
         // protocol sequence acknowledge .. ack10: S10F2ACK 
         static int ackc10 = 0;
 

@@ -1,7 +1,6 @@
 using System;
 using System.Windows.Forms;
 
-using PrinoRixCs;
 using ObdeLia;
 using DshDgvLib;
 
@@ -14,10 +13,10 @@ namespace PrinoRix {
         private String[] carid_list = new String[MAX_ID];
         private String[] carname_list = new String[MAX_ID];
         // S2F41 message send class
-        private DshRCmdRsp rsp_info;
-        private DshRCmd cmd_info;
+        private PrilavelRCmdRsp rsp_info;
+        private PrilavelRCmd cmd_info;
         // callback
-        static DshCallback.callback_s2f41 cback_s2f41 = new DshCallback.callback_s2f41(callback_s2f41);
+        static PrilavelCallback.callback_s2f41 cback_s2f41 = new PrilavelCallback.callback_s2f41(callback_s2f41);
 
         //
         public formS2F41() {
@@ -73,11 +72,11 @@ namespace PrinoRix {
             // command send setting
             setup_cmd_info();
             //
-            DshS2F41Send s2f41 = new DshS2F41Send(eqid, ref cmd_info);
+            PrilavelS2F41Send s2f41 = new PrilavelS2F41Send(eqid, ref cmd_info);
             // msg
-            disp_rc_info.disp_DshRCmd(cmd_info);
+            disp_rc_info.disp_DshRCmd(ref cmd_info);
             //
-            rsp_info = new DshRCmdRsp();
+            rsp_info = new PrilavelRCmdRsp();
             int ei;
             // Mode 0 delivers the reply to callback_s2f41, which disposes rsp_info; the wait path
             // disposes it here only when ei is 0.
@@ -91,15 +90,15 @@ namespace PrinoRix {
                 ei = s2f41.send_wait(ref rsp_info);
                 OutLog("  S2F41 send_wait() ei = " + ei);
                 if (ei == 0) {
-                    disp_rc_info.disp_DshRCmdRsp(rsp_info);
+                    disp_rc_info.disp_DshRCmdRsp(ref rsp_info);
                     rsp_info.Dispose();
                 }
             }
         }
-        static int callback_s2f41(int eqid, int end_status, ref DshRCmdRsp rspinfo, uint upara) {
+        static int callback_s2f41(int eqid, int end_status, ref PrilavelRCmdRsp rspinfo, uint upara) {
             DshLog.log("  ! s2f41_info.send_S2f41 end_status = " + end_status + "\r\n");
             if (end_status == 0) {
-                disp_rc_info.disp_DshRCmdRsp(rspinfo);
+                disp_rc_info.disp_DshRCmdRsp(ref rspinfo);
             }
             // Disposed whatever end_status is, so the callback owns the response object.
             rspinfo.Dispose();
@@ -109,7 +108,7 @@ namespace PrinoRix {
         private void setup_cmd_info() {
             //
             int i = 0;
-            cmd_info = new DshRCmd(eqid, cbCmd.Text);
+            cmd_info = new PrilavelRCmd(eqid, cbCmd.Text);
             //
             String str1 = cbCarid.Text;
             cmd_info.add_para("CARRIERID", str1);

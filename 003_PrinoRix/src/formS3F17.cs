@@ -24,7 +24,7 @@ namespace PrinoRix
         ObdeLia.DshCarActionRsp rsp_info;
         public int eqid = 0;
 
-        ObdeLia.DshCarAction obj_info = new ObdeLia.DshCarAction();
+        ObdeLia.PrilavelCarAction obj_info = new ObdeLia.PrilavelCarAction();
 
         int next_attr = 0;
         int attr_count = 0;
@@ -244,7 +244,7 @@ namespace PrinoRix
             // Each Init makes a new request object, and later Add calls fill that object. Action,
             // carrier and port are fixed at this point and are not read again when the request is
             // sent.
-            obj_info = new ObdeLia.DshCarAction(eqid, cbAction.Text, id, port_no);
+            obj_info = new ObdeLia.PrilavelCarAction(eqid, cbAction.Text, id, port_no);
             lstAttr.Items.Clear();
             cact_info_flag = 1;
             OutLog("BtnInit - next_attr=" + next_attr.ToString()
@@ -312,7 +312,7 @@ namespace PrinoRix
                     for (i = 0; i < lot_size; i++) {
                         // Slot numbers are appended as decimal text with no separator. A count of
                         // 3 gives "123", and 12 gives "123456789101112".
-                        obj_info.list[next_attr].slot_map.info += (i + 1);      // "123"
+                        obj_info.list[next_attr].slot_map.add_info(i + 1);      // "123"
                     }
                     break;
                 case 8:                          // SlotMapStatus
@@ -361,7 +361,7 @@ namespace PrinoRix
             }
             rsp_info = new ObdeLia.DshCarActionRsp();
 
-            disp_car_act_info.disp_DshCardAction(obj_info);
+            disp_car_act_info.disp_DshCardAction(ref obj_info);
 
             // obj_info is passed by ref and is not rebuilt after the send, so later sends,
             // including timer sends, repeat the same request until the next Init.
@@ -379,7 +379,7 @@ namespace PrinoRix
                 OutLog("  S3F17 send_wait() ei = " + ei.ToString());
                 // In block mode the reply is shown and disposed only when ei is 0.
                 if (ei == 0) {
-                    disp_port.disp_DshCarActionRsp(rsp_info);
+                    disp_port.disp_DshCarActionRsp(ref rsp_info);
                     rsp_info.Dispose();
                 }
             }
@@ -390,7 +390,7 @@ namespace PrinoRix
 
         //// callback
         //// 呼び出し後にDshCarActionRespのObjectを開放している
-        static ObdeLia.DshCallback.callback_s3f17 cback_s3f17 = new ObdeLia.DshCallback.callback_s3f17(callback_s3f17);
+        static ObdeLia.PrilavelCallback.callback_s3f17 cback_s3f17 = new ObdeLia.PrilavelCallback.callback_s3f17(callback_s3f17);
         static int ready_flag = 0;
         static int cont_flag = 0;
         static int send_count = 0;
@@ -405,7 +405,7 @@ namespace PrinoRix
             DshLog.log("  ! DshS3F17Send Callback() end_status = " + end_status.ToString() + "\r\n");
             if (end_status == 0)
             {
-                disp_port.disp_DshCarActionRsp(rsp_info);
+                disp_port.disp_DshCarActionRsp(ref rsp_info);
                 // 連続送信時のM/S
                 if(t1_enabled){
                     send_count++;

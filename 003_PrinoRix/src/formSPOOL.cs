@@ -22,8 +22,8 @@ namespace PrinoRix
         /// These delegate instances sit in static fields, as the existing note requires, so the
         /// same objects stay reachable for the whole process while the library may still call them.
         /// </summary>
-        private static ObdeLia.DshCallback.callback_s2f43 cback_s2f43 = new ObdeLia.DshCallback.callback_s2f43(callback_S2F43);
-        private static ObdeLia.DshCallback.callback_s6f23 cback_s6f23 = new ObdeLia.DshCallback.callback_s6f23(callback_S6F23);
+        private static ObdeLia.PrilavelCallback.callback_s2f43 cback_s2f43 = new ObdeLia.PrilavelCallback.callback_s2f43(callback_S2F43);
+        private static ObdeLia.PrilavelCallback.callback_s6f23 cback_s6f23 = new ObdeLia.PrilavelCallback.callback_s6f23(callback_S6F23);
 
         public struct TSP_LIST
         {
@@ -39,7 +39,7 @@ namespace PrinoRix
 
         private static int rsda;
         private int w_count = 0;                                    // Stream数
-        private ObdeLia.DshSpoolSend send_class = new ObdeLia.DshSpoolSend();
+        private ObdeLia.PrilavelSpoolSend send_class = new ObdeLia.PrilavelSpoolSend();
 
         internal System.Windows.Forms.Button btnQuit;
         internal System.Windows.Forms.Button btnResetAll;
@@ -105,7 +105,7 @@ namespace PrinoRix
 
                 // The library writes the functions straight into the new 16-slot array. Its return
                 // value is the count.
-                int ret = req_class.get(i, s_f_list[i].f_list);
+                int ret = req_class.GetSpoolInfo(i, s_f_list[i].f_list);
                 if (ret > 0) s_f_list[i].f_count = ret;
             }
         }
@@ -199,7 +199,7 @@ namespace PrinoRix
             {
                 // set is only called after the library's copy of the stream has been rebuilt from
                 // the local list.
-                req_class.set(s);
+                req_class.SetSpoolInfo(s);
                 OutLog("  req_class.set() OK");
             }
             // 表示
@@ -260,7 +260,7 @@ namespace PrinoRix
             int[] f_list = new int[128];
             // A negative count means the read failed. In that case the local list is left
             // untouched.
-            int count = req_class.get(s, f_list);
+            int count = req_class.GetSpoolInfo(s, f_list);
             if (count < 0)
             {
                 return -1;
@@ -287,7 +287,7 @@ namespace PrinoRix
             int[] f_list = new int[128];
             // This reads the library's current state again rather than the local list, so the log
             // shows what the library actually holds.
-            int count = req_class.get(s, f_list);
+            int count = req_class.GetSpoolInfo(s, f_list);
             if (count < 0)
             {
                 OutLog("----- S" + s.ToString() + " - none");
@@ -373,7 +373,7 @@ namespace PrinoRix
             w_count = Convert.ToInt32(txtScount.Text);    // Ｓの個数 入力用
             // A fresh send object drops every stream added so far. Convert.ToInt32 throws if
             // txtScount is not a number.
-            send_class = new ObdeLia.DshSpoolSend();
+            send_class = new ObdeLia.PrilavelSpoolSend();
         }
 
         private void btnAddInfo_Click(object sender, System.EventArgs e)
@@ -390,10 +390,10 @@ namespace PrinoRix
         {
             // 表示
 
-            disp_spool.disp_DshSpoolSend(send_class);
+            disp_spool.disp_DshSpoolSend(ref send_class);
 
             // S2F43送信 
-            ObdeLia.DshS2F43Send call_class = new ObdeLia.DshS2F43Send(eqid, ref send_class);
+            ObdeLia.PrilavelS2F43Send call_class = new ObdeLia.PrilavelS2F43Send(eqid, ref send_class);
             // 243 comes back as upara in callback_S2F43. The reply is written into the static
             // rsp_class.
             int ei = call_class.send_s2f43(ref rsp_class, cback_s2f43, 243);
@@ -411,7 +411,7 @@ namespace PrinoRix
             if (end_status == 0)
             {
                 // The reply is shown only when end_status is 0. Any other status is logged only.
-                disp_spool.disp_DshSpoolRsp(errinfo);
+                disp_spool.disp_DshSpoolRsp(ref errinfo);
             }
             return 0;
         }
@@ -424,7 +424,7 @@ namespace PrinoRix
             int rsda = cbRsdc.SelectedIndex; // 転送要求 / 削除要求
 
             // S6F23 送信 
-            ObdeLia.DshS6F23Send call_class = new ObdeLia.DshS6F23Send(eqid, rsda);
+            ObdeLia.PrilavelS6F23Send call_class = new ObdeLia.PrilavelS6F23Send(eqid, rsda);
             // The static rsda field, not the local one, receives the reply by reference. 623 comes
             // back as upara.
             int ei = call_class.send_s6f23(ref formSPOOL.rsda, cback_s6f23, 623);

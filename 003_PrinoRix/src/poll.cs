@@ -37,7 +37,7 @@ namespace PrinoRix
         /// <summary>
         /// Held in a static field so the delegate handed to native code is not garbage collected.
         /// </summary>
-        public static DshCallback.DshMsgPollEventHandler poll_event = poll_event_handler;
+        public static PrilavelCallback.PrilavelMsgPollEventHandler poll_event = poll_event_handler;
 
         public poll()
         {
@@ -62,13 +62,13 @@ namespace PrinoRix
         /// Deep-copies the message into CoTaskMem because the library may free the original once
         /// this returns.
         /// </summary>
-        static void poll_event_handler(int eqid, UInt32 trid, ref DSHMSG mmsg)
+        static void poll_event_handler(int eqid, UInt32 trid, ref DshMessage mmsg)
         {
             POLL_MSG pmsg = new POLL_MSG();
             IntPtr ptr1 = Marshal.AllocCoTaskMem(Marshal.SizeOf(pmsg));
             IntPtr ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(mmsg));
 
-            DSHMSG mp_msg = mmsg;
+            DshMessage mp_msg = mmsg;
 
             if (mmsg.length > 0)
             {
@@ -114,9 +114,9 @@ namespace PrinoRix
                 }
 
                 POLL_MSG pmsg;
-                DSHMSG mmsg;
+                DshMessage mmsg;
                 pmsg = (POLL_MSG)Marshal.PtrToStructure((IntPtr)ptr1, typeof(POLL_MSG));
-                mmsg = (DSHMSG)Marshal.PtrToStructure((IntPtr)pmsg.mmsg, typeof(DSHMSG));
+                mmsg = (DshMessage)Marshal.PtrToStructure((IntPtr)pmsg.mmsg, typeof(DshMessage));
 
                 // Handlers get a copy of the queued DSHMSG; buffer reassignments inside a handler
                 // do not reach the free below.
@@ -130,7 +130,7 @@ namespace PrinoRix
 
         }
 
-        void do_poll_msg_proc(int eqid, UInt32 trid, ref DSHMSG mmsg)
+        void do_poll_msg_proc(int eqid, UInt32 trid, ref DshMessage mmsg)
         {
 
             int s = mmsg.stream;

@@ -13,7 +13,7 @@ namespace PrinoRix
 
         private static void OutLog(string str) { DshLog.log(str + "\n"); }
 
-        public static void s10f1(int eqid, UInt32 trid, ref ObdeLia.DSHMSG smsg)
+        public static void s10f1(int eqid, UInt32 trid, ref ObdeLia.DshMessage smsg)
         {
             int ackc10 = 0;
             ObdeLia.DshTermMsg tmsg = new ObdeLia.DshTermMsg();
@@ -38,8 +38,8 @@ namespace PrinoRix
             }
             else
             {
-                ObdeLia.DSHMSG rmsg;
-                rmsg = new ObdeLia.DSHMSG();
+                ObdeLia.DshMessage rmsg;
+                rmsg = new ObdeLia.DshMessage();
                 rmsg.stream   = (byte)10;
                 rmsg.function = (byte)2;
                 rmsg.wbit     = 0;

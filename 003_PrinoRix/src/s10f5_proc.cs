@@ -9,7 +9,7 @@ namespace PrinoRix
     {
         private static void OutLog(string str) { DshLog.log(str + "\n"); }
 
-        public static void s10f5(int eqid, UInt32 trid, ref ObdeLia.DSHMSG smsg)
+        public static void s10f5(int eqid, UInt32 trid, ref ObdeLia.DshMessage smsg)
         {
             int ackc10 = 0;
             ObdeLia.DshTermMultiMsg tmsg = new ObdeLia.DshTermMultiMsg();

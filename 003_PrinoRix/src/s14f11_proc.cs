@@ -10,19 +10,19 @@ namespace PrinoRix
     {
         private static void OutLog(string str) { DshLog.log(str + "\n"); }
 
-        public static void s14f11(int eqid, UInt32 trid, ref ObdeLia.DSHMSG smsg)
+        public static void s14f11(int eqid, UInt32 trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S14F11 : Delete Object Request(Cj)");
 
-            ObdeLia.DshCj req_cj  = new ObdeLia.DshCj(eqid);
-            ObdeLia.DshS14Rsp rsp = new ObdeLia.DshS14Rsp();
+            ObdeLia.ControlJob req_cj  = new ObdeLia.ControlJob(eqid);
+            ObdeLia.ControlJobResponse rsp = new ObdeLia.ControlJobResponse();
             ObdeLia.DshS14F12Response reply = new ObdeLia.DshS14F12Response(eqid);
 
             int ackc10 = 0;
             int err_num = 0;
 
             // Replaces the instance made above without disposing it.
-            req_cj  = new ObdeLia.DshCj(eqid);
+            req_cj  = new ObdeLia.ControlJob(eqid);
             int ei = req_cj.decode(ref smsg);
             if (ei == 0)
             {

@@ -13,11 +13,11 @@ namespace PrinoRix
 
         private static void OutLog(string str) { DshLog.log(str + "\n"); }
 
-        public static void s14f19(int eqid, UInt32 trid, ref ObdeLia.DSHMSG smsg)
+        public static void s14f19(int eqid, UInt32 trid, ref ObdeLia.DshMessage smsg)
         {
         }
 
-        public static void s14f19_GEN(int eqid, UInt32 trid, ref ObdeLia.DSHMSG smsg)
+        public static void s14f19_GEN(int eqid, UInt32 trid, ref ObdeLia.DshMessage smsg)
         {
         }
 

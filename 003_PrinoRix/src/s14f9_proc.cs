@@ -9,12 +9,12 @@ namespace PrinoRix
     {
         private static void OutLog(string str) { DshLog.log(str + "\n"); }
 
-        public static void s14f9(int eqid, UInt32 trid, ref ObdeLia.DSHMSG smsg)
+        public static void s14f9(int eqid, UInt32 trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S14F9 : Create Object Request(Cj)");
 
-            ObdeLia.DshCj req_cj         = new ObdeLia.DshCj(eqid);
-            ObdeLia.DshS14Rsp rsp           = new ObdeLia.DshS14Rsp();
+            ObdeLia.ControlJob req_cj         = new ObdeLia.ControlJob(eqid);
+            ObdeLia.ControlJobResponse rsp           = new ObdeLia.ControlJobResponse();
             ObdeLia.DshS14F10Response reply = new ObdeLia.DshS14F10Response(eqid);
 
             int ackc10 = 0;
@@ -71,7 +71,7 @@ namespace PrinoRix
                 else
                 {
                     // Without a workflow the decoded job is only shown.
-                    disp_cj_info.disp_DshCj(eqid, req_cj);
+                    disp_cj_info.disp_DshCj(eqid, ref req_cj);
                 }
             }
 

@@ -9,14 +9,14 @@ namespace PrinoRix
     {
         private static void OutLog(string str) { DshLog.log(str + "\n"); }
 
-        public static void s15f13(int eqid, UInt32 trid, ref ObdeLia.DSHMSG smsg)
+        public static void s15f13(int eqid, UInt32 trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S15F13 : Create / Update Recipe Request");
 
             int ackc10 = 0;
             int err_num = 0;
 
-            ObdeLia.DshS15Rsp rsp;
+            ObdeLia.RecipeResponse rsp;
             ObdeLia.DshRecipe rdat = new ObdeLia.DshRecipe(eqid);
             int ei = rdat.decode(ref smsg);
             if (ei == 0)
@@ -24,13 +24,13 @@ namespace PrinoRix
                 // The recipe is stored before the ack is chosen, so it stays stored even when a
                 // nonzero ack is sent.
                 rdat.set();
-                disp_rcp_info.disp_DshRecipe(rdat);
+                disp_rcp_info.disp_DshRecipe(ref rdat);
 
                 ackc10 = formAckSet.get_ack_data(20);
 
                 // A nonzero configured ack adds three sample errors with codes 2, 3, 4.
                 if (ackc10 != 0) { err_num = 3; }
-                rsp = new ObdeLia.DshS15Rsp(ackc10);
+                rsp = new ObdeLia.RecipeResponse(ackc10);
                 for (int i = 0; i < err_num; i++)
                 {
                     rsp.add_error(i + 2, "err_text-" + i);
@@ -41,7 +41,7 @@ namespace PrinoRix
                 ackc10 = 5;
                 // A decode failure sends ack 5 with one error, code 2.
                 err_num = 1;
-                rsp = new ObdeLia.DshS15Rsp(ackc10);
+                rsp = new ObdeLia.RecipeResponse(ackc10);
                 for (int i = 0; i < err_num; i++)
                 {
                     rsp.add_error(i + 2, "err_text-" + i);
@@ -49,7 +49,7 @@ namespace PrinoRix
             }
 
 
-            ObdeLia.DshS15F14Response reply = new ObdeLia.DshS15F14Response(eqid);
+            ObdeLia.PrilavelS15F14Response reply = new ObdeLia.PrilavelS15F14Response(eqid);
             reply.response(trid, ref rsp);
 
             if (ackc10 == 0)

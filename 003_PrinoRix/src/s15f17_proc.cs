@@ -9,20 +9,20 @@ namespace PrinoRix
     {
         private static void OutLog(string str) { DshLog.log(str + "\n"); }
 
-        public static void s15f17(int eqid, UInt32 trid, ref ObdeLia.DSHMSG smsg)
+        public static void s15f17(int eqid, UInt32 trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S15F17 : Recipe Retrieve Request");
             int ackc10 = 0;
             int err_num = 0;
 
-            ObdeLia.DshRcpS15F18Rsp rsp;
+            ObdeLia.RecipeSectionResponse rsp;
             ObdeLia.DshRecipeRetrieve rdat = new ObdeLia.DshRecipeRetrieve();
 
             int ei = rdat.decode(ref smsg);
             if (ei == 0)
             {
-                disp_rcp_info.disp_DshRecipeRetrieve(rdat);
-                rsp = new ObdeLia.DshRcpS15F18Rsp();
+                disp_rcp_info.disp_DshRecipeRetrieve(ref rdat);
+                rsp = new ObdeLia.RecipeSectionResponse();
                 // A successful decode always returns the fixed body "rcp_body" with ack 0 and no
                 // errors.
                 rsp.set_init_info(1, "rcp_body", ackc10);
@@ -36,7 +36,7 @@ namespace PrinoRix
                 ackc10 = 5;
                 // A decode failure sends ack 5 with one error, code 2.
                 err_num = 1;
-                rsp = new ObdeLia.DshRcpS15F18Rsp();
+                rsp = new ObdeLia.RecipeSectionResponse();
                 rsp.set_init_info(1, "rcp_body", ackc10);
                 for (int i = 0; i < err_num; i++)
                 {
@@ -44,7 +44,7 @@ namespace PrinoRix
                 }
             }
 
-            ObdeLia.DshS15F18Response reply = new ObdeLia.DshS15F18Response(eqid);
+            ObdeLia.PrilavelS15F18Response reply = new ObdeLia.PrilavelS15F18Response(eqid);
             reply.response(trid, ref rsp);
 
             rdat.Dispose();

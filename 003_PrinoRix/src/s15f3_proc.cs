@@ -10,25 +10,25 @@ namespace PrinoRix
     {
         private static void OutLog(string str) { DshLog.log(str + "\n"); }
 
-        public static void s15f3(int eqid, UInt32 trid, ref ObdeLia.DSHMSG smsg)
+        public static void s15f3(int eqid, UInt32 trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S15F3 : Recipe Name Action Request");
 
             ObdeLia.DshRecipeNameAction tmsg = new ObdeLia.DshRecipeNameAction();
-            ObdeLia.DshS15Rsp rsp;
+            ObdeLia.RecipeResponse rsp;
             int ackc10 = 0;
             int err_num = 0;
 
             int ei = tmsg.decode(ref smsg);
             if (ei == 0)
             {
-                disp_rcp_info.disp_DshRecipeNameAction(tmsg);
+                disp_rcp_info.disp_DshRecipeNameAction(ref tmsg);
 
                 ackc10 = formAckSet.get_ack_data(18);
 
                 // A nonzero configured ack adds two sample errors with codes 5 and 7.
                 if (ackc10 != 0) { err_num = 2; }
-                rsp = new ObdeLia.DshS15Rsp(ackc10);
+                rsp = new ObdeLia.RecipeResponse(ackc10);
                 for (int i = 0; i < err_num; i++)
                 {
                     rsp.add_error(i * 2 + 5, "errtext-" + i);
@@ -40,14 +40,14 @@ namespace PrinoRix
                 ackc10 = 5;
                 // A decode failure sends ack 5 with one error, code 5.
                 err_num = 1;
-                rsp = new ObdeLia.DshS15Rsp(ackc10);
+                rsp = new ObdeLia.RecipeResponse(ackc10);
                 for (int i = 0; i < err_num; i++)
                 {
                     rsp.add_error(i * 2 + 5, "errtext-" + i);
                 }
             }
 
-            ObdeLia.DshS15F4Response reply = new ObdeLia.DshS15F4Response(eqid);
+            ObdeLia.PrilavelS15F4Response reply = new ObdeLia.PrilavelS15F4Response(eqid);
             reply.response(trid, ref rsp);
 
             tmsg.Dispose();

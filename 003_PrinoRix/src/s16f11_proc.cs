@@ -9,7 +9,7 @@ namespace PrinoRix
     {
         private static void OutLog(string str) { DshLog.log(str + "\n"); }
 
-        public static void s16f11(int eqid, UInt32 trid, ref ObdeLia.DSHMSG smsg)
+        public static void s16f11(int eqid, UInt32 trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S16F11 : PRJob Create");
 
@@ -22,7 +22,7 @@ namespace PrinoRix
             int ei = prj.decode(ref smsg);
             if (ei == 0)
             {
-                disp_prj_info.disp_DshPrj(prj);
+                disp_prj_info.disp_DshPrj(ref prj);
                 ei = prj.set();
                 if (ei == 0)
                 {
@@ -53,7 +53,7 @@ namespace PrinoRix
                 rsp.add_error(5, "S16F11 decode error");
             }
 
-            ObdeLia.DshS16F12Response reply = new ObdeLia.DshS16F12Response(eqid);
+            ObdeLia.PrilavelS16F12Response reply = new ObdeLia.PrilavelS16F12Response(eqid);
             reply.response(trid, ref rsp);
 
             // The workflow advances only when the ack is exactly 1, so a configured ack of 1 is

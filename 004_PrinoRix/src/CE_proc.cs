@@ -19,7 +19,7 @@ namespace PrinoRix
     /// in the report. Returns 1, 2 or 3 when the CEID is in the load, proc or unload list, and 0
     /// otherwise.
     /// </summary>
-    public static int S6F11_Process(int eqid, ref DshCeContent info)
+    public static int S6F11_Process(int eqid, ref PrilavelCeContent info)
     {
       // trig_request is static and is reset on every call, so its value only reflects the event
       // currently being handled.
@@ -130,7 +130,7 @@ namespace PrinoRix
     /// Returns 0 once VID vid has been found and stored in any report of the event, otherwise -1.
     /// Only the first occurrence is stored.
     /// </summary>
-    private static int scan_ce_link( int eqid , ref DshCeContent info , uint vid )
+    private static int scan_ce_link( int eqid , ref PrilavelCeContent info , uint vid )
     {
       if( info.count == 0 ) return -1 ;
       for( int i=0 ; i < info.count ; i++ ) {
@@ -142,7 +142,7 @@ namespace PrinoRix
       return -1 ;
     }
     
-    private static int scan_rp_link( int eqid , ref DshRpContent rinfo , uint vid )
+    private static int scan_rp_link( int eqid , ref PrilavelRpContent rinfo , uint vid )
     {
       if( rinfo.count == 0 ) return -1 ;
       for( int i=0 ; i < rinfo.count ; i++ ) {
@@ -156,7 +156,7 @@ namespace PrinoRix
     /// Searches one value and its nested lists depth-first. When vinfo.vid matches, the value is
     /// stored and 0 is returned whatever set_value returned.
     /// </summary>
-    private static int scan_set_v( int eqid , ref DshV_Value vinfo , uint vid )
+    private static int scan_set_v( int eqid , ref PrilavelV_Value vinfo , uint vid )
     {
       DshV v ;
       int ei ;
@@ -175,7 +175,7 @@ namespace PrinoRix
         IntPtr[] ptr = new IntPtr[count] ;
         System.Runtime.InteropServices.Marshal.Copy( vinfo.value , ptr , 0 , count ) ;
         for( int i=0 ; i < count ; i++ ) {
-          DshV_Value v_val = (DshV_Value)System.Runtime.InteropServices.Marshal.PtrToStructure( ptr[i] , typeof(DshV_Value) ) ;
+          PrilavelV_Value v_val = (PrilavelV_Value)System.Runtime.InteropServices.Marshal.PtrToStructure( ptr[i] , typeof(PrilavelV_Value) ) ;
           ei = scan_set_v( eqid , ref v_val , vid ) ;
           if( ei == 0 ) return 0 ;
         }
@@ -188,7 +188,7 @@ namespace PrinoRix
     /// variable that is present is stored even if others are missing, and the result is -1 if any
     /// of them was absent.
     /// </summary>
-    private static int RP_LoadPortProc(int eqid, ref DshCeContent info )
+    private static int RP_LoadPortProc(int eqid, ref PrilavelCeContent info )
     {       
       uint tv_vid ;
       int ei ;

@@ -667,8 +667,8 @@ namespace PrinoRix
             // 3 to 18; the SVs below are always written.
             if (state >= 3 && state <= 18)
             {
-                car_class.id = carid;
-                car_class.id = carid;
+                car_class.set_id(carid);
+                car_class.set_id(carid);
                 ei = car_class.set_id_status(load_carid_status);
                 OutLog("      SetCarIdStatus ei=" + ei.ToString());
                 ei = car_class.set_map_status(load_slotmap_status);
@@ -840,7 +840,7 @@ namespace PrinoRix
                 string mid   = Marshal.PtrToStringAnsi(loc_ptr);
                 string subst = Marshal.PtrToStringAnsi(usg_ptr);
                 string map   = Marshal.PtrToStringAnsi(smp_ptr);
-                ObdeLia.DshCarSlot slot_class = new ObdeLia.DshCarSlot(slot, subst, mid, map);
+                ObdeLia.PrilavelCarSlot slot_class = new ObdeLia.PrilavelCarSlot(slot, subst, mid, map);
                 car_class.add(slot_class);
             }
             car_class.@set();
@@ -886,7 +886,7 @@ namespace PrinoRix
                 OutLog("  !! S3F17 car info get error");
                 return -1;
             }
-            ObdeLia.DshCarAction action_class = new ObdeLia.DshCarAction(eqid, 11, carid, DshWpInfo.v_portid);
+            ObdeLia.PrilavelCarAction action_class = new ObdeLia.PrilavelCarAction(eqid, 11, carid, DshWpInfo.v_portid);
             
             // The content map is parameter 5, so it is filled through list index 0; index is then
             // moved on in step with each add_para, leaving the slot map at list index 3.
@@ -906,7 +906,7 @@ namespace PrinoRix
             for (i = 0; i < car_class.slot_count; i++)
             {
                 // The slot map is built by joining each slot's id into one string, in slot order.
-                action_class.list[index].slot_map.info += car_class.slot_list[i].id;
+                action_class.list[index].slot_map.add_info(car_class.slot_list[i].id);
             }
             index++;
             ObdeLia.DshCarActionRsp rsp_class = new ObdeLia.DshCarActionRsp();
@@ -947,7 +947,7 @@ namespace PrinoRix
             }
             // The proceed action uses the same action code as content, 11, but adds no parameters,
             // unlike send_S3F17_info_content.
-            ObdeLia.DshCarAction action_class = new ObdeLia.DshCarAction(eqid, 11, carid, port);
+            ObdeLia.PrilavelCarAction action_class = new ObdeLia.PrilavelCarAction(eqid, 11, carid, port);
             ObdeLia.DshS3F17Send s3f17_class;
             ObdeLia.DshCarActionRsp rsp_class;
             

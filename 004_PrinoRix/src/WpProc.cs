@@ -41,10 +41,10 @@ namespace PrinoRix {
 		public  static int active_flag;
 		public  static bool activated = false;
 
-		static DshS14Rsp s14f9_rsp;
-		static DshS14Rsp s14f11_rsp;
+		static ControlJobResponse s14f9_rsp;
+		static ControlJobResponse s14f11_rsp;
 		static DshS16Rsp s16f11_rsp = new DshS16Rsp();
-		DshS15Rsp rsp_s15f13  = new DshS15Rsp();
+		RecipeResponse rsp_s15f13  = new RecipeResponse();
 
 		public WpProc() {
 			// Stays at 0 until start_proc moves the machine to 101, where it waits for a carrier.
@@ -188,7 +188,7 @@ namespace PrinoRix {
 					case 10:
 						if (this.qmsg.code == 3593) {
 							cjid = DshWpInfo.get_cjid();
-							DshCj co = new DshCj(cjid);
+							ControlJob co = new ControlJob(cjid);
 							cj_state = 0;   //QUEUEED
 							co.state = cj_state;
 							co.set();
@@ -348,7 +348,7 @@ namespace PrinoRix {
 						sv_class.set_id(8230u);
 						sv_class.set_value(cj_state);
 
-						DshCj cobj = new DshCj();
+						ControlJob cobj = new ControlJob();
 						cobj.id = cjid;
 						cobj.state = cj_state;
 						cobj.set();
@@ -366,7 +366,7 @@ namespace PrinoRix {
 
 					case 16:
 						if (this.qmsg.code == 3595) {
-							DshCj cobj2 = new DshCj();
+							ControlJob cobj2 = new ControlJob();
 							cobj2.delete(cjid);
 
 							cj_state = 0;
@@ -491,7 +491,7 @@ namespace PrinoRix {
 						if (this.qmsg.code == 1547) {
 							cjid = DshWpInfo.get_cjid();
 
-							DshCj cobj = new DshCj(cjid);
+							ControlJob cobj = new ControlJob(cjid);
 							cobj.get();
 							cj_state = 0;   //QUEUEED
 							cobj.state = cj_state;
@@ -588,7 +588,7 @@ namespace PrinoRix {
 							sv_class.set_id(8230u);
 							sv_class.set_value(cj_state);
 
-							DshCj cobj2 = new DshCj();
+							ControlJob cobj2 = new ControlJob();
 							cobj2.get(cjid);
 							cobj2.state = cj_state;
 							cobj2.set();
@@ -606,7 +606,7 @@ namespace PrinoRix {
 
 					case 16:
 						if (this.qmsg.code == 1547) {
-							DshCj cobj3 = new DshCj();
+							ControlJob cobj3 = new ControlJob();
 
 							cj_state = 0;
 
@@ -713,7 +713,7 @@ namespace PrinoRix {
 				return -1;
 			}
 
-			DshS15F13Send sn = new DshS15F13Send(eqid, 0, ref cp);
+			PrilavelS15F13Send sn = new PrilavelS15F13Send(eqid, 0, ref cp);
 
 			rt = sn.send_wait(ref rsp_s15f13);
 			// rmack 0 is the only reply accepted as success.
@@ -755,7 +755,7 @@ namespace PrinoRix {
 				MessageBox.Show("  !! prjid not found-2");
 				return -1;
 			}
-			DshS16F11Send sn = new DshS16F11Send(eqid, ref po);
+			PrilavelS16F11Send sn = new PrilavelS16F11Send(eqid, ref po);
 			rt = sn.send_wait(ref s16f11_rsp);
 			sn.Dispose();
 
@@ -789,7 +789,7 @@ namespace PrinoRix {
 			cjid = Marshal.PtrToStringAnsi(a5);
 			Marshal.FreeCoTaskMem(a5);
 
-			DshCj cobj = new DshCj(eqid);
+			ControlJob cobj = new ControlJob(eqid);
 			rt = cobj.get(cjid);
 			if (rt < 0) {
 				OutLog("!! objid  not found");
@@ -797,11 +797,11 @@ namespace PrinoRix {
 				return -1;
 			}
 
-			s14f9_rsp = new DshS14Rsp();
+			s14f9_rsp = new ControlJobResponse();
 			// attr_count is saved before the send and written back afterwards, so the count on
 			// cobj ends the same as before the send.
 			int ac_bk = cobj.attr_count;
-			DshS14F9Send sn = new DshS14F9Send(eqid, ref cobj);
+			PrilavelS14F9Send sn = new PrilavelS14F9Send(eqid, ref cobj);
 			rt = sn.send_wait(ref s14f9_rsp);
 
 			cobj.Dispose();
@@ -836,7 +836,7 @@ namespace PrinoRix {
 			cjid = Marshal.PtrToStringAnsi(a5);
 			Marshal.FreeCoTaskMem(a5);
 
-			DshCj cobj = new DshCj(eqid);
+			ControlJob cobj = new ControlJob(eqid);
 			rt = cobj.get(cjid);
 			if (rt < 0) {
 				OutLog("!! objid  not found");
@@ -844,9 +844,9 @@ namespace PrinoRix {
 				return -1;
 			}
 
-			s14f11_rsp = new DshS14Rsp();
+			s14f11_rsp = new ControlJobResponse();
 			int ac_bk = cobj.attr_count;
-			DshS14F11Send sn = new DshS14F11Send(eqid, ref cobj);
+			PrilavelS14F11Send sn = new PrilavelS14F11Send(eqid, ref cobj);
 			rt = sn.send_wait(ref s14f11_rsp);
 
 			cobj.Dispose();

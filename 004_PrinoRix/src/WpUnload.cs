@@ -30,14 +30,14 @@ namespace PrinoRix
         private static IntPtr h_main;
         private int port;
         private string carid;
-        private ObdeLia.PrilavelSV sv_class;
-        private ObdeLia.PrilavelCar car_class;
-        private PrilavelWpInfo wp_info;
+        private ObdeLia.DshSV sv_class;
+        private ObdeLia.DshCar car_class;
+        private DshWpInfo wp_info;
         public System.Threading.AutoResetEvent trigEvent;
         public static IntPtr h_monitor;
         private System.Threading.Thread thread;
-        public PrilavelList msg_queue;
-        public PrilavelWpInfo.PRILAVEL_WP_MSG qmsg;
+        public DshList msg_queue;
+        public DshWpInfo.DSH_WP_MSG qmsg;
         private int load_port_association_status;
         public static int active_flag;
 
@@ -54,12 +54,12 @@ namespace PrinoRix
             fm = formMain.fm; /* formMainのインスタンスを取得して設定する。 */
             h_main = fm.Handle;    /* formMainWindowのハンドルをスクリーンレジスタに保存 */
             trigEvent = new System.Threading.AutoResetEvent(false);
-            msg_queue = new PrilavelList(16);
-            wp_info = new PrilavelWpInfo();
-            qmsg = new PrilavelWpInfo.PRILAVEL_WP_MSG();
+            msg_queue = new DshList(16);
+            wp_info = new DshWpInfo();
+            qmsg = new DshWpInfo.DSH_WP_MSG();
             // Registers this object as the shared unload instance. If a second one is constructed,
             // it replaces the first.
-            PrilavelWpInfo.wp_unload = this;    //PrilavelWpInfo から本インスタンスを参照する。
+            DshWpInfo.wp_unload = this;    //PrilavelWpInfo から本インスタンスを参照する。
             port = 1;
         }
         public void set_port(int ptn)
@@ -73,15 +73,15 @@ namespace PrinoRix
         void set_state(int st)
         {
             state = st;
-            PrilavelWpInfo.set_unload_state(st);
+            DshWpInfo.set_unload_state(st);
         }
         public void start_unload()
         {
-            eqid = PrilavelWpInfo.eqid;
+            eqid = DshWpInfo.eqid;
             // Both window handles are fetched again on every start rather than reused from
             // earlier.
             h_main = fm.Handle;
-            h_monitor = PrilavelWpInfo.get_monitor_handle();
+            h_monitor = DshWpInfo.get_monitor_handle();
             set_state(ST_WAIT_LOAD);  /* 搬出完了まで待機ステートに遷移 */
             // get_side() returns 0 for HOST mode; any other value selects EQ mode.
             if (fm.get_side() == 0)    /* HOSTモード */
@@ -115,8 +115,8 @@ namespace PrinoRix
             sub_state = SBST_NONE;
             int retry_flag = 0;
             
-            sv_class = new ObdeLia.PrilavelSV();
-            car_class = new ObdeLia.PrilavelCar();
+            sv_class = new ObdeLia.DshSV();
+            car_class = new ObdeLia.DshCar();
             while (abort_flag == 0 )
             {
                 if (retry_flag == 0 )
@@ -137,21 +137,21 @@ namespace PrinoRix
                 /* リトライフラグクリア。リトライが必要なステートでは途中でこのフラグをセットすること。*/
                 retry_flag = 0;
 
-                state = PrilavelWpInfo.get_unload_state();
+                state = DshWpInfo.get_unload_state();
                 int port_status;
                 switch (state)
                 {
                     case ST_WAIT_LOAD:  /* 搬出ポート解錠待ち */
                         if (qmsg.code == MSG_PR_DOCK)//ForkがLP上に到着
                         {
-                            port = PrilavelWpInfo.v_portid;
+                            port = DshWpInfo.v_portid;
 
                            
                             /* OHTがポートに到着したのでResultをプリアサインされていたキャリアに合わせる */
                             WinAPI.SendMessage(h_main, wp_msg.WM_WP_SETPREASS_ANKER2, 1, 0);
 
-                            carid = PrilavelWpInfo.get_carid();
-                            port = PrilavelWpInfo.get_port();
+                            carid = DshWpInfo.get_carid();
+                            port = DshWpInfo.get_port();
                             //MonitorにキャリアIDを送って表示させる
                             send_monitor_pt_dock("", carid, "");
                             set_state(ST_CLOSE_DOOR);
@@ -244,9 +244,9 @@ namespace PrinoRix
                         // With no end reservation the whole sequence is ended. Otherwise the
                         // handler is told the carrier is gone so it can wait for the next load,
                         // and this thread exits through abort_flag.
-                        if (PrilavelWpInfo.get_end_reservation() == 0)
+                        if (DshWpInfo.get_end_reservation() == 0)
                         {/* 搬出完了：搬入予約でないなら */
-                            PrilavelWpInfo.send_wp_msg(1, wp_msg.MSG_ALL_END, 0, 0, IntPtr.Zero, IntPtr.Zero);  //ステートを終了へ
+                            DshWpInfo.send_wp_msg(1, wp_msg.MSG_ALL_END, 0, 0, IntPtr.Zero, IntPtr.Zero);  //ステートを終了へ
                         }
                         else
                         {/* 搬出完了：搬入予約なら */
@@ -273,8 +273,8 @@ namespace PrinoRix
             sub_state = SBST_NONE;
             int retry_flag = 0;
 
-            sv_class = new ObdeLia.PrilavelSV();
-            car_class = new ObdeLia.PrilavelCar();
+            sv_class = new ObdeLia.DshSV();
+            car_class = new ObdeLia.DshCar();
             while (abort_flag == 0)
             {
                 if (retry_flag == 0)
@@ -293,7 +293,7 @@ namespace PrinoRix
 
                 // HOST mode only reacts to MSG_UNLOAD_STEP. Apart from the last step, the state
                 // here advances only when it is changed outside this thread.
-                state = PrilavelWpInfo.get_unload_state();
+                state = DshWpInfo.get_unload_state();
                 int port_status;
 
                 switch (state)
@@ -303,8 +303,8 @@ namespace PrinoRix
                         {
                             /* OHTがポートに到着したのでResultをプリアサインされていたキャリアに合わせる */
                             WinAPI.SendMessage(h_main, wp_msg.WM_WP_SETPREASS_ANKER2, 1, 0);
-                            carid = PrilavelWpInfo.get_carid();
-                            port = PrilavelWpInfo.get_port();
+                            carid = DshWpInfo.get_carid();
+                            port = DshWpInfo.get_port();
                             send_monitor_pt_dock("", carid, "");
                             // wParam 2 lights the port lamp as busy, and 0 turns it off.
                             WinAPI.SendMessage(h_monitor, WM_MONITOR_FORK_LAMP, 2, port);//2:eqが搬入作業中
@@ -355,7 +355,7 @@ namespace PrinoRix
                             set_state(ST_WAIT_LOAD);
                             // Ends the whole sequence. The state has already been reset to
                             // ST_WAIT_LOAD, so a restart begins by waiting for a dock.
-                            PrilavelWpInfo.send_wp_msg(1, wp_msg.MSG_ALL_END, 0, 0, IntPtr.Zero, IntPtr.Zero);  //ステートを終了へ
+                            DshWpInfo.send_wp_msg(1, wp_msg.MSG_ALL_END, 0, 0, IntPtr.Zero, IntPtr.Zero);  //ステートを終了へ
 
                             //重なり判定を下げ、Foup持ち込みを受け付け可能にしておく
                             WinAPI.SendMessage(h_main, wp_msg.WM_WP_SETPREASS_ANKER2, 0, 0);
@@ -374,9 +374,9 @@ namespace PrinoRix
         /// </summary>
         int send_s6f11_wait(uint ceid)   /* 送信＋応答待ち */
         {
-            ObdeLia.PrilavelS6F11Send obj_s6f11 = new ObdeLia.PrilavelS6F11Send();
+            ObdeLia.DshS6F11Send obj_s6f11 = new ObdeLia.DshS6F11Send();
             int err_code = obj_s6f11.send_wait(ceid);
-            ObdeLia.PrilavelCE ce = new ObdeLia.PrilavelCE(ceid);
+            ObdeLia.DshCE ce = new ObdeLia.DshCE(ceid);
             if (err_code == 0)
             {
                 OutLog("  s6f11 ceid=" + ceid.ToString() + "  " + ce.name);
@@ -397,7 +397,7 @@ namespace PrinoRix
         {
             // This local port comes from PrilavelWpInfo and hides the field, so the field value is
             // never used for these three messages.
-            int port = PrilavelWpInfo.get_port();
+            int port = DshWpInfo.get_port();
             // SendMessage is synchronous, so the buffer only has to live until the call returns.
             // The monitor must copy the text before returning, because the buffer is freed right
             // after.
@@ -414,7 +414,7 @@ namespace PrinoRix
         void disp_state(string str)
         {
             // -1 means no state display is shown, so nothing is sent.
-            if (PrilavelWpInfo.get_monitor_state() == -1) return;
+            if (DshWpInfo.get_monitor_state() == -1) return;
             IntPtr s = Marshal.StringToCoTaskMemAnsi(str);                            /* string⇒LPStr変換後文字列バッファに確保 */
             WinAPI.SendMessage(h_monitor, wp_msg.WM_MONITOR_DISP_STATE, s, 0);          /* Monitorの状態文字列エリアに表示更新依頼 */
             Marshal.FreeCoTaskMem(s);
@@ -423,13 +423,13 @@ namespace PrinoRix
         {
             // Stops timer 0 and returns the time since it was started, in seconds, shown for
             // example as "12.5 sec".
-            float t = ObdeLia.PrilavelLib.StopPerformanceTimer(0);           //時間計測を停止して、最後に停止した時点での差分時間を得る。
+            float t = ObdeLia.DshLib.StopPerformanceTimer(0);           //時間計測を停止して、最後に停止した時点での差分時間を得る。
             var s_str = t.ToString() + " sec";                                  //時間は最後に停止した時点での差分を秒に変換し、文字列に変換する。
             IntPtr s = Marshal.StringToCoTaskMemAnsi(s_str);                            /* string⇒LPStr変換後文字列バッファに確保 */
             WinAPI.SendMessage(h_monitor, wp_msg.WM_DISP_CYCLE_TIME_SEC, s, 0);   /* Monitor上の時間を表示するエリアに文字列を送って表示させる。 */
             Marshal.FreeCoTaskMem(s);
-            PrilavelWpInfo.bump_wp_count();//正常に終了したら搬出カウントを1つ上げる。
-            WinAPI.SendMessage(h_monitor, wp_msg.WM_DISP_EM_UNLOAD_COUNT, PrilavelWpInfo.get_wp_count(), 0);   /* Monitorの搬出回数表示用 */
+            DshWpInfo.bump_wp_count();//正常に終了したら搬出カウントを1つ上げる。
+            WinAPI.SendMessage(h_monitor, wp_msg.WM_DISP_EM_UNLOAD_COUNT, DshWpInfo.get_wp_count(), 0);   /* Monitorの搬出回数表示用 */
         }
 
         void OutLog(string str)  /* ログファイル出力 */

@@ -110,7 +110,7 @@ namespace PrinoRix {
     private int get_id_list()
     {            
       // id_count is read from the default-constructed instance.
-      id_count = al_class.id_count ; 
+      id_count = al_class.get_id_count() ; 
            
       if( id_count > 0 ) {
         id_list = new uint[id_count] ;      

@@ -135,7 +135,7 @@ namespace PrinoRix {
 
     private int get_id_list()
     {            
-      id_count = ce_class.id_count ; 
+      id_count = ce_class.get_id_count() ; 
            
       if( id_count > 0 ) {
         id_list = new uint[id_count] ;      

@@ -136,7 +136,7 @@ namespace PrinoRix {
 
     private int get_id_list()
     {            
-      id_count = rp_class.id_count ; 
+      id_count = rp_class.get_id_count() ; 
            
       if( id_count > 0 ) {
         id_list = new uint[id_count] ;      

@@ -135,7 +135,7 @@ namespace PrinoRix
 			{
 				case 0: // EC - 装置定数一覧表示
 					ObdeLia.DshEC EC_class = new ObdeLia.DshEC();
-					v_count = EC_class.id_count;
+					v_count = EC_class.get_id_count();
 					if (v_count > 0)
 					{
 						id_list = new uint[v_count];
@@ -146,7 +146,7 @@ namespace PrinoRix
 					break;
 				case 1: // SV - 装置状態変数一覧表示
 					ObdeLia.DshSV SV_class = new ObdeLia.DshSV();
-					v_count = SV_class.id_count;
+					v_count = SV_class.get_id_count();
 					if (v_count > 0)
 					{
 						id_list = new uint[v_count];
@@ -157,7 +157,7 @@ namespace PrinoRix
 					break;
 				case 2: // DVVAL - 装置データ変数一覧表示
 					ObdeLia.DshDV DV_class = new ObdeLia.DshDV();
-					v_count = DV_class.id_count;
+					v_count = DV_class.get_id_count();
 					if (v_count > 0)
 					{
 						id_list = new uint[v_count];
@@ -168,7 +168,7 @@ namespace PrinoRix
 					break;
 				case 3: // V - 装置変数一覧表示
 					ObdeLia.DshV V_class = new ObdeLia.DshV();
-					v_count = V_class.id_count;
+					v_count = V_class.get_id_count();
 					if (v_count > 0)
 					{
 						id_list = new uint[v_count];

@@ -22,7 +22,7 @@ namespace PrinoRix
 			OutLog("");
 		}
 
-		public static void disp_DshAlarmList(ref ObdeLia.DshAlarmList info)
+		public static void disp_DshAlarmList(ref ObdeLia.PrilavelAlarmList info)
 		{
 			OutLog("----- DshAlarmList Class Information -----");
 			OutLog("    count  = " + info.count.ToString());

@@ -13,7 +13,7 @@ namespace PrinoRix
 			DshLog.log(str + "\n");
 		}
 
-		public static void disp_DshCardAction(ref ObdeLia.DshCarAction info)
+		public static void disp_DshCardAction(ref ObdeLia.PrilavelCarAction info)
 		{
 			OutLog("----- DshCarAction Class Information -----");
 			OutLog("    action    = " + info.caction);

@@ -47,7 +47,7 @@ namespace PrinoRix
 			OutLog("");
 		}
 
-		public static void disp_slot_info(int i, ref ObdeLia.DshCarSlot info)
+		public static void disp_slot_info(int i, ref ObdeLia.PrilavelCarSlot info)
 		{
 			// The index is left-padded to two characters so slot lines line up, e.g. 3 becomes "
 			// 3".

@@ -12,7 +12,7 @@ namespace PrinoRix
 			DshLog.log(str + "\n");
 		}
 
-		public static void disp_DshCeContent(int eqid, ref ObdeLia.DshCeContent info)
+		public static void disp_DshCeContent(int eqid, ref ObdeLia.PrilavelCeContent info)
 		{
 			OutLog("----- DshCeContent Class Information-----");
 
@@ -37,7 +37,7 @@ namespace PrinoRix
 					{
 						for (int j = 0; j < v_count; j++)
 						{
-							ObdeLia.DshV_Value vl_class = info.rp_list[i].v_list[j];
+							ObdeLia.PrilavelV_Value vl_class = info.rp_list[i].v_list[j];
 							disp_DshV_Value(eqid, ref vl_class, j, 0);
 						}
 					}
@@ -49,7 +49,7 @@ namespace PrinoRix
 			ce_class.Dispose();
 		}
 
-		public static void disp_DshRpContent(int eqid, ref ObdeLia.DshRpContent info)
+		public static void disp_DshRpContent(int eqid, ref ObdeLia.PrilavelRpContent info)
 		{
 			OutLog("----- DshRpContent Class Information-----");
 
@@ -62,7 +62,7 @@ namespace PrinoRix
 			{
 				for (int i = 0; i < v_count; i++)
 				{
-					ObdeLia.DshV_Value vl_class = info.v_list[i];
+					ObdeLia.PrilavelV_Value vl_class = info.v_list[i];
 					disp_DshV_Value(eqid, ref vl_class, i, 0);
 				}
 			}
@@ -73,7 +73,7 @@ namespace PrinoRix
 		/// Format 0 is a list, which is shown by recursing into its children one level deeper; each
 		/// level indents by four more spaces.
 		/// </summary>
-		public static void disp_DshV_Value(int eqid, ref ObdeLia.DshV_Value info, int i, int lvl)
+		public static void disp_DshV_Value(int eqid, ref ObdeLia.PrilavelV_Value info, int i, int lvl)
 		{
 			ObdeLia.DshV v_class = new ObdeLia.DshV(eqid, info.vid);
 

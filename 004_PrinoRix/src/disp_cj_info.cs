@@ -12,7 +12,7 @@ namespace PrinoRix
 			DshLog.log(str + "\n");
 		}
 
-		public static void disp_DshCj(int eqid, ref ObdeLia.DshCj info)
+		public static void disp_DshCj(int eqid, ref ObdeLia.ControlJob info)
 		{
 			OutLog("----- DshCj - Control Job Class Information");
 			OutLog("    objspec    = " + info.objspec);
@@ -181,7 +181,7 @@ namespace PrinoRix
 		/// <summary>
 		/// func is used only in the header text, so one method serves several S14 responses.
 		/// </summary>
-		public static void disp_DshS14Rsp(int func, ref ObdeLia.DshS14Rsp info)
+		public static void disp_DshS14Rsp(int func, ref ObdeLia.ControlJobResponse info)
 		{
 			OutLog("----- Class DshS14Rsp - S14F" + func.ToString() + " -----");
 			OutLog("    objack    = " + info.objack.ToString());
@@ -198,7 +198,7 @@ namespace PrinoRix
 			OutLog("");
 		}
 
-		public static void disp_DshCjCmd(ref ObdeLia.DshCjCmd info)
+		public static void disp_DshCjCmd(ref ObdeLia.PrilavelCjCmd info)
 		{
 			OutLog("----- Class DshCjCmd - S16F27 Information");
 			OutLog("    cjid    = " + info.cjid);

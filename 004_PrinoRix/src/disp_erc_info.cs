@@ -13,7 +13,7 @@ namespace PrinoRix
 			DshLog.log(str + "\n");
 		}
 
-		public static void disp_DshERCmd(ref ObdeLia.DshERCmd info)
+		public static void disp_DshERCmd(ref ObdeLia.PrilavelERCmd info)
 		{
 			OutLog("----- DshERCmd Class Information -----");
 			OutLog("    objspec    = " + info.objspec);

@@ -14,7 +14,7 @@ namespace PrinoRix
             // line.
             formMain.fm.OutLog(str + "\n");
         }
-        public static void disp_DshFPP(ref DshFPP info)
+        public static void disp_DshFPP(ref PrilavelFPP info)
         {
             OutLog("----- Class DshFPP - FPP_info() -----");
             OutLog("    id         = " + info.fppid);

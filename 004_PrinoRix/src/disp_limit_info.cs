@@ -11,7 +11,7 @@ namespace PrinoRix
         {
             DshLog.log(str + "\n");
         }
-        public static void disp_DshLimitList(ref DshLimitList info)
+        public static void disp_DshLimitList(ref PrilavelLimitList info)
         {
             OutLog("===== DshLimitList Information =====");
             OutLog("    vid count  = " + info.count.ToString());
@@ -52,7 +52,7 @@ namespace PrinoRix
         /// eqid is needed only to look up each variable's name, because the response carries only
         /// the vid.
         /// </summary>
-        public static void disp_DshLimitRspList(int eqid, ref DshLimitRspList info)
+        public static void disp_DshLimitRspList(int eqid, ref PrilavelLimitRspList info)
         {
             OutLog("----- DshLimitRspList Class Information -----");
             OutLog("    vlaack   = " + info.vlaack.ToString());

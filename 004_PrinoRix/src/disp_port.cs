@@ -46,7 +46,7 @@ namespace PrinoRix
             }
             OutLog("");
         }
-        public static void disp_DshPortAccess(ref DshPortAccess info)
+        public static void disp_DshPortAccess(ref PrilavelPortAccess info)
         {
             OutLog("----- DshPortAccess Class -----");
             OutLog("    mode       = " + info.mode);
@@ -76,7 +76,7 @@ namespace PrinoRix
         /// This matches the carrier response layout above; only the header differs, and it names
         /// S3F23 and S3F25.
         /// </summary>
-        public static void disp_DshPortActionRsp(ref DshPortActionRsp info)
+        public static void disp_DshPortActionRsp(ref PrilavelPortActionRsp info)
         {
             OutLog("----- DshPortActionRsp Class (S3F23,F25)-----");
             OutLog("    caack    = " + info.caack.ToString());

@@ -12,7 +12,7 @@ namespace PrinoRix
         {
             DshLog.log(str + "\n");
         }
-        public static void disp_DshPP(ref DshPP info)
+        public static void disp_DshPP(ref ProcessProgram info)
         {
             OutLog("----- DshPP Class Infromation -----");
             OutLog("    ppid    = " + info.ppid);
@@ -27,7 +27,7 @@ namespace PrinoRix
             OutLog("    length = " + info.length.ToString());
             OutLog("");
         }
-        public static void disp_DshStrList(ref DshStrList info)
+        public static void disp_DshStrList(ref PrilavelStrList info)
         {
             OutLog("----- DshStrList Class Infromation -----");
             OutLog("    count   = " + info.count.ToString());
@@ -37,7 +37,7 @@ namespace PrinoRix
             }
             OutLog("");
         }
-        public static void disp_DshPVSList(ref DshPVSList list)
+        public static void disp_DshPVSList(ref PrilavelPVSList list)
         {
             OutLog("----- DshPSVList Class Infromation -----");
             OutLog("    ppid    = " + list.id);

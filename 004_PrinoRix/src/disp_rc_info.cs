@@ -10,7 +10,7 @@ namespace PrinoRix
         {
             DshLog.log(str + "\n");
         }
-        public static void disp_DshRCmd(ref DshRCmd info)
+        public static void disp_DshRCmd(ref PrilavelRCmd info)
         {
             OutLog("----- DshRCmd Class Information -----");
             OutLog("    rcmd       = " + info.cmd);
@@ -34,7 +34,7 @@ namespace PrinoRix
             }
             OutLog("");
         }
-        public static void disp_DshRCmdRsp(ref DshRCmdRsp info)
+        public static void disp_DshRCmdRsp(ref PrilavelRCmdRsp info)
         {
             OutLog("----- DshRCmdRsp Class Information -----");
             OutLog("    hcack  = " + info.hcack.ToString());

@@ -33,7 +33,7 @@ namespace PrinoRix
             OutLog("    cmd       = " + info.cmd.ToString());
             OutLog("");
         }
-        public static void disp_DshRecipeRename(ref DshRecipeRename info)
+        public static void disp_DshRecipeRename(ref PrilavelRecipeRename info)
         {
             // The header repeats the name-action title, even though this lists a rename.
             OutLog("----- Class DshRecipenameAction -----");
@@ -41,7 +41,7 @@ namespace PrinoRix
             OutLog("    new id    = " + info.new_rcpid);
             OutLog("");
         }
-        public static void disp_DshS15Rsp(int func, ref DshS15Rsp info)
+        public static void disp_DshS15Rsp(int func, ref RecipeResponse info)
         {
             OutLog("----- Class DshS15Rsp - S15F" + func.ToString() + " -----");
             // Only S15F8 carries rmspace and only S15F10 carries the recipe state and version;
@@ -75,7 +75,7 @@ namespace PrinoRix
             OutLog("    seccode = " + info.seccode.ToString());
             OutLog("");
         }
-        public static void disp_DshRcpS15F18Rsp(ref DshRcpS15F18Rsp info)
+        public static void disp_DshRcpS15F18Rsp(ref RecipeSectionResponse info)
         {
             OutLog("----- Class DshRcpS15F18Rsp -----");
             // The section name is an object that may be null, and when it is missing "(none)" is

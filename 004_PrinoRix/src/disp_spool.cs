@@ -39,7 +39,7 @@ namespace PrinoRix
         /// Unlike the spool table, this list is dense, so only the first count entries are read and
         /// no null check is made.
         /// </summary>
-        public static void disp_DshSpoolSend(ref DshSpoolSend info)
+        public static void disp_DshSpoolSend(ref PrilavelSpoolSend info)
         {
             OutLog("----- DshSpoolSend Class Information -----");
             OutLog("    count   = " + info.count.ToString());
@@ -66,13 +66,13 @@ namespace PrinoRix
             {
                 // Entries are cast to DshSpoolUnit to reach the stream and function list, while
                 // strack is read without the cast.
-                int strm = ((DshSpoolUnit)info.list[i]).stream;
+                int strm = ((PrilavelSpoolUnit)info.list[i]).stream;
                 OutLog("      stream  = S" + strm.ToString());
                 OutLog("      strack  = " + info.list[i].strack.ToString());
-                OutLog("      f count = " + ((DshSpoolUnit)info.list[i]).count.ToString());
-                for (int j = 0; j < ((DshSpoolUnit)info.list[i]).count; j++)
+                OutLog("      f count = " + ((PrilavelSpoolUnit)info.list[i]).count.ToString());
+                for (int j = 0; j < ((PrilavelSpoolUnit)info.list[i]).count; j++)
                 {
-                    OutLog("      " + j.ToString() + "  S" + strm.ToString() + "F" + ((DshSpoolUnit)info.list[i]).func_list[j].ToString());
+                    OutLog("      " + j.ToString() + "  S" + strm.ToString() + "F" + ((PrilavelSpoolUnit)info.list[i]).func_list[j].ToString());
                 }
             }
             OutLog("");

@@ -11,7 +11,7 @@ namespace PrinoRix
         /// <summary>
         /// Logs a trace definition and resolves each SVID to its name for the given equipment.
         /// </summary>
-        public static void disp_DshTrace(int eqid, ref DshTrace info)
+        public static void disp_DshTrace(int eqid, ref PrilavelTrace info)
         {
             OutLog("----- DshTrace Class Information -----");
             OutLog("    traceid      = " + info.traceid);
@@ -70,7 +70,7 @@ namespace PrinoRix
         /// Logs one trace value. A format of 0 marks a list, whose members are logged recursively
         /// with two more spaces of indent per level.
         /// </summary>
-        public static void disp_a_trace_data(int eqid, ref DshTraceData info, DshV_Value vinfo, int lvl)
+        public static void disp_a_trace_data(int eqid, ref DshTraceData info, PrilavelV_Value vinfo, int lvl)
         {
             DshSV sv = new DshSV(vinfo.vid);
 

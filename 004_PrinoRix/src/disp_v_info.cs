@@ -190,7 +190,7 @@ namespace PrinoRix
         /// Logs a reply value list under the caller's title; list-format entries have their nested
         /// values dumped starting at level 1.
         /// </summary>
-        public static void disp_DshV_ValueList(int eqid, string title, ref DshV_ValueList rsp_info)
+        public static void disp_DshV_ValueList(int eqid, string title, ref PrilavelV_ValueList rsp_info)
         {
             string str;
 
@@ -220,7 +220,7 @@ namespace PrinoRix
         /// Walks the nested list held in v_L_list. Names come from a DshV lookup by vid, but the
         /// values come from the reply itself.
         /// </summary>
-        public static void disp_L_list_value(int eqid, ref DshV_Value vinfo, int lvl)
+        public static void disp_L_list_value(int eqid, ref PrilavelV_Value vinfo, int lvl)
         {
             string lstr;
             string sstr = "      ";
@@ -228,11 +228,11 @@ namespace PrinoRix
             {
                 sstr += "  ";
             }
-            DshV_ValueList lilist = vinfo.v_L_list;
+            PrilavelV_ValueList lilist = vinfo.v_L_list;
 
             for (int j = 0; j < lilist.count; j++)
             {
-                DshV_Value lval = new DshV_Value();
+                PrilavelV_Value lval = new PrilavelV_Value();
                 lval = lilist.list[j];
                 DshV lvv = new DshV(eqid, lval.vid);
                 if (lval.format == 0)
@@ -254,7 +254,7 @@ namespace PrinoRix
 
 
         }
-        public static void disp_DshV_Value(ref DshV_Value info)
+        public static void disp_DshV_Value(ref PrilavelV_Value info)
         {
             string str;
             OutLog("----- DshV_Value Class -----");

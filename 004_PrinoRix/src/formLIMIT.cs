@@ -4,7 +4,7 @@ using System.ComponentModel;
 using System.Windows.Forms;
 using System.Runtime.InteropServices;
 using ObdeLia;
-using static ObdeLia.DshCallback;
+using static ObdeLia.PrilavelCallback;
 using static ObdeLia.DshLib;
 
 namespace PrinoRix
@@ -56,7 +56,7 @@ namespace PrinoRix
 		/// Held in a static field so this delegate stays referenced for as long as the library may
 		/// call it after start_event_monitor.
 		/// </summary>
-		private static DshLimitEventHandle limit_event = new DshLimitEventHandle(limit_event_handler);
+		private static PrilavelLimitEventHandle limit_event = new PrilavelLimitEventHandle(limit_event_handler);
 
 		private GroupBox gbS2Fx;
 		internal Label label8;
@@ -81,8 +81,8 @@ namespace PrinoRix
 		/// </summary>
 		private static callback_s2f45 cback_s2f45 = new callback_s2f45(callback_S2F45);
 
-		private DshLimitRspList rsp_list;
-		private DshLimitList list;
+		private PrilavelLimitRspList rsp_list;
+		private PrilavelLimitList list;
 
 		/// <summary>
 		/// Kept static so the delegate passed to sobj.send stays referenced until the reply
@@ -300,7 +300,7 @@ namespace PrinoRix
 		private static int callback_S2F45(
 			int eqid,
 			int end_status,
-			ref DshLimitRspList rspinfo,
+			ref PrilavelLimitRspList rspinfo,
 			uint upara)
 		{
 			DshLog.log("  ! send_class send_S2F45 Callback() end_status = " + end_status + "\n");
@@ -322,12 +322,12 @@ namespace PrinoRix
 		private void btnS2F47_Click(object sender, System.EventArgs e)
 		{
 			rsp_s2f48_list = new DshS2F48LimitRspList();
-			DshS2F47Send sobj = new DshS2F47Send(eqid);
+			PrilavelS2F47Send sobj = new PrilavelS2F47Send(eqid);
 
 			int i;
 			for (i = 0; i < index; i++)
 			{
-				sobj.vid += vid_list[i];
+				sobj.add_vid(vid_list[i]);
 			}
 
 			int ei;

@@ -134,10 +134,10 @@ namespace PrinoRix
         //      コールバック ＊＊＊＊＊＊＊＊＊＊＊                                     ＊
         // ＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊＊
         // enable callback
-        private static DshCallback.callback_enable cback_enable = new DshCallback.callback_enable(callback_enable);
+        private static PrilavelCallback.callback_enable cback_enable = new PrilavelCallback.callback_enable(callback_enable);
 
         // disable callback
-        private static DshCallback.callback_disable cback_disable = new DshCallback.callback_disable(callback_disable);
+        private static PrilavelCallback.callback_disable cback_disable = new PrilavelCallback.callback_disable(callback_disable);
 
 
         private static IntPtr app_mutex = (IntPtr)0;
@@ -419,8 +419,8 @@ namespace PrinoRix
 
             gem_class.common_log_path = @"c:\dshgemlib-64\logx\";
             gem_class.common_log_file = @"common.log";
-            DshDebug.log_form_handle = formid.fLog.Handle;
-            DshDebug.WM = WM_comm_state;
+            PrilavelDebug.set_log_form_handle(formid.fLog.Handle);
+            PrilavelDebug.set_WM(WM_comm_state);
 
             // Engine-wide limits must be set before start(), which reads them.
             gem_class.max_eqid = 2;
@@ -1399,7 +1399,7 @@ namespace PrinoRix
 		{
 			OutLog( "" );
 			OutLog( "----- 製品情報 ---------------------\n" );
-			String pd = ObdeLia.DshEngine.SN;
+			String pd = ObdeLia.DshEngine.get_SN();
 			OutLog( "  " + pd + "\n" );
 			
 			OutLog( "" );

@@ -20,8 +20,8 @@ namespace PrinoRix {
         private string[] id_list = new string[MAX_ID];
         private string[] name_list = new string[MAX_ID];
         private int id_count;
-        private DshPP pp_class;
-        private DshStrList str_list = new DshStrList();
+        private ProcessProgram pp_class;
+        private PrilavelStrList str_list = new PrilavelStrList();
 
         /// <summary>
         /// The callback delegates are held in static fields, so each send passes the same instance
@@ -29,15 +29,15 @@ namespace PrinoRix {
         /// this form has closed still has a live target. The callbacks are static and touch no form
         /// state.
         /// </summary>
-        private static DshCallback.callback_s7f1 cback_s7f1 = new DshCallback.callback_s7f1(callback_S7F1);
-        private static DshCallback.callback_s7f3 cback_s7f3 = new DshCallback.callback_s7f3(callback_S7F3);
-        private static DshCallback.callback_s7f5 cback_s7f5 = new DshCallback.callback_s7f5(callback_S7F5);
-        private static DshCallback.callback_s7f17 cback_s7f17 = new DshCallback.callback_s7f17(callback_S7F17);
-        private static DshCallback.callback_s7f19 cback_s7f19 = new DshCallback.callback_s7f19(callback_S7F19);
+        private static PrilavelCallback.callback_s7f1 cback_s7f1 = new PrilavelCallback.callback_s7f1(callback_S7F1);
+        private static PrilavelCallback.callback_s7f3 cback_s7f3 = new PrilavelCallback.callback_s7f3(callback_S7F3);
+        private static PrilavelCallback.callback_s7f5 cback_s7f5 = new PrilavelCallback.callback_s7f5(callback_S7F5);
+        private static PrilavelCallback.callback_s7f17 cback_s7f17 = new PrilavelCallback.callback_s7f17(callback_S7F17);
+        private static PrilavelCallback.callback_s7f19 cback_s7f19 = new PrilavelCallback.callback_s7f19(callback_S7F19);
         private static int dummy = 0;
-        private static DshCallback.callback_s7f27 cback_s7f27 = new DshCallback.callback_s7f27(callback_S7F27);
+        private static PrilavelCallback.callback_s7f27 cback_s7f27 = new PrilavelCallback.callback_s7f27(callback_S7F27);
         private static int ppgnt = 0;
-        private static DshCallback.callback_s7f29 cback_s7f29 = new DshCallback.callback_s7f29(callback_S7F29);
+        private static PrilavelCallback.callback_s7f29 cback_s7f29 = new PrilavelCallback.callback_s7f29(callback_S7F29);
 
         internal System.Windows.Forms.TextBox txtState;
         internal System.Windows.Forms.Label label4;
@@ -100,7 +100,7 @@ namespace PrinoRix {
             }
             // Opened for the equipment given by eqid, which must be set before the form is shown.
             // The list is loaded before the S7F17 selection is cleared.
-            pp_class = new DshPP(eqid);
+            pp_class = new ProcessProgram(eqid);
             setup_list();
             lstId.Items.Clear();
             return;
@@ -161,7 +161,7 @@ namespace PrinoRix {
             PrinoRix.disp_pp_info.disp_DshPP(ref pp_class);
         }
 
-        private void disp_pp_class(DshPP info) {
+        private void disp_pp_class(ProcessProgram info) {
             PrinoRix.disp_pp_info.disp_DshPP(ref info);
         }
 
@@ -244,7 +244,7 @@ namespace PrinoRix {
             // Convert.ToUInt32 throws if the text is not a number, is negative, or exceeds uint
             // range. Nothing here catches that exception.
             uint length = Convert.ToUInt32(txtLength.Text);
-            DshS7F1Send s7f1_class = new DshS7F1Send(eqid);
+            PrilavelS7F1Send s7f1_class = new PrilavelS7F1Send(eqid);
             int ei;
             if(fm.get_send_mode() == 0) {
                 // Mode 0 sends asynchronously and the result arrives in callback_S7F1. The last
@@ -283,7 +283,7 @@ namespace PrinoRix {
                 OutLog("  ?? "+id+" not found");
                 return;
             }
-            DshS7F3Send s7f3_class = new DshS7F3Send(eqid,ref pp_class);
+            PrilavelS7F3Send s7f3_class = new PrilavelS7F3Send(eqid,ref pp_class);
             int ei;
             if(fm.get_send_mode() == 0) {
                 ei = s7f3_class.send(ref ackc7,cback_s7f3,703);
@@ -308,7 +308,7 @@ namespace PrinoRix {
         private void btnSendS7F5_Click(object sender, EventArgs e) {
             string id = get_id();
             if( id == "" ) return;
-            DshS7F5Send s7f5_class = new DshS7F5Send(eqid,id);
+            PrilavelS7F5Send s7f5_class = new PrilavelS7F5Send(eqid,id);
             int ei;
             if(fm.get_send_mode() == 0) {
                 // In wait mode the reply is written into pp_class, replacing what was loaded.
@@ -327,7 +327,7 @@ namespace PrinoRix {
         /// The received process program is displayed only on success. info is the library's object,
         /// not this form's pp_class.
         /// </summary>
-        private static int callback_S7F5(Int32 eqid,Int32 end_status,ref DshPP info,UInt32 upara) {
+        private static int callback_S7F5(Int32 eqid,Int32 end_status,ref ProcessProgram info,UInt32 upara) {
             DshLog.log("  ! s7f5_send callback() end_status = "+end_status+"\n");
             if(end_status == 0) {
                 disp_pp_info.disp_DshPP(ref info);
@@ -350,12 +350,12 @@ namespace PrinoRix {
         /// collected with ID追加.
         /// </summary>
         private void btnSendS7F17_Click(object sender, EventArgs e) {
-            DshS7F17Send s7f17_class = new DshS7F17Send(eqid);
+            PrilavelS7F17Send s7f17_class = new PrilavelS7F17Send(eqid);
             // Every listed ID is appended to ppid in order with no separator. For the IDs "A1" and
             // "B2", ppid becomes "A1B2". An empty list leaves ppid as the constructor set it.
             int count = lstId.Items.Count;
             for(int i=0;i<count;i++) {
-                s7f17_class.ppid = s7f17_class.ppid +lstId.Items[i].ToString();
+                s7f17_class.add_ppid(lstId.Items[i].ToString());
             }
             int ei;
             if(fm.get_send_mode() == 0 ) {
@@ -380,7 +380,7 @@ namespace PrinoRix {
         }
 
         private void btnSendS7F19_Click(object sender, EventArgs e) {
-            DshS7F19Send s7f19_class = new DshS7F19Send(eqid);
+            PrilavelS7F19Send s7f19_class = new PrilavelS7F19Send(eqid);
             int ei;
             if(fm.get_send_mode() == 0) {
                 // In wait mode the returned ID list is stored in the form's str_list, which is
@@ -396,7 +396,7 @@ namespace PrinoRix {
             }
         }
 
-        private static int callback_S7F19(Int32 eqid,Int32 end_status,ref DshStrList info,UInt32 upara) {
+        private static int callback_S7F19(Int32 eqid,Int32 end_status,ref PrilavelStrList info,UInt32 upara) {
             DshLog.log("  ! s7f19_send callback() end_status = "+end_status+"\n");
             if(end_status == 0) {
                 disp_pp_info.disp_DshStrList(ref info);
@@ -407,12 +407,12 @@ namespace PrinoRix {
         private void btnSendS7F27_Click(object sender, EventArgs e) {
             string id = get_id();
             if( id == "" ) return;
-            DshPVSList pvs = new DshPVSList(id);
+            PrilavelPVSList pvs = new PrilavelPVSList(id);
             // Builds three fixed test entries: (0,1,"0"), (1,2,"1") and (2,3,"2").
             for(int i=0;i<3;i++) {
                 pvs.add(i,i+1,i.ToString());
             }
-            DshS7F27Send s7f27_class = new DshS7F27Send(eqid);
+            PrilavelS7F27Send s7f27_class = new PrilavelS7F27Send(eqid);
             int ei;
             if(fm.get_send_mode() == 0) {
                 // dummy only fills the ref argument required by the asynchronous call. The S7F27
@@ -433,7 +433,7 @@ namespace PrinoRix {
         private void btnSendS7F29_Click(object sender, EventArgs e) {
             // Throws on non-numeric, negative or overflowing text, like the S7F1 handler.
             uint length = Convert.ToUInt32(txtLength.Text);
-            DshS7F29Send s7f29_class = new DshS7F29Send(eqid);
+            PrilavelS7F29Send s7f29_class = new PrilavelS7F29Send(eqid);
             int ei;
             if(fm.get_send_mode() == 0) {
                 // ppgnt is static and shared by the asynchronous and waiting paths.

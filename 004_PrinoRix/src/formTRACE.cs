@@ -18,7 +18,7 @@ namespace PrinoRix
 		string[]     id_list = new string[MAX_ID];
 		string[]     name_list = new string[MAX_ID];
 		int          id_count = 0;
-		DshTrace     trace_class;
+		PrilavelTrace     trace_class;
 		DshSV        sv_info;
 
 		private uint[]   svid_list = new uint[MAX_ID];
@@ -161,7 +161,7 @@ namespace PrinoRix
 			// sv_info is only needed while setup_list builds the SVID list, so it is disposed
 			// right after.
 			sv_info = new DshSV(eqid);
-			trace_class = new DshTrace(eqid," ");
+			trace_class = new PrilavelTrace(eqid," ");
 			setup_list(0);
 			sv_info.Dispose();
 			if( id_count > 0 ) {
@@ -255,14 +255,14 @@ namespace PrinoRix
 
 			/* 一番最近の情報を取得する */
 			setup_list(1);
-			trace_class.id = id_list[cbId.SelectedIndex];
+			trace_class.set_id(id_list[cbId.SelectedIndex]);
 			restore();
 
 			/* 作業用のトレース情報を設定する。 */
 			if( set_trinfo() != 0 ) return;
 
 			/* ﾄﾚｰｽ情報を設定する。*/
-			ei = trace_class.set();
+			ei = trace_class.SetTraceInfo();
 			OutLog("  trace_class.set()  ei=" + ei.ToString());
 			disp_trace_class();
 		}
@@ -274,7 +274,7 @@ namespace PrinoRix
 		{
 			int  ei;
 			setup_list(1);
-			ei = trace_class.get(id_list[cbId.SelectedIndex]);
+			ei = trace_class.GetTraceInfo(id_list[cbId.SelectedIndex]);
 			OutLog("  trace_class.get() ei = " + ei.ToString());
 			if( ei >= 0 ) disp_trace_class();
 		}
@@ -387,7 +387,7 @@ namespace PrinoRix
 			// keeps the index inside the list.
 			for(i = 0; i < svcount; i ++) {
 				n = Convert.ToUInt32(lstSvId.Items[(int) i]);
-				trace_class.svid += n;
+				trace_class.add_svid(n);
 			}
 
 			return(0);
@@ -410,7 +410,7 @@ namespace PrinoRix
 			// With no IDs, cbId has no valid selection to index id_list with.
 			if( id_count == 0 ) return;
 
-			i = trace_class.get(id_list[cbId.SelectedIndex]);
+			i = trace_class.GetTraceInfo(id_list[cbId.SelectedIndex]);
 			// A failed get leaves the text boxes and lists as they were.
 			if( i < 0 ) return;
 
@@ -435,7 +435,7 @@ namespace PrinoRix
 		/* -----------------------------
 		 * S2F23 send Callback
 		 * ----------------------------- */
-		private static DshCallback.callback_s2f23 cback_s2f23 = new DshCallback.callback_s2f23(callback_S2F23);
+		private static PrilavelCallback.callback_s2f23 cback_s2f23 = new PrilavelCallback.callback_s2f23(callback_S2F23);
 		private static int callback_S2F23(int eqid, int end_status, ref int tiaack, uint upara) {
 
 			DshLog.log("  ! send_class send_S2F23 Callback() end_status = " 
@@ -492,7 +492,7 @@ namespace PrinoRix
 
 			/* 作業用のトレース情報を設定する。 */
 			set_trinfo();
-			trace_class.id = id_list[cbId.SelectedIndex];
+			trace_class.set_id(id_list[cbId.SelectedIndex]);
 
 			// The trace number sent is id_no plus one. The completion result arrives through
 			// cback_s2f23, not through ei.

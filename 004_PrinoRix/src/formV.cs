@@ -8,8 +8,6 @@ using PrinoRix;
 
 namespace PrinoRix
 {
-    using DshDataLib;
-    using DshSecsItemLib;
 
     public partial class formV : Form
     {

@@ -9,7 +9,7 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void s16f15(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s16f15(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S16F15 : Multi PRJob Create");
             ObdeLia.DshMultiPrj prj = new ObdeLia.DshMultiPrj(eqid);
@@ -56,7 +56,7 @@ namespace PrinoRix
                 sdata.prjid += "    ";
                 sdata.add_error(5, "Decode Error");
             }
-            ObdeLia.DshS16F16Response response = new ObdeLia.DshS16F16Response(eqid);
+            ObdeLia.PrilavelS16F16Response response = new ObdeLia.PrilavelS16F16Response(eqid);
             response.response(trid, ref sdata);
             if ((ack == 1) && (DshWpInfo.wp_proc != null))
             {

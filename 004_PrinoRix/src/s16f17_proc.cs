@@ -7,7 +7,7 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void s16f17(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s16f17(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S16F17 : PRJob Dequeue");
             ObdeLia.DshS16MultiPrjRsp sdata;
@@ -122,7 +122,7 @@ namespace PrinoRix
                 sdata.add_error(5, "decode error");
             }
             disp_prj_info.disp_DshS16MultiPrjRsp(0x12, ref sdata);
-            ObdeLia.DshS16F18Response response = new ObdeLia.DshS16F18Response(eqid);
+            ObdeLia.PrilavelS16F18Response response = new ObdeLia.PrilavelS16F18Response(eqid);
             response.response(trid, sdata);
             prlist.Dispose();
             sdata.Dispose();

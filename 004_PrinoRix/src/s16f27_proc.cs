@@ -7,10 +7,10 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void s16f27(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s16f27(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S16F27 : Control Command Request");
-            ObdeLia.DshCjCmd data = new ObdeLia.DshCjCmd();
+            ObdeLia.PrilavelCjCmd data = new ObdeLia.PrilavelCjCmd();
             ObdeLia.DshS16F27Rsp sdata;
             int num = 0;
             int num2 = data.decode(ref smsg);
@@ -33,7 +33,7 @@ namespace PrinoRix
                 num = 0;
                 sdata = new ObdeLia.DshS16F27Rsp(num, 5, "decode error");
             }
-            ObdeLia.DshS16F28Response response = new ObdeLia.DshS16F28Response(eqid);
+            ObdeLia.PrilavelS16F28Response response = new ObdeLia.PrilavelS16F28Response(eqid);
             response.response(trid, ref sdata);
             data.Dispose();
             sdata.Dispose();

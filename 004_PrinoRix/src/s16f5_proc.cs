@@ -7,7 +7,7 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void s16f5(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s16f5(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S16F5 : PRJob Command Requeset");
             ObdeLia.DshPrjCmd cmdinfo = new ObdeLia.DshPrjCmd();
@@ -39,7 +39,7 @@ namespace PrinoRix
                 sdata = new ObdeLia.DshS16Rsp(cmdinfo.prjid, num);
                 sdata.add_error(5, "decode error");
             }
-            ObdeLia.DshS16F6Response response = new ObdeLia.DshS16F6Response(eqid);
+            ObdeLia.PrilavelS16F6Response response = new ObdeLia.PrilavelS16F6Response(eqid);
             response.response(trid, ref sdata);
             cmdinfo.Dispose();
             sdata.Dispose();

@@ -9,7 +9,7 @@ namespace PrinoRix
     /// Replies to an S2F17 date-time request with an S2F18 that holds the current local time as a
     /// 16-character ASCII string.
     /// </summary>
-    public static void s2f17(int eqid, UInt32 trid, ref DSHMSG smsg)
+    public static void s2f17(int eqid, UInt32 trid, ref DshMessage smsg)
     {
       DateTime t = DateTime.Now;
       
@@ -19,7 +19,7 @@ namespace PrinoRix
                   + t.Hour.ToString("D2") + t.Minute.ToString("D2") + t.Second.ToString("D2")
                   + (t.Millisecond/10).ToString("D2");
 
-      DSHMSG smsg2 = new DSHMSG();
+      DshMessage smsg2 = new DshMessage();
 
       smsg2.stream = 2;
       smsg2.function = 18;

@@ -2,15 +2,15 @@ namespace PrinoRix
 {
     internal class s2f23_proc
     {
-        public static void s2f23(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s2f23(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             DshLog.log(" S2F23 : Trace Condition Received***\n");
             int ack = 0;
-            ObdeLia.DshTrace traceinfo = new ObdeLia.DshTrace(eqid);
+            ObdeLia.PrilavelTrace traceinfo = new ObdeLia.PrilavelTrace(eqid);
             int num2 = traceinfo.decode(ref smsg);
             if (num2 >= 0)
             {
-                traceinfo.set();
+                traceinfo.SetTraceInfo();
                 traceinfo.enable();
                 disp_trace_info.disp_DshTrace(eqid, ref traceinfo);
                 ack = formAckSet.get_ack_data(2);
@@ -19,7 +19,7 @@ namespace PrinoRix
             {
                 ack = 1;
             }
-            ObdeLia.DshS2F24Response response = new ObdeLia.DshS2F24Response(eqid);
+            ObdeLia.PrilavelS2F24Response response = new ObdeLia.PrilavelS2F24Response(eqid);
             response.response(trid, ack);
             traceinfo.Dispose();
             response.Dispose();

@@ -7,12 +7,12 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void s2f41(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s2f41(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog(" S2F41 : Remote Host Command Received");
             int ack = 0;
             int num2 = 0;
-            ObdeLia.DshRCmd cmdinfo = new ObdeLia.DshRCmd();
+            ObdeLia.PrilavelRCmd cmdinfo = new ObdeLia.PrilavelRCmd();
             int num3 = cmdinfo.decode(ref smsg);
             if (num3 >= 0)
             {
@@ -28,7 +28,7 @@ namespace PrinoRix
                 OutLog("  !! S2F41 decode error");
                 ack = 1;
             }
-            ObdeLia.DshRCmdRsp response = new ObdeLia.DshRCmdRsp(ack);
+            ObdeLia.PrilavelRCmdRsp response = new ObdeLia.PrilavelRCmdRsp(ack);
             int index = 0;
             while (index < num2)
             {
@@ -41,7 +41,7 @@ namespace PrinoRix
                 response.add_ack(str, index + 1);
                 index++;
             }
-            ObdeLia.DshS2F42Response response2 = new ObdeLia.DshS2F42Response(eqid);
+            ObdeLia.PrilavelS2F42Response response2 = new ObdeLia.PrilavelS2F42Response(eqid);
             response2.response(trid, ref response);
             cmdinfo.Dispose();
             response.Dispose();

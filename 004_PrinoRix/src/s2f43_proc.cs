@@ -7,11 +7,11 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void s2f43(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s2f43(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S2F43 Reset Stream and Function(Spooling)");
             ObdeLia.DshSpool spool = new ObdeLia.DshSpool(eqid);
-            ObdeLia.DshSpoolList list = new ObdeLia.DshSpoolList();
+            ObdeLia.PrilavelSpoolList list = new ObdeLia.PrilavelSpoolList();
             int ack = 0;
             ObdeLia.DshSpoolRsp sdata;
             int num2 = list.decode(ref smsg);
@@ -29,7 +29,7 @@ namespace PrinoRix
                         spool.add_func(stream, list.list[index].func_list[num6]);
                         num6++;
                     }
-                    spool.set(stream);
+                    spool.SetSpoolInfo(stream);
                     index++;
                 }
                 disp_spool.disp_DshSpool(ref spool);
@@ -37,7 +37,7 @@ namespace PrinoRix
                 sdata = new ObdeLia.DshSpoolRsp(ack);
                 if (ack != 0)
                 {
-                    ObdeLia.DshSpoolRspUnit sdataPara = new ObdeLia.DshSpoolRspUnit {
+                    ObdeLia.PrilavelSpoolRspUnit sdataPara = new ObdeLia.PrilavelSpoolRspUnit {
                         strack = 1
                     };
                     int num7 = 0;
@@ -51,12 +51,12 @@ namespace PrinoRix
                         int num8 = 0;
                         while (num8 < list.list[num7].count)
                         {
-                            sdataPara.func += list.list[num7].func_list[num8];
+                            sdataPara.add_func(list.list[num7].func_list[num8]);
                             num8++;
                         }
                         num7++;
                     }
-                    sdata.add(sdataPara);
+                    sdata.Add(sdataPara);
                 }
             }
             else
@@ -64,7 +64,7 @@ namespace PrinoRix
                 ack = 1;
                 sdata = new ObdeLia.DshSpoolRsp(ack);
             }
-            ObdeLia.DshS2F44Response response = new ObdeLia.DshS2F44Response(eqid);
+            ObdeLia.PrilavelS2F44Response response = new ObdeLia.PrilavelS2F44Response(eqid);
             response.response(trid, ref sdata);
             spool.Dispose();
             list.Dispose();

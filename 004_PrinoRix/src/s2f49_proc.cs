@@ -7,11 +7,11 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void s2f49(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s2f49(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S2F49 : Enhanced Remote Command Received");
-            ObdeLia.DshERCmd data = new ObdeLia.DshERCmd();
-            ObdeLia.DshRCmdRsp sdata;
+            ObdeLia.PrilavelERCmd data = new ObdeLia.PrilavelERCmd();
+            ObdeLia.PrilavelRCmdRsp sdata;
             int num = 0;
             int num2 = 0;
             int num3 = data.decode(ref smsg);
@@ -23,7 +23,7 @@ namespace PrinoRix
                 {
                     num2 = data.count;
                 }
-                sdata = new ObdeLia.DshRCmdRsp(num);
+                sdata = new ObdeLia.PrilavelRCmdRsp(num);
                 if (num2 > 0)
                 {
                     int index = 0;
@@ -54,9 +54,9 @@ namespace PrinoRix
             {
                 OutLog("  !! S2F49 decode error");
                 num = 5;
-                sdata = new ObdeLia.DshRCmdRsp(num);
+                sdata = new ObdeLia.PrilavelRCmdRsp(num);
             }
-            ObdeLia.DshS2F50Response response = new ObdeLia.DshS2F50Response(eqid);
+            ObdeLia.PrilavelS2F50Response response = new ObdeLia.PrilavelS2F50Response(eqid);
             response.response(trid, ref sdata);
             data.Dispose();
             sdata.Dispose();

@@ -9,7 +9,7 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void s3f17(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s3f17(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             int num = ObdeLia.dsh_lib.DshGetS3F17ActionObjectIndex(ref smsg);
             OutLog(" action_obj=" + num.ToString());
@@ -23,13 +23,13 @@ namespace PrinoRix
             }
         }
 
-        public static void s3f17_CarrierAction(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s3f17_CarrierAction(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S3F17 : Carrier Action Control");
             int ack = 0;
             int num2 = 0;
             ObdeLia.DshCarActionRsp sdata = new ObdeLia.DshCarActionRsp(eqid);
-            ObdeLia.DshCarAction info = new ObdeLia.DshCarAction(eqid);
+            ObdeLia.PrilavelCarAction info = new ObdeLia.PrilavelCarAction(eqid);
             int num3 = info.decode(ref smsg);
             if (num3 == 0)
             {
@@ -78,7 +78,7 @@ namespace PrinoRix
                 sdata = new ObdeLia.DshCarActionRsp(ack);
                 sdata.add_error(0x63, "Msg Format Error");
             }
-            ObdeLia.DshS3F18Response response = new ObdeLia.DshS3F18Response(eqid);
+            ObdeLia.PrilavelS3F18Response response = new ObdeLia.PrilavelS3F18Response(eqid);
             num3 = response.response(trid, ref sdata);
             if (ack == 0)
             {
@@ -100,7 +100,7 @@ namespace PrinoRix
             response.Dispose();
         }
 
-        public static void S3F17_ProceedWithCarrier(int eqid, ref ObdeLia.DshCarAction info)
+        public static void S3F17_ProceedWithCarrier(int eqid, ref ObdeLia.PrilavelCarAction info)
         {
             int num = 0;
             int count = 0;
@@ -195,7 +195,7 @@ namespace PrinoRix
             }
         }
 
-        public static int DoS3F17Proc(int eqid, ref ObdeLia.DshCarAction info, ref ObdeLia.DshCar car_class)
+        public static int DoS3F17Proc(int eqid, ref ObdeLia.PrilavelCarAction info, ref ObdeLia.DshCar car_class)
         {
             int num = 0;
             int num2 = 0;
@@ -211,7 +211,7 @@ namespace PrinoRix
             return num;
         }
 
-        public static int DoProceedWithCarrier(int eqid, ref ObdeLia.DshCarAction info, ref ObdeLia.DshCarActionPara pinfo, ref ObdeLia.DshCar car_class)
+        public static int DoProceedWithCarrier(int eqid, ref ObdeLia.PrilavelCarAction info, ref ObdeLia.PrilavelCarActionPara pinfo, ref ObdeLia.DshCar car_class)
         {
             int num = 0;
             switch (pinfo.attr_index)
@@ -239,7 +239,7 @@ namespace PrinoRix
                     int index = 0;
                     while ((index < pinfo.capacity) && (index < slotLimit))
                     {
-                        ObdeLia.DshCarSlot slot = new ObdeLia.DshCarSlot(pinfo.slot_map.slotid_list[index], pinfo.content_map.lotid_list[index], pinfo.content_map.subst_list[index], pinfo.location) {
+                        ObdeLia.PrilavelCarSlot slot = new ObdeLia.PrilavelCarSlot(pinfo.slot_map.slotid_list[index], pinfo.content_map.lotid_list[index], pinfo.content_map.subst_list[index], pinfo.location) {
                             state = pinfo.slot_map.slotid_list[index]
                         };
                         car_class.add(slot);
@@ -268,7 +268,7 @@ namespace PrinoRix
             return num;
         }
 
-        public static void s3f17_PodAction(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s3f17_PodAction(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
         }
 

@@ -9,12 +9,12 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void s3f25(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s3f25(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S3F25 : Port  Action  Received");
             int ack = 0;
             int num2 = 0;
-            ObdeLia.DshPortActionRsp sdata;
+            ObdeLia.PrilavelPortActionRsp sdata;
             ObdeLia.DshPortAction info = new ObdeLia.DshPortAction();
             int num3 = info.decode(ref smsg);
             if (num3 == 0)
@@ -25,7 +25,7 @@ namespace PrinoRix
                 {
                     num2 = 1;
                 }
-                sdata = new ObdeLia.DshPortActionRsp(ack);
+                sdata = new ObdeLia.PrilavelPortActionRsp(ack);
                 int index = 0;
                 while (index < num2)
                 {
@@ -38,7 +38,7 @@ namespace PrinoRix
                 OutLog("  !! S3F25 decode error");
                 ack = 5;
                 num2 = 1;
-                sdata = new ObdeLia.DshPortActionRsp(ack);
+                sdata = new ObdeLia.PrilavelPortActionRsp(ack);
                 int num6 = 0;
                 while (num6 < num2)
                 {
@@ -46,7 +46,7 @@ namespace PrinoRix
                     num6++;
                 }
             }
-            ObdeLia.DshS3F26Response response = new ObdeLia.DshS3F26Response(eqid);
+            ObdeLia.PortActionResponder response = new ObdeLia.PortActionResponder(eqid);
             response.response(trid, ref sdata);
             info.Dispose();
             sdata.Dispose();

@@ -7,13 +7,13 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void s3f27(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s3f27(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog(" S3F27 : Port  Access Change  Received");
             int ack = 0;
             int num2 = 0;
             ObdeLia.DshPortAccessRsp sdata;
-            ObdeLia.DshPortAccess info = new ObdeLia.DshPortAccess();
+            ObdeLia.PrilavelPortAccess info = new ObdeLia.PrilavelPortAccess();
             int num3 = info.decode(ref smsg);
             if (num3 == 0)
             {
@@ -55,7 +55,7 @@ namespace PrinoRix
                     num7++;
                 }
             }
-            ObdeLia.DshS3F28Response response = new ObdeLia.DshS3F28Response(eqid);
+            ObdeLia.PortAccessResponder response = new ObdeLia.PortAccessResponder(eqid);
             response.response(trid, ref sdata);
             info.Dispose();
             sdata.Dispose();

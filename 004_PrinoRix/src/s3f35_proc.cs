@@ -7,7 +7,7 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void s3f35(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s3f35(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S3F35 : Reticle Transfer Job Request");
             ObdeLia.TS3F36_ERR_INFO ts3f36_err_info = new ObdeLia.TS3F36_ERR_INFO();

@@ -7,7 +7,7 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void s5f1(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s5f1(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S5F1 : Alarm Report");
             int ack = 0;
@@ -26,7 +26,7 @@ namespace PrinoRix
                 OutLog("  !! s5f1 decode error");
                 ack = 1;
             }
-            ObdeLia.DshS5F2Response response = new ObdeLia.DshS5F2Response(eqid);
+            ObdeLia.PrilavelS5F2Response response = new ObdeLia.PrilavelS5F2Response(eqid);
             response.response(trid, ack);
             info.Dispose();
             response.Dispose();

@@ -6,21 +6,21 @@ namespace PrinoRix
     {
         private static formMain fm;
         private static int tiack;
-        private static ObdeLia.DshCallback.callback_s2f31 cback_s2f31 = new ObdeLia.DshCallback.callback_s2f31(callback_s2f31);
+        private static ObdeLia.PrilavelCallback.callback_s2f31 cback_s2f31 = new ObdeLia.PrilavelCallback.callback_s2f31(callback_s2f31);
 
         private static  void OutLog(string str)
         {
             DshLog.log(str + "\n");
         }
 
-        public static void s6f11(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s6f11(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             int num = 0;
             fm = formMain.fm;
             int ceack = 0;
             int cp_ack = 0;
-            ObdeLia.DshS6F12Response response = new ObdeLia.DshS6F12Response(eqid);
-            ObdeLia.DshCeContent data = new ObdeLia.DshCeContent(eqid);
+            ObdeLia.PrilavelS6F12Response response = new ObdeLia.PrilavelS6F12Response(eqid);
+            ObdeLia.PrilavelCeContent data = new ObdeLia.PrilavelCeContent(eqid);
             num = data.decode(ref smsg);
             if (num == 0)
             {
@@ -59,7 +59,7 @@ namespace PrinoRix
             DateTime now = DateTime.Now;
             string str = (now.Millisecond / 10).ToString("d2");
             string dt = now.ToString("yyyyMMddHHmmss" + str);
-           ObdeLia.DshS2F31Send send = new ObdeLia.DshS2F31Send(eqid, dt);
+           ObdeLia.PrilavelS2F31Send send = new ObdeLia.PrilavelS2F31Send(eqid, dt);
             send.send_s2f31(ref tiack, cback_s2f31, 231);
         }
 

@@ -7,7 +7,7 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void s6f1(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s6f1(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog("  S6F1 : Trace Data");
             ObdeLia.DshTraceData data = new ObdeLia.DshTraceData(eqid);
@@ -24,7 +24,7 @@ namespace PrinoRix
                 num = 1;
             }
             OutLog("  S6F2 ackc6 = " + num.ToString());
-            ObdeLia.DshS6F2Response response = new ObdeLia.DshS6F2Response(eqid);
+            ObdeLia.PrilavelS6F2Response response = new ObdeLia.PrilavelS6F2Response(eqid);
             response.response(trid, num);
             data.Dispose();
             response = null;

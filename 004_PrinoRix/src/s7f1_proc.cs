@@ -7,7 +7,7 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void s7f1(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s7f1(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             int ack = 0;
             OutLog(" S7F1 : Process Program Inquire");
@@ -21,7 +21,7 @@ namespace PrinoRix
             {
                 ack = 1;
             }
-            ObdeLia.DshS7F2Response response = new ObdeLia.DshS7F2Response(eqid);
+            ObdeLia.PrilavelS7F2Response response = new ObdeLia.PrilavelS7F2Response(eqid);
             response.response(trid, ack);
             data.Dispose();
             response.Dispose();

@@ -10,10 +10,10 @@ namespace PrinoRix
             formMain.fm.OutLog(str + "\n");
         }
         //
-        public static void s7f23(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s7f23(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog(" S7F23 : Formatted Process Program Rcvd ");
-            ObdeLia.DshFPP fpp = new ObdeLia.DshFPP(eqid);
+            ObdeLia.PrilavelFPP fpp = new ObdeLia.PrilavelFPP(eqid);
             int ack = 0;
             int ei = fpp.decode(ref smsg);
             // A decode failure skips set() and replies with ack 1.
@@ -31,7 +31,7 @@ namespace PrinoRix
                 ack = 1;
             }
             //
-            ObdeLia.DshS7F24Response rsp = new ObdeLia.DshS7F24Response(eqid);
+            ObdeLia.FormattedProgramAckResponse rsp = new ObdeLia.FormattedProgramAckResponse(eqid);
             // The S7F24 reply is sent on both paths.
             rsp.response(trid, ack);
         }

@@ -10,10 +10,10 @@ namespace PrinoRix
             formMain.fm.OutLog(str + "\n");
         }
         //
-        public static void s7f25(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s7f25(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog(" S7F25 : Formatted Process Program Rcvd ");
-            ObdeLia.DshFPP fpp = new ObdeLia.DshFPP();
+            ObdeLia.PrilavelFPP fpp = new ObdeLia.PrilavelFPP();
             int ei = fpp.decode_S7F25(ref smsg);
             if (ei == 0)
             {
@@ -26,7 +26,7 @@ namespace PrinoRix
                 OutLog("  decode_S7F25() error");
             }
             //
-            ObdeLia.DshS7F26Response rsp = new ObdeLia.DshS7F26Response();
+            ObdeLia.FormattedProgramResponse rsp = new ObdeLia.FormattedProgramResponse();
             // The reply is sent even when decoding failed, carrying whatever fppid the object
             // holds at that point.
             rsp.response(trid, fpp.fppid);

@@ -10,10 +10,10 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
         //
-        public static void s7f27(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s7f27(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog(" S7F27 : Process Program Send ");
-            ObdeLia.DshPVSList pvs = new ObdeLia.DshPVSList();
+            ObdeLia.PrilavelPVSList pvs = new ObdeLia.PrilavelPVSList();
             int ei = pvs.decode(ref smsg);
             if (ei == 0)
             {
@@ -21,7 +21,7 @@ namespace PrinoRix
                 disp_pp_info.disp_DshPVSList(ref pvs);
             }
             //
-            ObdeLia.DshS7F28Response rsp = new ObdeLia.DshS7F28Response(eqid);
+            ObdeLia.Stream7Function28Response rsp = new ObdeLia.Stream7Function28Response(eqid);
             // S7F28 is sent whether or not decoding succeeded, and no ack value is passed here.
             rsp.response(trid);
             // Both objects are disposed only after the reply is sent.

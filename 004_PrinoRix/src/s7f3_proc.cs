@@ -10,10 +10,10 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
         //
-        public static void s7f3(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s7f3(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog(" S7F3 : Process Program Rcvd");
-            ObdeLia.DshPP pp = new ObdeLia.DshPP(eqid);
+            ObdeLia.ProcessProgram pp = new ObdeLia.ProcessProgram(eqid);
             int ack = 0;
             int ei = pp.decode(ref smsg);
             if (ei == 0)
@@ -30,7 +30,7 @@ namespace PrinoRix
                 ack = 1;
             }
             //
-            ObdeLia.DshS7F4Response rsp = new ObdeLia.DshS7F4Response(eqid);
+            ObdeLia.PrilavelS7F4Response rsp = new ObdeLia.PrilavelS7F4Response(eqid);
             // The S7F4 reply goes out on both paths, and pp and rsp are disposed only after it.
             rsp.response(trid, ack);
             pp.Dispose();

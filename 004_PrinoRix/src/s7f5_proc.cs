@@ -10,10 +10,10 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
         //
-        public static void s7f5(int eqid, uint trid, ref ObdeLia.DSHMSG smsg)
+        public static void s7f5(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
             OutLog(" S7F5 : Process Program Rcvd ");
-            ObdeLia.DshPP pp = new ObdeLia.DshPP();
+            ObdeLia.ProcessProgram pp = new ObdeLia.ProcessProgram();
             int ei = pp.decode_S7F5(ref smsg);
             if (ei == 0)
             {
@@ -27,7 +27,7 @@ namespace PrinoRix
                 OutLog("  decode_S7F5() error");
             }
             //
-            ObdeLia.DshS7F6Response rsp = new ObdeLia.DshS7F6Response(eqid);
+            ObdeLia.PrilavelS7F6Response rsp = new ObdeLia.PrilavelS7F6Response(eqid);
             // The reply carries pp's ppid and ppbody as they stand at this point, so pp is
             // disposed only afterwards.
             rsp.response(trid, pp.ppid, pp.ppbody);

@@ -13,7 +13,7 @@ namespace PrinoRix
             // as init_list(0, 0, 0) sets it, not holding an earlier build.
             id_list.init_list(0, 0, 0);
             ObdeLia.DshAlarm alarm = new ObdeLia.DshAlarm(eqid);
-            int count = alarm.id_count;
+            int count = alarm.get_id_count();
             if (count <= 0) return 0;
             //
             id_list.init_list(count, 0, count);
@@ -26,7 +26,7 @@ namespace PrinoRix
         {
             id_list.init_list(0, 0, 0);
             ObdeLia.DshCE ce = new ObdeLia.DshCE(eqid);
-            int count = ce.id_count;
+            int count = ce.get_id_count();
             if (count <= 0) return 0;
             //
             id_list.init_list(count, 0, count);

@@ -22,7 +22,7 @@ Class CE_proc
   Private Shared trig_request As Integer = 0
 
   Private Shared Sub OutLog(ByVal str As String)
-    PrilavelLog.log(str + vbLf)
+    DshLog.log(str + vbLf)
   End Sub
 
   ''' <summary>
@@ -43,7 +43,7 @@ Class CE_proc
       trig_request = 3
     End If
 
-    Dim ce As New PrilavelCE(eqid, info.ceid)
+    Dim ce As New DshCE(eqid, info.ceid)
 
     Dim vid As UInt32
     ' A CEID with no case here, or an empty case, changes nothing, but its trigger kind is still
@@ -89,22 +89,22 @@ Class CE_proc
         If trig_request <> 0 Then
           ' Read after RP_LoadPortProc, so any 8201 value carried in this report has already been
           ' passed to set_value.
-          Dim v As New PrilavelV(eqid, 8201)
+          Dim v As New DshV(eqid, 8201)
           ' PtrToStringAnsi returns Nothing when the pointer is IntPtr.Zero.
           Dim str As String = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(v.value)
-          PrilavelWpInfo.carid = str
+          DshWpInfo.carid = str
         End If
       Case 15795 ' LoadPortA.Transfer - LoadRequest
 
         Dim ret_int As Integer = RP_LoadPortProc(eqid, info)
         ' トリガー要求コマンド有りの場合
         If trig_request <> 0 Then
-          Dim v As New PrilavelV(eqid, 8201)
+          Dim v As New DshV(eqid, 8201)
           Dim str As String = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(v.value)
-          PrilavelWpInfo.carid = str
+          DshWpInfo.carid = str
 
           If trig_request <> 0 Then
-            Dim cir As New PrilavelCar(str)
+            Dim cir As New DshCar(str)
             If cir.valid = False Then
               ' Leaves the Select; the caller still gets trig_request.
               Exit Select
@@ -195,13 +195,13 @@ Class CE_proc
                                        ByRef vinfo As PrilavelV_Value, _
                                        ByVal vid As UInt32) As Integer
 
-    Dim v As PrilavelV
+    Dim v As DshV
     Dim i, j, size, ret_int As Integer
     Dim result() As System.IntPtr
     Dim sts As PrilavelV_Value
 
     If vinfo.vid = vid Then
-      v = New PrilavelV(eqid, vid)
+      v = New DshV(eqid, vid)
       ' Returns 0 whatever set_value returns.
       ret_int = v.set_value(vinfo.value)
       Return 0
@@ -236,14 +236,14 @@ Class CE_proc
     ret_int = 0
 
     ' One variable is reused: set_id switches it to each VID before format and value are read.
-    Dim v As New PrilavelV(eqid)
+    Dim v As New DshV(eqid)
     Dim vid As UInt32
 
     vid = 8199
     ret = scan_ce_link(eqid, info, vid)
     If ret = 0 Then
       v.set_id(vid)
-      PrilavelWpInfo.v_transfer_status = PrilavelLib.PrilavelPtrFmtDataInt(v.format, v.value)
+      DshWpInfo.v_transfer_status = DshLib.DshPtrFmtDataInt(v.format, v.value)
     Else
       ret_int = -1
     End If
@@ -253,8 +253,8 @@ Class CE_proc
     If ret = 0 Then
       v.set_id(vid)
       Dim int_port As Integer
-      int_port = PrilavelLib.PrilavelPtrFmtDataInt(v.format, v.value)
-      PrilavelWpInfo.port = int_port
+      int_port = DshLib.DshPtrFmtDataInt(v.format, v.value)
+      DshWpInfo.port = int_port
 
     Else
       ret_int = -1
@@ -265,7 +265,7 @@ Class CE_proc
     If ret = 0 Then
       v.set_id(vid)
       OutLog("  S6F11 SV_LoadCarId = " + System.Runtime.InteropServices.Marshal.PtrToStringAnsi(v.value))
-      PrilavelWpInfo.v_carid = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(v.value)
+      DshWpInfo.v_carid = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(v.value)
 
     Else
       ret_int = -1
@@ -275,7 +275,7 @@ Class CE_proc
     ret = scan_ce_link(eqid, info, vid)
     If ret = 0 Then
       v.set_id(vid)
-      PrilavelWpInfo.v_load_carid_status = PrilavelLib.PrilavelPtrFmtDataInt(v.format, v.value)
+      DshWpInfo.v_load_carid_status = DshLib.DshPtrFmtDataInt(v.format, v.value)
     Else
       ret_int = -1
     End If
@@ -284,7 +284,7 @@ Class CE_proc
     ret = scan_ce_link(eqid, info, vid)
     If ret = 0 Then
       v.set_id(vid)
-      PrilavelWpInfo.v_slotmap_status = PrilavelLib.PrilavelPtrFmtDataInt(v.format, v.value)
+      DshWpInfo.v_slotmap_status = DshLib.DshPtrFmtDataInt(v.format, v.value)
     Else
       ret_int = -1
     End If
@@ -293,7 +293,7 @@ Class CE_proc
     ret = scan_ce_link(eqid, info, vid)
     If ret = 0 Then
       v.set_id(vid)
-      PrilavelWpInfo.v_association_status = PrilavelLib.PrilavelPtrFmtDataInt(v.format, v.value)
+      DshWpInfo.v_association_status = DshLib.DshPtrFmtDataInt(v.format, v.value)
     Else
       ret_int = -1
     End If
@@ -302,7 +302,7 @@ Class CE_proc
     ret = scan_ce_link(eqid, info, vid)
     If ret = 0 Then
       v.set_id(vid)
-      PrilavelWpInfo.v_access_status = PrilavelLib.PrilavelPtrFmtDataInt(v.format, v.value)
+      DshWpInfo.v_access_status = DshLib.DshPtrFmtDataInt(v.format, v.value)
     Else
       ret_int = -1
     End If

@@ -18,7 +18,7 @@ Public Class formSPOOL
 
     Public s_f_list(0 To 127) As TSP_LIST
     Dim w_count As Integer = 0 'work
-    Dim send_class As New DshSpoolSend
+    Dim send_class As New PrilavelSpoolSend
 
     Private Sub formSPOOL_Load( _
            ByVal sender As System.Object, _
@@ -49,7 +49,7 @@ Public Class formSPOOL
             Me.s_f_list(s).f_list = New Integer(0 To 15) {}
             ' get fills the list and returns its count. A negative count means the stream has
             ' none, so only a positive count is stored and f_count otherwise stays 0.
-            n = req_class.get(s, Me.s_f_list(s).f_list)
+            n = req_class.GetSpoolInfo(s, Me.s_f_list(s).f_list)
             If n > 0 Then
                 Me.s_f_list(s).f_count = n
             End If
@@ -131,7 +131,7 @@ Public Class formSPOOL
             GoTo _RET
         End If
         ' set is called only after set_a_stream has rebuilt the stream in req_class.
-        req_class.set(c)
+        req_class.SetSpoolInfo(c)
         OutLog(" req_class.set() OK")
 _RET:
         disp_spool_info(c)
@@ -179,7 +179,7 @@ _RET:
 
         ' A negative count returns -1 and leaves s_f_list untouched. Otherwise the count and the
         ' values are copied into the local list.
-        n = req_class.get(s, f_list)
+        n = req_class.GetSpoolInfo(s, f_list)
         If n < 0 Then
             Return (-1)
         End If
@@ -196,7 +196,7 @@ _RET:
         Dim f_list(0 To 127) As Integer
         Dim n As Integer
 
-        n = req_class.get(s, f_list)
+        n = req_class.GetSpoolInfo(s, f_list)
         If n < 0 Then
             OutLog("----- S" + s.ToString() + " - none")
             GoTo _RET
@@ -282,7 +282,7 @@ _RET:
         w_count = Convert.ToInt32(txtScount.Text)
         ' Replacing send_class with an empty one means the following "add" clicks build a new
         ' S2F43 list from scratch.
-        send_class = New DshSpoolSend
+        send_class = New PrilavelSpoolSend
     End Sub
 
     Private Sub btnAddInfo_Click( _
@@ -306,7 +306,7 @@ _RET:
         '<add_send display>
         disp_spool.disp_DshSpoolSend(send_class)
 
-        Dim s2f43_class As New DshS2F43Send(eqid, send_class)
+        Dim s2f43_class As New PrilavelS2F43Send(eqid, send_class)
         ' A new response object is created for each send.
         rsp_class = New DshSpoolRsp
         ' 243 here and 623 for S6F23 are tag values. The callbacks only log their upara argument.
@@ -318,7 +318,7 @@ _RET:
     '***********************************************************
     '   callback_S2F43
     '***********************************************************
-    Private Shared cback_s2f43 As New DshCallback.callback_s2f43(AddressOf callback_S2F43)
+    Private Shared cback_s2f43 As New PrilavelCallback.callback_s2f43(AddressOf callback_S2F43)
     ''' <summary>
     ''' The callback is Shared, so it cannot reach form controls and only logs. The response is
     ''' shown only on end_status 0, but it is disposed in every case.
@@ -344,14 +344,14 @@ _RET:
         ' Load sets no selection on cbRsdc, so this is -1 until the user picks an item. Index 0 is
         ' the transfer request and index 1 the delete request.
         Dim rdc As Integer = cbRsdc.SelectedIndex
-        Dim s6f23_class As New DshS6F23Send(eqid, rdc)
+        Dim s6f23_class As New PrilavelS6F23Send(eqid, rdc)
         ir = s6f23_class.send_s6f23(rsda, cback_s6f23, 623)
     End Sub
 
     '***********************************************************
     '   callback_S6F23
     '***********************************************************
-    Private Shared cback_s6f23 As New DshCallback.callback_s6f23(AddressOf callback_S6F23)
+    Private Shared cback_s6f23 As New PrilavelCallback.callback_s6f23(AddressOf callback_S6F23)
     ''' <summary>
     ''' This rsda is the callback's own ByRef argument, not the Shared field of the same name.
     ''' </summary>

@@ -350,7 +350,7 @@ Class disp_v_info
 
 	'' ------------ Display DshV_ValueList --------------
 
-	Public Shared Sub disp_DshV_ValueList(ByVal title As String, ByRef rsp_info As DshV_ValueList)
+	Public Shared Sub disp_DshV_ValueList(ByVal title As String, ByRef rsp_info As PrilavelV_ValueList)
 		Dim i As Integer
 		Dim str As String
 
@@ -371,7 +371,7 @@ Class disp_v_info
 	End Sub
 
 
-	Public Shared Sub disp_DshV_Value(ByRef info As DshV_Value)
+	Public Shared Sub disp_DshV_Value(ByRef info As PrilavelV_Value)
 		Dim str As String
 
 		OutLog("----- DshV_Value Class -----")
@@ -496,7 +496,7 @@ Class disp_trace_info
 	''' <summary>
 	''' Each svid is resolved through a new DshSV on eqid only to print its name.
 	''' </summary>
-	Public Shared Sub disp_DshTrace(ByVal eqid As Integer, ByRef info As DshTrace)
+	Public Shared Sub disp_DshTrace(ByVal eqid As Integer, ByRef info As PrilavelTrace)
 		Dim i As Integer
 		Dim v As DshSV
 
@@ -686,7 +686,7 @@ Class disp_spool
 	''' Unlike disp_DshSpool, this list is compact: only the first count entries are read, and none
 	''' is tested for Nothing.
 	''' </summary>
-	Public Shared Sub disp_DshSpoolSend(ByRef info As DshSpoolSend)
+	Public Shared Sub disp_DshSpoolSend(ByRef info As PrilavelSpoolSend)
 		OutLog("----- DshSpoolSend Class Information -----")
 		Dim i, j, n As Integer
 

@@ -334,7 +334,7 @@ Public Class WpLoad
 
 
     Private Sub HOST_load_thread()
-        setup_load_ce_wp_tab()
+        WP_MSG.setup_load_ce_wp_tab()
 
         active_flag = 1
         Dim ret As Integer = 0
@@ -566,9 +566,9 @@ Public Class WpLoad
         ' Carrier ID, slot map and access statuses are written only while the state is between 3
         ' and 18. The SVs below are written in every state.
         If state >= 3 AndAlso state <= 18 Then
-            car.id = carid
+            car.set_id(carid)
 
-            car.id = carid
+            car.set_id(carid)
             ret = car.set_id_status(load_carid_status)
             OutLog("      SetCarIdStatus ei=" + ret.ToString())
             ret = car.set_map_status(load_slotmap_status)
@@ -718,7 +718,7 @@ Public Class WpLoad
             Dim substid As String = Marshal.PtrToStringAnsi(ptr_name)
             Dim id As String = Marshal.PtrToStringAnsi(ptr_value)
             Dim subst_status As String = Marshal.PtrToStringAnsi(ptr_sub)
-            Dim data As New ObdeLia.DshCarSlot(mid, id, substid, subst_status)
+            Dim data As New ObdeLia.PrilavelCarSlot(mid, id, substid, subst_status)
             car.add(data)
 
         Next
@@ -776,7 +776,7 @@ Public Class WpLoad
         Dim i As Integer = 0
         ' i indexes act.list in step with add_para, so it must advance after every add_para for
         ' act.list(i) to address the parameter just added.
-        Dim act As New ObdeLia.DshCarAction(eqid, 11, carid, DshWpInfo.v_portid)
+        Dim act As New ObdeLia.PrilavelCarAction(eqid, 11, carid, DshWpInfo.v_portid)
 
         act.add_para(5, car.slot_count)
         For j As Integer = 0 To car.slot_count - 1
@@ -793,7 +793,7 @@ Public Class WpLoad
         act.add_para(7, car.slot_count)
         For j As Integer = 0 To car.slot_count - 1
             ' The slot map is all slot ids joined in slot order: ids "3", "3" and "1" give "331".
-            act.list(i).slot_map.info = act.list(i).slot_map.info + car.slot_list(j).id
+            act.list(i).slot_map.add_info(car.slot_list(j).id)
         Next
         i += 1
 
@@ -834,7 +834,7 @@ Public Class WpLoad
 
         '------------------------------------------
         'S3F17 
-        Dim act As New ObdeLia.DshCarAction(eqid, 11, carid, port)
+        Dim act As New ObdeLia.PrilavelCarAction(eqid, 11, carid, port)
         Dim send As New ObdeLia.DshS3F17Send(eqid, act)
 
         Dim rsp As New ObdeLia.DshCarActionRsp

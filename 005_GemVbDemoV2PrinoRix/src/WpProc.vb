@@ -26,9 +26,9 @@ Public Class WpProc
     Public msg_queue As DshList
     Public qmsg As DshWpInfo.DSH_WP_MSG
     Public Shared active_flag As Integer
-    Dim rsp_s15f13 As New ObdeLia.DshS15Rsp
-    Private Shared s14f9_rsp As ObdeLia.DshS14Rsp
-    Private Shared s14f11_rsp As ObdeLia.DshS14Rsp
+    Dim rsp_s15f13 As New ObdeLia.RecipeResponse
+    Private Shared s14f9_rsp As ObdeLia.ControlJobResponse
+    Private Shared s14f11_rsp As ObdeLia.ControlJobResponse
 
     Public Sub New()
         set_state(0)
@@ -177,7 +177,7 @@ Public Class WpProc
                     cjid = DshWpInfo.get_cjid()
                     ' The control job state is stored as 0 and reported through SV 8230 before
                     ' CE_CJobSelected.
-                    Dim cj As New DshCj(cjid)
+                    Dim cj As New ControlJob(cjid)
                     cj_state = 0
                     cj.state = cj_state
                     cj.set()
@@ -298,7 +298,7 @@ Public Class WpProc
                     cj_state = 5
                     sv_class.set_id(8230)
                     sv_class.set_value(cj_state)
-                    Dim cj As New DshCj
+                    Dim cj As New ControlJob
                     cj.id = cjid
                     cj.state = cj_state
                     cj.set()
@@ -314,7 +314,7 @@ Public Class WpProc
                     If qmsg.code <> 3595 Then
                         Continue While
                     End If
-                    Dim cj As New DshCj
+                    Dim cj As New ControlJob
                     cj.delete(cjid)
                     cj_state = 0
                     sv_class.set_id(8230)
@@ -427,7 +427,7 @@ Public Class WpProc
                         Continue While
                     End If
                     cjid = DshWpInfo.get_cjid()
-                    Dim cj As New DshCj(cjid)
+                    Dim cj As New ControlJob(cjid)
                     ' Existing attributes are read first, so set() writes them back with only
                     ' the state changed to 0.
                     cj.get()                            ' 状態取得
@@ -513,7 +513,7 @@ Public Class WpProc
                     sv_class.set_id(8230)
                     sv_class.set_value(cj_state)
 
-                    Dim cj As New DshCj
+                    Dim cj As New ControlJob
                     cj.get(cjid)
                     cj.state = cj_state
                     cj.set()
@@ -531,7 +531,7 @@ Public Class WpProc
                     If qmsg.code <> 1547 Then
                         Continue While
                     End If
-                    Dim cj As New DshCj
+                    Dim cj As New ControlJob
                     cj_state = 0
                     sv_class.set_id(8230)
                     sv_class.set_value(cj_state)
@@ -652,7 +652,7 @@ Public Class WpProc
             Return -1
         End If
 
-        Dim s15f13 As New ObdeLia.DshS15F13Send(eqid, 0, rc)
+        Dim s15f13 As New ObdeLia.PrilavelS15F13Send(eqid, 0, rc)
         ret = s15f13.send_wait(rsp_s15f13)
         If ret = 0 Then
             If rsp_s15f13.rmack <> 0 Then
@@ -694,7 +694,7 @@ Public Class WpProc
             MessageBox.Show("  !! prjid not found-2")
             Return -1
         End If
-        Dim s16f11 As New ObdeLia.DshS16F11Send(eqid, prj)
+        Dim s16f11 As New ObdeLia.PrilavelS16F11Send(eqid, prj)
         ret = s16f11.send_wait(s16f11_rsp)
         s16f11.Dispose()
         If ret = 0 Then
@@ -731,7 +731,7 @@ Public Class WpProc
         cjid = Marshal.PtrToStringAnsi(ptr)
         Marshal.FreeCoTaskMem(ptr)
 
-        Dim cj As New ObdeLia.DshCj(eqid)
+        Dim cj As New ObdeLia.ControlJob(eqid)
         ret = cj.get(cjid)
         If ret < 0 Then
             OutLog("!! objid  not found")
@@ -739,10 +739,10 @@ Public Class WpProc
             Return -1
         End If
 
-        s14f9_rsp = New ObdeLia.DshS14Rsp()
+        s14f9_rsp = New ObdeLia.ControlJobResponse()
 
         Dim cnt As Integer = cj.attr_count
-        Dim s14f9 As New ObdeLia.DshS14F9Send(eqid, cj)
+        Dim s14f9 As New ObdeLia.PrilavelS14F9Send(eqid, cj)
         ret = s14f9.send_wait(s14f9_rsp)
 
         cj.Dispose()
@@ -778,7 +778,7 @@ Public Class WpProc
         cjid = Marshal.PtrToStringAnsi(ptr)
         Marshal.FreeCoTaskMem(ptr)
 
-        Dim cj As New ObdeLia.DshCj(eqid)
+        Dim cj As New ObdeLia.ControlJob(eqid)
         ret = cj.get(cjid)
         If ret < 0 Then
             OutLog("!! objid  not found")
@@ -788,10 +788,10 @@ Public Class WpProc
 
         ' The shared response object is created again on every call, so no values carry over
         ' from an earlier reply.
-        s14f11_rsp = New ObdeLia.DshS14Rsp()
+        s14f11_rsp = New ObdeLia.ControlJobResponse()
 
         Dim cnt As Integer = cj.attr_count
-        Dim s14f11 As New ObdeLia.DshS14F11Send(eqid, cj)
+        Dim s14f11 As New ObdeLia.PrilavelS14F11Send(eqid, cj)
         ret = s14f11.send_wait(s14f11_rsp)
 
         cj.Dispose()

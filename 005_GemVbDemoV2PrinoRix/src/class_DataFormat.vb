@@ -10,7 +10,7 @@ Class class_DataFormat
   ''' before and after the change.
   ''' </summary>
   Public Shared Sub setup_data_format(ByVal fm As formMain, _
-                                      ByVal gem_class As PrilavelEngine, _
+                                      ByVal gem_class As DshEngine, _
                                       ByVal fmt_index As Integer)
 
     show_data_format(fm, gem_class)
@@ -48,7 +48,7 @@ Class class_DataFormat
   ''' setting 42 the line reads " VID format    = U2 42".
   ''' </summary>
   Private Shared Sub show_data_format(ByVal fm As formMain, _
-                                      ByVal gem_class As PrilavelEngine)
+                                      ByVal gem_class As DshEngine)
 
     Dim int_format As Integer
     Dim str_size As String

@@ -397,7 +397,7 @@ Class disp_alarm
         OutLog(" altx = " + info.altx)
         OutLog("")
     End Sub
-    Public Shared Sub disp_DshAlarmList(ByRef info As ObdeLia.DshAlarmList)
+    Public Shared Sub disp_DshAlarmList(ByRef info As ObdeLia.PrilavelAlarmList)
         OutLog("----- DshAlarmList Class Information -----")
         OutLog(" count = " + info.count.ToString)
         Dim count As Integer = info.count - 1, i As Integer = 0
@@ -414,7 +414,7 @@ Class disp_car_act_info
     Private Shared Sub OutLog(ByVal str As String)
         DshLog.log(str + vbLf)
     End Sub
-    Public Shared Sub disp_DshCardAction(ByRef info As ObdeLia.DshCarAction)
+    Public Shared Sub disp_DshCardAction(ByRef info As ObdeLia.PrilavelCarAction)
         OutLog("----- DshCarAction Class Information -----")
         OutLog(" action = " + info.caction)
         OutLog(" carid = " + info.carid)
@@ -497,7 +497,7 @@ Class disp_car_info
         End If
         OutLog("")
     End Sub
-    Public Shared Sub disp_slot_info(ByVal i As Integer, ByRef info As ObdeLia.DshCarSlot)
+    Public Shared Sub disp_slot_info(ByVal i As Integer, ByRef info As ObdeLia.PrilavelCarSlot)
         OutLog(" " + ObdeLia.DshLib.LeftPad(i.ToString, 2) + ". slotid = " + info.id.ToString)
         OutLog(" mid = " + info.mid)
         OutLog(" substid = " + info.substid)
@@ -508,7 +508,7 @@ Class disp_ce_info
     Private Shared Sub OutLog(ByVal str As String)
         DshLog.log(str + vbLf)
     End Sub
-    Public Shared Sub disp_DshCeContent(ByVal eqid As Integer, ByRef info As ObdeLia.DshCeContent)
+    Public Shared Sub disp_DshCeContent(ByVal eqid As Integer, ByRef info As ObdeLia.PrilavelCeContent)
         OutLog("----- DshCeContent Class Information-----")
         ' The DshCE object is built only to look up the event name for the log line.
         Dim e As New ObdeLia.DshCE(eqid, info.ceid)
@@ -528,14 +528,14 @@ Class disp_ce_info
                 OutLog(" v_count = " + count3.ToString)
                 If count3 > 0 Then
                     For i = 0 To count3 - 1
-                        Dim v_list As ObdeLia.DshV_Value = info.rp_list(j).v_list(i)
+                        Dim v_list As ObdeLia.PrilavelV_Value = info.rp_list(j).v_list(i)
                         disp_DshV_Value(eqid, v_list, i, 0)
                     Next
                 End If
             Next
         End If
     End Sub
-    Public Shared Sub disp_DshRpContent(ByVal eqid As Integer, ByRef info As ObdeLia.DshRpContent)
+    Public Shared Sub disp_DshRpContent(ByVal eqid As Integer, ByRef info As ObdeLia.PrilavelRpContent)
         OutLog("----- DshRpContent Class Information-----")
         Dim count As Integer = 0, i As Integer = 0
         Dim r As New ObdeLia.DshReport(eqid, info.rpid)
@@ -544,7 +544,7 @@ Class disp_ce_info
         OutLog(" v count = " + count.ToString)
         If count > 0 Then
             For i = 0 To count - 1
-                Dim v_list As ObdeLia.DshV_Value = info.v_list(i)
+                Dim v_list As ObdeLia.PrilavelV_Value = info.v_list(i)
                 disp_DshV_Value(eqid, v_list, i, 0)
             Next
         End If
@@ -553,7 +553,7 @@ Class disp_ce_info
     ''' i is the position printed for this value, and lvl controls indentation; top-level callers
     ''' pass 0.
     ''' </summary>
-    Public Shared Sub disp_DshV_Value(ByVal eqid As Integer, ByRef info As ObdeLia.DshV_Value, ByVal i As Integer, ByVal lvl As Integer)
+    Public Shared Sub disp_DshV_Value(ByVal eqid As Integer, ByRef info As ObdeLia.PrilavelV_Value, ByVal i As Integer, ByVal lvl As Integer)
         Dim v As New ObdeLia.DshV(eqid, info.vid), j As Integer = 0, value As String = ""
         ' Every level adds three spaces of indent; for example, lvl 2 gives a six-space prefix
         ' before the line's own spacing.

@@ -47,8 +47,8 @@ Class class_dgv_Alarm
   Private name_list() As String
   Private id_count As Integer = 0
 
-  Private al_class As New PrilavelAlarm
-  Private class_dgv As New PrilavelDgvLib.PrilavelDgv
+  Private al_class As New DshAlarm
+  Private class_dgv As New DshDgvLib.DshDgv
 
   Private title As String = "Alarm - アラーム情報一覧表"
 
@@ -105,7 +105,7 @@ Class class_dgv_Alarm
     For i = 0 To id_count - 1
 
       ' Each row uses its own PrilavelAlarm, disposed once its fields are copied.
-      al_class = New PrilavelAlarm(id_list(i))
+      al_class = New DshAlarm(id_list(i))
 
       str(0) = (i + 1).ToString
       str(1) = al_class.name
@@ -137,7 +137,7 @@ Class class_dgv_Alarm
   '   <- アラーム数（ -1=エラー）
   Private Function get_id_list() As Integer
 
-    id_count = al_class.id_count
+    id_count = al_class.get_id_count()
     If id_count <= 0 Then Return id_count
 
     ' The arrays are sized to the exact count before the library fills them.

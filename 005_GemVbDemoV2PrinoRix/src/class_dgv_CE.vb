@@ -203,7 +203,7 @@ Friend Class class_dgv_CE
     Private Function get_id_list() As Integer
         ' The arrays are only reallocated when the count is positive. When the count is 0 they
         ' keep old contents, but disp_data never reads them then.
-        id_count = ce_class.id_count
+        id_count = ce_class.get_id_count()
 
         If id_count > 0 Then
             ReDim id_list(id_count - 1)

@@ -199,7 +199,7 @@ Friend Class class_dgv_Report
     Private Function get_id_list() As Integer
         ' The arrays are only reallocated when the count is positive. A zero count leaves them as
         ' they were, and disp_data then skips them.
-        id_count = rp_class.id_count
+        id_count = rp_class.get_id_count()
 
         If id_count > 0 Then
             ReDim id_list(id_count - 1)

@@ -160,7 +160,7 @@ Friend Class class_dgv_v
         Select Case v_index
             Case 0      ' "EC - 装置定数一覧表"
                 Dim ec_class As New ObdeLia.DshEC
-                v_count = ec_class.id_count
+                v_count = ec_class.get_id_count()
                 If v_count > 0 Then
                     ReDim id_list(v_count - 1)
                     ReDim name_list(v_count - 1)
@@ -168,7 +168,7 @@ Friend Class class_dgv_v
                 End If
             Case 1      ' "SV - 装置状態変数一覧表"
                 Dim sv_class As New ObdeLia.DshSV
-                v_count = sv_class.id_count
+                v_count = sv_class.get_id_count()
                 If v_count > 0 Then
                     ReDim id_list(v_count - 1)
                     ReDim name_list(v_count - 1)
@@ -176,7 +176,7 @@ Friend Class class_dgv_v
                 End If
             Case 2      ' "DVVAL - 装置データ変数一覧表"
                 Dim dv_class As New ObdeLia.DshDV
-                v_count = dv_class.id_count
+                v_count = dv_class.get_id_count()
                 If v_count > 0 Then
                     ReDim id_list(v_count - 1)
                     ReDim name_list(v_count - 1)
@@ -184,7 +184,7 @@ Friend Class class_dgv_v
                 End If
             Case 3
                 Dim v_class As New ObdeLia.DshV
-                v_count = v_class.id_count
+                v_count = v_class.get_id_count()
                 If v_count > 0 Then
                     ReDim id_list(v_count - 1)
                     ReDim name_list(v_count - 1)

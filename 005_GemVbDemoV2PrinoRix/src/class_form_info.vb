@@ -53,6 +53,33 @@ Friend Class class_form_info
     ''' </summary>
     Public Const FX_MAX_EQ As Integer = 8           ' 装置数
 
+    '' set_form_info に渡す form の種類
+    Public Enum FORMCLASS_TYPE
+        CLASS_EC = FX_EC
+        CLASS_SV = FX_SV
+        CLASS_DV = FX_DV
+        CLASS_V = FX_V
+        CLASS_TRACE = FX_TRACE
+        CLASS_LIMIT = FX_LIMIT
+        CLASS_CE = FX_CE
+        CLASS_RP = FX_RP
+        CLASS_AL = FX_AL
+        CLASS_PP = FX_PP
+        CLASS_FPP = FX_FPP
+        CLASS_RCP = FX_RCP
+        CLASS_CAR = FX_CAR
+        CLASS_SUBST = FX_SUBST
+        CLASS_S10F1 = FX_TERM_MSG
+        CLASS_CJ = FX_CJ
+        CLASS_PRJ = FX_PRJ
+        CLASS_SPOOL = FX_SPOOL
+        CLASS_SendReq = FX_SEND_REQ
+        CLASS_PORT = FX_PORT
+        CLASS_S2F41 = FX_S2F41
+        CLASS_S2F49 = FX_S2F49
+        CLASS_S3F17 = FX_S3F17
+    End Enum
+
     '' Form情報テーブル
     Private Shared form_tab(FX_MAX_EQ - 1, FX_MAX - 1) As Form
     '

@@ -11,7 +11,7 @@ Class disp_cj_info
     End Sub
 
     '=======================================================
-    Public Shared Sub disp_DshCj(ByVal eqid As Integer, ByRef info As ObdeLia.DshCj)
+    Public Shared Sub disp_DshCj(ByVal eqid As Integer, ByRef info As ObdeLia.ControlJob)
 
         ' Prints the header fields, then walks attr_list and prints each attribute by its
         ' attr_index. An index that matches no case still gets its attrid line, but no value.
@@ -201,7 +201,7 @@ Class disp_cj_info
     ''' Logs an S14 reply, with func giving the function number in the header. For example, func 10
     ''' prints "S14F10". Each error entry prints one errcode/errtext pair.
     ''' </summary>
-    Public Shared Sub disp_DshS14Rsp(ByVal func As Integer, ByRef info As ObdeLia.DshS14Rsp)
+    Public Shared Sub disp_DshS14Rsp(ByVal func As Integer, ByRef info As ObdeLia.ControlJobResponse)
         Dim x As Integer
         Dim count As Integer
 
@@ -222,7 +222,7 @@ Class disp_cj_info
     ''' <summary>
     ''' The command parameter is read and printed only when para_flag is set.
     ''' </summary>
-    Public Shared Sub disp_DshCjCmd(ByRef info As ObdeLia.DshCjCmd)
+    Public Shared Sub disp_DshCjCmd(ByRef info As ObdeLia.PrilavelCjCmd)
         OutLog("----- Class DshCjCmd - S16F27 Information")
         OutLog(" cjid = " & info.cjid)
         OutLog(" cmd = " & info.cmd.ToString())

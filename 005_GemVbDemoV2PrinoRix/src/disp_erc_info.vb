@@ -6,7 +6,7 @@ Class disp_erc_info
     End Sub
 
     '=======================================================
-    Public Shared Sub disp_DshERCmd(ByRef info As ObdeLia.DshERCmd)
+    Public Shared Sub disp_DshERCmd(ByRef info As ObdeLia.PrilavelERCmd)
         ' Logs a remote command and its parameters. Each parameter takes one of three shapes: a
         ' single value, a value list in sub_list, or, when multi_flag is 1, several named values
         ' in para_list.

@@ -9,7 +9,7 @@ Class disp_fpp_info
     ''' Logs a formatted process program: the header fields, then each ccode with its parameters.
     ''' Both loops are bounded by the stored counts rather than by array lengths.
     ''' </summary>
-    Public Shared Sub disp_DshFPP(ByRef info As ObdeLia.DshFPP)
+    Public Shared Sub disp_DshFPP(ByRef info As ObdeLia.PrilavelFPP)
         Dim x As Integer
         Dim y As Integer
 

@@ -8,7 +8,7 @@ Class disp_limit_info
     ''' <summary>
     ''' Logs each entry of list through disp_DshLimit, bounded by count.
     ''' </summary>
-    Public Shared Sub disp_DshLimitList(ByRef info As ObdeLia.DshLimitList)
+    Public Shared Sub disp_DshLimitList(ByRef info As ObdeLia.PrilavelLimitList)
         Dim x As Integer
 
         OutLog("===== DshLimitList Information =====")
@@ -47,7 +47,7 @@ Class disp_limit_info
     ''' Variable names come from a DshV built for eqid and each vid. lvack applies to each variable,
     ''' and limitack to each limit id.
     ''' </summary>
-    Public Shared Sub disp_DshLimitRspList(ByVal eqid As Integer, ByRef info As ObdeLia.DshLimitRspList)
+    Public Shared Sub disp_DshLimitRspList(ByVal eqid As Integer, ByRef info As ObdeLia.PrilavelLimitRspList)
         Dim x As Integer
         Dim y As Integer
 

@@ -54,7 +54,7 @@ Class disp_port
     End Sub
 
     '=======================================================
-    Public Shared Sub disp_DshPortAccess(ByRef info As ObdeLia.DshPortAccess)
+    Public Shared Sub disp_DshPortAccess(ByRef info As ObdeLia.PrilavelPortAccess)
         ' Prints the access mode and each port it applies to.
         Dim x As Integer
         Dim count As Integer
@@ -91,7 +91,7 @@ Class disp_port
         OutLog("")
     End Sub
 
-    Public Shared Sub disp_DshPortActionRsp(ByRef info As ObdeLia.DshPortActionRsp)
+    Public Shared Sub disp_DshPortActionRsp(ByRef info As ObdeLia.PrilavelPortActionRsp)
         Dim x As Integer
         Dim count As Integer
 

@@ -10,7 +10,7 @@ Class disp_pp_info
     ''' <summary>
     ''' ppbody is logged in full within a single OutLog call.
     ''' </summary>
-    Public Shared Sub disp_DshPP(ByRef info As ObdeLia.DshPP)
+    Public Shared Sub disp_DshPP(ByRef info As ObdeLia.ProcessProgram)
         OutLog("----- DshPP Class Infromation -----")
         OutLog(" ppid = " & info.ppid)
         OutLog(" ppbody = " & info.ppbody)
@@ -27,7 +27,7 @@ Class disp_pp_info
         OutLog("")
     End Sub
 
-    Public Shared Sub disp_DshStrList(ByRef info As ObdeLia.DshStrList)
+    Public Shared Sub disp_DshStrList(ByRef info As ObdeLia.PrilavelStrList)
         Dim x As Integer
 
         OutLog("----- DshStrList Class Infromation -----")

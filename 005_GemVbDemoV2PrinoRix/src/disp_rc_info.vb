@@ -10,7 +10,7 @@ Private Shared Sub OutLog(ByVal str As String)
 
 End Sub
 
-Public Shared Sub disp_DshRCmd(ByRef info As ObdeLia.DshRCmd)
+Public Shared Sub disp_DshRCmd(ByRef info As ObdeLia.PrilavelRCmd)
   OutLog("----- DshRCmd Class Information -----")
   OutLog(" rcmd = " & info.cmd)
   OutLog(" para count = " & info.count.ToString())
@@ -35,7 +35,7 @@ Public Shared Sub disp_DshRCmd(ByRef info As ObdeLia.DshRCmd)
 
 End Sub
 
-Public Shared Sub disp_DshRCmdRsp(ByRef info As ObdeLia.DshRCmdRsp)
+Public Shared Sub disp_DshRCmdRsp(ByRef info As ObdeLia.PrilavelRCmdRsp)
   OutLog("----- DshRCmdRsp Class Information -----")
   OutLog(" hcack = " & info.hcack.ToString())
   OutLog(" count = " & info.count.ToString())

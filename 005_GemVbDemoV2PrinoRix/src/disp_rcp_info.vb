@@ -36,7 +36,7 @@ Public Shared Sub disp_DshRecipeNameAction(ByRef info As ObdeLia.DshRecipeNameAc
   OutLog("")
 End Sub
 
-Public Shared Sub disp_DshRecipeRename(ByRef info As ObdeLia.DshRecipeRename)
+Public Shared Sub disp_DshRecipeRename(ByRef info As ObdeLia.PrilavelRecipeRename)
   OutLog("----- Class DshRecipenameAction -----")
   OutLog(" id = " & info.rcpid)
   OutLog(" new id = " & info.new_rcpid)
@@ -48,7 +48,7 @@ End Sub
 ''' func picks the extra fields: 8 adds rmspace, and 10 adds rcpstate and rcpver. Other function
 ''' numbers print only rmack and the error list.
 ''' </summary>
-Public Shared Sub disp_DshS15Rsp(ByVal func As Integer, ByRef info As ObdeLia.DshS15Rsp)
+Public Shared Sub disp_DshS15Rsp(ByVal func As Integer, ByRef info As ObdeLia.RecipeResponse)
   OutLog("----- Class DshS15Rsp - S15F" & func.ToString() & " -----")
   Dim count As Integer
   If func = 8 Then
@@ -81,7 +81,7 @@ Public Shared Sub disp_DshRecipeRetrieve(ByRef info As ObdeLia.DshRecipeRetrieve
 
 End Sub
 
-Public Shared Sub disp_DshRcpS15F18Rsp(ByRef info As ObdeLia.DshRcpS15F18Rsp)
+Public Shared Sub disp_DshRcpS15F18Rsp(ByRef info As ObdeLia.RecipeSectionResponse)
   OutLog("----- Class DshRcpS15F18Rsp -----")
 
   ' m_secnm can be Nothing. In that case "(none)" is printed and its attributes are skipped.

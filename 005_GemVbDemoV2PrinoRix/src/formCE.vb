@@ -26,7 +26,7 @@ Partial Public Class formCE
     Public next_ce_name As String                   ' RCMDで参照される名前
     Dim erack As Int32 = 0                          ' s2f37用受信データ
     Dim s2f37_info As ObdeLia.DshS2F37Send      ' s2f37 送信クラス
-    Dim rspinfo As ObdeLia.DshCeContent         ' S6F15の応答 DshCeContent 
+    Dim rspinfo As ObdeLia.PrilavelCeContent         ' S6F15の応答 DshCeContent 
     Dim set_flag As Int32 = 0                       ' s2f35 ThreadCheck
     Dim ce_count As Int32 = 0                       ' s2f35 設定するCEID数
     Dim c_count As Int32 = 0                        ' s2f35 設定済みCEID数
@@ -39,10 +39,10 @@ Partial Public Class formCE
     ''' The callbacks are kept in Shared fields so the same delegate instances stay referenced after
     ''' a send call returns and until its callback runs.
     ''' </summary>
-    Private Shared cback_s2f37 As DshCallback.callback_s2f37 = AddressOf callback_S2F37
-    Private Shared cback_s6f15 As DshCallback.callback_s6f15 = AddressOf callback_S6F15
-    Private Shared cback_s2f35 As DshCallback.callback_s2f35 = AddressOf callback_S2F35
-    Private Shared cback_s6f11 As DshCallback.callback_s6f11 = AddressOf callback_NotifyEvent
+    Private Shared cback_s2f37 As PrilavelCallback.callback_s2f37 = AddressOf callback_S2F37
+    Private Shared cback_s6f15 As PrilavelCallback.callback_s6f15 = AddressOf callback_S6F15
+    Private Shared cback_s2f35 As PrilavelCallback.callback_s2f35 = AddressOf callback_S2F35
+    Private Shared cback_s6f11 As PrilavelCallback.callback_s6f11 = AddressOf callback_NotifyEvent
 
     ''' <summary>
     ''' These flags and the counter are Shared, so all open formCE instances read and write the same
@@ -104,7 +104,7 @@ Partial Public Class formCE
         ' Stops continuous sending first, so no tick sends while the form is closing.
         timer1.Enabled = False
         ' Clears this equipment's entry so the main form no longer refers to a closed form.
-        fCE(eqid) = Nothing
+        formid.fCE(eqid) = Nothing
         ' Re-enabled so the main form can open this screen again.
         fm.btnCe.Enabled = True
 
@@ -264,7 +264,7 @@ Partial Public Class formCE
 
         Dim ceid As UInteger = get_id()
 
-        Dim ce_content As ObdeLia.DshCeContent = New ObdeLia.DshCeContent
+        Dim ce_content As ObdeLia.PrilavelCeContent = New ObdeLia.PrilavelCeContent
         ' ei 0 means the content was read. The content object is disposed either way.
         Dim ei As Int32 = obj_info.get_content(ce_content)
         OutLog("  get_content() ei=" & ei.ToString)
@@ -286,7 +286,7 @@ Partial Public Class formCE
         s2f37_info = New ObdeLia.DshS2F37Send(eqid)
         If (ceid_flag > 0) Then
             Dim ceid As UInteger = id_list(cbId.SelectedIndex)
-            s2f37_info.ceid = s2f37_info.ceid + ceid
+            s2f37_info.add_ceid(ceid)
         End If
         Dim ceed As Int32 = cbOnOff.SelectedIndex
         ' Mode 0 sends with a callback and the value 237. Any other mode blocks and fills erack
@@ -324,7 +324,7 @@ Partial Public Class formCE
 
         ' Kept in a field because the asynchronous path hands it to callback_S6F15, which disposes
         ' it.
-        rspinfo = New ObdeLia.DshCeContent(eqid)        ' S6F15応答
+        rspinfo = New ObdeLia.PrilavelCeContent(eqid)        ' S6F15応答
         Dim ceid As UInteger
         Dim s6f15_info As ObdeLia.DshS6F15Send = New ObdeLia.DshS6F15Send(eqid)
         ceid = id_list(cbId.SelectedIndex)
@@ -342,7 +342,7 @@ Partial Public Class formCE
     ' S6F15応答
     Private Shared Function callback_S6F15(ByVal eqid As Int32, _
                                            ByVal end_status As Int32, _
-                                           ByRef rspinfo As DshCeContent, _
+                                           ByRef rspinfo As PrilavelCeContent, _
                                            ByVal upara As UInteger) As Int32
 
         DshLog.log("  ! send_class send_S6F15 Callback() end_status = " & end_status.ToString & vbLf)
@@ -491,7 +491,7 @@ Partial Public Class formCE
         Dim ce_obj As ObdeLia.DshCE
         For i As Int32 = 0 To id_count - 1
             ' The id_list position i is also this CE's position for add_rpid.
-            s2f35_info.ceid = s2f35_info.ceid + id_list(i)
+            s2f35_info.add_ceid(id_list(i))
             ce_obj = New ObdeLia.DshCE(eqid, id_list(i))
             ' A CE with no linked reports gets an empty RPID list.
             For j As Int32 = 0 To ce_obj.rp_count - 1
@@ -561,7 +561,7 @@ Partial Public Class formCE
             dsh_lib.SendMessage(h_ce, 3005, 0, 0)
 
             If formMain.fm.get_ce_disp_mode() = 1 Then      ' 0:イベント通知なし 1:情報を出力 
-                Dim ce_content As ObdeLia.DshCeContent = New ObdeLia.DshCeContent()
+                Dim ce_content As ObdeLia.PrilavelCeContent = New ObdeLia.PrilavelCeContent()
                 ei = ce_obj.get_content(ce_content)
                 If ei = 0 Then
                     disp_ce_info.disp_DshCeContent(eqid, ce_content)
@@ -596,7 +596,7 @@ Partial Public Class formCE
             dsh_lib.SendMessage(h_ce, 3005, 0, 0)
 
             If formMain.fm.get_ce_disp_mode() = 1 Then    ' 0:イベント通知なし 1:情報を出力
-                Dim ce_content As ObdeLia.DshCeContent = New ObdeLia.DshCeContent()
+                Dim ce_content As ObdeLia.PrilavelCeContent = New ObdeLia.PrilavelCeContent()
                 Dim ei As Int32 = ce_obj.get_content(ce_content)
                 If ei = 0 Then
                     disp_ce_info.disp_DshCeContent(eqid, ce_content)

@@ -26,19 +26,19 @@ Public Partial Class formCJ
     Private ceid_list(MAX_ID - 1) As UInteger
     Private cename_list(MAX_ID - 1) As String
 
-    Private obj_info As DshCj
+    Private obj_info As ControlJob
 
-    Private errinfo9 As New DshS14Rsp()
-    Private errinfo11 As New DshS14Rsp()
+    Private errinfo9 As New ControlJobResponse()
+    Private errinfo11 As New ControlJobResponse()
     Private erinfo27 As New DshS16F27Rsp()
 
     ''' <summary>
     ''' Held in Shared fields so one delegate per reply type stays referenced for the life of the
     ''' process. The callbacks are Shared too and reach the form only through formid.fCJ(eqid).
     ''' </summary>
-    Private Shared cback_s14f9 As New DshCallback.callback_s14f9(AddressOf callback_S14F9)
-    Private Shared cback_s14f11 As New DshCallback.callback_s14f11(AddressOf callback_S14F11)
-    Private Shared cback_s16f27 As New DshCallback.callback_s16f27(AddressOf callback_S16F27)
+    Private Shared cback_s14f9 As New PrilavelCallback.callback_s14f9(AddressOf callback_S14F9)
+    Private Shared cback_s14f11 As New PrilavelCallback.callback_s14f11(AddressOf callback_S14F11)
+    Private Shared cback_s16f27 As New PrilavelCallback.callback_s16f27(AddressOf callback_S16F27)
 
     Public Sub New()
         'この呼び出しは、Windows フォーム デザイナで必要です。
@@ -60,7 +60,7 @@ Public Partial Class formCJ
         End If
 
         ' Must exist before setup_list, which reads its id list.
-        obj_info = New DshCj(eqid)
+        obj_info = New ControlJob(eqid)
         setup_list()
 
         setup_state_list()
@@ -228,6 +228,90 @@ Public Partial Class formCJ
         disp_obj_info()
     End Sub
 
+    ''' <summary>
+    ''' Reads the 設定情報 controls into obj_info: the selected CJID, objspec, objtype and one entry
+    ''' for each attribute.
+    ''' </summary>
+    Private Function setup_cj_info() As Integer
+        obj_info.id = cbId.Text
+        obj_info.objspec = txtObjspec.Text
+        obj_info.objtype = txtObjtype.Text
+
+        Dim list As New List(Of DshCjAttrInfo)
+        Dim a As DshCjAttrInfo
+
+        a = add_attr(list, DshCjAttr.carr_id_list, "CarrierInputSpec")
+        a.text_list = New DshTextList()
+        a.text_list.add(cbCaridInput.Text)
+
+        a = add_attr(list, DshCjAttr.slot_list, "CurrentPRJob")
+        a.text_list = New DshTextList()
+        a.text_list.add(cbPrjidCurrent.Text)
+
+        a = add_attr(list, DshCjAttr.process_program_id, "DataCollectionPlan")
+        a.str_data = txtCollect.Text
+
+        a = add_attr(list, DshCjAttr.material_out_status, "MtrlOutByStatus")
+        Dim mstat As New DshMaterialOutStatus()
+        mstat.status = cbMtrlStatus.SelectedIndex
+        mstat.car_slot.carid = cbCaridStatus.Text
+        a.mtrl_out_status = New DshMaterialOutStatus() {mstat}
+        a.status_count = 1
+
+        a = add_attr(list, DshCjAttr.material_out_spec, "MtrlOutSpec")
+        Dim mspec As New DshMaterialOutSpec()
+        mspec.src_car_slot.carid = cbCaridSrc.Text
+        mspec.dst_car_slot.carid = cbCaridDst.Text
+        a.mtrl_out_spec = New DshMaterialOutSpec() {mspec}
+        a.spec_count = 1
+
+        a = add_attr(list, DshCjAttr.pause_event, "PauseEvent")
+        a.pause_event = New DshPauseEvent()
+        If cbCeid.SelectedIndex >= 0 Then
+            a.pause_event.ceid_list = New UInteger() {ceid_list(cbCeid.SelectedIndex)}
+            a.pause_event.count = 1
+        End If
+
+        a = add_attr(list, DshCjAttr.proc_control_spec, "ProcessingCtrlSpec")
+        Dim pspec As New DshProcControlSpec()
+        pspec.prjobid = cbPrjidProc.Text
+        pspec.control_rule_list.control_list = New DshObjPara() {New DshObjPara(txtControlName.Text, txtControlVal.Text)}
+        pspec.control_rule_list.count = 1
+        Dim orule As New DshStatusPara()
+        orule.status = cbOutputStatus.SelectedIndex
+        orule.format = DshLib.TDATA_ASCII
+        orule.size = txtOutputVal.Text.Length
+        orule.value = Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(txtOutputVal.Text)
+        pspec.output_rule_list.output_list = New DshStatusPara() {orule}
+        pspec.output_rule_list.count = 1
+        a.proc_control_spec = New DshProcControlSpec() {pspec}
+        a.proc_count = 1
+
+        a = add_attr(list, DshCjAttr.ordered_mgmt_flag, "ProcessOrderMgmt")
+        a.num_data = cbOrderMgmt.SelectedIndex
+
+        a = add_attr(list, DshCjAttr.prj_state_list, "PRJobStatusList")
+        a.prj_state_list = New DshPrjStateList()
+        a.prj_state_list.prj_list = New String() {cbPrjidState.Text}
+        a.prj_state_list.state_list = New Integer() {cbPrjState.SelectedIndex}
+        a.prj_state_list.count = 1
+
+        a = add_attr(list, DshCjAttr.start_method_flag, "StartMethod")
+        a.num_data = cbJobStart.SelectedIndex
+
+        obj_info.attr_list = list.ToArray()
+        obj_info.attr_count = list.Count
+        Return 0
+    End Function
+
+    Private Shared Function add_attr(ByVal list As List(Of DshCjAttrInfo), ByVal index As DshCjAttr, ByVal attrid As String) As DshCjAttrInfo
+        Dim a As New DshCjAttrInfo()
+        a.attr_index = index
+        a.attrid = attrid
+        list.Add(a)
+        Return a
+    End Function
+
     Private Sub btnGetInfo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnGetInfo.Click
         Dim ei As Integer
 
@@ -340,7 +424,7 @@ Public Partial Class formCJ
         ' rejects ids that are not registered.
         cjid = cbId.Text
 
-        Dim cj As New DshCj(eqid)
+        Dim cj As New ControlJob(eqid)
         If cj.get(cjid) < 0 Then
             OutLog(" ?? id not found")
         Else
@@ -348,7 +432,7 @@ Public Partial Class formCJ
             ' itself fails, because then no reply will come.
             btnS14F9.Enabled = False
 
-            Dim send_info As New DshS14F9Send(eqid, cj)
+            Dim send_info As New PrilavelS14F9Send(eqid, cj)
             Dim ei As Integer
             ' The last argument is the upara value. The callbacks log the upara they receive.
             ei = send_info.send_S14F9(errinfo9, cback_s14f9, 1409UI)
@@ -362,7 +446,7 @@ Public Partial Class formCJ
         End If
     End Sub
 
-    Private Shared Function callback_S14F9(ByVal eqid As Integer, ByVal end_status As Integer, ByRef errinfo As DshS14Rsp, ByVal upara As UInteger) As Integer
+    Private Shared Function callback_S14F9(ByVal eqid As Integer, ByVal end_status As Integer, ByRef errinfo As ControlJobResponse, ByVal upara As UInteger) As Integer
         DshLog.log(" ! send_info send_S14F9 Callback() end_status = " + end_status.ToString() + vbLf)
         DshLog.log(" upara = " + upara.ToString() + vbLf)
         If end_status = 0 Then
@@ -383,13 +467,13 @@ Public Partial Class formCJ
 
         cjid = cbId.Text
 
-        Dim cj As New DshCj(eqid, cjid)
+        Dim cj As New ControlJob(eqid, cjid)
         If cj.get(cjid) < 0 Then
             OutLog(" ?? id not found")
             Return
         End If
 
-        Dim send_info As New DshS14F11Send(eqid, cj)
+        Dim send_info As New PrilavelS14F11Send(eqid, cj)
         Dim ei As Integer
         ei = send_info.send_s14f11(errinfo11, cback_s14f11, 14011UI)
         OutLog(" send_info.send_s14f11() ei = " + ei.ToString())
@@ -401,7 +485,7 @@ Public Partial Class formCJ
         OutLog(" cjid = " + cj.cjid)
     End Sub
 
-    Private Shared Function callback_S14F11(ByVal eqid As Integer, ByVal end_status As Integer, ByRef errinfo As DshS14Rsp, ByVal upara As UInteger) As Integer
+    Private Shared Function callback_S14F11(ByVal eqid As Integer, ByVal end_status As Integer, ByRef errinfo As ControlJobResponse, ByVal upara As UInteger) As Integer
         DshLog.log(" ! send_info send_S14F11 Callback() end_status = " + end_status.ToString() + vbLf)
         DshLog.log(" upara = " + upara.ToString() + vbLf)
         If end_status = 0 Then
@@ -424,7 +508,7 @@ Public Partial Class formCJ
         End If
 
         Dim send_info As New DshS16F27Send(eqid)
-        Dim cmd_info As New DshCjCmd()
+        Dim cmd_info As New PrilavelCjCmd()
         pcid = cbId.Text
         ' The command code is the position in cbCjCmd, so CjStart sends 0 and CJHOQ sends 7.
         pcmd = cbCjCmd.SelectedIndex
@@ -434,7 +518,7 @@ Public Partial Class formCJ
             cmd_info.set_cmd_info(pcid, pcmd, txtParaname.Text, txtParaval.Text)
         End If
 
-        send_info.cmd_info = cmd_info
+        send_info.set_cmd_info(cmd_info)
 
         ' A new response object for each send. The callback disposes the one it receives.
         erinfo27 = New DshS16F27Rsp()

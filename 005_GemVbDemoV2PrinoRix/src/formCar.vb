@@ -257,10 +257,10 @@ Partial Public Class formCAR
         ' whatever slot_count is.
         Me.obj_info.init_set(cbId.Text, slot_max, usage, mapstatus, idstatus, accstatus, location)
         '' set slot info
-        Dim obj_slot As DshCarSlot
+        Dim obj_slot As PrilavelCarSlot
         For ii As Integer = 0 To slot_count - 1
             ' Every slot gets the same SubstId, Mid and Location taken from the text boxes.
-            obj_slot = New DshCarSlot(car_slot_id(ii), Me.txtSubstid.Text, Me.txtMid.Text, Me.txtLocation.Text)
+            obj_slot = New PrilavelCarSlot(car_slot_id(ii), Me.txtSubstid.Text, Me.txtMid.Text, Me.txtLocation.Text)
             obj_info.add(obj_slot)
         Next
 

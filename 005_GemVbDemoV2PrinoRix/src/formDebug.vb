@@ -40,8 +40,8 @@ Public Class formDebug
         Me.Left = fm.Left + fm.Width
 
         ' Reading Me.Handle here gives the libraries the window that WndProc listens on.
-        DshDebug.trace_form_handle = Me.Handle
-        DshDebug.trace_WM = 3002
+        PrilavelDebug.set_trace_form_handle(Me.Handle)
+        PrilavelDebug.set_trace_WM(3002)
 
         If Not System.IO.File.Exists(log_file) Then
             ' Both branches open debug.log for writing; when the file exists it is appended to, so
@@ -51,7 +51,7 @@ Public Class formDebug
             strm = New System.IO.StreamWriter(log_file, True)
         End If
 
-        DshDebug.init_DshDebug()
+        PrilavelDebug.init_PrilavelDebug()
 
         ' The saved per-class trace flags are applied after init_DshDebug has run.
         load_enable_flag()
@@ -67,7 +67,7 @@ Public Class formDebug
         ' Indexes 0 to 187 give 188 entries, and an entry's position in cbDbgX is the class number
         ' passed to DshDebug.
         For i = 0 To 187
-            cbDbgX.Items.Add(DshDebug.get_class_name(i))
+            cbDbgX.Items.Add(PrilavelDebug.get_class_name(i))
         Next
 
         ' セル選択項目の初期設定
@@ -141,7 +141,7 @@ Public Class formDebug
         End If
 
         ' cbEnable の値を見て指定されたクラスのトレースをセットする。
-        DshDebug.set_trace_flag(cbDbgX.SelectedIndex, enable_flag)
+        PrilavelDebug.set_trace_flag(cbDbgX.SelectedIndex, enable_flag)
 
         OutLog(" set class " + cbDbgX.Text + " " + cbEnable.Text)
 
@@ -152,14 +152,14 @@ Public Class formDebug
 
         OutLog("<全new/dis/finｶｳﾝﾄのﾘｾｯﾄ>")
         For i = 0 To cbDbgX.Items.Count - 1
-            DshDebug.reset_trace_count(i)
+            PrilavelDebug.reset_trace_count(i)
         Next
     End Sub
     Private Sub btnEnableAll_Click(sender As Object, e As EventArgs) Handles btnEnableAll.Click
 
         ' 全てのクラスのトレースを有効にする。
         For i = 0 To cbDbgX.Items.Count - 1
-            DshDebug.set_trace_flag(i, True)
+            PrilavelDebug.set_trace_flag(i, True)
         Next
         OutLog("all class trace enabled")
         OutLog("")
@@ -169,7 +169,7 @@ Public Class formDebug
 
         ' 全てのクラスのトレースを無効にする
         For i = 0 To cbDbgX.Items.Count - 1
-            DshDebug.set_trace_flag(i, False)
+            PrilavelDebug.set_trace_flag(i, False)
         Next
         OutLog("all class trace disabled")
         OutLog("")
@@ -183,7 +183,7 @@ Public Class formDebug
         Dim name_str As String
         Dim jx As Integer = cbDbgX.SelectedIndex ' 選択されたクラスの番号
 
-        j = DshDebug.get_trace_count(jx, n, d, f) '個別クラスカウント
+        j = PrilavelDebug.get_trace_count(jx, n, d, f) '個別クラスカウント
         ' A negative result means no counts are available for this class, and nothing more is
         ' shown.
         If j < 0 Then
@@ -212,7 +212,7 @@ Public Class formDebug
         For i = 0 To cbDbgX.Items.Count - 1
 
             ' (i) クラスに対する現在の加算メモリ(new/dispose カウント)を取得する
-            j = DshDebug.get_trace_count(i, n, d, f)
+            j = PrilavelDebug.get_trace_count(i, n, d, f)
             If j < 0 Then
 
             Else
@@ -240,7 +240,7 @@ Public Class formDebug
         For i = 0 To cbDbgX.Items.Count - 1
 
             ' (i) クラスに対する現在の加算メモリ(new/dispose カウント)を取得する
-            j = DshDebug.get_trace_count(i, n, d, f)
+            j = PrilavelDebug.get_trace_count(i, n, d, f)
             If j < 0 Then
 
             ElseIf (n = 0 AndAlso d = 0 AndAlso f = 0) Then
@@ -279,7 +279,7 @@ Public Class formDebug
         For i = 0 To cbDbgX.Items.Count - 1
 
             ' (i) クラスに対する現在の加算メモリ(new/dispose カウント)を取得する
-            j = DshDebug.get_trace_count(i, n, d, f)
+            j = PrilavelDebug.get_trace_count(i, n, d, f)
             If j < 0 Then
 
             ElseIf n = d Then
@@ -327,10 +327,10 @@ Public Class formDebug
     ' 各種 option 設定
     '---------------------------------------------------------------
     Public Shared Sub set_option_data()
-        DshEngine.engine_debug_mode = opt_eng_send_recv_log
+        DshEngine.set_engine_debug_mode(opt_eng_send_recv_log)
         HSMS.D_SetDebugMode(Convert.ToInt32(opt_dshdr2_socket_log))
-        DshDebug.enable_log(opt_class_logA)
-        DshDebug.enable_trace_log(opt_master_trace_log)
+        PrilavelDebug.enable_log(opt_class_logA)
+        PrilavelDebug.enable_trace_log(opt_master_trace_log)
         DshLog.dbg_N = Convert.ToInt32(opt_class_logD)
     End Sub
 
@@ -355,16 +355,16 @@ Public Class formDebug
         Call DshEngine.set_common_log_mode(opt_common_log_mode, 6)
 
         ' 送受信系ログの記録モードの設定
-        DshEngine.engine_debug_mode = opt_eng_send_recv_log
+        DshEngine.set_engine_debug_mode(opt_eng_send_recv_log)
 
         ' Dshdr2.Socket put/get packet ログの記録モードの設定
         HSMS.D_SetDebugMode(Convert.ToInt32(opt_dshdr2_socket_log))
 
         ' ドライバーのクラスログの記録
-        DshDebug.enable_log(opt_class_logA)
+        PrilavelDebug.enable_log(opt_class_logA)
 
         ' 各クラスのトレース記録の書き込み許可をセット
-        DshDebug.enable_trace_log(opt_master_trace_log)
+        PrilavelDebug.enable_trace_log(opt_master_trace_log)
     End Sub
 
     Private Sub disp_opt_data()
@@ -496,7 +496,7 @@ Public Class formDebug
         ' Each class is written as its index line and then a 1 or 0 line. Example: class 5 enabled
         ' gives "5" and then "1".
         For i = 0 To 186
-            enable_fg = DshDebug.get_trace_flag(i)
+            enable_fg = PrilavelDebug.get_trace_flag(i)
             If (enable_fg) Then
                 n = 1
             Else
@@ -543,7 +543,7 @@ Public Class formDebug
                 enable_fg = True
             End If
             ' The index comes from the file, not from the loop, so the lines may be in any order.
-            DshDebug.set_trace_flag(x, enable_fg)
+            PrilavelDebug.set_trace_flag(x, enable_fg)
         Next
         strmOptR.Close()
     End Sub

@@ -418,23 +418,23 @@ Partial Public Class formEC
     ''' Kept in a Shared field so the delegate stays referenced for as long as a reply can arrive.
     ''' </summary>
     Private Shared cback_s2f13 As New _
-        ObdeLia.DshCallback.callback_s2f13(AddressOf callback_S2F13)
-    Private Shared rsp_info213 As ObdeLia.DshV_ValueList
+        ObdeLia.PrilavelCallback.callback_s2f13(AddressOf callback_S2F13)
+    Private Shared rsp_info213 As ObdeLia.PrilavelV_ValueList
     Private Sub btnS2F13_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) _
             Handles btnS2F13.Click
         ' Stays disabled until the callback signals WM_btn, or until the send fails below.
         btnS2F13.Enabled = False
-        Dim send_info As New ObdeLia.DshS2F13Send
+        Dim send_info As New ObdeLia.PrilavelS2F13Send
         send_info.eqid = eqid
         send_info.clear()
 
         For i As Integer = 0 To vid_count - 1
-            send_info.vid += vid_list(i)
+            send_info.add_vid(vid_list(i))
         Next
 
         ' A new response object is created for each request, and callback_S2F13 disposes it.
-        rsp_info213 = New ObdeLia.DshV_ValueList()
+        rsp_info213 = New ObdeLia.PrilavelV_ValueList()
         Dim ei As Integer = _
             send_info.send_s2f13(rsp_info213, cback_s2f13, 213)
         ' A failed send clears go_flag and re-enables the button here. Otherwise the timer waits
@@ -451,7 +451,7 @@ Partial Public Class formEC
 
     '===== callback 関数 =====
     Private Shared Function callback_S2F13(ByVal eqid As Integer, _
-            ByVal end_status As Integer, ByRef rsp_info As ObdeLia.DshV_ValueList, _
+            ByVal end_status As Integer, ByRef rsp_info As ObdeLia.PrilavelV_ValueList, _
         ByVal upara As UInteger) As Integer
         DshLog.log(" ! send_info send_S2F13 Callback() end_status = " _
             & end_status.ToString & vbLf)
@@ -469,13 +469,13 @@ Partial Public Class formEC
 
     '===== EC S2F15 送信 =====
     Private Shared cback_s2f15 As New _
-        ObdeLia.DshCallback.callback_s2f15(AddressOf callback_S2F15)
+        ObdeLia.PrilavelCallback.callback_s2f15(AddressOf callback_S2F15)
     Private Shared eac As Integer = 0
 
     Private Sub btnS2F15_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) _
             Handles btnS2F15.Click
-        Dim send_info As New ObdeLia.DshS2F15Send(eqid)
+        Dim send_info As New ObdeLia.PrilavelS2F15Send(eqid)
         ' Only S2F15 refuses an empty selection; S2F13 and S2F29 send with whatever vid_count
         ' holds, including zero.
         If vid_count = 0 Then
@@ -514,16 +514,16 @@ Partial Public Class formEC
 
     '===== S2F29 送信 =====
     Private Shared cback_s2f29 As New _
-        ObdeLia.DshCallback.callback_s2f29(AddressOf callback_S2F29)
+        ObdeLia.PrilavelCallback.callback_s2f29(AddressOf callback_S2F29)
     Private v_list As ObdeLia.DshEC_NameList
 
 
     Private Sub btnS2F29_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) _
             Handles btnS2F29.Click
-        Dim send_info As New ObdeLia.DshS2F29Send(eqid)
+        Dim send_info As New ObdeLia.PrilavelS2F29Send(eqid)
         For i As Integer = 0 To vid_count - 1
-            send_info.vid += vid_list(i)
+            send_info.add_vid(vid_list(i))
         Next
 
         v_list = New ObdeLia.DshEC_NameList()

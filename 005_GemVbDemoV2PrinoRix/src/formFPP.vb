@@ -8,20 +8,20 @@ Public Class formFPP
 	Private Const MAX_ID As Integer = 256
 	Private id_list(MAX_ID-1) As String
 	Private name_list(MAX_ID-1) As String
-	Private fpp_class As DshFPP
+	Private fpp_class As PrilavelFPP
 	''' <summary>
 	''' Each S7F25 send replaces this with a new reply object. In non-blocking mode callback_S7F25
 	''' receives it and disposes it.
 	''' </summary>
-	Private Shared fpp_rsp As DshFPP		' response information
+	Private Shared fpp_rsp As PrilavelFPP		' response information
 '----------------------------------------- s7f23
 	Private Shared ackc7 As Integer = 0
 	''' <summary>
 	''' Kept in Shared fields so the same delegate instances are passed on every send and stay
 	''' reachable after the click handler returns.
 	''' </summary>
-	Private Shared cback_s7f23 As DshCallback.callback_s7f23 = AddressOf callback_S7F23 
-	Private Shared cback_s7f25 As DshCallback.callback_s7f25 = AddressOf callback_S7F25
+	Private Shared cback_s7f23 As PrilavelCallback.callback_s7f23 = AddressOf callback_S7F23 
+	Private Shared cback_s7f25 As PrilavelCallback.callback_s7f25 = AddressOf callback_S7F25
 '
 ' Form Load
 '------------------------------------------------------ Form_Load
@@ -30,7 +30,7 @@ Public Class formFPP
 		fm = formMain.fm
 		Me.Left = fm.Left + fm.Width
 
-		fpp_class = New DshFPP(" ")		' create new FPP class
+		fpp_class = New PrilavelFPP(" ")		' create new FPP class
 		setup_list()
 		cbBlock.SelectedIndex = 0			' un-block mode
 	End Sub
@@ -68,6 +68,17 @@ Public Class formFPP
 	End Sub
 '------------------------------------------  alloc new ID
 	Private Sub btnAlloc_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAlloc.Click
+		Dim dlg_id_str As String = ""
+		If dlg_id.DlgBox("Allocate FPPID ", "AllocateするFPPIDを入力してください。", "FPPID001", dlg_id_str) <> 0 Then Return
+		Dim ei As Integer = fpp_class.alloc_id(dlg_id_str)
+		OutLog("  fpp_class.alloc_id() ei = " & ei.ToString)
+		setup_list()
+		For i As Integer = 0 To id_count - 1
+			If id_list(i) = dlg_id_str Then
+				cbId.SelectedIndex = i
+				Exit For
+			End If
+		Next
 	End Sub
 '-------------------------------------------  get id_list
 	Private Sub btnGetList_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnGetList.Click
@@ -94,6 +105,28 @@ Public Class formFPP
 		OutLog("  fpp_class.set()  ei=" & ei.ToString)
 		disp_fpp_class()
 	End Sub
+'------------------------------------------  text boxes to class (CCODE-1: A, I4  CCODE-2: A, A, U4)
+	Private Function set_fppinfo() As Integer
+		fpp_class.mdln = txtMdln.Text
+		fpp_class.softrev = txtSoftrev.Text
+
+		Dim c1 As New PrilavelCCode(txtCcode_1.Text)
+		c1.add_para(txtPpara_1_1.Text)
+		Dim p As IntPtr = DshLib.StringToFormatData(txtPpara_1_2.Text, HSMS.F_I4)
+		c1.add_para(HSMS.F_I4, 1, p)
+		Runtime.InteropServices.Marshal.FreeCoTaskMem(p)
+
+		Dim c2 As New PrilavelCCode(txtCcode_2.Text)
+		c2.add_para(txtPpara_2_1.Text)
+		c2.add_para(txtPpara_2_2.Text)
+		p = DshLib.StringToFormatData(txtPpara_2_3.Text, HSMS.F_U4)
+		c2.add_para(HSMS.F_U4, 1, p)
+		Runtime.InteropServices.Marshal.FreeCoTaskMem(p)
+
+		fpp_class.ccode_list = New PrilavelCCode() {c1, c2}
+		fpp_class.ccode_count = 2
+		Return 0
+	End Function
 '-------------------------------------------  get information from server
 	Private Sub btnGetInfo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnGetInfo.Click
 		Dim ei As Integer = fpp_class.get(id_list(cbId.SelectedIndex)) 	' ID
@@ -175,7 +208,7 @@ Public Class formFPP
 		End If
 		Dim s7f25_class As New DshS7F25Send( id)
 
-		fpp_rsp = New DshFPP					' create reply class
+		fpp_rsp = New PrilavelFPP					' create reply class
 		Dim ei As Integer
 		If cbBlock.SelectedIndex = 0 Then	' unblock mode
 			ei = s7f25_class.send(fpp_rsp, cback_s7f25, 725UI)
@@ -195,7 +228,7 @@ Public Class formFPP
 '-------------------------------------------------------- s7f25 call back function
 	Private Shared Function callback_S7F25( _
 			ByVal eqid As Integer, ByVal end_status As Integer, _
-			ByRef info As DshFPP, ByVal upara As UInteger) As Integer
+			ByRef info As PrilavelFPP, ByVal upara As UInteger) As Integer
 		formMain.fm.OutLog("  ! s7f25_send callback() end_status = " & end_status.ToString & vbLf)
 		If end_status = 0 Then
 			disp_fpp_info.disp_DshFPP(info)

@@ -25,20 +25,20 @@ Public Partial Class formLIMIT
     Private Shared index As Integer
 
     ' S2F46/46用
-    Private rsp_list As DshLimitRspList
+    Private rsp_list As PrilavelLimitRspList
 
     ' S2F47/48 送信用
     'userdata = 2 : 指令S2F47
-    Private list As DshLimitList
+    Private list As PrilavelLimitList
     ''' <summary>
     ''' Shared delegate fields keep one instance of each callback referenced for the life of the
     ''' class. The callbacks are Shared and get eqid as a parameter instead of using instance
     ''' fields.
     ''' </summary>
-    Private Shared cback_s2f45 As DshCallback.callback_s2f45 = AddressOf callback_S2F45
+    Private Shared cback_s2f45 As PrilavelCallback.callback_s2f45 = AddressOf callback_S2F45
     'userdata = 3 : 指令S2F48
     Private rsp_s2f48_list As DshS2F48LimitRspList
-    Private Shared cback_s2f47 As DshCallback.callback_s2f47 = AddressOf callback_S2F47
+    Private Shared cback_s2f47 As PrilavelCallback.callback_s2f47 = AddressOf callback_S2F47
 
     Private Const MAX_LMTID As Integer = 3
     Private Const W_TEXT_LMT As Integer = 40
@@ -203,8 +203,24 @@ Public Partial Class formLIMIT
         index += 1
     End Sub
 
+    Private Sub btnS2F45_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnS2F45.Click
+        ' VIDﾘｽﾄ の各 VID の Limit 定義を送る
+        list = New PrilavelLimitList
+        For i As Integer = 0 To index - 1
+            Dim lmt As New DshLimit(eqid, vid_list(i))
+            list.add_limit(lmt)
+            lmt.Dispose()
+        Next
+        Dim send_info As New PrilavelS2F45Send(eqid)
+        send_info.set_list(list)
+
+        rsp_list = New PrilavelLimitRspList
+        Dim ei As Integer = send_info.send_s2f45(rsp_list, cback_s2f45, 245)
+        OutLog(" send_info.send_S2F45() ei = " & ei.ToString)
+    End Sub
+
     Private Shared Function callback_S2F45(ByVal eqid As Integer, ByVal end_status As Integer, _
-                                    ByRef rspinfo As DshLimitRspList, _
+                                    ByRef rspinfo As PrilavelLimitRspList, _
                                     ByVal upara As UInteger) As Integer
         DshLog.log("  ! send_class send_S2F45 Callback() end_status = " & end_status.ToString & vbLf)
         DshLog.log("    upara = " & upara.ToString & vbLf)
@@ -217,10 +233,10 @@ Public Partial Class formLIMIT
     End Function
 
     Private Sub btnS2F47_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnS2F47.Click
-        Dim send_info As New DshS2F47Send(eqid)
+        Dim send_info As New PrilavelS2F47Send(eqid)
         For i As Integer = 0 To index - 1
             ' Entries go in the order they were added. btnAdd does not reject duplicates.
-            send_info.vid += vid_list(i)
+            send_info.add_vid(vid_list(i))
         Next
 
         ' クラス作成

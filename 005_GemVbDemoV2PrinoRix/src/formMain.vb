@@ -64,8 +64,8 @@ Public Class formMain
     ''' The callbacks are held in Shared fields so the delegates passed to enable and disable stay
     ''' referenced for the whole run, not only during the call.
     ''' </summary>
-    Private Shared cback_enable As New ObdeLia.DshCallback.callback_enable(AddressOf callback_enable)
-    Private Shared cback_disable As New ObdeLia.DshCallback.callback_disable(AddressOf callback_disable)
+    Private Shared cback_enable As New ObdeLia.PrilavelCallback.callback_enable(AddressOf callback_enable)
+    Private Shared cback_disable As New ObdeLia.PrilavelCallback.callback_disable(AddressOf callback_disable)
 
     '' +++++++++++++++++++++++++++++++++++++++++++++++++++++++
     Private Sub formMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -235,8 +235,8 @@ Public Class formMain
         gem_class.common_log_file = "common.log"
 
         ''' Initialize
-        ObdeLia.DshDebug.log_form_handle = formid.fLog.Handle
-        ObdeLia.DshDebug.WM = WM_comm_state
+        ObdeLia.PrilavelDebug.set_log_form_handle(formid.fLog.Handle)
+        ObdeLia.PrilavelDebug.set_WM(WM_comm_state)
 
         ''' set max eqid
         gem_class.max_eqid = 2
@@ -650,6 +650,7 @@ Public Class formMain
 
     Private Sub btnMsgSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMsgSend.Click
         f_SendReq = New formSendReq
+        formid.fSendReq(eqid) = f_SendReq
         btnMsgSend.Enabled = False
         f_SendReq.Show()
 
@@ -1107,7 +1108,7 @@ Public Class formMain
         OutLog("----- 製品情報 --------------------------------")
         OutLog("")
 
-        Dim str As String = ObdeLia.DshEngine.SN
+        Dim str As String = ObdeLia.DshEngine.get_SN()
         OutLog("  " + str + vbLf)
         OutLog("")
 
@@ -1324,7 +1325,7 @@ Public Class formMain
     '' ++++++++++++++++++++++++++++++++++++++++++++++
     ''  WP state
     '' ++++++++++++++++++++++++++++++++++++++++++++++
-    Private Sub btnState_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnState.Enter
+    Private Sub btnState_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnState.Click
         OutLog("")
         OutLog("***** WP state *********************")
         OutLog("  load    state    : " + DshWpInfo.get_load_state().ToString)
@@ -1337,6 +1338,10 @@ Public Class formMain
     ''   WP monitor
     '' ++++++++++++++++++++++++++++++++++++++++++++++
     Private Sub btnMonitor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMonitor.Click
+        class_wp_ope.f_monitor = New formMonitor
+        set_form_prop(class_wp_ope.f_monitor)
+        class_wp_ope.f_monitor.Show()
+        btnMonitor.Enabled = False
     End Sub
 
     Private Sub timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timer2.Tick

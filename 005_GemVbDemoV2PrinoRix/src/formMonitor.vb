@@ -337,7 +337,7 @@ Public Class formMonitor
     ''' <summary>
     ''' Kept in a Shared field so the delegate stays referenced after btnOnline_Click returns.
     ''' </summary>
-    Private Shared cback_s1f17 As New DshCallback.callback_s1f17(AddressOf callback_s1f17)
+    Private Shared cback_s1f17 As New PrilavelCallback.callback_s1f17(AddressOf callback_s1f17)
     Private Shared onlack As Integer
     Private Shared Function callback_s1f17(ByVal eqid As Integer, ByVal end_status As Integer, _
                ByRef onlack As Integer, ByVal upara As UInt32) As Integer
@@ -382,7 +382,7 @@ Public Class formMonitor
         ei = s15send.send_s1f15(oflack, cback_s1f15, 115)
         DshLog.log("  s1f15_send() ei = " & ei.ToString & vbLf)
     End Sub
-    Private Shared cback_s1f15 As New DshCallback.callback_s1f15(AddressOf callback_s1f15)
+    Private Shared cback_s1f15 As New PrilavelCallback.callback_s1f15(AddressOf callback_s1f15)
     Private Shared oflack As Integer
     Private Shared Function callback_s1f15(ByVal eqid As Integer, ByVal end_status As Integer, _
                ByRef oflack As Integer, ByVal upara As UInt32) As Integer
@@ -440,7 +440,7 @@ Public Class formMonitor
     Private Sub send_s3f27()
         'Send S3,F27
         Dim ei As Integer
-        Dim acc As New DshPortAccess(eqid, DshWpInfo.get_access_mode)
+        Dim acc As New PrilavelPortAccess(eqid, DshWpInfo.get_access_mode)
         acc.port(0) += 1    'AccP1
         acc.port(1) += 2   'AccP2
 
@@ -450,7 +450,7 @@ Public Class formMonitor
         ei = s27send.send_s3f27(einfoa, cback_s3f27, 327)
         OutLog("  s3f27_send() ei = " & ei.ToString)
     End Sub
-    Private Shared cback_s3f27 As New DshCallback.callback_s3f27(AddressOf callback_s3f27)
+    Private Shared cback_s3f27 As New PrilavelCallback.callback_s3f27(AddressOf callback_s3f27)
     Private Shared einfoa As DshPortAccessRsp
     Private Shared Function callback_s3f27(ByVal eqid As Integer, ByVal end_status As Integer, _
             ByRef einfo As DshPortAccessRsp, ByVal upara As UInt32) As Integer
@@ -460,6 +460,55 @@ Public Class formMonitor
             OutLog("   caack = " & einfoa.caack.ToString & vbCrLf)
         End If
         einfo.Dispose()
+        Return 0
+    End Function
+
+    '--- 操作ステップ: ボタンが有効になった工程を担当の WP スレッドへ渡す -----------
+    Private Sub btnLoadStep_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+            Handles btnLoad1.Click, btnLoad2.Click, btnLoadEnd.Click, btnVerifyId.Click, btnOpenFoup.Click, btnSlotMap.Click
+        CType(sender, Button).Enabled = False
+        If DshWpInfo.wp_load IsNot Nothing Then DshWpInfo.wp_load.trigEvent.Set()
+    End Sub
+
+    Private Sub btnProcStep_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+            Handles btnProcStart.Click, btnProcEnd.Click
+        CType(sender, Button).Enabled = False
+        If DshWpInfo.wp_proc IsNot Nothing Then DshWpInfo.wp_proc.trigEvent.Set()
+    End Sub
+
+    Private Sub btnUnloadStep_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+            Handles btnCloseFoup.Click, btnUnload.Click
+        CType(sender, Button).Enabled = False
+        If DshWpInfo.wp_unload IsNot Nothing Then DshWpInfo.wp_unload.trigEvent.Set()
+    End Sub
+
+    Private Sub btnLocal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLocal.Click
+        change_control(1)
+    End Sub
+
+    Private Sub btnRemote_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemote.Click
+        change_control(2)
+    End Sub
+
+    Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
+        txtAlarm.Text = ""
+        txtTMsg.Text = ""
+    End Sub
+
+    '--- 端末ﾒｯｾｰｼﾞ (S10F1) -------------------------------------------------
+    Private Sub btnTMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTMsg.Click
+        Dim t_info As New DshTermMsg
+        t_info.set_info(1, txtTMsg.Text)
+        Dim s10f1_info As New DshS10F1Send(eqid, t_info)
+        Dim ei As Integer = s10f1_info.send_s10f1(ackc10, cback_s10f1, 1001)
+        OutLog("  s10f1_send() ei = " & ei.ToString)
+    End Sub
+    Private Shared cback_s10f1 As New PrilavelCallback.callback_s10f1(AddressOf callback_s10f1)
+    Private Shared ackc10 As Integer
+    Private Shared Function callback_s10f1(ByVal eqid As Integer, ByVal end_status As Integer, _
+               ByRef ackc10 As Integer, ByVal upara As UInt32) As Integer
+        DshLog.log("  ! send_s10f1 callback() end_status = " & end_status.ToString & vbLf)
+        DshLog.log("    ackc10 = " & ackc10.ToString & vbLf)
         Return 0
     End Function
 

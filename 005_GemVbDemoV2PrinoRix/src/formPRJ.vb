@@ -28,12 +28,12 @@ Partial Public Class formPRJ
     ''' Shared fields keep one delegate per callback for the life of the process, and the same
     ''' instance is passed on every send.
     ''' </summary>
-    Private Shared cback_s16f5 As DshCallback.callback_s16f5 = AddressOf callback_S16F5
-    Private Shared cback_s16f11 As DshCallback.callback_s16f11 = AddressOf callback_S16F11
-    Private Shared cback_s16f15 As DshCallback.callback_s16f15 = AddressOf callback_S16F15
-    Private Shared cback_s16f17 As DshCallback.callback_s16f17 = AddressOf callback_S16F17
-    Private Shared cback_s16f19 As DshCallback.callback_s16f19 = AddressOf callback_S16F19
-    Private Shared cback_s16f21 As DshCallback.callback_s16f21 = AddressOf callback_S16F21
+    Private Shared cback_s16f5 As PrilavelCallback.callback_s16f5 = AddressOf callback_S16F5
+    Private Shared cback_s16f11 As PrilavelCallback.callback_s16f11 = AddressOf callback_S16F11
+    Private Shared cback_s16f15 As PrilavelCallback.callback_s16f15 = AddressOf callback_S16F15
+    Private Shared cback_s16f17 As PrilavelCallback.callback_s16f17 = AddressOf callback_S16F17
+    Private Shared cback_s16f19 As PrilavelCallback.callback_s16f19 = AddressOf callback_S16F19
+    Private Shared cback_s16f21 As PrilavelCallback.callback_s16f21 = AddressOf callback_S16F21
     Private obj_info As DshPrj
 
     Private erinfo5 As DshS16Rsp
@@ -328,7 +328,7 @@ Partial Public Class formPRJ
             obj_info.mid = obj_info.mid & m_id(k)
         Next
         For l = 0 To ceid_c - 1
-            obj_info.ceid = obj_info.ceid + ceid_list(cbCeid.SelectedIndex)
+            obj_info.add_ceid(ceid_list(cbCeid.SelectedIndex))
         Next
 
         Return 0
@@ -440,7 +440,7 @@ Partial Public Class formPRJ
 
     Private Sub btnS16F11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS16F11.Click
         Dim ei As Integer
-        Dim send_info As DshS16F11Send
+        Dim send_info As PrilavelS16F11Send
         Dim _obj As DshPrj
 
         If id_count = 0 Then Exit Sub
@@ -455,7 +455,7 @@ Partial Public Class formPRJ
         End If
 
         'PRJオブジェクトの生成
-        send_info = New DshS16F11Send(eqid, _obj)
+        send_info = New PrilavelS16F11Send(eqid, _obj)
         'オブジェクト生成メッセージ
         erinfo11 = New DshS16Rsp()
         'S16F11送信
@@ -477,11 +477,11 @@ Partial Public Class formPRJ
 
     Private Sub btnS16F15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS16F15.Click
         Dim ei As Integer
-        Dim send_info As DshS16F15Send
+        Dim send_info As PrilavelS16F15Send
 
         If id_count = 0 Then Exit Sub
         'PRJオブジェクトの生成
-        send_info = New DshS16F15Send(eqid)
+        send_info = New PrilavelS16F15Send(eqid)
         send_info.add_id(cbId.Text)
 
         'オブジェクト生成メッセージ
@@ -499,11 +499,11 @@ Partial Public Class formPRJ
     End Function
     Private Sub btnS16F17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS16F17.Click
         Dim ei As Integer
-        Dim send_info As DshS16F17Send
+        Dim send_info As PrilavelS16F17Send
 
         If id_count = 0 Then Exit Sub
         'PRJオブジェクトの生成
-        send_info = New DshS16F17Send(eqid)
+        send_info = New PrilavelS16F17Send(eqid)
         send_info.list.prjid = send_info.list.prjid & cbId.Text
 
         'オブジェクト生成メッセージ
@@ -527,9 +527,9 @@ Partial Public Class formPRJ
     ''' </summary>
     Private Sub btnS16F19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS16F19.Click
         Dim ei As Integer
-        Dim send_info As DshS16F19Send
+        Dim send_info As PrilavelS16F19Send
         'PRJオブジェクトの生成
-        send_info = New DshS16F19Send(eqid)
+        send_info = New PrilavelS16F19Send(eqid)
 
         'オブジェクト生成メッセージ
         list19 = New DshPrjStateList()
@@ -547,9 +547,9 @@ Partial Public Class formPRJ
     End Function
     Private Sub btnS16F21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS16F21.Click
         Dim ei As Integer
-        Dim send_info As DshS16F21Send
+        Dim send_info As PrilavelS16F21Send
         'PRJオブジェクトの生成
-        send_info = New DshS16F21Send(eqid)
+        send_info = New PrilavelS16F21Send(eqid)
 
         'S16F21送信
         ei = send_info.send_S16F21(prj_space, cback_s16f21, 1621)

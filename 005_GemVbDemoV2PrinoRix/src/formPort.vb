@@ -4,21 +4,21 @@ Public Class formPort
     Public eqid As Integer = 0
     Dim port_info As DshPortAction
     Dim para_count As Integer = 0
-    Dim rsp_info As DshPortActionRsp
-    Dim acc_info As DshPortAccess
+    Dim rsp_info As PrilavelPortActionRsp
+    Dim acc_info As PrilavelPortAccess
     Dim rspacc_info As DshPortAccessRsp
     Dim gport_info As New DshPortGroupAction
     Dim gpara_count As Integer = 0
-    Dim grsp_info As DshPortActionRsp
+    Dim grsp_info As PrilavelPortActionRsp
 
     ''' <summary>
     ''' The Shared fields keep one delegate per reply type reachable for the whole process. Every
     ''' send passes the same object, and it stays valid after this form closes while a reply may
     ''' still be due.
     ''' </summary>
-    Private Shared cback_s3f25 As New DshCallback.callback_s3f25(AddressOf callback_s3f25)
-    Private Shared cback_s3f27 As New DshCallback.callback_s3f27(AddressOf callback_s3f27)
-    Private Shared cback_s3f23 As New DshCallback.callback_s3f23(AddressOf callback_s3f23)
+    Private Shared cback_s3f25 As New PrilavelCallback.callback_s3f25(AddressOf callback_s3f25)
+    Private Shared cback_s3f27 As New PrilavelCallback.callback_s3f27(AddressOf callback_s3f27)
+    Private Shared cback_s3f23 As New PrilavelCallback.callback_s3f23(AddressOf callback_s3f23)
 
     Private Shared Sub OutLog(ByVal str As String)
         DshLog.log(str)
@@ -31,7 +31,7 @@ Public Class formPort
         Me.Left = formid.fm.Left + formid.fm.Width
 
         port_info = New DshPortAction
-        acc_info = New DshPortAccess
+        acc_info = New PrilavelPortAccess
 
         cbAction.Items.Clear()
         cbAction.Items.Add("ReserveAtPort")
@@ -142,7 +142,7 @@ Public Class formPort
         lstPara.Items.Add(pname)
     End Sub
 
-    Private Sub btnSetAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSetAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetAll.Click
         para_count = 3
         txtCount.Text = para_count.ToString
 
@@ -161,7 +161,7 @@ Public Class formPort
         Dim sname As New DshS3F25Send(eqid, port_info)
         ' A new response object is made for each send because the callback disposes the one it
         ' receives.
-        rsp_info = New DshPortActionRsp
+        rsp_info = New PrilavelPortActionRsp
 
         Dim ei As Integer = sname.send_s3f25(rsp_info, cback_s3f25, 315)
         OutLog(" s3f25_info.send_s3f25() ei = " + ei.ToString)
@@ -175,7 +175,7 @@ Public Class formPort
     ''' </summary>
     Private Shared Function callback_s3f25(ByVal eqid As Integer _
                                         , ByVal end_status As Integer _
-                                        , ByRef rsp_info As ObdeLia.DshPortActionRsp _
+                                        , ByRef rsp_info As ObdeLia.PrilavelPortActionRsp _
                                         , ByVal upara As UInt32) As Integer
         DshLog.log(" ! callback_s3f25() callback end_status = " + end_status.ToString + vbCrLf)
 
@@ -195,7 +195,7 @@ Public Class formPort
         ' is not replaced.
         Dim cnt As Integer = Convert.ToInt32(txtCountA.Text)
 
-        acc_info = New DshPortAccess(eqid, mode)
+        acc_info = New PrilavelPortAccess(eqid, mode)
 
         lstPort.Items.Clear()
     End Sub
@@ -291,7 +291,7 @@ Public Class formPort
         disp_port.disp_DshPortGroupAction(gport_info)
 
         Dim send As New DshS3F23Send(eqid, gport_info)
-        grsp_info = New DshPortActionRsp
+        grsp_info = New PrilavelPortActionRsp
 
         ' Mode 0 hands the reply to callback_s3f23. Any other mode uses send_wait and shows the
         ' reply here only when ei is 0.
@@ -309,7 +309,7 @@ Public Class formPort
 
     Private Shared Function callback_s3f23(ByVal eqid As Integer _
                                         , ByVal end_status As Integer _
-                                        , ByRef grsp_info As ObdeLia.DshPortActionRsp _
+                                        , ByRef grsp_info As ObdeLia.PrilavelPortActionRsp _
                                         , ByVal upara As UInt32) As Integer
         DshLog.log("  ! callback_s3f23() callback end_status = " + end_status.ToString + vbCrLf)
 

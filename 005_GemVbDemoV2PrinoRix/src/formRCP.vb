@@ -104,7 +104,7 @@ Public Class formRCP
 
     Private Sub btnSetInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetInfo.Click
         ' cbId.SelectedIndex must point into the list loaded by setup_list.
-        rcp_class.id = id_list(cbId.SelectedIndex)
+        rcp_class.set_id(id_list(cbId.SelectedIndex))
         Dim ret As Integer = set_rcpinfo()
         If ret <> 0 Then
             Return
@@ -154,13 +154,13 @@ Public Class formRCP
     End Sub
 
 #Region " S15Fx "
-    Private errinfo3 As DshS15Rsp
+    Private errinfo3 As RecipeResponse
 
     ''' <summary>
     ''' A Shared field holds one delegate instance, which is reused for every send from every open
     ''' form and stays referenced while a reply is pending.
     ''' </summary>
-    Private Shared cback_s15f3 As DshCallback.callback_s15f3 = New DshCallback.callback_s15f3(AddressOf callback_S15F3)
+    Private Shared cback_s15f3 As PrilavelCallback.callback_s15f3 = New PrilavelCallback.callback_s15f3(AddressOf callback_S15F3)
 
     Private Sub btnS15F3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS15F3.Click
         Dim send_info As New DshS15F3Send(eqid)
@@ -171,7 +171,7 @@ Public Class formRCP
         Dim rmnscmd As Integer = cbS15F3.SelectedIndex
         ' A new response object is created for each send and replaces the previous one in the
         ' field.
-        errinfo3 = New DshS15Rsp(0)
+        errinfo3 = New RecipeResponse(0)
         ei = send_info.send_S15F3(cbId.Text, rmnscmd, errinfo3, cback_s15f3, 1503)
 
         OutLog(" send_info.send_s15f3() ei = " + ei.ToString())
@@ -179,7 +179,7 @@ Public Class formRCP
 
     End Sub
     Private Shared Function callback_S15F3(ByVal eqid As Integer, ByVal end_status As Integer, _
-                                            ByRef errinfo As DshS15Rsp, _
+                                            ByRef errinfo As RecipeResponse, _
                                             ByVal upara As UInteger) As Integer
         DshLog.log(" ! send_info send_S15F3 Callback() end_status = " + end_status.ToString() + vbLf)
         If end_status = 0 Then
@@ -192,9 +192,9 @@ Public Class formRCP
         Return 0
     End Function
 
-    Private errinfo5 As DshS15Rsp
+    Private errinfo5 As RecipeResponse
 
-    Private Shared cback_s15f5 As DshCallback.callback_s15f5 = New DshCallback.callback_s15f5(AddressOf callback_S15F5)
+    Private Shared cback_s15f5 As PrilavelCallback.callback_s15f5 = New PrilavelCallback.callback_s15f5(AddressOf callback_S15F5)
     Private Sub btnS15F5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS15F5.Click
         Dim send_info As New DshS15F5Send(eqid)
         Dim ei As Integer
@@ -204,7 +204,7 @@ Public Class formRCP
         ' Only the new name is trimmed. The current ID is sent exactly as typed in cbId.
         new_rcpid = txtNewRcp.Text.Trim()
 
-        errinfo5 = New DshS15Rsp(0)
+        errinfo5 = New RecipeResponse(0)
         ei = send_info.send_S15F5(cur_rcpid, new_rcpid, errinfo5, cback_s15f5, 1505)
 
         OutLog(" send_info.send_S15F5 ei = " + ei.ToString())
@@ -212,7 +212,7 @@ Public Class formRCP
 
     End Sub
     Private Shared Function callback_S15F5(ByVal eqid As Integer, ByVal end_status As Integer, _
-                                            ByRef errinfo As DshS15Rsp, _
+                                            ByRef errinfo As RecipeResponse, _
                                             ByVal upara As UInteger) As Integer
         DshLog.log(" ! send_info send_S15F5 Callback() end_status = " + end_status.ToString() + vbLf)
         If end_status = 0 Then
@@ -224,23 +224,23 @@ Public Class formRCP
     End Function
 
 
-    Private errinfo7 As DshS15Rsp
+    Private errinfo7 As RecipeResponse
 
-    Private Shared cback_s15f7 As DshCallback.callback_s15f7 = New DshCallback.callback_s15f7(AddressOf callback_S15F7)
+    Private Shared cback_s15f7 As PrilavelCallback.callback_s15f7 = New PrilavelCallback.callback_s15f7(AddressOf callback_S15F7)
     Private Sub btnS15F7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS15F7.Click
         Dim send_info As New DshS15F7Send(eqid)
         Dim ei As Integer
         Dim cur_rcpid As String
         cur_rcpid = cbId.Text
 
-        errinfo7 = New DshS15Rsp(0)
+        errinfo7 = New RecipeResponse(0)
         ei = send_info.send_S15F7(cur_rcpid, errinfo7, cback_s15f7, 1507)
 
         OutLog(" send_info.send_S15F7() ei = " + ei.ToString())
         OutLog(" rcpid = " + cur_rcpid)
     End Sub
     Private Shared Function callback_S15F7(ByVal eqid As Integer, ByVal end_status As Integer, _
-                                            ByRef errinfo As DshS15Rsp, _
+                                            ByRef errinfo As RecipeResponse, _
                                             ByVal upara As UInteger) As Integer
         DshLog.log(" ! send_info.send_S15F7 Callback() end_status = " + end_status.ToString() + vbLf)
         If end_status = 0 Then
@@ -251,23 +251,23 @@ Public Class formRCP
 
         Return 0
     End Function
-    Private errinfo9 As DshS15Rsp
+    Private errinfo9 As RecipeResponse
 
-    Private Shared cback_s15f9 As DshCallback.callback_s15f9 = New DshCallback.callback_s15f9(AddressOf callback_S15F9)
+    Private Shared cback_s15f9 As PrilavelCallback.callback_s15f9 = New PrilavelCallback.callback_s15f9(AddressOf callback_S15F9)
     Private Sub btnS15F9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS15F9.Click
         Dim send_info As New DshS15F9Send(eqid)
         Dim ei As Integer
         Dim cur_rcpid As String
         cur_rcpid = cbId.Text
 
-        errinfo9 = New DshS15Rsp(0)
+        errinfo9 = New RecipeResponse(0)
         ei = send_info.send_S15F9(cur_rcpid, errinfo9, cback_s15f9, 1509)
 
         OutLog(" send_info.send_S15F9() ei = " + ei.ToString())
         OutLog(" rcpid = " + cur_rcpid)
     End Sub
     Private Shared Function callback_S15F9(ByVal eqid As Integer, ByVal end_status As Integer, _
-                                            ByRef errinfo As DshS15Rsp, _
+                                            ByRef errinfo As RecipeResponse, _
                                             ByVal upara As UInteger) As Integer
         DshLog.log(" ! send_info.send_S15F9 Callback() end_status = " + end_status.ToString() + vbLf)
         DshLog.log(" upara = " + upara.ToString() + vbLf)
@@ -279,9 +279,9 @@ Public Class formRCP
 
         Return 0
     End Function
-    Private errinfo13 As DshS15Rsp
+    Private errinfo13 As RecipeResponse
 
-    Private Shared cback_s15f13 As DshCallback.callback_s15f13 = New DshCallback.callback_s15f13(AddressOf callback_S15F13)
+    Private Shared cback_s15f13 As PrilavelCallback.callback_s15f13 = New PrilavelCallback.callback_s15f13(AddressOf callback_S15F13)
 
     Private Sub btnS15F13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS15F13.Click
         ' This local shadows the rcp_class field. It is built from the combo text and fetched
@@ -298,8 +298,8 @@ Public Class formRCP
         ' fails below. This keeps only one S15F13 outstanding at a time.
         btnS15F13.Enabled = False
 
-        Dim send_info As New DshS15F13Send(eqid, 0, rcp_class)
-        errinfo13 = New DshS15Rsp(0)
+        Dim send_info As New PrilavelS15F13Send(eqid, 0, rcp_class)
+        errinfo13 = New RecipeResponse(0)
         ei = send_info.send_s15f13(errinfo13, cback_s15f13, 1513)
 
         OutLog(" send_info.send_s15f13() ei = " + ei.ToString())
@@ -312,7 +312,7 @@ Public Class formRCP
 
     End Sub
     Private Shared Function callback_S15F13(ByVal eqid As Integer, ByVal end_status As Integer, _
-                                            ByRef errinfo As DshS15Rsp, _
+                                            ByRef errinfo As RecipeResponse, _
                                             ByVal upara As UInteger) As Integer
         DshLog.log(" ! send_info send_S15F13 Callback() end_status = " + end_status.ToString() + vbLf)
         DshLog.log(" upara = " + upara.ToString() + vbLf)
@@ -328,10 +328,10 @@ Public Class formRCP
         Return 0
     End Function
 
-    Private errinfo17 As DshRcpS15F18Rsp
+    Private errinfo17 As RecipeSectionResponse
 
 
-    Private Shared cback_s15f17 As DshCallback.callback_s15f17 = New DshCallback.callback_s15f17(AddressOf callback_S15F17)
+    Private Shared cback_s15f17 As PrilavelCallback.callback_s15f17 = New PrilavelCallback.callback_s15f17(AddressOf callback_S15F17)
     Private Sub btnS15F17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS15F17.Click
         Dim send_info As New DshS15F17Send(eqid)
         Dim ei As Integer
@@ -341,14 +341,14 @@ Public Class formRCP
         ' for example "1a" or "99999999999".
         Dim rcpseccode As Integer = Convert.ToInt32(txtSecCode.Text, 10)
 
-        errinfo17 = New DshRcpS15F18Rsp()
+        errinfo17 = New RecipeSectionResponse()
 
         ei = send_info.send_S15F17(cur_rcpid, rcpseccode, errinfo17, cback_s15f17, 1517)
         OutLog(" send_info.send_S15F17() ei = " + ei.ToString())
         OutLog(" rcpid = " + cur_rcpid)
     End Sub
     Private Shared Function callback_S15F17(ByVal eqid As Integer, ByVal end_status As Integer, _
-                                            ByRef errinfo As DshRcpS15F18Rsp, _
+                                            ByRef errinfo As RecipeSectionResponse, _
                                             ByVal upara As UInteger) As Integer
         DshLog.log(" ! send_info.send_S15F17() end_status = " + end_status.ToString() + vbLf)
         If end_status = 0 Then

@@ -124,7 +124,7 @@ Public Class formRP
 #End Region
     Private Sub btnGetContent_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetContent.Click
         Dim rpid = get_id()
-        Dim rspinfo = New DshRpContent(eqid, rpid)
+        Dim rspinfo = New PrilavelRpContent(eqid, rpid)
         Dim ei = obj_info.get_content(rspinfo)
         If (ei >= 0) Then
             disp_ce_info.disp_DshRpContent(eqid, rspinfo)
@@ -158,20 +158,20 @@ Public Class formRP
         Next
     End Sub
 #Region "send_S6F19"
-    Dim rspinfo As DshRpContent
+    Dim rspinfo As PrilavelRpContent
     ''' <summary>
     ''' This is Shared, like callback_S6F19, so one delegate serves every send. The callback
     ''' receives eqid and rspinfo as arguments and reads no form fields.
     ''' </summary>
-    Private Shared cback_s6f19 As New DshCallback.callback_s6f19(AddressOf callback_S6F19)
+    Private Shared cback_s6f19 As New PrilavelCallback.callback_s6f19(AddressOf callback_S6F19)
     Private Sub btnS6F19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS6F19.Click
-        rspinfo = New DshRpContent(eqid)
-        Dim r = New DshS6F19Send(eqid)
+        rspinfo = New PrilavelRpContent(eqid)
+        Dim r = New PrilavelS6F19Send(eqid)
         Dim rpid = id_list(cbId.SelectedIndex)
         ' 619 comes back as upara in callback_S6F19, which only logs it.
         Dim ei As Integer = r.send_S6F19(rpid, rspinfo, cback_s6f19, 619)
     End Sub
-    Private Shared Function callback_S6F19(ByVal eqid As Integer, ByVal end_status As Integer, ByRef rspinfo As DshRpContent, ByVal upara As UInteger) As Integer
+    Private Shared Function callback_S6F19(ByVal eqid As Integer, ByVal end_status As Integer, ByRef rspinfo As PrilavelRpContent, ByVal upara As UInteger) As Integer
         DshLog.log(" ! send_info send_S6F19 Callback() end_status = " & end_status.ToString & ControlChars.Lf)
         DshLog.log(" upara = " & upara.ToString & ControlChars.Lf)
         If end_status = 0 Then disp_ce_info.disp_DshRpContent(eqid, rspinfo)
@@ -224,7 +224,7 @@ Public Class formRP
             ' This is read again for each report, so every RPID can link a different number of
             ' VIDs.
             v_count = Convert.ToInt32(txtVidCount.Text)
-            s2f33_info.rpid += cur_rpid     'RPID
+            s2f33_info.add_rpid(cur_rpid)     'RPID
             set_flag = 2
             cv_count = 0                    'vid set count
             cbOrderP.SelectedIndex = 0      'order
@@ -260,7 +260,7 @@ Public Class formRP
 #Region "send_s2f33"
     Private drack As Integer = 0
     Private s2f33_info As DshS2F33Send
-    Private Shared cback_s2f33 As New DshCallback.callback_s2f33(AddressOf callback_S2F33)
+    Private Shared cback_s2f33 As New PrilavelCallback.callback_s2f33(AddressOf callback_S2F33)
 
     Private Sub btnS2F33_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS2F33.Click
         ' Keep the index now, because setup_list clears cbId and that resets SelectedIndex to -1
@@ -313,7 +313,7 @@ Public Class formRP
         ' report position passed to add_vid.
         For i = 0 To id_count - 1
             Dim rinfo = New DshReport(id_list(i))
-            s2f33_info.rpid += id_list(i)
+            s2f33_info.add_rpid(id_list(i))
             For j = 0 To rinfo.v_count - 1
                 s2f33_info.add_vid(i, rinfo.vid_list(j))
             Next

@@ -84,7 +84,7 @@ Public Class formS10F1
     ''' Kept in a shared field so the delegate handed to the library stays referenced for the life
     ''' of the class.
     ''' </summary>
-    Private Shared cback_s10f1 As New DshCallback.callback_s10f1(AddressOf callback_s10f1)
+    Private Shared cback_s10f1 As New PrilavelCallback.callback_s10f1(AddressOf callback_s10f1)
     Private Shared Function callback_s10f1( _
             ByVal eqid As Integer, _
             ByVal end_status As Integer, _
@@ -129,7 +129,7 @@ Public Class formS10F1
         End If
     End Sub
 
-    Private Shared cback_s10f3 As New DshCallback.callback_s10f3(AddressOf callback_s10f3)
+    Private Shared cback_s10f3 As New PrilavelCallback.callback_s10f3(AddressOf callback_s10f3)
     Private Shared Function callback_s10f3( _
             ByVal eqid As Integer, _
             ByVal end_status As Integer, _
@@ -192,7 +192,7 @@ Public Class formS10F1
         End If
     End Sub
 
-    Private Shared cback_s10f5 As New DshCallback.callback_s10f5(AddressOf callback_s10f5)
+    Private Shared cback_s10f5 As New PrilavelCallback.callback_s10f5(AddressOf callback_s10f5)
     Private Shared Function callback_s10f5( _
             ByVal eqid As Integer, _
             ByVal end_status As Integer, _

@@ -484,6 +484,17 @@ Public Class formSUBST
 
     End Sub
 
+    ''' <summary>
+    ''' Joined by AddHandler in New: appends cbHLocId, TimeIn and TimeOut to the location history.
+    ''' </summary>
+    Private Sub btnAddLocHist_Click(ByVal sender As System.Object, _
+                                    ByVal e As System.EventArgs)
+
+        Dim ei As Integer = obj_info.add_hist(cbHLocId.Text, txtTimeIn.Text, txtTimeOut.Text)
+        Call OutLog(" obj_info.add_hist() ei = " & ei.ToString())
+
+    End Sub
+
     Private Sub btnGetHistCount_Click(ByVal sender As System.Object, _
                                       ByVal e As System.EventArgs) _
                                       Handles btnGetHistCount.Click

@@ -9,7 +9,7 @@ Partial Public Class formTRACE
     Const MAX_ID As Integer = 256
     Private id_list(MAX_ID - 1) As String
     Private name_list(MAX_ID - 1) As String
-    Private trace_class As ObdeLia.DshTrace
+    Private trace_class As ObdeLia.PrilavelTrace
     Private sv_info As ObdeLia.DshSV
 
     Private svid_count As Integer
@@ -38,7 +38,7 @@ Partial Public Class formTRACE
         txtSvCount.Text = "1"
         txtTotSmp.Text = "9"
         Me.sv_info = New ObdeLia.DshSV(Me.eqid)
-        Me.trace_class = New ObdeLia.DshTrace(Me.eqid, " ")
+        Me.trace_class = New ObdeLia.PrilavelTrace(Me.eqid, " ")
         setup_list()
         If id_count > 0 Then cbId.SelectedIndex = 0
 
@@ -128,21 +128,21 @@ Partial Public Class formTRACE
     End Sub
 
     Private Sub btnSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSet.Click
-        Me.trace_class.id = id_list(cbId.SelectedIndex)
+        Me.trace_class.set_id(id_list(cbId.SelectedIndex))
 
         Dim ei As Integer = set_trinfo()
         If ei <> 0 Then
             Exit Sub
         End If
 
-        ei = Me.trace_class.set()
+        ei = Me.trace_class.SetTraceInfo()
         OutLog(" trace_class.set() ei=" & ei.ToString)
         disp_trace_class()
 
     End Sub
 
     Private Sub btnGet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGet.Click
-        Dim ei As Integer = trace_class.get(id_list(cbId.SelectedIndex))
+        Dim ei As Integer = trace_class.GetTraceInfo(id_list(cbId.SelectedIndex))
         OutLog(" trace_class.get() ei = " & ei.ToString)
         ' The trace is shown only for a non-negative result.
         If ei >= 0 Then disp_trace_class()
@@ -233,7 +233,7 @@ Partial Public Class formTRACE
         ' point is reused here as the index into lstSvId.
         For point = 0 To SvCount - 1
             Dim w As UInt32 = Convert.ToUInt32(Me.lstSvId.Items(point))
-            Me.trace_class.svid = Me.trace_class.svid + w
+            Me.trace_class.add_svid(w)
         Next point
 
         Return 0
@@ -242,7 +242,7 @@ Partial Public Class formTRACE
     ''' <summary>
     ''' Kept in a Shared field so a single delegate instance exists for the class.
     ''' </summary>
-    Private Shared cback_s2f23 As New ObdeLia.DshCallback.callback_s2f23(AddressOf callback_S2F23)
+    Private Shared cback_s2f23 As New ObdeLia.PrilavelCallback.callback_s2f23(AddressOf callback_S2F23)
     Private Shared Function callback_S2F23(ByVal eqid As Integer, ByVal end_status As Integer, _
                                            ByRef tiaack As Integer, ByVal upara As UInt32) As Integer
         DshLog.log(" ! send_info send_S2F23 Callback() end_status = " & end_status.ToString & vbLf)
@@ -254,6 +254,20 @@ Partial Public Class formTRACE
         Return 0
     End Function
 
+    Private Sub btnS2F23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS2F23.Click
+        If Not PrinoRix.dlg_id.DlgConfirm("トレース情報送信 [S2F23 Trace Initialize Send]", _
+                "トレース情報をEquipmentに送信します。" & vbLf & "よろしいですか。") Then Exit Sub
+
+        If set_trinfo() <> 0 Then Exit Sub
+        Me.trace_class.set_id(id_list(cbId.SelectedIndex))
+
+        Dim send_info As New ObdeLia.PrilavelS2F23Send(eqid)
+        send_info.set_info(Me.trace_class)
+        ' The result arrives through cback_s2f23.
+        Dim ei As Integer = send_info.send(tiaack, cback_s2f23, 223)
+        OutLog(" send_info.send_S2F23() ei = " & ei.ToString & " tiaack = " & tiaack.ToString)
+    End Sub
+
     Private Sub cbId_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbId.SelectedIndexChanged
         refresh_val()
     End Sub
@@ -261,7 +275,7 @@ Partial Public Class formTRACE
     Private Sub refresh_val()
         ' With no registered TRIDs there is no entry in id_list to read for the selection.
         If id_count = 0 Then Exit Sub
-        Dim ei As Integer = Me.trace_class.get(Me.id_list(cbId.SelectedIndex))
+        Dim ei As Integer = Me.trace_class.GetTraceInfo(Me.id_list(cbId.SelectedIndex))
         ' On a negative result the fields keep their previous values.
         If ei < 0 Then Exit Sub
         txtDsper.Text = Me.trace_class.dsper

@@ -19,7 +19,7 @@ Friend Class s10f1_proc
     '/****************************************************************/
     '/*      Termial Display S10F1
     '/****************************************************************/
-    Public Shared Sub s10f1(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s10f1(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
         Dim OBJ As DshTermMsg
         Dim ei As Integer
         Dim err As Integer
@@ -40,8 +40,8 @@ Friend Class s10f1_proc
             OBJ10F2.response(trid, err)
         Else
 
-            Dim smsg10f2 As DSHMSG
-            smsg10f2 = New DSHMSG
+            Dim smsg10f2 As DshMessage
+            smsg10f2 = New DshMessage
             smsg10f2.stream = 10
             smsg10f2.function = 2
             smsg10f2.wbit = 0

@@ -13,7 +13,7 @@ Friend Class s10f3_proc
     '/****************************************************************/
     '/*      Termial Display S10F3
     '/****************************************************************/
-    Public Shared Sub s10f3(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s10f3(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
         Dim OBJ As DshTermMsg
         Dim ei As Integer
         Dim err As Integer

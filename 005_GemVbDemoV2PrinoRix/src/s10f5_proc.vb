@@ -13,7 +13,7 @@ Friend Class s10f5_proc
     '/****************************************************************/
     '/*      Termial Display Multi S10F5
     '/****************************************************************/
-    Public Shared Sub s10f5(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s10f5(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
         Dim OBJ As DshTermMultiMsg
         Dim ei As Integer
         Dim err As Integer

@@ -10,11 +10,11 @@ Friend Class s14f11_proc
 
 
 #Region "  Encode, Decode"
-    Public Shared Sub s14f11(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s14f11(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
         OutLog("  S14F11 : Delete Object Request(Cj)")
 
-        Dim req_class As DshCj
-        Dim rsp_obj As DshS14Rsp
+        Dim req_class As ControlJob
+        Dim rsp_obj As ControlJobResponse
         Dim result_class As DshS14F12Response
         Dim ei As Integer
         Dim err As Integer
@@ -25,8 +25,8 @@ Friend Class s14f11_proc
         err = 0
         err_cnt = 0
 
-        req_class = New DshCj(eqid)
-        rsp_obj = New DshS14Rsp
+        req_class = New ControlJob(eqid)
+        rsp_obj = New ControlJobResponse
         result_class = New DshS14F12Response(eqid)
 
         ei = req_class.decode(smsg)

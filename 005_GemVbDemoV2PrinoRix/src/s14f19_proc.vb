@@ -15,11 +15,11 @@ Friend Class s14f19_proc
     End Sub
 #End Region
 
-    Public Shared Sub s14f19(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s14f19(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
         
     End Sub
 
-    Public Shared Sub s14f19_GEN(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s14f19_GEN(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
         
     End Sub
 

@@ -9,11 +9,11 @@ Friend Class s14f9_proc
 
 
 #Region "  Encode, Decode"
-    Public Shared Sub s14f9(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s14f9(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
         OutLog("  S14F9 : Create Object Request(Cj)")
 
-        Dim req_class As DshCj
-        Dim rsp_obj As DshS14Rsp
+        Dim req_class As ControlJob
+        Dim rsp_obj As ControlJobResponse
         Dim result_class As DshS14F10Response
         Dim ei As Integer
         Dim err As Integer
@@ -24,8 +24,8 @@ Friend Class s14f9_proc
         err = 0
         err_cnt = 0
 
-        req_class = New DshCj(eqid)
-        rsp_obj = New DshS14Rsp
+        req_class = New ControlJob(eqid)
+        rsp_obj = New ControlJobResponse
         result_class = New DshS14F10Response(eqid)
 
         ei = req_class.decode(smsg)

@@ -9,11 +9,11 @@ Friend Class s15f13_proc
 
 
 #Region "  Encode, Decode"
-    Public Shared Sub s15f13(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s15f13(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
         OutLog("  S15F13 : Create / Update Recipe Request")
         Dim req_class As DshRecipe
-        Dim rsp_obj As DshS15Rsp
-        Dim result_class As DshS15F14Response
+        Dim rsp_obj As RecipeResponse
+        Dim result_class As PrilavelS15F14Response
         Dim ei As Integer
         Dim err As Integer
         Dim err_cnt As Integer
@@ -41,7 +41,7 @@ Friend Class s15f13_proc
                 err_cnt = 3
             End If
             ' rsp_obj is built in both branches, so the Dispose below always has an object.
-            rsp_obj = New DshS15Rsp(err)
+            rsp_obj = New RecipeResponse(err)
             For i = 0 To (err_cnt - 1)
                 rsp_obj.add_error(i + 2, "err_text-" & i.ToString)
             Next
@@ -49,13 +49,13 @@ Friend Class s15f13_proc
             err = 5
             ' A decode failure sends ack 5 with exactly one entry, code 2.
             err_cnt = 1
-            rsp_obj = New DshS15Rsp(err)
+            rsp_obj = New RecipeResponse(err)
             For i = 0 To (err_cnt - 1)
                 rsp_obj.add_error(i + 2, "err_text-" & i.ToString)
             Next
         End If
 
-        result_class = New DshS15F14Response(eqid)
+        result_class = New PrilavelS15F14Response(eqid)
         result_class.response(trid, rsp_obj)
 
         '/*------------------------------------------*/

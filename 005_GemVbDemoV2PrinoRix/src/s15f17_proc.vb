@@ -9,7 +9,7 @@ Class s15f17_proc
     ''' <summary>
     ''' On a good decode i stays 0, so the loop adds no errors and the reply carries ack 0.
     ''' </summary>
-    Public Shared Sub s15f17(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DSHMSG)
+    Public Shared Sub s15f17(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DshMessage)
         OutLog(" S15F17 : Recipe Retrieve Request")
         Dim ret As Integer
         Dim ack, i As Integer
@@ -20,11 +20,11 @@ Class s15f17_proc
 
         ret = rcp_retrieve.decode(smsg)
 
-        Dim s15f18 As DshRcpS15F18Rsp
+        Dim s15f18 As RecipeSectionResponse
         If ret = 0 Then
             disp_rcp_info.disp_DshRecipeRetrieve(rcp_retrieve)
 
-            s15f18 = New DshRcpS15F18Rsp
+            s15f18 = New RecipeSectionResponse
             ' The reply body is always the fixed text "rcp_body" with first argument 1.
             s15f18.set_init_info(1, "rcp_body", ack)
             For j As Integer = 0 To i - 1
@@ -35,7 +35,7 @@ Class s15f17_proc
             ' A decode failure sends ack 5 with one error, code 2.
             ack = 5
             i = 1
-            s15f18 = New DshRcpS15F18Rsp
+            s15f18 = New RecipeSectionResponse
             s15f18.set_init_info(1, "rcp_body", ack)
             For j As Integer = 0 To i - 1
                 s15f18.add_err(j + 2, "err_text-" & j.ToString())
@@ -43,7 +43,7 @@ Class s15f17_proc
         End If
 
         ''Reply
-        Dim s15f18_rsp As New DshS15F18Response(eqid)
+        Dim s15f18_rsp As New PrilavelS15F18Response(eqid)
         s15f18_rsp.response(trid, s15f18)
     End Sub
 

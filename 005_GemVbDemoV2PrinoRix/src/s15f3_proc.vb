@@ -11,7 +11,7 @@ Class s15f3_proc
     ''' Always sends exactly one S15F4 reply. A decode failure answers with ack 5 and one sample
     ''' error.
     ''' </summary>
-    Public Shared Sub s15f3(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DSHMSG)
+    Public Shared Sub s15f3(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DshMessage)
         OutLog(" S15F3 : Recipe Name Action Request")
 
         Dim rn_action As New DshRecipeNameAction()
@@ -20,7 +20,7 @@ Class s15f3_proc
         err_count = 0
 
         ret = rn_action.decode(smsg)
-        Dim s15f4 As DshS15Rsp
+        Dim s15f4 As RecipeResponse
         If ret = 0 Then
             disp_rcp_info.disp_DshRecipeNameAction(rn_action)
 
@@ -29,7 +29,7 @@ Class s15f3_proc
             If ack <> 0 Then
                 err_count = 2
             End If
-            s15f4 = New DshS15Rsp(ack)
+            s15f4 = New RecipeResponse(ack)
             ' Codes are i*2+5, so two errors give codes 5 and 7 with texts "errtext-0" and
             ' "errtext-1".
             For i = 0 To (err_count - 1)
@@ -39,7 +39,7 @@ Class s15f3_proc
             OutLog(" !! S15F3 decode error")
             ack = 5
             err_count = 1
-            s15f4 = New DshS15Rsp(ack)
+            s15f4 = New RecipeResponse(ack)
             For i = 0 To (err_count - 1)
                 s15f4.add_error(i * 2 + 5, "errtext-" + i.ToString())
             Next
@@ -47,7 +47,7 @@ Class s15f3_proc
         End If
 
         ''reply
-        Dim s15f4_rsp As New DshS15F4Response(eqid)
+        Dim s15f4_rsp As New PrilavelS15F4Response(eqid)
         s15f4_rsp.response(trid, s15f4)
     End Sub
 

@@ -9,16 +9,16 @@ Class s15f5_proc
     ''' <summary>
     ''' Always sends one reply, built as DshS15Rsp and sent through DshS15F6Response.
     ''' </summary>
-    Public Shared Sub s15f5(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DSHMSG)
+    Public Shared Sub s15f5(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DshMessage)
         OutLog(" S15F5 : Recipe Rename Request")
 
-        Dim rename As New DshRecipeRename(eqid)
+        Dim rename As New PrilavelRecipeRename(eqid)
         Dim ack = 0
         Dim i, err_count, ret As Integer
         err_count = 0
 
         ret = rename.decode(smsg)
-        Dim s15f16 As DshS15Rsp
+        Dim s15f16 As RecipeResponse
         If ret = 0 Then
             disp_rcp_info.disp_DshRecipeRename(rename)
 
@@ -30,7 +30,7 @@ Class s15f5_proc
                 err_count = 3
             End If
 
-            s15f16 = New DshS15Rsp(ack)
+            s15f16 = New RecipeResponse(ack)
             ' Codes are i+2, so three errors give codes 2, 3 and 4.
             For i = 0 To (err_count - 1)
                 s15f16.add_error(i + 2, "err_text-" + i.ToString())
@@ -39,7 +39,7 @@ Class s15f5_proc
             OutLog(" !! S15F5 decode error")
             ack = 5
             err_count = 1
-            s15f16 = New DshS15Rsp(ack)
+            s15f16 = New RecipeResponse(ack)
             For i = 0 To (err_count - 1)
                 s15f16.add_error(i + 2, "err_text-" + i.ToString())
             Next
@@ -47,7 +47,7 @@ Class s15f5_proc
         End If
 
         ''Reply
-        Dim s15f16_rsp As New DshS15F6Response(eqid)
+        Dim s15f16_rsp As New PrilavelS15F6Response(eqid)
         s15f16_rsp.response(trid, s15f16)
 
     End Sub

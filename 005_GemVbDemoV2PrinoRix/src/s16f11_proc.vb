@@ -6,7 +6,7 @@ Class s16f11_proc
         DshLog.log(str & vbLf)
     End Sub
 
-    Public Shared Sub s16f11(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DSHMSG)
+    Public Shared Sub s16f11(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DshMessage)
         OutLog("  S16F11 : PRJob Create")
         Dim i, ack, err_count, ret As Integer
         Dim proc_state As Integer
@@ -49,7 +49,7 @@ Class s16f11_proc
             s16f12.add_error(5, "S16F11 decode error")
         End If
 
-        Dim s16f12_res As New DshS16F12Response(eqid)
+        Dim s16f12_res As New PrilavelS16F12Response(eqid)
         s16f12_res.response(trid, s16f12)
 
         '''WP callback

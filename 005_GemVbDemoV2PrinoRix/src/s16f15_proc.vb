@@ -6,7 +6,7 @@ Class s16f15_proc
         DshLog.log(str & vbLf)
     End Sub
 
-    Public Shared Sub s16f15(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DSHMSG)
+    Public Shared Sub s16f15(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DshMessage)
         OutLog("  S16F15 : Multi PRJob Create")
 
         Dim i, ack, err_count, ret As Integer
@@ -50,7 +50,7 @@ Class s16f15_proc
             s16f16.add_error(5, "Decode Error")
         End If
 
-        Dim s16f16_res As New DshS16F16Response(eqid)
+        Dim s16f16_res As New PrilavelS16F16Response(eqid)
         s16f16_res.response(trid, s16f16)
 
         '''wp callback

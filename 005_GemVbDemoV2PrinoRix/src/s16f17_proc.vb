@@ -6,7 +6,7 @@ Class s16f17_proc
         DshLog.log(str & vbLf)
     End Sub
 
-    Public Shared Sub s16f17(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DSHMSG)
+    Public Shared Sub s16f17(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DshMessage)
         OutLog(" S16F17 : PRJob Dequeue")
         ' An empty id list means dequeue every existing job.
         Dim lst As New DshPrjIdList()
@@ -117,7 +117,7 @@ Class s16f17_proc
         ' The reply is displayed before it is sent.
         disp_prj_info.disp_DshS16MultiPrjRsp(18, s16f18_ack)
 
-        Dim s16f18 As New DshS16F18Response(eqid)
+        Dim s16f18 As New PrilavelS16F18Response(eqid)
         s16f18.response(trid, s16f18_ack)
     End Sub
 

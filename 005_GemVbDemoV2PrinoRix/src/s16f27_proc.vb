@@ -6,12 +6,12 @@ Class s16f27_proc
         DshLog.log(str & vbLf)
     End Sub
 
-    Public Shared Sub s16f27(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DSHMSG)
+    Public Shared Sub s16f27(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DshMessage)
         OutLog(" S16F27 : Control Command Request")
         Dim ack, ret As Integer
         ack = 0
 
-        Dim cj_cmd As New DshCjCmd()
+        Dim cj_cmd As New PrilavelCjCmd()
 
         ret = cj_cmd.decode(smsg)
         Dim s16f28 As DshS16F27Rsp
@@ -35,7 +35,7 @@ Class s16f27_proc
         End If
 
         ''Reply
-        Dim s16f28_rsp As New DshS16F28Response(eqid)
+        Dim s16f28_rsp As New PrilavelS16F28Response(eqid)
         s16f28_rsp.response(trid, s16f28)
     End Sub
 

@@ -6,7 +6,7 @@ Class s16f5_proc
         DshLog.log(str & vbLf)
     End Sub
 
-    Public Shared Sub s16f5(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DSHMSG)
+    Public Shared Sub s16f5(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DshMessage)
         OutLog(" S16F5 : PRJob Command Requeset")
 
         Dim i, ack, err_count, ret As Integer
@@ -40,7 +40,7 @@ Class s16f5_proc
         End If
 
         ''reply
-        Dim s16f6 As New DshS16F6Response(eqid)
+        Dim s16f6 As New PrilavelS16F6Response(eqid)
         s16f6.response(trid, s16f6_ack)
     End Sub
 

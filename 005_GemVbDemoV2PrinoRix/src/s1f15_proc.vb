@@ -1,7 +1,7 @@
 Imports ObdeLia
 
 Class s1f15_proc
-    Public Shared Sub s1f15(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DSHMSG)
+    Public Shared Sub s1f15(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DshMessage)
         DshLog.log(" S1F15 : Offline Request" & vbLf)
 
         Dim ack As Integer
@@ -14,7 +14,7 @@ Class s1f15_proc
         End If
 
         ''send reply
-        Dim s1f16 As New DshS1F16Response(eqid)
+        Dim s1f16 As New PrilavelS1F16Response(eqid)
         s1f16.response(trid, ack)
         s1f16.Dispose()
     End Sub

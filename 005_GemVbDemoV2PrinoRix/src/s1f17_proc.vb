@@ -1,7 +1,7 @@
 Imports ObdeLia
 
 Class s1f17_proc
-    Public Shared Sub s1f17(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DSHMSG)
+    Public Shared Sub s1f17(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DshMessage)
         DshLog.log(" S1F17 : Online Request" & vbLf)
 
         ' Control switches online before the ack is read from slot 1, whatever value it holds.
@@ -13,7 +13,7 @@ Class s1f17_proc
         ack = formAckSet.get_ack_data(1)
 
         ''send reply
-        Dim s1f18 As New DshS1F18Response(eqid)
+        Dim s1f18 As New PrilavelS1F18Response(eqid)
         s1f18.response(trid, ack)
         s1f18.Dispose()
     End Sub

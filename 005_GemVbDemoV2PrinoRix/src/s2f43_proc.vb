@@ -6,12 +6,12 @@ Class s2f43_proc
         DshLog.log(str & vbLf)
     End Sub
 
-    Public Shared Sub s2f43(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DSHMSG)
+    Public Shared Sub s2f43(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DshMessage)
         OutLog("  S2F43 Reset Stream and Function(Spooling)")
 
         Dim ret As Integer
         Dim spool As New DshSpool(eqid)
-        Dim list As New DshSpoolList()
+        Dim list As New PrilavelSpoolList()
         Dim s As Integer
 
         Dim s2f44 As DshSpoolRsp
@@ -28,7 +28,7 @@ Class s2f43_proc
                 For j As Integer = 0 To (list.list(i).count - 1)
                     spool.add_func(s, list.list(i).func_list(j))
                 Next
-                spool.set(s)
+                spool.SetSpoolInfo(s)
             Next
 
             ''-- Rsp1-sub1 define spool stream & function
@@ -41,7 +41,7 @@ Class s2f43_proc
             s2f44 = New DshSpoolRsp(ack)
             If ack <> 0 Then
                 '-- build error rsp1-sub2
-                Dim rsp_unit As New DshSpoolRspUnit()
+                Dim rsp_unit As New PrilavelSpoolRspUnit()
                 rsp_unit.strack = 1
                 For i As Integer = 0 To (list.count - 1)
                     rsp_unit.stream = list.list(i).stream
@@ -50,7 +50,7 @@ Class s2f43_proc
                     End If
 
                     For j As Integer = 0 To (list.list(i).count - 1)
-                        rsp_unit.func = rsp_unit.func + list.list(i).func_list(j)
+                        rsp_unit.add_func(list.list(i).func_list(j))
                     Next
                 Next
                 s2f44.add(rsp_unit)
@@ -66,7 +66,7 @@ Class s2f43_proc
             End If
         End If
 
-        Dim s2f44_res As New DshS2F44Response(eqid)
+        Dim s2f44_res As New PrilavelS2F44Response(eqid)
         s2f44_res.response(trid, s2f44)
 
         ' Everything is disposed only after the reply has been sent.

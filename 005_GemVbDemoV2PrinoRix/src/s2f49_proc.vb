@@ -6,17 +6,17 @@ Class s2f49_proc
         DshLog.log(str & vbLf)
     End Sub
 
-    Public Shared Sub s2f49(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DSHMSG)
+    Public Shared Sub s2f49(ByVal eqid As Integer, ByVal trid As UInteger, ByRef smsg As DshMessage)
         OutLog(" S2F49 : Enhanced Remote Command Received")
 
         Dim ack, err_count, ret As Integer
-        Dim erc_cmd As New DshERCmd()
+        Dim erc_cmd As New PrilavelERCmd()
         ack = 0
         err_count = 0
 
         ret = erc_cmd.decode(smsg)
 
-        Dim s2f50 As DshRCmdRsp
+        Dim s2f50 As PrilavelRCmdRsp
         If ret = 0 Then
             disp_erc_info.disp_DshERCmd(erc_cmd)
             ' The ack comes from slot 6. A nonzero ack adds one entry per decoded command item.
@@ -25,7 +25,7 @@ Class s2f49_proc
                 err_count = erc_cmd.count
             End If
 
-            s2f50 = New DshRCmdRsp(ack)
+            s2f50 = New PrilavelRCmdRsp(ack)
             If err_count > 0 Then
                 For i As Integer = 0 To (err_count - 1)
                     Dim temp_name As String = "?????"
@@ -48,11 +48,11 @@ Class s2f49_proc
             OutLog(" !! S2F49 decode error")
             ' A decode failure answers ack 5 with no entries.
             ack = 5
-            s2f50 = New DshRCmdRsp(ack)
+            s2f50 = New PrilavelRCmdRsp(ack)
         End If
 
         '' reply
-        Dim s2f50_response As New DshS2F50Response(eqid)
+        Dim s2f50_response As New PrilavelS2F50Response(eqid)
         s2f50_response.response(trid, s2f50)
     End Sub
 

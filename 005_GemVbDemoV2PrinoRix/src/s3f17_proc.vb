@@ -11,7 +11,7 @@ Class s3f17_proc
     ''' Routes S3F17 by the decoded action object index. Index 0 goes to the carrier handler and any
     ''' other value goes to the port handler.
     ''' </summary>
-    Public Shared Sub s3f17(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As ObdeLia.DSHMSG)
+    Public Shared Sub s3f17(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As ObdeLia.DshMessage)
         Dim action_obj As Integer
         action_obj = dsh_lib.DshGetS3F17ActionObjectIndex(smsg)
         OutLog("  action_obj=" & action_obj.ToString)
@@ -25,7 +25,7 @@ Class s3f17_proc
 
     '----------------------------------------------------
 
-    Public Shared Sub s3f17_CarrierAction(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s3f17_CarrierAction(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
 
         OutLog("  S3F17 : Carrier Action Control")
 
@@ -33,7 +33,7 @@ Class s3f17_proc
         Dim ei As Integer
         Dim et As Integer = 0
         Dim rsp As New ObdeLia.DshCarActionRsp(eqid)
-        Dim action_info As New DshCarAction(eqid)
+        Dim action_info As New PrilavelCarAction(eqid)
 
         ' A nonzero decode result skips all action processing and replies with acka3 = 1 and one
         ' error entry.
@@ -102,7 +102,7 @@ Class s3f17_proc
             rsp.add_error(2 * i + 1, "err_text" & i.ToString)
         Next
 
-        Dim rmsg As New DshS3F18Response(eqid)
+        Dim rmsg As New PrilavelS3F18Response(eqid)
         ' The S3F18 reply is sent before the follow-up below, so the reply does not wait on the
         ' WaferPro message or the display.
         ei = rmsg.response(trid, rsp)
@@ -141,7 +141,7 @@ Class s3f17_proc
     ''' then substrates are registered from the content map, and lot, substrate, usage and location
     ''' status values are published.
     ''' </summary>
-    Public Shared Sub S3F17_ProceedWithCarrier(ByVal eqid As Integer, ByRef info As DshCarAction)
+    Public Shared Sub S3F17_ProceedWithCarrier(ByVal eqid As Integer, ByRef info As PrilavelCarAction)
         Dim load_agv As Integer = 0
         Dim slotcount As Integer
         Dim index As Integer
@@ -279,7 +279,7 @@ Class s3f17_proc
     ''' first failure, or 0 when all succeed. The carrier is saved only on 0, including when the
     ''' list is empty.
     ''' </summary>
-    Public Shared Function DoS3F17Proc(ByVal eqid As Integer, ByRef info As DshCarAction, ByRef car_class As DshCar) As Integer
+    Public Shared Function DoS3F17Proc(ByVal eqid As Integer, ByRef info As PrilavelCarAction, ByRef car_class As DshCar) As Integer
         Dim ret As Integer = 0
         Dim index As Integer = 0
 
@@ -300,10 +300,10 @@ Class s3f17_proc
     ''' Maps one attribute onto the carrier record by attr_index. Every branch returns 0. Indexes 1,
     ''' 7, 9 and unknown indexes change nothing.
     ''' </summary>
-    Public Shared Function DoProceedWithCarrier(ByVal eqid As Integer, ByRef info As DshCarAction, ByRef pinfo As DshCarActionPara, ByRef car_class As DshCar) As Integer
+    Public Shared Function DoProceedWithCarrier(ByVal eqid As Integer, ByRef info As PrilavelCarAction, ByRef pinfo As PrilavelCarActionPara, ByRef car_class As DshCar) As Integer
         Dim ret As Integer = 0
         Dim i As Integer
-        Dim slot_class As DshCarSlot
+        Dim slot_class As PrilavelCarSlot
 
         Select Case (pinfo.attr_index)
             Case 1
@@ -333,7 +333,7 @@ Class s3f17_proc
                 Dim map_count As Integer = Math.Min(ListCount(pinfo.slot_map.slotid_list), Math.Min(ListCount(pinfo.content_map.lotid_list), ListCount(pinfo.content_map.subst_list)))
 
                 For i = 0 To Math.Min(CInt(pinfo.capacity), map_count) - 1
-                    slot_class = New DshCarSlot(pinfo.slot_map.slotid_list(i), pinfo.content_map.lotid_list(i), pinfo.content_map.subst_list(i), pinfo.location)
+                    slot_class = New PrilavelCarSlot(pinfo.slot_map.slotid_list(i), pinfo.content_map.lotid_list(i), pinfo.content_map.subst_list(i), pinfo.location)
                     slot_class.state = pinfo.slot_map.slotid_list(i)
                     car_class.add(slot_class)
                 Next
@@ -363,7 +363,7 @@ Class s3f17_proc
         Return ret
     End Function
 
-    Public Shared Sub s3f17_PodAction(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s3f17_PodAction(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
 
     End Sub
 

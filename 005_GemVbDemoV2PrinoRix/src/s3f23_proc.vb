@@ -8,7 +8,7 @@ Class s3f23_proc
 
     '--------------------------------------------------------
 
-    Public Shared Sub s3f23(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s3f23(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
 
 
         OutLog(" S3F23 : Port Group Action Received")
@@ -39,7 +39,7 @@ Class s3f23_proc
             et = 1
         End If
 
-        Dim rsp As New ObdeLia.DshPortActionRsp(err_code)
+        Dim rsp As New ObdeLia.PrilavelPortActionRsp(err_code)
         Dim ii As Integer
 
         ' At most one error entry, numbered 3, is added, and only when the code is nonzero.
@@ -47,7 +47,7 @@ Class s3f23_proc
             rsp.add_error(ii + 3, "ErrText-" & ii.ToString)
         Next
 
-        Dim rmsg As New ObdeLia.DshS3F24Response(eqid)
+        Dim rmsg As New ObdeLia.PrilavelS3F24Response(eqid)
         ei = rmsg.response(trid, rsp)
 
     End Sub

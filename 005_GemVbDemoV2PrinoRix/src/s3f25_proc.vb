@@ -8,7 +8,7 @@ Class s3f25_proc
 
     '--------------------------------------------------------
 
-    Public Shared Sub s3f25(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s3f25(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
 
         OutLog(" S3F25 : Port Action Received")
 
@@ -31,27 +31,27 @@ Class s3f25_proc
                 et = 1
             End If
 
-            Dim rsp As New ObdeLia.DshPortActionRsp(err_code)
+            Dim rsp As New ObdeLia.PrilavelPortActionRsp(err_code)
 
             For ii = 0 To et - 1
                 rsp.add_error(ii + 3, "ErrText-" & ii.ToString)
             Next
 
-            Dim rmsg As New ObdeLia.DshS3F26Response(eqid)
+            Dim rmsg As New ObdeLia.PortActionResponder(eqid)
             ei = rmsg.response(trid, rsp)
 
         Else
             OutLog(" !! S3F25 decode error")
             err_code = 5
             et = 1
-            Dim rsp As New ObdeLia.DshPortActionRsp(err_code)
+            Dim rsp As New ObdeLia.PrilavelPortActionRsp(err_code)
             ' The decode-failure reply carries exactly one error entry: code 3 with the text
             ' DecodeError.
             For ii = 0 To et - 1
                 rsp.add_error(ii + 3, "DecodeError")
             Next
 
-            Dim rmsg As New ObdeLia.DshS3F26Response(eqid)
+            Dim rmsg As New ObdeLia.PortActionResponder(eqid)
             ei = rmsg.response(trid, rsp)
 
 

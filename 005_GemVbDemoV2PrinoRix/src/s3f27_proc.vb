@@ -8,7 +8,7 @@ Class s3f27_proc
 
     '--------------------------------------------------------
 
-    Public Shared Sub s3f27(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s3f27(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
 
         OutLog(" S3F27 : Port  Access Change  Received")
 
@@ -17,7 +17,7 @@ Class s3f27_proc
         Dim et As Integer = 0
         Dim ii As Integer
 
-        Dim rinfo As New DshPortAccess
+        Dim rinfo As New PrilavelPortAccess
 
         ei = rinfo.decode(smsg)
         If (ei = 0) Then
@@ -55,7 +55,7 @@ Class s3f27_proc
                 rsp.add_error(i, ii + 3, "ErrText-" & ii.ToString)
             Next
 
-            Dim rmsg As New ObdeLia.DshS3F28Response(eqid)
+            Dim rmsg As New ObdeLia.PortAccessResponder(eqid)
             ei = rmsg.response(trid, rsp)
 
             rinfo.Dispose()
@@ -74,7 +74,7 @@ Class s3f27_proc
 
             Next
 
-            Dim rmsg As New ObdeLia.DshS3F28Response(eqid)
+            Dim rmsg As New ObdeLia.PortAccessResponder(eqid)
             ei = rmsg.response(trid, rsp)
 
         End If

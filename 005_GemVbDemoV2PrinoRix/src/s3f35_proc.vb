@@ -10,7 +10,7 @@ Class s3f35_proc
     ''' Decodes a reticle transfer job request and displays it. The acknowledge code is taken from
     ''' formAckSet entry 26, or set to 1 when decoding fails.
     ''' </summary>
-    Public Shared Sub s3f35(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s3f35(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
         '--------------------------------------------------------
 
         OutLog(" S3F35 : Reticle Transfer Job Request")

@@ -6,7 +6,7 @@ Class s5f1_proc
         DshLog.log(str & vbLf)
     End Sub
 
-    Public Shared Sub s5f1(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s5f1(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
         '--------------------------------------------------------
 
         OutLog("  S5F1 : Alarm Report")
@@ -30,7 +30,7 @@ Class s5f1_proc
             ackc5 = 1
         End If
 
-        Dim rmsg As New DshS5F2Response(eqid)
+        Dim rmsg As New PrilavelS5F2Response(eqid)
 
         rmsg.response(trid, ackc5)
 

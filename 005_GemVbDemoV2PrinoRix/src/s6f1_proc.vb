@@ -6,7 +6,7 @@ Class s6f1_proc
         DshLog.log(str & vbLf)
     End Sub
 
-    Public Shared Sub s6f1(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s6f1(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
         Dim defc As Integer
         Dim ackc6 As Integer
 
@@ -31,7 +31,7 @@ Class s6f1_proc
         End If
         OutLog(" S6F2 ackc6 = " & ackc6.ToString)
 
-        Dim rmsg As New DshS6F2Response(eqid)
+        Dim rmsg As New PrilavelS6F2Response(eqid)
         rmsg.response(trid, ackc6)
 
 

@@ -6,7 +6,7 @@ Class s7f1_proc
         DshLog.log(str & vbLf)
     End Sub
 
-    Public Shared Sub s7f1(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s7f1(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
         '--------------------------------------------------------
 
         OutLog(" S7F1 : Process Program Inquire")
@@ -24,7 +24,7 @@ Class s7f1_proc
             ackc7 = 1
         End If
 
-        Dim rmsg As New DshS7F2Response(eqid)
+        Dim rmsg As New PrilavelS7F2Response(eqid)
         rmsg.response(trid, ackc7)
     End Sub
 

@@ -10,14 +10,14 @@ Class s7f23_proc
         formMain.fm.OutLog(str & vbLf)
     End Sub
 
-    Public Shared Sub s7f23(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s7f23(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
 
 
         '--------------------------------------------------------
 
         OutLog(" S7F23 : Formatted Process Program Rcvd ")
 
-        Dim fpp_class As New DshFPP(eqid)
+        Dim fpp_class As New PrilavelFPP(eqid)
 
         Dim ackc7 As Integer
         Dim defc As Integer
@@ -42,7 +42,7 @@ Class s7f23_proc
             ackc7 = 1
         End If
 
-        Dim rmsg As New DshS7F24Response(eqid)
+        Dim rmsg As New FormattedProgramAckResponse(eqid)
         rmsg.response(trid, ackc7)
 
     End Sub

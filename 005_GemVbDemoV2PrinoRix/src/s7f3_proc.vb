@@ -6,14 +6,14 @@ Class s7f3_proc
         DshLog.log(str & vbLf)
     End Sub
 
-    Public Shared Sub s7f3(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DSHMSG)
+    Public Shared Sub s7f3(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
 
 
         '--------------------------------------------------------
 
         OutLog(" S7F3 : Process Program Rcvd ")
 
-        Dim pp_class As New DshPP(eqid)
+        Dim pp_class As New ProcessProgram(eqid)
 
         Dim ackc7 As Integer
         Dim defc As Integer
@@ -39,7 +39,7 @@ Class s7f3_proc
             ackc7 = 1
         End If
 
-        Dim rmsg As New DshS7F4Response(eqid)
+        Dim rmsg As New PrilavelS7F4Response(eqid)
 
         rmsg.response(trid, ackc7)
 

@@ -13,7 +13,7 @@ Class setup_id_list
 
         al_class = New DshAlarm(eqid)
 
-        alids = al_class.id_count
+        alids = al_class.get_id_count()
         If (alids <= 0) Then
             Return 0
         End If
@@ -34,7 +34,7 @@ Class setup_id_list
 
         ce_class = New DshCE(eqid)
 
-        ceids = ce_class.id_count
+        ceids = ce_class.get_id_count()
         If (ceids <= 0) Then
             Return 0
         End If

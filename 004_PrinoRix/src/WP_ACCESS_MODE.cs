@@ -1,0 +1,7 @@
+namespace PrinoRix
+{
+    internal enum WP_ACCESS_MODE
+    {
+        AUTO = 1
+    }
+}
