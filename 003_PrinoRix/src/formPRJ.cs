@@ -442,7 +442,7 @@ namespace PrinoRix {
                     ObdeLia.DshCar co = new ObdeLia.DshCar(sCarid[i]);
                     co.get();
 
-                    obj_info.car_class += co;
+                    obj_info.car_class = co;
 
                     co.Dispose();
                 }

@@ -254,7 +254,7 @@ Class CE_proc
       v.set_id(vid)
       Dim int_port As Integer
       int_port = DshLib.DshPtrFmtDataInt(v.format, v.value)
-      DshWpInfo.port = int_port
+      DshWpInfo.set_port(int_port)
 
     Else
       ret_int = -1

@@ -25,7 +25,7 @@ Partial Public Class formCE
     Public next_ceid As UInteger                    ' RCMDで参照される次のCEID
     Public next_ce_name As String                   ' RCMDで参照される名前
     Dim erack As Int32 = 0                          ' s2f37用受信データ
-    Dim s2f37_info As ObdeLia.DshS2F37Send      ' s2f37 送信クラス
+    Dim s2f37_info As ObdeLia.PrilavelS2F37Send      ' s2f37 送信クラス
     Dim rspinfo As ObdeLia.PrilavelCeContent         ' S6F15の応答 DshCeContent 
     Dim set_flag As Int32 = 0                       ' s2f35 ThreadCheck
     Dim ce_count As Int32 = 0                       ' s2f35 設定するCEID数
@@ -33,7 +33,7 @@ Partial Public Class formCE
     Dim rp_count As Int32                           ' s2f35 設定するRPID(Link)数
     Dim r_count As Int32 = 0                        ' s2f35 設定済みRPID数
     Dim lrack As Int32 = 0                          ' lrack
-    Dim s2f35_info As ObdeLia.DshS2F35Send      ' s2f35 送信クラス
+    Dim s2f35_info As ObdeLia.PrilavelS2F35Send      ' s2f35 送信クラス
 
     ''' <summary>
     ''' The callbacks are kept in Shared fields so the same delegate instances stay referenced after
@@ -94,7 +94,7 @@ Partial Public Class formCE
         cbTarget.SelectedIndex = 0
         '  S2F35
         cbOrderP.SelectedIndex = 0
-        s2f35_info = New ObdeLia.DshS2F35Send(eqid)
+        s2f35_info = New ObdeLia.PrilavelS2F35Send(eqid)
     End Sub
 
     Private Sub formCE_FormClosing( _
@@ -283,7 +283,7 @@ Partial Public Class formCE
     Private Sub btnS2F37_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS2F37.Click
 
         Dim ceid_flag As Int32 = If(cbTarget.SelectedIndex = 0, 1, 0)   ' 0=個別, 1=全部
-        s2f37_info = New ObdeLia.DshS2F37Send(eqid)
+        s2f37_info = New ObdeLia.PrilavelS2F37Send(eqid)
         If (ceid_flag > 0) Then
             Dim ceid As UInteger = id_list(cbId.SelectedIndex)
             s2f37_info.add_ceid(ceid)
@@ -326,7 +326,7 @@ Partial Public Class formCE
         ' it.
         rspinfo = New ObdeLia.PrilavelCeContent(eqid)        ' S6F15応答
         Dim ceid As UInteger
-        Dim s6f15_info As ObdeLia.DshS6F15Send = New ObdeLia.DshS6F15Send(eqid)
+        Dim s6f15_info As ObdeLia.PrilavelS6F15Send = New ObdeLia.PrilavelS6F15Send(eqid)
         ceid = id_list(cbId.SelectedIndex)
         If fm.get_send_mode() = 0 Then
             Dim ei As Int32 = s6f15_info.send(ceid, rspinfo, cback_s6f15, 615)
@@ -364,7 +364,7 @@ Partial Public Class formCE
                               ByVal e As System.EventArgs) Handles btnInit.Click
         ' Non-numeric text makes Convert.ToInt32 throw.
         ce_count = Convert.ToInt32(txtCount.Text)
-        s2f35_info = New ObdeLia.DshS2F35Send(eqid)
+        s2f35_info = New ObdeLia.PrilavelS2F35Send(eqid)
         ' S2F35 building steps through set_flag. 1 means the CE count is set and a link init is
         ' expected, 2 means RPIDs for the current CE are being added, and 3 means everything is
         ' set and sending is allowed. For example, with 2 CEs of 3 RPIDs each: init, link init, 3
@@ -487,7 +487,7 @@ Partial Public Class formCE
 
         ' Built fresh from every CEID's current links. The step-by-step state and set_flag are
         ' left unchanged.
-        s2f35_info = New ObdeLia.DshS2F35Send(eqid)
+        s2f35_info = New ObdeLia.PrilavelS2F35Send(eqid)
         Dim ce_obj As ObdeLia.DshCE
         For i As Int32 = 0 To id_count - 1
             ' The id_list position i is also this CE's position for add_rpid.

@@ -507,7 +507,7 @@ Public Partial Class formCJ
             Return
         End If
 
-        Dim send_info As New DshS16F27Send(eqid)
+        Dim send_info As New PrilavelS16F27Send(eqid)
         Dim cmd_info As New PrilavelCjCmd()
         pcid = cbId.Text
         ' The command code is the position in cbCjCmd, so CjStart sends 0 and CJHOQ sends 7.

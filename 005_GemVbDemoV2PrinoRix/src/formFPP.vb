@@ -174,7 +174,7 @@ Public Class formFPP
 			OutLog("  ?? " & id & " not found")
 			Return
 		End If
-		Dim s7f23_class As New DshS7F23Send( fpp_class )
+		Dim s7f23_class As New PrilavelS7F23Send( fpp_class )
 		Dim ei As Integer
 		If cbBlock.SelectedIndex = 0 Then	' unblock mode
 			' 723UI comes back to the callback as upara, which the callback does not read.
@@ -206,7 +206,7 @@ Public Class formFPP
 			OutLog("  ?? " & id & " not found")
 			Return
 		End If
-		Dim s7f25_class As New DshS7F25Send( id)
+		Dim s7f25_class As New PrilavelS7F25Send( id)
 
 		fpp_rsp = New PrilavelFPP					' create reply class
 		Dim ei As Integer

@@ -130,7 +130,7 @@ Public Partial Class formLIMIT
         ' Clear first, so limit IDs from an earlier set or get are not sent again.
         obj_info.clear()
 
-        Dim fmt As Integer = obj_info.format()
+        Dim fmt As Integer = obj_info.format
         For i As Integer = 0 To count - 1
             ' Rows come from the three text-box sets, so count must stay within MAX_LMTID even
             ' though cbCount offers up to 10.
@@ -323,7 +323,7 @@ Public Partial Class formLIMIT
         ' Cleared after the count is set, so rows at and past cnt show blank.
         Me.clear_limit_text()
 
-        Dim fmt As Integer = obj_info.format()
+        Dim fmt As Integer = obj_info.format
         For i As Integer = 0 To cnt - 1
             txtIdList(i).Text = obj_info.id_list(i).ToString
             txtUppList(i).Text = DshLib.DshPtrToFmtDataString(obj_info.upper_db(i), fmt, 1)

@@ -441,12 +441,12 @@ Public Class formMonitor
         'Send S3,F27
         Dim ei As Integer
         Dim acc As New PrilavelPortAccess(eqid, DshWpInfo.get_access_mode)
-        acc.port(0) += 1    'AccP1
-        acc.port(1) += 2   'AccP2
+        acc.add_port(1)   'AccP1
+        acc.add_port(2)  'AccP2
 
         ' einfoa is Shared, so each send replaces the response object the callback reads.
         einfoa = New DshPortAccessRsp
-        Dim s27send As New DshS3F27Send(eqid, acc)
+        Dim s27send As New PrilavelS3F27Send(eqid, acc)
         ei = s27send.send_s3f27(einfoa, cback_s3f27, 327)
         OutLog("  s3f27_send() ei = " & ei.ToString)
     End Sub

@@ -158,7 +158,7 @@ Public Class formPort
     Private Sub btnSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSend.Click
         disp_port.disp_DshPortAction(port_info)
 
-        Dim sname As New DshS3F25Send(eqid, port_info)
+        Dim sname As New PrilavelS3F25Send(eqid, port_info)
         ' A new response object is made for each send because the callback disposes the one it
         ' receives.
         rsp_info = New PrilavelPortActionRsp
@@ -219,7 +219,7 @@ Public Class formPort
     Private Sub btnSendA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSendA.Click
         disp_port.disp_DshPortAccess(acc_info)
 
-        Dim sname As New DshS3F27Send(eqid, acc_info)
+        Dim sname As New PrilavelS3F27Send(eqid, acc_info)
         rspacc_info = New DshPortAccessRsp
 
         Dim ei As Integer = sname.send_s3f27(rspacc_info, cback_s3f27, 327)
@@ -290,7 +290,7 @@ Public Class formPort
     Private Sub btnGSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGSend.Click
         disp_port.disp_DshPortGroupAction(gport_info)
 
-        Dim send As New DshS3F23Send(eqid, gport_info)
+        Dim send As New PrilavelS3F23Send(eqid, gport_info)
         grsp_info = New PrilavelPortActionRsp
 
         ' Mode 0 hands the reply to callback_s3f23. Any other mode uses send_wait and shows the

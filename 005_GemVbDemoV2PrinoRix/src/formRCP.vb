@@ -163,7 +163,7 @@ Public Class formRCP
     Private Shared cback_s15f3 As PrilavelCallback.callback_s15f3 = New PrilavelCallback.callback_s15f3(AddressOf callback_S15F3)
 
     Private Sub btnS15F3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS15F3.Click
-        Dim send_info As New DshS15F3Send(eqid)
+        Dim send_info As New PrilavelS15F3Send(eqid)
         Dim ei As Integer
 
         ' rmnscmd is the cbS15F3 position: Create=0, Delete=1. Typed text that matches no item
@@ -196,7 +196,7 @@ Public Class formRCP
 
     Private Shared cback_s15f5 As PrilavelCallback.callback_s15f5 = New PrilavelCallback.callback_s15f5(AddressOf callback_S15F5)
     Private Sub btnS15F5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS15F5.Click
-        Dim send_info As New DshS15F5Send(eqid)
+        Dim send_info As New PrilavelS15F5Send(eqid)
         Dim ei As Integer
         Dim new_rcpid As String
         Dim cur_rcpid As String
@@ -228,7 +228,7 @@ Public Class formRCP
 
     Private Shared cback_s15f7 As PrilavelCallback.callback_s15f7 = New PrilavelCallback.callback_s15f7(AddressOf callback_S15F7)
     Private Sub btnS15F7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS15F7.Click
-        Dim send_info As New DshS15F7Send(eqid)
+        Dim send_info As New PrilavelS15F7Send(eqid)
         Dim ei As Integer
         Dim cur_rcpid As String
         cur_rcpid = cbId.Text
@@ -255,7 +255,7 @@ Public Class formRCP
 
     Private Shared cback_s15f9 As PrilavelCallback.callback_s15f9 = New PrilavelCallback.callback_s15f9(AddressOf callback_S15F9)
     Private Sub btnS15F9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS15F9.Click
-        Dim send_info As New DshS15F9Send(eqid)
+        Dim send_info As New PrilavelS15F9Send(eqid)
         Dim ei As Integer
         Dim cur_rcpid As String
         cur_rcpid = cbId.Text
@@ -333,7 +333,7 @@ Public Class formRCP
 
     Private Shared cback_s15f17 As PrilavelCallback.callback_s15f17 = New PrilavelCallback.callback_s15f17(AddressOf callback_S15F17)
     Private Sub btnS15F17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS15F17.Click
-        Dim send_info As New DshS15F17Send(eqid)
+        Dim send_info As New PrilavelS15F17Send(eqid)
         Dim ei As Integer
         Dim cur_rcpid As String
         cur_rcpid = cbId.Text

@@ -12,7 +12,7 @@ Class s2f23_proc
         ' Any non-negative decode result is accepted. The trace is stored and enabled before it is
         ' displayed. A failed decode answers ack 1.
         If ret >= 0 Then
-            tr.Set()
+            tr.SetTraceInfo()
             tr.enable()
             disp_trace_info.disp_DshTrace(eqid, tr)
             ack = formAckSet.get_ack_data(2)

@@ -94,6 +94,40 @@ int val_check(const var_t *v, const unsigned char *p, int n);
 void var_free(var_t *v);
 char *ce_text(eq_t *e, uint32_t ceid, char *out, size_t n);
 
+/* gem_desc.c: descriptions of the shared structs */
+typedef struct sd sd_t;
+typedef struct { const char *name; char kind, ek; int off, cnt, fmt, size; const sd_t *sub; int one; } fd_t;
+struct sd { const char *name; int size; const fd_t *f; int n; };
+extern const sd_t
+	d_DshMessage, d_SYSTEMTIME, d_TMSG_QUEUE_INFO, d_TDshList, d_TERR_INFO, d_TBACKUP_INFO,
+	d_TBIN_DLIST, d_TTEXT_DLIST, d_TV_INFO, d_TEC_INFO, d_TSV_INFO, d_TV_VALUE, d_TV_VALUE_LIST,
+	d_TEC_NAME, d_TEC_NAME_LIST, d_TSV_NAME_LIST, d_TLIMIT_INFO, d_TLIMIT_LIST, d_TLIMIT_ERR_INFO,
+	d_TLIMIT_ERR_LIST, d_TLIMIT_ID_INFO, d_TLIMIT_RSP_INFO, d_TLIMIT_RSP_LIST, d_TVLIMIT_EVENT_INFO,
+	d_TAL_INFO, d_TAL_S5F1_INFO, d_TAL_S5F6_LIST, d_TCE_INFO, d_TCE_LINK, d_TCE_LIST, d_TV_CONTENT,
+	d_TRP_CONTENT, d_TCE_CONTENT, d_TRP_INFO, d_TRP_DEFINE, d_TRP_LIST, d_TTRACE_INFO, d_TTRACE_SV,
+	d_TTRACE_DATA, d_TSTRE_INFO, d_TSPOOL_INFO, d_TSTRE_ERR_INFO, d_TSPOOL_ERR_INFO, d_TRCMD_PARA,
+	d_TRCMD_INFO, d_TRCMD_HERR_INFO, d_TRCMD_ERR_INFO, d_TERCMD_PARA, d_TERCMD_INFO,
+	d_TERCMD_HERR_INFO, d_TERCMD_ERR_INFO, d_TSLOT_INFO, d_TCAR_INFO, d_TCACT_CONTENT,
+	d_TCACT_SLOT_INFO, d_TCACT_PARA, d_TCACT_INFO, d_TCACT_ERR_INFO, d_TACCESS_INFO,
+	d_TACCESS_ERR_PORT, d_TACCESS_ERR_INFO, d_TPORT_PARA, d_TPORT_INFO, d_TPORTG_PARA, d_TPORTG_INFO,
+	d_TPACT_CONTENTMAP, d_TPACT_SLOTMAP, d_TPACT_PARA, d_TPACT_INFO, d_TPOD_INFO, d_TSUBST_LOC_HIST,
+	d_TSUBST_INFO, d_TRTC_INFO, d_TRTC_ATTR_INFO, d_TRTC_PLACE_INST_INFO, d_TRTC_REMOVE_INST_INFO,
+	d_TS3F35_INFO, d_TS3F36_ERR_INFO, d_TPP_INFO, d_TPPID_LIST, d_TPPINQ_INFO, d_TPP_PVS_LIST,
+	d_TFPP_CCODE, d_TFPP_PPARA, d_TFPP_INFO, d_TRCP_PARA, d_TRCP_ATTR, d_TRCP_INFO, d_TRCP_ERR_INFO,
+	d_TRCP_ACT_INFO, d_TRCP_RENAME_INFO, d_TRCP_RETRIEVE_INFO, d_TRCP_S15F8_INFO, d_TRCP_S15F10_INFO,
+	d_RecipeSectionName, d_TRCP_S15F18_INFO, d_TOBJ_ATTR_INFO, d_TOBJ_INFO, d_TOBJ_ERR_INFO,
+	d_TOBJ_S14_ERR_INFO, d_TATTR_INFO, d_TCJ_TEXT_INFO, d_TCTRL_RULE, d_TOUT_RULE, d_TCTRL_SPEC,
+	d_TMTRL_OUT_SPEC, d_TMTRL_OUT_STAT, d_TPAUSE_EVENT, d_TVOID_LIST, d_TCJ_CMD_INFO,
+	d_TCJ_CMD_ERR_INFO, d_TPRJ_INFO, d_TPRJ_LIST, d_TPRJ_ERR_INFO, d_TPRJ_DEQ_INFO,
+	d_TPRJ_DEQ_ERR_INFO, d_TPRJ_CMD_INFO, d_TPRJ_CMD_ERR_INFO, d_TPRJ_STATE_LIST, d_TGSV_PARA,
+	d_TRACT_PARA, d_TRACT_INFO, d_TRACT_ERR_INFO, d_TS14F19_INFO, d_TS14F20_ERR_INFO, d_TS14F21_INFO,
+	d_TTERMTEXT_INFO, d_TPRI_PRO_INFO, d_TSV_NAME;
+int vbytes(int fmt, int size);
+void sd_free(const sd_t *d, void *p);
+void sd_copy(const sd_t *d, void *dst, const void *src);
+size_t sd_text(const sd_t *d, const void *p, char *out, size_t n);
+char *sd_str(const sd_t *d, const void *p, char *out, size_t n);
+
 /* gem_secs.c: SECS-II bodies */
 typedef struct { unsigned char *buf; int len, cap; } sx_t;
 int sx_put(sx_t *w, int fmt, const void *data, int count);
