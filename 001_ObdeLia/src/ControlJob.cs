@@ -223,10 +223,16 @@ namespace ObdeLia
                         DshProcControlSpec ps = a.proc_control_spec[i];
                         TCTRL_SPEC c = new TCTRL_SPEC();
                         dsh_lib.DshInitCjProcessCtrlSpec(ref c, ps.prjobid, ps.control_rule_list.count, ps.output_rule_list.count);
-                        foreach (DshObjPara r in ps.control_rule_list.control_list)
+                        for (int j = 0; j < ps.control_rule_list.count; j++)
+                        {
+                            DshObjPara r = ps.control_rule_list.control_list[j];
                             dsh_lib.DshPutCjCtrlRuleInfo(ref c, r.name, r.format, r.size, r.value);
-                        foreach (DshStatusPara r in ps.output_rule_list.output_list)
+                        }
+                        for (int j = 0; j < ps.output_rule_list.count; j++)
+                        {
+                            DshStatusPara r = ps.output_rule_list.output_list[j];
                             dsh_lib.DshPutCjOutRuleInfo(ref c, r.status, r.format, r.size, r.value);
+                        }
                         dsh_lib.DshPutCjVoidList_TCTRL_SPEC(ref vl, ref c);
                         dsh_lib.DshFreeTCTRL_SPEC(ref c);
                     }

@@ -216,9 +216,15 @@ namespace ObdeLia
             }
         }
 
+        /// <summary>
+        /// Returns after the reply is sent (or the engine's wait time ran out), so the caller may
+        /// free msg.buffer then.
+        /// </summary>
         public static int send_response(int eqid, uint trid, ref DshMessage msg)
         {
-            return prilavel_api.GemSendResponse(eqid, ref msg, IntPtr.Zero, trid, (prilavel_api.CallbackSendResponsePtrA)null, IntPtr.Zero);
+            int ret = prilavel_api.GemSendResponse(eqid, ref msg, IntPtr.Zero, trid, (prilavel_api.CallbackSendResponsePtrA)null, IntPtr.Zero);
+            DshEngine.wait_rsp_sent(trid);
+            return ret;
         }
 
         public static int any_xaction_on_send_req_queue(int eqid)

@@ -55,6 +55,16 @@ namespace ObdeLia
             hist_list = new DshLocHist[0];
         }
 
+        /// <summary>
+        /// Appends to this object's history only; set() writes it to the engine.
+        /// </summary>
+        public int add_hist(string location, string time_in, string time_out)
+        {
+            Array.Resize(ref hist_list, hist_count + 1);
+            hist_list[hist_count++] = new DshLocHist(location, time_in, time_out);
+            return 0;
+        }
+
         public void init_set(string substid, string acquired_id, string lot_id, string location,
             string source, string destination, string batch_location, string pos_in_batch,
             int id_status, int material_status, int proc_state, int state, int loc_state,
@@ -116,8 +126,7 @@ namespace ObdeLia
                 Marshal.Copy(info.hist.time_in, tin, 0, n);
                 Marshal.Copy(info.hist.time_out, tout, 0, n);
             }
-            hist_list = new DshLocHist[n];
-            for (int i = 0; i < n; i++) hist_list[hist_count++] = new DshLocHist(str(loc[i]), str(tin[i]), str(tout[i]));
+            for (int i = 0; i < n; i++) add_hist(str(loc[i]), str(tin[i]), str(tout[i]));
             dsh_lib.DshFreeTSUBST_INFO(ref info);
             return 0;
         }

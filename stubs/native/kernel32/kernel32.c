@@ -3,7 +3,8 @@
  * programs declare. Events are pthread based. A named mutex is a lock file /tmp/<name>.lock
  * held with flock while a handle to it is open (closing it or the process ending frees it);
  * ownership is not kept, the programs only test whether the name already exists.
- * CopyMemory stays with Mono's own dllmap. Built by stubs/Stubs.targets as libkernel32.so.
+ * Built by stubs/Stubs.targets as libkernel32.so, which also writes ObdeLia.dll.config mapping
+ * kernel32.dll to it (Mono's own dllmap sends kernel32.dll to the runtime, which has CopyMemory).
  */
 #include <stdint.h>
 #include <stdio.h>

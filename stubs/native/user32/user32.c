@@ -29,7 +29,7 @@ static void init(void)
 	MonoClass *wndproc = mono_class_from_name(swf, "System.Windows.Forms", "XplatUIDriver/WndProc");
 	MonoClass *control = mono_class_from_name(swf, "System.Windows.Forms", "Control");
 	MonoClass *delegate = mono_class_from_name(mono_get_corlib(), "System", "Delegate");
-	void *args[2];
+	void *args[2], *stackdata, *cookie = mono_threads_enter_gc_unsafe_region(&stackdata);
 
 	args[0] = mono_type_get_object(domain, mono_class_get_type(wndproc));
 	args[1] = mono_method_get_object(domain, mono_class_get_method_from_name(xplatui, "SendMessage", 4), xplatui);
@@ -37,19 +37,20 @@ static void init(void)
 	msg_class = mono_class_from_name(swf, "System.Windows.Forms", "Msg");
 	from_handle = mono_class_get_method_from_name(control, "FromHandle", 1);
 	invoke = mono_class_get_method_from_name(control, "Invoke", 2);
+	mono_threads_exit_gc_unsafe_region(cookie, &stackdata);
 }
 
 intptr_t SendMessage(intptr_t hwnd, int msg, intptr_t wp, intptr_t lp)
 {
 	static pthread_once_t once = PTHREAD_ONCE_INIT;
-	void *stackdata, *cookie = mono_threads_enter_gc_unsafe_region(&stackdata);
 	MonoDomain *domain = mono_domain_get();
 	MonoObject *ctl, *res = NULL, *exc = NULL;
 	MonoArray *args;
 	intptr_t ret = 0;
-	void *p[2];
+	void *p[2], *stackdata, *cookie;
 
-	pthread_once(&once, init);
+	pthread_once(&once, init);	/* waits outside the unsafe region, so a collection can go on meanwhile */
+	cookie = mono_threads_enter_gc_unsafe_region(&stackdata);
 	p[0] = &hwnd;
 	ctl = mono_runtime_invoke(from_handle, NULL, p, NULL);
 	if (ctl) {
