@@ -316,7 +316,7 @@ namespace PrinoRix
             int mode = 0;
             DshWpInfo.set_control_mode(mode);
             //change SV
-            set_control_sv(new DshSV(8194), mode);
+            set_control_sv(new DshSV(eqid, 8194), mode);
 
             // 状態変化を通知する
             //Send S1,F15
@@ -339,7 +339,7 @@ namespace PrinoRix
         {
             DshWpInfo.set_access_mode(mode);
             //change SV
-            DshSV sv = new DshSV(8221);
+            DshSV sv = new DshSV(eqid, 8221);
             int ei = sv.set_value(mode);
             if (ei < 0)
                 OutLog("  !! SV_Access1Mode change fail. ei=" + ei.ToString());

@@ -11,6 +11,7 @@
 #include <dirent.h>
 #include <sys/stat.h>
 #include <sys/time.h>
+#include <dlfcn.h>
 #include "gem.h"
 
 eq_t g_eq[MAX_EQ];
@@ -97,6 +98,21 @@ static pthread_cond_t q_cond = PTHREAD_COND_INITIALIZER;
 static pthread_mutex_t q_mx = PTHREAD_MUTEX_INITIALIZER;
 static int q_started;
 
+/* Mono attaches this thread when it runs a callback; detached again it does not hold up the
+   program's exit */
+static void detach(void)
+{
+	static void *(*cur)(void);
+	static void (*det)(void *);
+	void *t;
+	if (!cur) {
+		cur = (void *(*)(void))dlsym(RTLD_DEFAULT, "mono_thread_current");
+		det = (void (*)(void *))dlsym(RTLD_DEFAULT, "mono_thread_detach");
+	}
+	if (cur && det && (t = cur()) != NULL)
+		det(t);
+}
+
 static void *worker(void *arg)
 {
 	(void)arg;
@@ -112,6 +128,7 @@ static void *worker(void *arg)
 		if (j->kind == 0) ((cb_def_t)j->cb)(j->eqid, 0, j->upara);
 		else if (j->kind == 1) ((cb_id_t)j->cb)(j->eqid, 0, j->id, j->upara);
 		else ((cb_ptr_t)j->cb)(j->eqid, 0, j->info, j->upara);
+		detach();
 		free(j->info);
 		lock();
 		if (j->eqid >= 0 && j->eqid < MAX_EQ && g_eq[j->eqid].pending > 0)
