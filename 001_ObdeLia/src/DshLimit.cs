@@ -119,7 +119,7 @@ namespace ObdeLia
             return ret;
         }
 
-        private void setup_info(ref TLIMIT_INFO info) {
+        internal void setup_info(ref TLIMIT_INFO info) {
             format = info.format;
             size = info.asize;
             if (info.count > 0) {

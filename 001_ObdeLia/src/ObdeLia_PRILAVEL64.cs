@@ -1694,6 +1694,18 @@ namespace ObdeLia
 		    return ret;
 		}
 
+        public const int DATA_ID_ALID = prilavel_const.X_FMT_ALID;
+        public const int DATA_ID_VID = prilavel_const.X_FMT_VID;
+        public const int DATA_ID_ECID = prilavel_const.X_FMT_ECID;
+        public const int DATA_ID_DVVALNAMEID = prilavel_const.X_FMT_DVID;
+        public const int DATA_ID_SVID = prilavel_const.X_FMT_SVID;
+        public const int DATA_ID_RPTID = prilavel_const.X_FMT_RPID;
+        public const int DATA_ID_CEID = prilavel_const.X_FMT_CEID;
+        public const int DATA_ID_DATAID = prilavel_const.X_FMT_DATAID;
+        public const int DATA_ID_SV_VALUE = 18;     // SV values; past the X_FMT_ ids
+        public const int SECS2_ITEM_FORMAT_U2 = HSMS.F_U2;
+        public const int SECS2_ITEM_FORMAT_U4 = HSMS.F_U4;
+
         public int set_data_format(int x, int format)
 		{
 			return prilavel_api.GemSetDataFormat(x, format);

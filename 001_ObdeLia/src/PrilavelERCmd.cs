@@ -114,6 +114,13 @@ namespace ObdeLia
             return list[count++];
         }
 
+        public void add_para(string name, string value) {
+            PrilavelObjParaList p = add_list();
+            p.cp_name = name;
+            p.para_list = new DshObjPara[] { new DshObjPara(name, value) };
+            p.count = 1;
+        }
+
         public void copy(ref PrilavelERCmd dst) {
             dst.clear();
             dst.objspec = objspec;

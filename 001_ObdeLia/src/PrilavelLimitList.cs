@@ -1,4 +1,5 @@
 using System;
+using System.Runtime.InteropServices;
 
 namespace ObdeLia
 {
@@ -36,6 +37,26 @@ namespace ObdeLia
             Array.Resize(ref list, count + 1);
             list[count] = new DshLimit(limit.eqid);
             limit.copy(ref list[count++]);
+        }
+
+        /// <summary>
+        /// Reads a received S2F45: one DshLimit of equipment eqid per variable.
+        /// </summary>
+        public int decode(int eqid, ref DshMessage smsg) {
+            TLIMIT_LIST info = new TLIMIT_LIST();
+            if (dsh_lib.DshDecodeS2F45(ref smsg, ref info) < 0) return -1;
+            clear();
+            IntPtr[] plist = new IntPtr[info.count];
+            if (info.count > 0) Marshal.Copy(info.limit_list, plist, 0, info.count);
+            list = new DshLimit[info.count];
+            for (; count < info.count; count++) {
+                TLIMIT_INFO li = (TLIMIT_INFO)Marshal.PtrToStructure(plist[count], typeof(TLIMIT_INFO));
+                list[count] = new DshLimit(eqid);
+                list[count].vid = li.vid;
+                list[count].setup_info(ref li);
+            }
+            dsh_lib.DshFreeTLIMIT_LIST(ref info);
+            return 0;
         }
     }
 }

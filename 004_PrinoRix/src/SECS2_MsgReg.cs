@@ -71,10 +71,12 @@ namespace PrinoRix
 				if ((rv = eq_class.set_pri_msg(7, 3)) != 0) break; // S7F3
 				if ((rv = eq_class.set_pri_msg(7, 5)) != 0) break; // S7F5
 				if ((rv = eq_class.set_pri_msg(7, 23)) != 0) break; // S7F23
+				if ((rv = eq_class.set_pri_msg(7, 25)) != 0) break; // S7F25
 
 				if ((rv = eq_class.set_pri_msg(15, 3)) != 0) break; // S15F3
 				if ((rv = eq_class.set_pri_msg(15, 5)) != 0) break; // S15F5
 				if ((rv = eq_class.set_pri_msg(15, 13)) != 0) break;  // S15F13
+				if ((rv = eq_class.set_pri_msg(15, 17)) != 0) break; // S15F17
 
 				// All registrations succeeded; rv is 0 here.
 				break;

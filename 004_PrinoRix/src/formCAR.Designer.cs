@@ -298,7 +298,7 @@ namespace PrinoRix
             this.label1.Size = new System.Drawing.Size(64, 16);
             this.label1.TabIndex = 389;
             this.label1.Text = "CarID選択";
-            this.AutoScaleDimensions = new System.Drawing.SizeF(6!, 12!);
+            this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 12F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
             this.ClientSize = new System.Drawing.Size(372, 513);
             this.Controls.Add(this.groupBox1);

@@ -319,6 +319,41 @@ namespace PrinoRix
 			return 0;
 		}
 
+		// VIDリストの各VIDのリミット情報を S2F45 で送信
+		private void btnS2F45_Click(object sender, System.EventArgs e)
+		{
+			list = new PrilavelLimitList();
+			for (int i = 0; i < index; i++)
+			{
+				DshLimit limit = new DshLimit(eqid, vid_list[i]);
+				list.add_limit(ref limit);
+				limit.Dispose();
+			}
+			disp_limit_info.disp_DshLimitList(ref list);
+
+			rsp_list = new PrilavelLimitRspList();
+			PrilavelS2F45Send sobj = new PrilavelS2F45Send(eqid);
+			sobj.set_list(ref list);
+
+			int ei;
+			if (fm.get_send_mode() == 0)
+			{
+				ei = sobj.send(ref rsp_list, cback_s2f45, 245);
+				OutLog("  send_class.send_S2f45() ei = " + ei);
+			}
+			else
+			{
+				ei = sobj.send_wait(ref rsp_list);
+				OutLog("  S2F45 send_wait() ei = " + ei);
+				if (ei == 0)
+				{
+					disp_limit_info.disp_DshLimitRspList(eqid, ref rsp_list);
+				}
+			}
+			sobj.Dispose();
+			list.Dispose();
+		}
+
 		private void btnS2F47_Click(object sender, System.EventArgs e)
 		{
 			rsp_s2f48_list = new DshS2F48LimitRspList();

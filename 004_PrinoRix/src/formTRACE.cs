@@ -494,11 +494,10 @@ namespace PrinoRix
 			set_trinfo();
 			trace_class.set_id(id_list[cbId.SelectedIndex]);
 
-			// The trace number sent is id_no plus one. The completion result arrives through
-			// cback_s2f23, not through ei.
-			ei = fm.cpmng[eqid].s2f23_class.send_TIA((uint)(trace_class.id_no+1),
-				trace_class.dsper,(uint)trace_class.total_sample,
-				(uint)trace_class.group_size,trace_class.svid,cback_s2f23,sfcd);
+			// The completion result arrives through cback_s2f23, not through ei.
+			PrilavelS2F23Send s2f23_class = new PrilavelS2F23Send(eqid);
+			s2f23_class.set_info(ref trace_class);
+			ei = s2f23_class.send_s2f23(ref tiaack, cback_s2f23, sfcd);
 
 			if( ei != 0 ) {
 				DshLog.log("  send_S2F23 send_TIA() ei = " + ei.ToString() + " (err)");

@@ -34,14 +34,12 @@ typedef struct {
 	int fmt, asize, max_asize, min_asize;
 	unsigned char *val, *nom, *min, *max;	/* val: asize items; the others one item or NULL */
 	uint32_t *vids;				/* format L: the VIDs it holds (asize of them) */
-	int lim_count;
-	struct limit { int id; unsigned char *upper, *lower; } *lims;
-	unsigned char *lim_min, *lim_max;
+	TLIMIT_INFO *limit;
 } var_t;
 
 typedef struct { uint32_t id; char *name; int enabled; int n; uint32_t *ids; } link_t;	/* CE, RP */
 typedef struct { uint32_t id; char *name; int alcd; char *altx; uint32_t ce_on, ce_off; int enabled, set; } alarm_t;
-typedef struct { char *id; int n; char **ids; void *info; } named_t;	/* TR, CAR, PP, ... */
+typedef struct { char *id; int state; void *info; } named_t;	/* TR, CAR, PP, ...: info holds the id first */
 
 typedef struct { int n, cap; void **p; } vec_t;
 
@@ -59,7 +57,7 @@ typedef struct {
 } eq_t;
 
 extern eq_t g_eq[MAX_EQ];
-extern int g_fmt[16];
+extern int g_fmt[32];
 extern pthread_mutex_t g_lock;
 
 void lock(void);
@@ -73,6 +71,7 @@ void slog(int eqid, const char *fmt, ...) __attribute__((format(printf, 2, 3)));
 void later_def(int eqid, cb_def_t cb, uintptr_t upara);
 void later_id(int eqid, cb_id_t cb, uint32_t id, uintptr_t upara);
 void later_ptr(int eqid, cb_ptr_t cb, void *info, uintptr_t upara);
+void later_msg(int eqid, cb_rsp_t cb, DshMessage *m);
 
 /* gem_def.c */
 int unit_size(int fmt);
@@ -127,6 +126,19 @@ void sd_free(const sd_t *d, void *p);
 void sd_copy(const sd_t *d, void *dst, const void *src);
 size_t sd_text(const sd_t *d, const void *p, char *out, size_t n);
 char *sd_str(const sd_t *d, const void *p, char *out, size_t n);
+
+extern const sd_t d_vl_stat, d_vl_spec, d_vl_ctrl;
+typedef struct { TV_VALUE v; uint32_t vid; } tv_value_x;
+
+/* gem_build.c */
+char *S(const char *s);
+void *vdup(int fmt, int size, const void *p);
+void pushp(void **arr, int32_t *n, void *x);
+void pushi(void **arr, int32_t *n, int32_t x);
+void *slots(int n, size_t size);
+API void DshInitTLIMIT_INFO(TLIMIT_INFO *l, uint32_t vid, int fmt, int asize, int count);
+API int DshPutTLIMIT_INFO(TLIMIT_INFO *l, int limit_id, const void *upper, const void *lower);
+API int DshDsperToBin(const char *dsper);
 
 /* gem_secs.c: SECS-II bodies */
 typedef struct { unsigned char *buf; int len, cap; } sx_t;

@@ -11,11 +11,10 @@
 #include <dirent.h>
 #include <sys/stat.h>
 #include <sys/time.h>
-#include <dlfcn.h>
 #include "gem.h"
 
 eq_t g_eq[MAX_EQ];
-int g_fmt[16] = { F_U4, F_U4, F_U4, F_U4, F_U4, F_U4, F_U4, F_U4, F_U4, F_U4, F_U4, F_U4, F_U4, F_U4, F_U4, F_U4 };
+int g_fmt[32];
 pthread_mutex_t g_lock;
 static pthread_once_t once = PTHREAD_ONCE_INIT;
 static char log_file[1024];
@@ -91,27 +90,12 @@ void slog(int eqid, const char *fmt, ...)
 	unlock();
 }
 
-/* ---- completion callbacks: a FIFO served by one thread of the stand-in ---- */
+/* ---- completion callbacks: a FIFO served by one thread of the stand-in, which ends when the
+   queue is empty (a thread Mono attached for a callback must not outlive the program) ---- */
 typedef struct job { struct job *next; int kind, eqid; void *cb; void *info; uint32_t id; uintptr_t upara; } job_t;
 static job_t *q_head, *q_tail;
-static pthread_cond_t q_cond = PTHREAD_COND_INITIALIZER;
 static pthread_mutex_t q_mx = PTHREAD_MUTEX_INITIALIZER;
 static int q_started;
-
-/* Mono attaches this thread when it runs a callback; detached again it does not hold up the
-   program's exit */
-static void detach(void)
-{
-	static void *(*cur)(void);
-	static void (*det)(void *);
-	void *t;
-	if (!cur) {
-		cur = (void *(*)(void))dlsym(RTLD_DEFAULT, "mono_thread_current");
-		det = (void (*)(void *))dlsym(RTLD_DEFAULT, "mono_thread_detach");
-	}
-	if (cur && det && (t = cur()) != NULL)
-		det(t);
-}
 
 static void *worker(void *arg)
 {
@@ -119,16 +103,19 @@ static void *worker(void *arg)
 	for (;;) {
 		job_t *j;
 		pthread_mutex_lock(&q_mx);
-		while (!q_head)
-			pthread_cond_wait(&q_cond, &q_mx);
+		if (!q_head) {
+			q_started = 0;
+			pthread_mutex_unlock(&q_mx);
+			return NULL;
+		}
 		j = q_head;
 		q_head = j->next;
 		if (!q_head) q_tail = NULL;
 		pthread_mutex_unlock(&q_mx);
 		if (j->kind == 0) ((cb_def_t)j->cb)(j->eqid, 0, j->upara);
 		else if (j->kind == 1) ((cb_id_t)j->cb)(j->eqid, 0, j->id, j->upara);
-		else ((cb_ptr_t)j->cb)(j->eqid, 0, j->info, j->upara);
-		detach();
+		else if (j->kind == 2) ((cb_ptr_t)j->cb)(j->eqid, 0, j->info, j->upara);
+		else ((cb_rsp_t)j->cb)(j->eqid, j->info);
 		free(j->info);
 		lock();
 		if (j->eqid >= 0 && j->eqid < MAX_EQ && g_eq[j->eqid].pending > 0)
@@ -156,13 +143,13 @@ static void later(int kind, int eqid, void *cb, void *info, uint32_t id, uintptr
 	}
 	if (q_tail) q_tail->next = j; else q_head = j;
 	q_tail = j;
-	pthread_cond_signal(&q_cond);
 	pthread_mutex_unlock(&q_mx);
 }
 
 void later_def(int eqid, cb_def_t cb, uintptr_t upara) { if (cb) later(0, eqid, (void *)cb, NULL, 0, upara); }
 void later_id(int eqid, cb_id_t cb, uint32_t id, uintptr_t upara) { if (cb) later(1, eqid, (void *)cb, NULL, id, upara); }
 void later_ptr(int eqid, cb_ptr_t cb, void *info, uintptr_t upara) { if (cb) later(2, eqid, (void *)cb, info, 0, upara); else free(info); }
+void later_msg(int eqid, cb_rsp_t cb, DshMessage *m) { later(3, eqid, (void *)cb, m, 0, 0); }
 
 /* ---- library ---- */
 API void GemSetCommonLogFile(const char *dir, const char *file, int size)
@@ -255,13 +242,13 @@ API int GemGetCommDeviceStatus(int device) { return eq_get(device) ? 0 : -1; }
 
 API int GemSetDataFormat(int x, int format)
 {
-	if (x < 0 || x >= 16 || unit_size(format) <= 0) return -1;
+	if (x < 0 || x >= 32 || unit_size(format) <= 0) return -1;
 	g_fmt[x] = format;
 	slog(-1, "GemSetDataFormat id=%d format=%s", x, fmt_name(format));
 	return 0;
 }
 
-API int GemGetDataFormat(int x) { return (x < 0 || x >= 16) ? -1 : g_fmt[x]; }
+API int GemGetDataFormat(int x) { return (x < 0 || x >= 32) ? -1 : g_fmt[x] ? g_fmt[x] : F_U4; }
 
 void time_text(char *t)
 {

@@ -7,6 +7,7 @@
 #include <stdlib.h>
 #include <string.h>
 #include <strings.h>
+#include <stdint.h>
 #include "gem.h"
 
 static const struct { const char *n; int c, u; } fmts[] = {
@@ -178,9 +179,8 @@ int named_find(vec_t *vec, const char *id)
 
 void var_free(var_t *v)
 {
-	int i;
-	for (i = 0; i < v->lim_count; i++) { free(v->lims[i].upper); free(v->lims[i].lower); }
-	free(v->lims); free(v->lim_min); free(v->lim_max);
+	sd_free(&d_TLIMIT_INFO, v->limit);
+	free(v->limit);
 	free(v->name); free(v->units); free(v->val); free(v->nom); free(v->min); free(v->max); free(v->vids); free(v);
 }
 
@@ -298,14 +298,19 @@ static const char *def_al(eq_t *e, char **t, int n)
 static const char *def_limit(eq_t *e, char **t, int n)
 {
 	var_t *v;
+	unsigned char *up, *lo;
 	int bad = 0;
 	if (n < 5) return "LIMIT needs: vid limitid upperdb lowerdb";
 	if (!(v = var_find(e, (uint32_t)strtoul(t[1], NULL, 0), 'V'))) return "LIMIT names an unknown variable";
-	v->lims = realloc(v->lims, sizeof *v->lims * (v->lim_count + 1));
-	v->lims[v->lim_count].id = atoi(t[2]);
-	v->lims[v->lim_count].upper = one_item(v->fmt, t[3], &bad);
-	v->lims[v->lim_count].lower = one_item(v->fmt, t[4], &bad);
-	v->lim_count++;
+	if (!v->limit) {
+		v->limit = calloc(1, sizeof *v->limit);
+		DshInitTLIMIT_INFO(v->limit, v->id, v->fmt, 1, 0);
+	}
+	up = one_item(v->fmt, t[3], &bad);
+	lo = one_item(v->fmt, t[4], &bad);
+	DshPutTLIMIT_INFO(v->limit, atoi(t[2]), up, lo);
+	free(up);
+	free(lo);
 	return bad ? "bad value" : NULL;
 }
 

@@ -27,6 +27,32 @@ typedef struct { uint32_t vid; void *name; void *units; } TSV_NAME;
 #define PTR(p, off) (*(void **)((char *)(p) + (off)))
 #define INT(p, off) (*(int32_t *)((char *)(p) + (off)))
 
+/* TVOID_LIST as the lists of control job attributes 4, 5 and 7 */
+static const fd_t f_vl_stat[] = { F(TVOID_LIST, void_count, i), P(TVOID_LIST, void_list, void_count, TMTRL_OUT_STAT) };
+static const fd_t f_vl_spec[] = { F(TVOID_LIST, void_count, i), P(TVOID_LIST, void_list, void_count, TMTRL_OUT_SPEC) };
+static const fd_t f_vl_ctrl[] = { F(TVOID_LIST, void_count, i), P(TVOID_LIST, void_list, void_count, TCTRL_SPEC) };
+const sd_t d_vl_stat = { "TVOID_LIST", sizeof(TVOID_LIST), f_vl_stat, 2 };
+const sd_t d_vl_spec = { "TVOID_LIST", sizeof(TVOID_LIST), f_vl_spec, 2 };
+const sd_t d_vl_ctrl = { "TVOID_LIST", sizeof(TVOID_LIST), f_vl_ctrl, 2 };
+static const sd_t d_str = { "char*", 0, NULL, 0 };
+
+/* what a variant attribute points at: &d_str for a text, a struct, or NULL for a number */
+static const sd_t *variant(const sd_t *d, const void *p)
+{
+	int x = d == &d_TOBJ_ATTR_INFO ? ((const TOBJ_ATTR_INFO *)p)->attr_index : d == &d_TCACT_PARA ? ((const TCACT_PARA *)p)->attr_index : -1;
+	if (d == &d_TOBJ_ATTR_INFO) {
+		static const sd_t *cj[] = { &d_str, &d_TCJ_TEXT_INFO, &d_TCJ_TEXT_INFO, &d_str, &d_vl_stat, &d_vl_spec,
+			&d_TPAUSE_EVENT, &d_vl_ctrl, NULL, &d_TPRJ_STATE_LIST };
+		return x >= 0 && x < 10 ? cj[x] : NULL;
+	}
+	if (d == &d_TCACT_PARA) {
+		static const sd_t *ca[] = { &d_str, &d_str, NULL, NULL, NULL, &d_TCACT_CONTENT, &d_str, &d_TCACT_SLOT_INFO,
+			NULL, NULL, &d_str };
+		return x >= 0 && x < 11 ? ca[x] : NULL;
+	}
+	return NULL;
+}
+
 int vbytes(int fmt, int size)
 {
 	int u = unit_size(fmt);
@@ -52,6 +78,9 @@ void sd_free(const sd_t *d, void *p)
 		const fd_t *f = &d->f[i];
 		void **pp = (void **)((char *)p + f->off), **arr = *pp;
 		n = f->cnt >= 0 ? INT(p, f->cnt) : 0;
+		const sd_t *vt = f->kind == 'x' ? variant(d, p) : NULL;
+		if (vt == &d_str) { free(*pp); *pp = NULL; continue; }
+		if (vt) { sd_free(vt, *pp); free(*pp); *pp = NULL; continue; }
 		switch (f->kind) {
 		case 'e': sd_free(f->sub, (char *)p + f->off); continue;
 		case 'a':
@@ -86,7 +115,10 @@ void sd_copy(const sd_t *d, void *dst, const void *src)
 		const fd_t *f = &d->f[i];
 		void **pp = (void **)((char *)dst + f->off), **arr = *pp, **na;
 		n = f->cnt >= 0 ? INT(src, f->cnt) : 0;
+		const sd_t *vt = f->kind == 'x' ? variant(d, src) : NULL;
 		if (!*pp && f->kind != 'e') continue;
+		if (vt == &d_str) { *pp = strdup(*pp); continue; }
+		if (vt) { *pp = malloc(vt->size); sd_copy(vt, *pp, arr); continue; }
 		switch (f->kind) {
 		case 'e': sd_copy(f->sub, pp, (char *)src + f->off); break;
 		case 's': *pp = strdup(*pp); break;
@@ -137,13 +169,17 @@ size_t sd_text(const sd_t *d, const void *p, char *out, size_t n)
 		const fd_t *f = &d->f[i];
 		void *v = PTR(p, f->off), **arr = v;
 		c = f->cnt >= 0 ? INT(p, f->cnt) : 0;
+		const sd_t *vt = f->kind == 'x' ? variant(d, p) : NULL;
 		PUT("%s%s=", i ? " " : "", f->name);
+		if (vt == &d_str) { PUT("\"%s\"", v ? (char *)v : ""); continue; }
+		if (vt) { if (k < n) k += sd_text(vt, v, out + k, n - k); continue; }
 		switch (f->kind) {
 		case 'i': PUT("%d", INT(p, f->off)); break;
 		case 'u': PUT("%u", (uint32_t)INT(p, f->off)); break;
 		case 'h': PUT("%u", *(uint16_t *)((char *)p + f->off)); break;
 		case 's': PUT("\"%s\"", v ? (char *)v : ""); break;
-		case 'x': case 'b': PUT("%p", v); break;
+		case 'x': PUT("%ld", (long)(intptr_t)v); break;
+		case 'b': PUT("%p", v); break;
 		case 'e': if (k < n) k += sd_text(f->sub, (char *)p + f->off, out + k, n - k); break;
 		case 'r': if (k < n) k += v ? sd_text(f->sub, v, out + k, n - k) : (size_t)snprintf(out + k, n - k, "-"); break;
 		case 'a': case 'p': case 'w':

@@ -29,7 +29,7 @@ int sx_str(sx_t *w, const char *s) { return sx_put(w, F_A, s ? s : "", s ? (int)
 int sx_u4(sx_t *w, uint32_t x) { return sx_put(w, F_U4, &x, 1); }
 int sx_id(sx_t *w, int kind, uint32_t x)
 {
-	int f = g_fmt[kind & 15];
+	int f = g_fmt[kind & 31] ? g_fmt[kind & 31] : F_U4;
 	uint64_t v = x;
 	unsigned char b[8];
 	int u = unit_size(f);
