@@ -2347,7 +2347,7 @@ namespace ObdeLia
         /// The entry point is given as the exact export name, so renaming the managed method does
         /// not change the native symbol it binds to.
         /// </summary>
-        [DllImport("dshgemlib64.dll", EntryPoint = "DshInitSubstInfo@64")]
+        [DllImport("dshgemlib64.dll", EntryPoint = "DshInitSubstInfo")]
         public static extern void DshInitSubstInfo(ref TSUBST_INFO info,
            Byte[] substid,
            Byte[] acquiredID,
@@ -2369,7 +2369,7 @@ namespace ObdeLia
         /// <summary>
         /// Same export as the Byte[] overload. Here the eight text fields go in as ANSI copies.
         /// </summary>
-        [DllImport("dshgemlib64.dll", EntryPoint = "DshInitSubstInfo@64")]
+        [DllImport("dshgemlib64.dll", EntryPoint = "DshInitSubstInfo")]
         public static extern void DshInitSubstInfo(ref TSUBST_INFO info,
            string substid,
            string acquiredID,

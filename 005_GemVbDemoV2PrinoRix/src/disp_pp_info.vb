@@ -38,6 +38,18 @@ Class disp_pp_info
         OutLog("")
     End Sub
 
+    Public Shared Sub disp_DshPVSList(ByRef list As ObdeLia.PrilavelPVSList)
+        OutLog("----- DshPSVList Class Infromation -----")
+        OutLog("    ppid    = " & list.id)
+        OutLog("    count   = " & list.count.ToString())
+        For i As Integer = 0 To list.count - 1
+            OutLog("      " & i.ToString() & ". ackc7a = " & list.list(i).ackc7a.ToString())
+            OutLog("         seqnum = " & list.list(i).seqnum.ToString())
+            OutLog("         errw7  = " & list.list(i).errw7)
+        Next
+        OutLog("")
+    End Sub
+
     ''' <summary>
     ''' ppid and ppbody arrive as ANSI string pointers and are converted with
     ''' Marshal.PtrToStringAnsi. Unlike the other printers, this block ends without a blank line.

@@ -368,7 +368,7 @@ Public Class formMonitor
         Call DshWpInfo.set_control_mode(mode)
         Dim s15send As DshS1F15Send
         'change SV
-        Dim sv As New DshSV(8194)
+        Dim sv As New DshSV(eqid, 8194)
         ei = sv.set_value(mode)
         If ei < 0 Then
             OutLog("  !! SV_ControlState change fail. ei=" & ei.ToString)
@@ -398,7 +398,7 @@ Public Class formMonitor
         Dim mode As Integer = 1   ' 0:MANUAL,  1:AUTO
         Call DshWpInfo.set_access_mode(mode)
         'change SV
-        Dim sv As New DshSV(8221)
+        Dim sv As New DshSV(eqid, 8221)
         ' The same mode is written to both 8221 and 8222; a failure on the first still lets the
         ' second be tried.
         ei = sv.set_value(mode)
@@ -422,7 +422,7 @@ Public Class formMonitor
         Dim mode As Integer = 0
         Call DshWpInfo.set_access_mode(mode)
         'change SV
-        Dim sv As New DshSV(8221)
+        Dim sv As New DshSV(eqid, 8221)
         ei = sv.set_value(mode)
         If ei < 0 Then
             OutLog("  !! SV_Access1Mode change fail. ei=" & ei.ToString)

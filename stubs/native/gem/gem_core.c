@@ -157,10 +157,11 @@ API void GemSetCommonLogFile(const char *dir, const char *file, int size)
 	char d[1024];
 	map_path(dir, d, sizeof d);
 	lock();
-	snprintf(log_file, sizeof log_file, "%s%s%s", d, (d[0] && d[strlen(d) - 1] != '/') ? "/" : "", file ? file : "");
+	if (file && *file)
+		snprintf(log_file, sizeof log_file, "%s%s%s", d, (d[0] && d[strlen(d) - 1] != '/') ? "/" : "", file);
 	log_size = size;
 	unlock();
-	slog(-1, "GemSetCommonLogFile dir=%s file=%s size=%d", dir, file, size);
+	slog(-1, "GemSetCommonLogFile dir=%s file=%s size=%d", dir ? dir : "", file ? file : "", size);
 }
 
 API void GemSetLogHandle(void *h, int wm) { log_handle = h; log_wm = wm; }
