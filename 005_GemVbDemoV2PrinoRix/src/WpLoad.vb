@@ -543,7 +543,7 @@ Public Class WpLoad
 
         Dim ptr As IntPtr
         ptr = Marshal.StringToCoTaskMemAnsi(str)
-        WinAPI.SendMessage(h_monitor, 3003, CInt(ptr), 0)
+        WinAPI.SendMessage(h_monitor, 3003, ptr, 0)
         Marshal.FreeCoTaskMem(ptr)
     End Sub
 

@@ -616,7 +616,7 @@ Public Class WpProc
             Exit Sub
         End If
         Dim ptr As IntPtr = Marshal.StringToCoTaskMemAnsi(str)
-        WinAPI.SendMessage(h_monitor, 3003, CInt(ptr), 0)
+        WinAPI.SendMessage(h_monitor, 3003, ptr, 0)
         Marshal.FreeCoTaskMem(ptr)
 
     End Sub

@@ -373,7 +373,7 @@ Public Class DshLog
             Dim tosend As IntPtr = Marshal.StringToCoTaskMemAnsi(str)
             ' The pointer is freed as soon as SendMessage returns, so the window that handles 3001
             ' must copy the text before returning and never keep the pointer.
-            ObdeLia.dsh_lib.SendMessage(h, 3001, CInt(tosend), 0)
+            ObdeLia.dsh_lib.SendMessage(h, 3001, tosend, 0)
             Marshal.FreeCoTaskMem(tosend)
         Finally
             Monitor.Exit(syncObject)

@@ -365,6 +365,28 @@ Class s3f17_proc
 
     Public Shared Sub s3f17_PodAction(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
 
+        OutLog("  S3F17 : Pod Action Control")
+
+        Dim acka3 As Integer
+        Dim info As New TPACT_INFO
+        If dsh_lib.DshDecodeS3F17_Pod(smsg, info) = 0 Then
+            OutLog("    action_index = " & info.action_index.ToString & " podid = " & _
+                   System.Runtime.InteropServices.Marshal.PtrToStringAnsi(info.podid) & _
+                   " ptn = " & info.ptn.ToString & " attr_count = " & info.attr_count.ToString)
+            acka3 = formAckSet.get_ack_data(formAckSet.ACK_S3F17)
+            If acka3 = 0 Then
+                acka3 = PodActionProc(eqid, info)
+            End If
+            dsh_lib.DshFreeTPACT_INFO(info)
+        Else
+            acka3 = 1
+        End If
+
+        Dim rsp As New ObdeLia.DshCarActionRsp(acka3)
+        Dim rmsg As New PrilavelS3F18Response(eqid)
+        rmsg.response(trid, rsp)
+        rsp.Dispose()
+        rmsg.Dispose()
     End Sub
 
     Private Shared Function PodActionProc(ByVal eqid As Integer, ByRef info As TPACT_INFO) As Integer
