@@ -230,6 +230,12 @@ namespace ObdeLia
             return (s ?? "").PadLeft(n);
         }
 
+        /// A send's saved request, kept for its completion callback as a handle to the same
+        /// objects; the callback (or a failed send) releases it with free_attr.
+        public static IntPtr save_attr(object o) { return GCHandle.ToIntPtr(GCHandle.Alloc(o)); }
+        public static object load_attr(IntPtr p) { return GCHandle.FromIntPtr(p).Target; }
+        public static void free_attr(IntPtr p) { GCHandle.FromIntPtr(p).Free(); }
+
         public static void m_print()
         {
             PrilavelDebug.OutLog("m_count = " + m_count.ToString());

@@ -104,8 +104,7 @@ namespace ObdeLia
             attr_save.upara = upara;
             attr_save.erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(typeof(TPRJ_CMD_ERR_INFO)));
             Marshal.StructureToPtr(new TPRJ_CMD_ERR_INFO(), attr_save.erptr, false);
-            IntPtr attr_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(attr_save));
-            Marshal.StructureToPtr(attr_save, attr_ptr, false);
+            IntPtr attr_ptr = DshLib.save_attr(attr_save);
 
             int ret = prilavel_api.GemSendS16F5(eqid, ref info, attr_save.erptr, cback_s16f5, attr_ptr);
             dsh_lib.DshFreeTPRJ_CMD_INFO(ref info);
@@ -113,18 +112,18 @@ namespace ObdeLia
             if (ret < 0)
             {
                 Marshal.FreeCoTaskMem(attr_save.erptr);
-                Marshal.FreeCoTaskMem(attr_ptr);
+                DshLib.free_attr(attr_ptr);
             }
             return ret;
         }
 
         private static int callback_S16F5(int eqid, int end_status, ref TPRJ_CMD_ERR_INFO einfo, IntPtr save_ptr)
         {
-            TS16F5_attr_save attr_save = (TS16F5_attr_save)Marshal.PtrToStructure(save_ptr, typeof(TS16F5_attr_save));
+            TS16F5_attr_save attr_save = (TS16F5_attr_save)DshLib.load_attr(save_ptr);
             if (end_status >= 0) setup_rsp(ref einfo, attr_save.rsp_info);
             attr_save.callback(eqid, end_status, ref attr_save.rsp_info, attr_save.upara);
             Marshal.FreeCoTaskMem(attr_save.erptr);
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
             return 0;
         }
 

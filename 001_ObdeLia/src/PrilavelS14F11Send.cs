@@ -75,21 +75,20 @@ namespace ObdeLia
 			// reads and frees them.
 			tsave.erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(em));
 			Marshal.StructureToPtr(em,tsave.erptr,false);
-			IntPtr		tmp = Marshal.AllocCoTaskMem(Marshal.SizeOf(tsave));
-			Marshal.StructureToPtr(tsave,tmp,false);
+			IntPtr		tmp = DshLib.save_attr(tsave);
 			int rc = prilavel_api.GemSendS14F11(eqid,ref info,tsave.erptr,cback_s14f11,tmp);
 			dsh_lib.DshFreeTOBJ_INFO(ref info);
 			// On send failure the callback never runs, so both blocks are released here; on
 			// success the callback owns them.
 			if(rc < 0) {
 				Marshal.FreeCoTaskMem(tsave.erptr);
-				Marshal.FreeCoTaskMem(tmp);
+				DshLib.free_attr(tmp);
 			}
 			return rc;
 		}
 		private static int callback_S14F11(int eqid, int end_status, ref TOBJ_S14_ERR_INFO einfo, IntPtr save_ptr)
 		{
-			TS14F11_para_save	para = (TS14F11_para_save)Marshal.PtrToStructure(save_ptr,typeof(TS14F11_para_save));
+			TS14F11_para_save	para = (TS14F11_para_save)DshLib.load_attr(save_ptr);
 			// A negative end status leaves the response cleared but still passes it to the user
 			// callback.
 			if(end_status >= 0) {
@@ -104,7 +103,7 @@ namespace ObdeLia
 			// Both blocks allocated in send_S14F11 are released here, after the user callback
 			// returns.
 			Marshal.FreeCoTaskMem(para.erptr);
-			Marshal.FreeCoTaskMem(save_ptr);
+			DshLib.free_attr(save_ptr);
 			return 0;
 		}
 

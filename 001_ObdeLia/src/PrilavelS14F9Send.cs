@@ -239,8 +239,7 @@ namespace ObdeLia
     
 				// save carries the caller's callback, upara and response object to the static
 				// callback through the save_in pointer.
-				save_in = Marshal.AllocCoTaskMem( Marshal.SizeOf( save ) );
-				Marshal.StructureToPtr( save , save_in , false );
+				save_in = DshLib.save_attr(save);
 
 				rtn = prilavel_api.GemSendS14F9(eqid, ref info , save.erptr , cback_s14f9 , save_in );
 
@@ -258,7 +257,7 @@ namespace ObdeLia
 			{
 				// A negative rtn means the callback will not run, so both blocks are freed here.
 				// On success they belong to the callback.
-				Marshal.FreeCoTaskMem( save_in );
+				DshLib.free_attr( save_in );
 
 				Marshal.FreeCoTaskMem( save.erptr );
 			}
@@ -287,7 +286,7 @@ namespace ObdeLia
 			TS14F9_para_save save;
 			// Rebuilds the parameters that were stored at send time from the pointer handed back
 			// by the native side.
-			save = (TS14F9_para_save)Marshal.PtrToStructure( save_ptr , typeof( TS14F9_para_save ) );
+			save = (TS14F9_para_save)DshLib.load_attr(save_ptr);
 
 			// A negative end_status carries no reply data. rsp_info stays as cleared, but the user
 			// callback is still invoked.
@@ -316,7 +315,7 @@ namespace ObdeLia
 			// Both blocks are freed after every callback, so each save_in pointer serves one reply
 			// only.
 			Marshal.FreeCoTaskMem( save.erptr );
-			Marshal.FreeCoTaskMem( save_ptr );
+			DshLib.free_attr( save_ptr );
 			return 0;
 		}
 

@@ -170,8 +170,7 @@ namespace ObdeLia
 			save.erptr = Marshal.AllocCoTaskMem( Marshal.SizeOf( info_err ) );
 			Marshal.StructureToPtr( info_err , save.erptr , false );
     
-			IntPtr save_in = Marshal.AllocCoTaskMem( Marshal.SizeOf( save ) );
-			Marshal.StructureToPtr( save , save_in , false );
+			IntPtr save_in = DshLib.save_attr(save);
 
 			int rtn = prilavel_api.GemSendS15F13(eqid, ref pinfo, update_flag , save.erptr , 
 				cback_s15f13 , save_in );
@@ -185,7 +184,7 @@ namespace ObdeLia
 			{
 				// A negative rtn means no callback will run, so both blocks are freed here.
 				Marshal.FreeCoTaskMem( save.erptr );
-				Marshal.FreeCoTaskMem( save_in );
+				DshLib.free_attr( save_in );
 			}
 
 			return rtn;
@@ -210,7 +209,7 @@ namespace ObdeLia
 			IntPtr save_ptr )
 		{
 			TS15F13_para_save save;
-			save = (TS15F13_para_save)Marshal.PtrToStructure( save_ptr , typeof( TS15F13_para_save ) );
+			save = (TS15F13_para_save)DshLib.load_attr(save_ptr);
 
 			// The native error info is read and freed only when end_status >= 0, and this happens
 			// before the user callback runs.
@@ -229,7 +228,7 @@ namespace ObdeLia
 
 			// Frees both blocks after each reply, so every save_in pointer serves one reply only.
 			Marshal.FreeCoTaskMem( save.erptr );
-			Marshal.FreeCoTaskMem( save_ptr );
+			DshLib.free_attr( save_ptr );
             return 0;
 		}
 

@@ -126,8 +126,7 @@ namespace ObdeLia
 			save.erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(info));
 			Marshal.StructureToPtr(info, save.erptr, false);
 
-			IntPtr save_in = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
-			Marshal.StructureToPtr(save, save_in, false);
+			IntPtr save_in = DshLib.save_attr(save);
 
 			// rcpid and rcpseccode are passed directly, so no native info needs to be freed after
 			// the send.
@@ -138,7 +137,7 @@ namespace ObdeLia
 			{
 				// A negative rtn means the callback will not run, so both blocks are freed here.
 				Marshal.FreeCoTaskMem(save.erptr);
-				Marshal.FreeCoTaskMem(save_in);
+				DshLib.free_attr(save_in);
 			}
 			return rtn;
 		}
@@ -158,7 +157,7 @@ namespace ObdeLia
 		private static int callback_S15F17(int eqid, int end_status, ref TRCP_S15F18_INFO einfo, IntPtr save_ptr)
 		{
 			TS15F17_attr_save save;
-			save = (TS15F17_attr_save)Marshal.PtrToStructure(save_ptr, typeof(TS15F17_attr_save));
+			save = (TS15F17_attr_save)DshLib.load_attr(save_ptr);
 
 			if (end_status >= 0)
 			{
@@ -172,7 +171,7 @@ namespace ObdeLia
 			// Frees both blocks after each reply. The native data itself is freed inside
 			// setup_rsp_info.
 			Marshal.FreeCoTaskMem(save.erptr);
-			Marshal.FreeCoTaskMem(save_ptr);
+			DshLib.free_attr(save_ptr);
 
 			return 0;
 		}

@@ -124,8 +124,7 @@ namespace ObdeLia
 			save.erptr = Marshal.AllocCoTaskMem( Marshal.SizeOf( info_err ) );
 			Marshal.StructureToPtr( info_err , save.erptr , false );
 
-			IntPtr save_in = Marshal.AllocCoTaskMem( Marshal.SizeOf( save ) );
-			Marshal.StructureToPtr( save , save_in , false );
+			IntPtr save_in = DshLib.save_attr(save);
 
 			int rtn = prilavel_api.GemSendS15F3( eqid , rcpid , RemoteCommand , save.erptr , cback_s15f3 , save_in );
 
@@ -134,7 +133,7 @@ namespace ObdeLia
 			{
 				// A negative rtn means no callback will follow, so both blocks are freed here.
 				Marshal.FreeCoTaskMem( save.erptr );
-				Marshal.FreeCoTaskMem( save_in );
+				DshLib.free_attr( save_in );
 			}
 			return rtn;
 		}
@@ -159,7 +158,7 @@ namespace ObdeLia
 			IntPtr save_ptr )
 		{
 			TS15F3_attr_save save;
-			save = (TS15F3_attr_save)Marshal.PtrToStructure( save_ptr , typeof( TS15F3_attr_save ) );
+			save = (TS15F3_attr_save)DshLib.load_attr(save_ptr);
 
 			// Reply fields are copied only when end_status >= 0. Otherwise the user callback gets
 			// the cleared rspinfo.
@@ -179,7 +178,7 @@ namespace ObdeLia
 
 			// Both blocks are freed after every reply, so each save_in pointer is used once.
 			Marshal.FreeCoTaskMem( save.erptr );
-			Marshal.FreeCoTaskMem( save_ptr );
+			DshLib.free_attr( save_ptr );
 			return 0;
 		}
 

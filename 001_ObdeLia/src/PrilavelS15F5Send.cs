@@ -85,14 +85,13 @@ public class PrilavelS15F5Send : IDisposable {
         erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(einfo));
         Marshal.StructureToPtr(einfo, erptr, false);
         sv.erptr = erptr;
-        ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(sv));
-        Marshal.StructureToPtr(sv, ptr, false );
+        ptr = DshLib.save_attr(sv);
         ret = prilavel_api.GemSendS15F5(eqid, rcpid, new_rcpid, erptr, cback_s15f5, ptr);
         // On a negative return no callback will arrive, so both blocks are freed here; otherwise
         // callback_S15F5 owns them.
         if(ret < 0) {
             Marshal.FreeCoTaskMem(sv.erptr);
-            Marshal.FreeCoTaskMem(ptr);
+            DshLib.free_attr(ptr);
         }
         return ret;
     }
@@ -110,8 +109,7 @@ public class PrilavelS15F5Send : IDisposable {
     static int callback_S15F5(int eqid, 
         int end_status, ref TRCP_ERR_INFO einfo, 
         IntPtr save_ptr) {
-        TS15F5_attr_save sv = (TS15F5_attr_save)Marshal.PtrToStructure(save_ptr, 
-            typeof(TS15F5_attr_save));
+        TS15F5_attr_save sv = (TS15F5_attr_save)DshLib.load_attr(save_ptr);
         // On a negative end_status einfo is neither read nor freed, and the callback receives the
         // response as clear() left it.
         if(end_status >= 0) {
@@ -122,7 +120,7 @@ public class PrilavelS15F5Send : IDisposable {
         }
         sv.callback(eqid, end_status, ref sv.rsp_info, sv.upara);
         Marshal.FreeCoTaskMem(sv.erptr);
-        Marshal.FreeCoTaskMem(save_ptr);
+        DshLib.free_attr(save_ptr);
         return 0;
     }
     public int send_wait(string rcpid, string new_rcp, ref RecipeResponse rsp_info) {

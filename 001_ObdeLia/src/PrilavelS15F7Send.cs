@@ -68,13 +68,12 @@ public class PrilavelS15F7Send : IDisposable {
         erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(einfo));
         Marshal.StructureToPtr(einfo, erptr, false);
         sv.erptr = erptr;
-        ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(sv));
-        Marshal.StructureToPtr(sv, ptr, false );
+        ptr = DshLib.save_attr(sv);
         ret = prilavel_api.GemSendS15F7(eqid, objspec, erptr, cback_s15f7, ptr);
         // On failure nothing reaches the callback, so both blocks are freed here to avoid a leak.
         if(ret < 0) {
             Marshal.FreeCoTaskMem(sv.erptr);
-            Marshal.FreeCoTaskMem(ptr);
+            DshLib.free_attr(ptr);
         }
         return ret;
     }
@@ -88,8 +87,7 @@ public class PrilavelS15F7Send : IDisposable {
     static int callback_S15F7(int eqid, 
         int end_status, ref TRCP_S15F8_INFO einfo, 
         IntPtr save_ptr) {
-        TS15F7_attr_save sv = (TS15F7_attr_save)Marshal.PtrToStructure(save_ptr, 
-            typeof(TS15F7_attr_save));
+        TS15F7_attr_save sv = (TS15F7_attr_save)DshLib.load_attr(save_ptr);
 
         if(end_status >= 0) {
             sv.rsp_info.rmack = einfo.rmack;
@@ -106,7 +104,7 @@ public class PrilavelS15F7Send : IDisposable {
         // Both blocks are released after the user callback, so the callback must finish with the
         // response before it returns.
         Marshal.FreeCoTaskMem(sv.erptr);
-        Marshal.FreeCoTaskMem(save_ptr);
+        DshLib.free_attr(save_ptr);
         return 0;
     }
     public int send_wait(string objspec, ref RecipeResponse rsp_info) {

@@ -67,13 +67,12 @@ public class PrilavelS15F9Send : IDisposable {
         erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(einfo));
         Marshal.StructureToPtr(einfo, erptr, false);
         sv.erptr = erptr;
-        ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(sv));
-        Marshal.StructureToPtr(sv, ptr, false );
+        ptr = DshLib.save_attr(sv);
         ret = prilavel_api.GemSendS15F9(eqid, rcpid, erptr, cback_s15f9, ptr);
         // No callback follows a negative return, so the unmanaged memory is released immediately.
         if(ret < 0) {
             Marshal.FreeCoTaskMem(sv.erptr);
-            Marshal.FreeCoTaskMem(ptr);
+            DshLib.free_attr(ptr);
         }
         return ret;
     }
@@ -87,8 +86,7 @@ public class PrilavelS15F9Send : IDisposable {
     static int callback_S15F9(int eqid, 
         int end_status, ref TRCP_S15F10_INFO einfo, 
         IntPtr save_ptr) {
-        TS15F9_attr_save sv = (TS15F9_attr_save)Marshal.PtrToStructure(save_ptr, 
-            typeof(TS15F9_attr_save));
+        TS15F9_attr_save sv = (TS15F9_attr_save)DshLib.load_attr(save_ptr);
 
         if(end_status >= 0) {
             sv.rsp_info.rmack = einfo.rmack;
@@ -104,7 +102,7 @@ public class PrilavelS15F9Send : IDisposable {
         Marshal.FreeCoTaskMem(sv.erptr);
         // save_ptr is freed last because sv was read from it, and its erptr points to the second
         // block.
-        Marshal.FreeCoTaskMem(save_ptr);
+        DshLib.free_attr(save_ptr);
         return 0;
     }
     public int send_wait(string rcpid, ref RecipeResponse rsp_info) {

@@ -125,8 +125,7 @@ public class PrilavelS16F11Send : IDisposable {
         erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(einfo));
         Marshal.StructureToPtr(einfo, erptr, false);
         sv.erptr = erptr;
-        ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(sv));
-        Marshal.StructureToPtr(sv, ptr, false );
+        ptr = DshLib.save_attr(sv);
         ret = prilavel_api.GemSendS16F11(eqid, ref pinfo, erptr, cback_s16f11, ptr);
         // pinfo is freed right after the native call, whatever it returned, since the native side
         // needs it only during the call.
@@ -134,7 +133,7 @@ public class PrilavelS16F11Send : IDisposable {
         // A failed send means no callback, so this method frees the blocks itself.
         if(ret < 0) {
             Marshal.FreeCoTaskMem(sv.erptr);
-            Marshal.FreeCoTaskMem(ptr);
+            DshLib.free_attr(ptr);
         }
         return ret;
     }
@@ -148,8 +147,7 @@ public class PrilavelS16F11Send : IDisposable {
     static int callback_S16F11(int eqid, 
         int end_status, ref TPRJ_ERR_INFO einfo, 
         IntPtr save_ptr) {
-        TS16F11_attr_save sv = (TS16F11_attr_save)Marshal.PtrToStructure(save_ptr, 
-            typeof(TS16F11_attr_save));
+        TS16F11_attr_save sv = (TS16F11_attr_save)DshLib.load_attr(save_ptr);
         if(end_status >= 0) {
             IntPtr[] list;
             // prj_count entries are copied, but only the first one is used for the response.
@@ -168,7 +166,7 @@ public class PrilavelS16F11Send : IDisposable {
         Marshal.FreeCoTaskMem(sv.erptr);
         // Released after the user callback, which completes the ownership of the blocks passed to
         // native code.
-        Marshal.FreeCoTaskMem(save_ptr);
+        DshLib.free_attr(save_ptr);
         return 0;
     }
     public int send_wait(ref DshS16Rsp rsp_info) {

@@ -162,8 +162,7 @@ namespace ObdeLia
             Marshal.StructureToPtr(err_info, attr_save.erptr, false);
 
             /* TS16F15_attr_save 구조체 메모리 할당 */
-            IntPtr attr_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(attr_save));
-            Marshal.StructureToPtr(attr_save, attr_ptr, false);
+            IntPtr attr_ptr = DshLib.save_attr(attr_save);
 
             ret = prilavel_api.GemSendS16F15(eqid, ref prj_list, attr_save.erptr, cback_s16f15, attr_ptr);
             // The project list is freed right after the send call, so the native send must not
@@ -174,7 +173,7 @@ namespace ObdeLia
             if (ret < 0)
             {
                 Marshal.FreeCoTaskMem(attr_save.erptr);
-                Marshal.FreeCoTaskMem(attr_ptr);
+                DshLib.free_attr(attr_ptr);
             }
             return ret;
         }
@@ -184,7 +183,7 @@ namespace ObdeLia
         {
             // save_ptr is the attr_ptr passed in send_S16F15. rsp_info is an object reference, so
             // filling it here is visible to the original caller.
-            TS16F15_attr_save attr_save = (TS16F15_attr_save)Marshal.PtrToStructure(save_ptr, typeof(TS16F15_attr_save));
+            TS16F15_attr_save attr_save = (TS16F15_attr_save)DshLib.load_attr(save_ptr);
 
             // The reply fields are copied and freed only for a non-negative status. The user
             // callback always runs, even on failure, so the caller is always notified.
@@ -218,7 +217,7 @@ namespace ObdeLia
             // These frees must follow the user callback because attr_save.erptr and save_ptr are
             // still being read up to that point.
             Marshal.FreeCoTaskMem(attr_save.erptr);
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
             return 0;
         }
 

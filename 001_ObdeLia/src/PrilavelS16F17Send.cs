@@ -123,8 +123,7 @@ namespace ObdeLia
             Marshal.StructureToPtr(err_info, attr_save.erptr, false);
 
             /* TS16F17_attr_save 구조체 메모리 할당 */
-            IntPtr attr_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(attr_save));
-            Marshal.StructureToPtr(attr_save, attr_ptr, false);
+            IntPtr attr_ptr = DshLib.save_attr(attr_save);
 
             ret = prilavel_api.GemSendS16F17(eqid, ref prj_info, attr_save.erptr, cback_s16f17, attr_ptr);
             // The dequeue info is freed right after the send call, so the native send must not
@@ -135,7 +134,7 @@ namespace ObdeLia
             if (ret < 0)
             {
                 Marshal.FreeCoTaskMem(attr_save.erptr);
-                Marshal.FreeCoTaskMem(attr_ptr);
+                DshLib.free_attr(attr_ptr);
             }
             return ret;
         }
@@ -143,7 +142,7 @@ namespace ObdeLia
         /* Project 제거 ACK 응답에 대한 콜백 함수 */
         private static int callback_S16F17(int eqid, int end_status, ref TPRJ_ERR_INFO einfo, IntPtr save_ptr)
 		{
-            TS16F17_attr_save attr_save = (TS16F17_attr_save)Marshal.PtrToStructure(save_ptr, typeof(TS16F17_attr_save));
+            TS16F17_attr_save attr_save = (TS16F17_attr_save)DshLib.load_attr(save_ptr);
 
             // The reply is copied and freed only on a non-negative status. The caller's callback
             // runs in every case.
@@ -177,7 +176,7 @@ namespace ObdeLia
             // These are freed last because attr_save.erptr and save_ptr are read until the user
             // callback returns.
             Marshal.FreeCoTaskMem(attr_save.erptr);
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
             return 0;
 		}
 

@@ -88,15 +88,14 @@ namespace ObdeLia
             Marshal.StructureToPtr(state_info, attr_save.erptr, false);
 
             /* TS16F19_attr_save 구조체 메모리 할당 */
-            IntPtr attr_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(attr_save));
-            Marshal.StructureToPtr(attr_save, attr_ptr, false);
+            IntPtr attr_ptr = DshLib.save_attr(attr_save);
 
             int ret = prilavel_api.GemSendS16F19(eqid, attr_save.erptr, cback_s16f19, attr_ptr);
             // Only failure frees these blocks here. On success the callback frees them.
             if (ret < 0)
             {
                 Marshal.FreeCoTaskMem(attr_save.erptr);
-                Marshal.FreeCoTaskMem(attr_ptr);
+                DshLib.free_attr(attr_ptr);
             }
             return ret;
         }
@@ -104,7 +103,7 @@ namespace ObdeLia
         /* Project 상태 파악 응답에 대한 콜백 함수 */
         private static int callback_S16F19(int eqid, int end_status, ref TPRJ_STATE_LIST einfo, IntPtr save_ptr)
 		{
-            TS16F19_attr_save attr_save = (TS16F19_attr_save)Marshal.PtrToStructure(save_ptr, typeof(TS16F19_attr_save));
+            TS16F19_attr_save attr_save = (TS16F19_attr_save)DshLib.load_attr(save_ptr);
 
             // Only a status of exactly 0 copies results, whereas other message callbacks accept
             // any non-negative status. The user callback still runs for every status.
@@ -137,7 +136,7 @@ namespace ObdeLia
             // These are freed after the user callback, because save_ptr and erptr are read up to
             // that point.
             Marshal.FreeCoTaskMem(attr_save.erptr);
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
             return 0;
         }
 

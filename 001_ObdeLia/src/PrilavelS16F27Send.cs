@@ -150,8 +150,7 @@ namespace ObdeLia
             Marshal.StructureToPtr(err_info, attr_save.erptr, false);
 
             /* TS16F27_attr_save 구조체 메모리 할당 */
-            IntPtr attr_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(attr_save));
-            Marshal.StructureToPtr(attr_save, attr_ptr, false);
+            IntPtr attr_ptr = DshLib.save_attr(attr_save);
 
             ret = prilavel_api.GemSendS16F27(eqid, ref cmd_info, attr_save.erptr, cback_s16f27, attr_ptr);
             dsh_lib.DshFreeTCJ_CMD_INFO(ref cmd_info);
@@ -159,7 +158,7 @@ namespace ObdeLia
             if (ret < 0)
             {
                 Marshal.FreeCoTaskMem(attr_save.erptr);
-                Marshal.FreeCoTaskMem(attr_ptr);
+                DshLib.free_attr(attr_ptr);
             }
             return ret;
         }
@@ -167,7 +166,7 @@ namespace ObdeLia
         /* Project PR 명령 ACK 응답에 대한 콜백 함수 */
         private static int callback_S16F27(int eqid, int end_status, ref TCJ_CMD_ERR_INFO einfo, IntPtr save_ptr)
 		{
-            TS16F27_attr_save attr_save = (TS16F27_attr_save)Marshal.PtrToStructure(save_ptr, typeof(TS16F27_attr_save));
+            TS16F27_attr_save attr_save = (TS16F27_attr_save)DshLib.load_attr(save_ptr);
 
             if (end_status >= 0)
             {
@@ -192,7 +191,7 @@ namespace ObdeLia
             // These are freed after the user callback, because save_ptr and erptr are read up to
             // that point.
             Marshal.FreeCoTaskMem(attr_save.erptr);
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
             return 0;
         }
 

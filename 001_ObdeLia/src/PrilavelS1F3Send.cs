@@ -170,15 +170,14 @@ public class PrilavelS1F3Send : IDisposable
 		my_data.erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(vl));
 		Marshal.StructureToPtr(vl, my_data.erptr, false);
 
-		IntPtr ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(my_data));
-		Marshal.StructureToPtr(my_data, ptr, false);
+		IntPtr ptr = DshLib.save_attr(my_data);
 		int res = prilavel_api.GemSendS1F3(eqid, vid_list, count, my_data.erptr, cback_s1f3, ptr);
 		// A negative result means no callback will run, so both blocks are freed here to avoid
 		// leaking them.
 		if(res < 0)
 		{
 			Marshal.FreeCoTaskMem(my_data.erptr);
-			Marshal.FreeCoTaskMem(ptr);
+			DshLib.free_attr(ptr);
 		}
 		return res;
 	}
@@ -199,7 +198,7 @@ public class PrilavelS1F3Send : IDisposable
 	private static int callback_S1F3(int eqid,int end_status,ref TV_VALUE_LIST vlist,IntPtr save_ptr)
 	{
 		// 呼出し側へのポインタをStructureに変換(キャスト相当)
-		TS1F3_attr_save my_data = (TS1F3_attr_save)Marshal.PtrToStructure(save_ptr ,typeof(TS1F3_attr_save));
+		TS1F3_attr_save my_data = (TS1F3_attr_save)DshLib.load_attr(save_ptr);
 		// Values are converted only on normal completion; a count mismatch turns end_status into
 		// -1 before the user callback sees it.
 		if(end_status == 0)
@@ -210,7 +209,7 @@ public class PrilavelS1F3Send : IDisposable
 		// Freed after the user callback returns, so the callback must not keep references into the
 		// native reply.
 		Marshal.FreeCoTaskMem(my_data.erptr);
-		Marshal.FreeCoTaskMem(save_ptr);
+		DshLib.free_attr(save_ptr);
 
 		return 0;
 	}

@@ -169,14 +169,13 @@ public class PrilavelS2F13Send : IDisposable
 		my_data.erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(vl));
 		Marshal.StructureToPtr(vl, my_data.erptr, false);
 
-		IntPtr ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(my_data));
-		Marshal.StructureToPtr(my_data, ptr, false);
+		IntPtr ptr = DshLib.save_attr(my_data);
 		// On success ownership of both blocks passes to callback_S2F13.
 		int res = prilavel_api.GemSendS2F13(eqid, vid_list, count, my_data.erptr, cback_s2f13, ptr);
 		if(res < 0)
 		{
 			Marshal.FreeCoTaskMem(my_data.erptr);
-			Marshal.FreeCoTaskMem(ptr);
+			DshLib.free_attr(ptr);
 		}
 		return res;
 	}
@@ -197,7 +196,7 @@ public class PrilavelS2F13Send : IDisposable
 	private static int callback_S2F13(int eqid,int end_status,ref TV_VALUE_LIST vlist,IntPtr save_ptr)
 	{
 		// 呼出し側へのポインタをStructureに変換(キャスト相当)
-		TS2F13_attr_save my_data = (TS2F13_attr_save)Marshal.PtrToStructure(save_ptr ,typeof(TS2F13_attr_save));
+		TS2F13_attr_save my_data = (TS2F13_attr_save)DshLib.load_attr(save_ptr);
 		if(end_status == 0)
 		{
 			int ec_count = my_data.ec_count;
@@ -219,7 +218,7 @@ public class PrilavelS2F13Send : IDisposable
 		// callback, only on normal completion.
 		if(end_status == 0) dsh_lib.DshFreeTV_VALUE_LIST(ref vlist);
 		Marshal.FreeCoTaskMem(my_data.erptr);
-		Marshal.FreeCoTaskMem(save_ptr);
+		DshLib.free_attr(save_ptr);
 
 		return 0;
 	}

@@ -152,14 +152,13 @@ public class PrilavelS2F29Send : IDisposable
 		// 1構造体のメモリから blocにメモリBlock変換 sizeOf(er)バイト分コピー
 		Marshal.StructureToPtr(er, my_data.erptr, false); 
 
-		IntPtr ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(my_data));  
-		Marshal.StructureToPtr(my_data, ptr, false); 
+		IntPtr ptr = DshLib.save_attr(my_data);  
 		// On success ownership of both blocks passes to callback_S2F29.
 		int res = prilavel_api.GemSendS2F29(eqid, vid_list, count, my_data.erptr, cback_s2f29, ptr);
 		if(res < 0)
 		{
 			Marshal.FreeCoTaskMem(my_data.erptr);  
-			Marshal.FreeCoTaskMem(ptr);  
+			DshLib.free_attr(ptr);  
 		}
 		return res;
 	}
@@ -180,7 +179,7 @@ public class PrilavelS2F29Send : IDisposable
 	private static int callback_S2F29(int eqid,int end_status,ref TEC_NAME_LIST list,IntPtr save_ptr)
 	{
 		// 呼出し側へのポインタをStructureに変換(キャスト相当)
-		TS2F29_attr_save my_data = (TS2F29_attr_save)Marshal.PtrToStructure(save_ptr ,typeof(TS2F29_attr_save));
+		TS2F29_attr_save my_data = (TS2F29_attr_save)DshLib.load_attr(save_ptr);
 		if(end_status == 0)
 		{
 			// Each entry is a pointer to a TEC_NAME; name and units are read as ANSI strings and
@@ -204,7 +203,7 @@ public class PrilavelS2F29Send : IDisposable
 		// callback must not keep its pointers.
 		if(end_status == 0) dsh_lib.DshFreeTEC_NAME_LIST(ref list);
 		Marshal.FreeCoTaskMem(my_data.erptr);  
-		Marshal.FreeCoTaskMem(save_ptr);  
+		DshLib.free_attr(save_ptr);  
 		
 		return 0;
 	}

@@ -83,8 +83,7 @@ namespace ObdeLia
             attr.erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(erpools));
             Marshal.StructureToPtr(erpools, attr.erptr, false);
 
-            IntPtr sptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(attr));
-            Marshal.StructureToPtr(attr, sptr, false);
+            IntPtr sptr = DshLib.save_attr(attr);
             #region Initialize and create structures needed for function.
             TRCMD_INFO rinfo = new TRCMD_INFO();
             errcode = setup_cmd_info(ref rinfo, ref cmd_info);
@@ -94,7 +93,7 @@ namespace ObdeLia
                 errcode = prilavel_api.GemSendS2F41(eqid, ref rinfo, attr.erptr, cback_s2f41, sptr);
                 // On a failed send both native blocks are freed here, because the callback will
                 // not run.
-                if (errcode < 0) { Marshal.FreeCoTaskMem(attr.erptr); Marshal.FreeCoTaskMem(sptr); }
+                if (errcode < 0) { Marshal.FreeCoTaskMem(attr.erptr); DshLib.free_attr(sptr); }
             }
             // rinfo is freed on every path, including when setup_cmd_info fails part way.
             dsh_lib.DshFreeTRCMD_INFO(ref rinfo);
@@ -108,7 +107,7 @@ namespace ObdeLia
                 System.IntPtr save_ptr	// Call: Attributes Structure.
         )
         {
-            TS2F41_attr_save attr = (TS2F41_attr_save)Marshal.PtrToStructure(save_ptr, typeof(TS2F41_attr_save));
+            TS2F41_attr_save attr = (TS2F41_attr_save)DshLib.load_attr(save_ptr);
             // Before the user callback runs, the response is parsed only when the transaction
             // succeeded; otherwise rsp_info stays empty from the clear at send time.
             if (end_status == 0) // 정확하게 수신되었을 경우에만 처리함.
@@ -119,7 +118,7 @@ namespace ObdeLia
             // attr.erptr is freed after the user callback, so the callback may still read the
             // response.
             Marshal.FreeCoTaskMem(attr.erptr);
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
             return 0;
         }
         public int send_wait(ref PrilavelRCmdRsp rsp_info)

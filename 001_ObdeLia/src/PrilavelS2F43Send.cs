@@ -153,8 +153,7 @@ namespace ObdeLia
 
             // save_class holds managed references, so this copy is only read back in the callback,
             // not used by native code.
-            System.IntPtr savePtr = System.Runtime.InteropServices.Marshal.AllocCoTaskMem(System.Runtime.InteropServices.Marshal.SizeOf(save_class));
-            System.Runtime.InteropServices.Marshal.StructureToPtr(save_class , savePtr, false);
+            System.IntPtr savePtr = DshLib.save_attr(save_class);
 
             ret = setup_spool_info(ref sp, ref sp_info);
 
@@ -170,7 +169,7 @@ namespace ObdeLia
             if (ret < 0)
             {
                 System.Runtime.InteropServices.Marshal.FreeCoTaskMem(save_class.erptr);
-                System.Runtime.InteropServices.Marshal.FreeCoTaskMem(savePtr);
+                DshLib.free_attr(savePtr);
             }
 
             // The native spool list is released in both cases, so GemSendS2F43 must not keep sp
@@ -187,7 +186,7 @@ namespace ObdeLia
         /// </summary>
         private static int callback_S2F43(int eqid, int end_status, ref TSPOOL_ERR_INFO rsp, System.IntPtr save_ptr)
         {
-            TS2F43_attr_save save_class = (TS2F43_attr_save)System.Runtime.InteropServices.Marshal.PtrToStructure(save_ptr, typeof(TS2F43_attr_save));
+            TS2F43_attr_save save_class = (TS2F43_attr_save)DshLib.load_attr(save_ptr);
 
             // rsack is copied even when end_status is nonzero, so the callback still sees it on a
             // failed exchange; the per-stream list is filled only on success.
@@ -202,7 +201,7 @@ namespace ObdeLia
             // Freed only after the user callback returns, so the callback must not keep rsp's
             // pointers.
             System.Runtime.InteropServices.Marshal.FreeCoTaskMem(save_class.erptr);
-            System.Runtime.InteropServices.Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
 
             return 0;
         }

@@ -70,8 +70,7 @@ namespace ObdeLia
             attr.erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(erpools));
             Marshal.StructureToPtr(erpools, attr.erptr, false);
 
-            IntPtr sptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(attr));
-            Marshal.StructureToPtr(attr, sptr, false);
+            IntPtr sptr = DshLib.save_attr(attr);
             #region Initialize and create structures needed for function.
             // This local shadows the field of the same name; this.limit_list is the managed
             // source.
@@ -83,7 +82,7 @@ namespace ObdeLia
             }
             // Covers both a failed setup and a failed send; in either case no callback will free
             // these blocks.
-            if (errcode < 0) { Marshal.FreeCoTaskMem(attr.erptr); Marshal.FreeCoTaskMem(sptr); }
+            if (errcode < 0) { Marshal.FreeCoTaskMem(attr.erptr); DshLib.free_attr(sptr); }
             dsh_lib.DshFreeTLIMIT_LIST(ref limit_list);
             #endregion
             return errcode;
@@ -95,7 +94,7 @@ namespace ObdeLia
                 System.IntPtr save_ptr	// Call: Attributes Structure.
         )
         {
-            TS2F45_attr_save attr = (TS2F45_attr_save)Marshal.PtrToStructure(save_ptr, typeof(TS2F45_attr_save));
+            TS2F45_attr_save attr = (TS2F45_attr_save)DshLib.load_attr(save_ptr);
             // The ack is copied even when end_status is non-zero, so the callback always sees the
             // raw vlaack value.
             attr.rsp_info.vlaack = rsp.vlaack;
@@ -105,7 +104,7 @@ namespace ObdeLia
             }
             attr.callback(eqid, end_status, ref attr.rsp_info, attr.upara);
             Marshal.FreeCoTaskMem(attr.erptr);
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
             return 0;
         }
         public int send_wait(ref PrilavelLimitRspList rsplist)

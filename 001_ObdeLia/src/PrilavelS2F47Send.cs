@@ -79,11 +79,10 @@ namespace ObdeLia
             attr.erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(erpools));
             Marshal.StructureToPtr(erpools, attr.erptr, false);
 
-            IntPtr sptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(attr));
-            Marshal.StructureToPtr(attr, sptr, false);
+            IntPtr sptr = DshLib.save_attr(attr);
 
             int errcode = prilavel_api.GemSendS2F47(eqid, vid_list, count, attr.erptr, cback_s2f47, sptr);
-            if (errcode < 0) { Marshal.FreeCoTaskMem(attr.erptr); Marshal.FreeCoTaskMem(sptr); }
+            if (errcode < 0) { Marshal.FreeCoTaskMem(attr.erptr); DshLib.free_attr(sptr); }
             return errcode;
         }
         static private int callback_S2F47(
@@ -93,7 +92,7 @@ namespace ObdeLia
                 System.IntPtr save_ptr		// Call: Attributes Structure.
         )
         {
-            TS2F47_attr_save attr = (TS2F47_attr_save)Marshal.PtrToStructure(save_ptr, typeof(TS2F47_attr_save));
+            TS2F47_attr_save attr = (TS2F47_attr_save)DshLib.load_attr(save_ptr);
             if (end_status == 0) // 정확하게 수신되었을 경우에만 처리함.
             {
                 setup_rsp_info(eqid, ref attr.limit_rsp_list, ref rsp_info);
@@ -104,7 +103,7 @@ namespace ObdeLia
             if (end_status == 0) dsh_lib.DshFreeTLIMIT_RSP_LIST(ref rsp_info);
 
             Marshal.FreeCoTaskMem(attr.erptr);
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
             return 0;
         }
         public int send_wait(ref DshS2F48LimitRspList limit_rsp_list)

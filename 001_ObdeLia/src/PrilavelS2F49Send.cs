@@ -168,8 +168,7 @@ namespace ObdeLia
 
 			// The save block is passed to the driver as the user pointer and comes back as
 			// save_ptr in the callback. Ownership moves to the callback once the send succeeds.
-			IntPtr atts_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(atts_send));
-			Marshal.StructureToPtr(atts_send, atts_ptr, false);
+			IntPtr atts_ptr = DshLib.save_attr(atts_send);
 
 			TERCMD_INFO stinfo = new TERCMD_INFO();
 		  ret = setup_cmd_info(ref stinfo, ref cmd_info);
@@ -181,7 +180,7 @@ namespace ObdeLia
 			// must not be freed, or the callback would read freed memory.
 			if(ret < 0) {
 				Marshal.FreeCoTaskMem(atts_send.erptr);
-				Marshal.FreeCoTaskMem(atts_ptr);
+				DshLib.free_attr(atts_ptr);
 			}
 
 			// The request structure is freed on every path, since the driver only needs it during
@@ -206,7 +205,7 @@ namespace ObdeLia
 		{
 			// Rebuilds the managed struct from the unmanaged copy; rsp_info is the same object the
 			// caller passed to send_s2f49.
-			TS2F49_attr_save atts_save = (TS2F49_attr_save)Marshal.PtrToStructure(save_ptr, typeof(TS2F49_attr_save));
+			TS2F49_attr_save atts_save = (TS2F49_attr_save)DshLib.load_attr(save_ptr);
 			atts_save.rsp_info.clear();
 
 			// 因為先做 callback , 免得 free atts_save 太早
@@ -221,7 +220,7 @@ namespace ObdeLia
 			atts_save.callback(eqid, end_status, ref atts_save.rsp_info, atts_save.upara);
 
 			Marshal.FreeCoTaskMem(atts_save.erptr);
-			Marshal.FreeCoTaskMem(save_ptr);
+			DshLib.free_attr(save_ptr);
 			return 0;
 		}
 

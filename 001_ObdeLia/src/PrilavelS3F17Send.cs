@@ -125,8 +125,7 @@ namespace ObdeLia
             Marshal.StructureToPtr(er_info, save.erptr, false);
 
 
-            IntPtr save_ptr = Marshal.AllocCoTaskMem (Marshal.SizeOf(save));
-            Marshal.StructureToPtr(save, save_ptr, false);
+            IntPtr save_ptr = DshLib.save_attr(save);
 
             TCACT_INFO cact_info = new TCACT_INFO();
             ret = setup_action_info(ref cact_info);
@@ -139,7 +138,7 @@ namespace ObdeLia
             // success callback_S3F17 owns and frees them.
             if (ret < 0) {
                 Marshal.FreeCoTaskMem (save.erptr);
-                Marshal.FreeCoTaskMem (save_ptr);
+                DshLib.free_attr (save_ptr);
             }
             // The native request copy is freed in every path, since GemSendS3F17 has already
             // consumed it by the time it returns.
@@ -168,8 +167,7 @@ namespace ObdeLia
         /// </summary>
         private static int callback_S3F17(int eqid, int end_status, 
                         ref TCACT_ERR_INFO rsp, IntPtr save_ptr) {
-            TS3F17_attr_save save = (TS3F17_attr_save) Marshal.PtrToStructure(
-                                save_ptr, typeof(TS3F17_attr_save));
+            TS3F17_attr_save save = (TS3F17_attr_save) DshLib.load_attr(save_ptr);
 
             save.rsp_info.caack = rsp.caack;
             if (end_status >= 0) {
@@ -195,7 +193,7 @@ namespace ObdeLia
             // blocks from send_s3f17 are freed in every case.
             if (end_status == 0) dsh_lib.DshFreeTCACT_ERR_INFO (ref rsp);
             Marshal.FreeCoTaskMem (save.erptr);
-            Marshal.FreeCoTaskMem (save_ptr);
+            DshLib.free_attr (save_ptr);
             return 0;
         }
 

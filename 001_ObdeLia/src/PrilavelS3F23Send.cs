@@ -146,8 +146,7 @@ namespace ObdeLia
 
 			// Passed as the driver's user pointer and returned as save_ptr. After a successful
 			// send, the callback owns it.
-			IntPtr atts_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(atts_send));
-			Marshal.StructureToPtr(atts_send, atts_ptr, false);
+			IntPtr atts_ptr = DshLib.save_attr(atts_send);
 
 			TPORTG_INFO stinfo = new TPORTG_INFO();
 		  ret = setup_action_info(ref stinfo);
@@ -159,7 +158,7 @@ namespace ObdeLia
 			// freeing them here would leave the callback reading freed memory.
 			if(ret < 0) {
 				Marshal.FreeCoTaskMem(atts_send.erptr);
-				Marshal.FreeCoTaskMem(atts_ptr);
+				DshLib.free_attr(atts_ptr);
 			}
 
 			dsh_lib.DshFreeTPORTG_INFO(ref stinfo);
@@ -180,7 +179,7 @@ namespace ObdeLia
 							ref TCACT_ERR_INFO rsp,
 							IntPtr save_ptr) 
 		{
-			TS3F23_attr_save atts_save = (TS3F23_attr_save)Marshal.PtrToStructure(save_ptr, typeof(TS3F23_attr_save));
+			TS3F23_attr_save atts_save = (TS3F23_attr_save)DshLib.load_attr(save_ptr);
 			// Unlike S2F49 and S3F27, the reply is parsed for every end_status, and the response
 			// is not cleared first.
 			atts_save.rsp_info.caack = rsp.caack;
@@ -201,7 +200,7 @@ namespace ObdeLia
 
 			dsh_lib.DshFreeTCACT_ERR_INFO(ref rsp);
 			Marshal.FreeCoTaskMem(atts_save.erptr);
-			Marshal.FreeCoTaskMem(save_ptr);
+			DshLib.free_attr(save_ptr);
 			return 0;
 		}
 

@@ -131,8 +131,7 @@ namespace ObdeLia
             save_class.erptr = System.Runtime.InteropServices.Marshal.AllocCoTaskMem(System.Runtime.InteropServices.Marshal.SizeOf(erinfo));
             System.Runtime.InteropServices.Marshal.StructureToPtr(erinfo , save_class.erptr, false);
 
-            System.IntPtr savePtr = System.Runtime.InteropServices.Marshal.AllocCoTaskMem(System.Runtime.InteropServices.Marshal.SizeOf(save_class));
-            System.Runtime.InteropServices.Marshal.StructureToPtr(save_class , savePtr, false);
+            System.IntPtr savePtr = DshLib.save_attr(save_class);
 
             TPORT_INFO act = new TPORT_INFO();
             int ret = 0;
@@ -161,7 +160,7 @@ namespace ObdeLia
             if (ret < 0)
             {
                 System.Runtime.InteropServices.Marshal.FreeCoTaskMem(save_class.erptr);
-                System.Runtime.InteropServices.Marshal.FreeCoTaskMem(savePtr);
+                DshLib.free_attr(savePtr);
             }
 
             dsh_lib.DshFreeTPORT_INFO(ref act);
@@ -175,7 +174,7 @@ namespace ObdeLia
         /// </summary>
         private static int callback_S3F25(int eqid, int end_status, ref TCACT_ERR_INFO rsp, System.IntPtr save_ptr)
         {
-            TS3F25_attr_save save_class = (TS3F25_attr_save)System.Runtime.InteropServices.Marshal.PtrToStructure(save_ptr, typeof(TS3F25_attr_save));
+            TS3F25_attr_save save_class = (TS3F25_attr_save)DshLib.load_attr(save_ptr);
 
             if (end_status == 0)
             {
@@ -185,7 +184,7 @@ namespace ObdeLia
             save_class.callback(eqid, end_status, ref save_class.rsp_info, save_class.upara);
 
             System.Runtime.InteropServices.Marshal.FreeCoTaskMem(save_class.erptr);
-            System.Runtime.InteropServices.Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
 
             return 0;
         }

@@ -136,8 +136,7 @@ namespace ObdeLia
 			atts_send.erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(rinfo));
 			Marshal.StructureToPtr(rinfo, atts_send.erptr, false);
 
-			IntPtr atts_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(atts_send));
-			Marshal.StructureToPtr(atts_send, atts_ptr, false);
+			IntPtr atts_ptr = DshLib.save_attr(atts_send);
 
 			TACCESS_INFO stinfo = new TACCESS_INFO();
 			dsh_lib.DshInitTACCESS_INFO(ref stinfo, 
@@ -156,7 +155,7 @@ namespace ObdeLia
 			// A failed send gets no callback, so both unmanaged blocks are released here.
 			if(ret < 0) {
 				Marshal.FreeCoTaskMem(atts_send.erptr);
-				Marshal.FreeCoTaskMem(atts_ptr);
+				DshLib.free_attr(atts_ptr);
 			}
 
 			dsh_lib.DshFreeTACCESS_INFO(ref stinfo);
@@ -176,7 +175,7 @@ namespace ObdeLia
 							ref TACCESS_ERR_INFO rsp,
 							IntPtr save_ptr) 
 		{
-			TS3F27_attr_save atts_save = (TS3F27_attr_save)Marshal.PtrToStructure(save_ptr, typeof(TS3F27_attr_save));
+			TS3F27_attr_save atts_save = (TS3F27_attr_save)DshLib.load_attr(save_ptr);
 
 			// 因為先做 callback , 免得 free atts_save 太早
 			if (end_status == 0) {
@@ -186,7 +185,7 @@ namespace ObdeLia
 			// Runs before the save blocks are freed, so the user code still sees valid data.
 			atts_save.callback(eqid, end_status, ref atts_save.rsp_info, atts_save.upara);
 			Marshal.FreeCoTaskMem(atts_save.erptr);
-			Marshal.FreeCoTaskMem(save_ptr);
+			DshLib.free_attr(save_ptr);
 			return 0;
 		}
 

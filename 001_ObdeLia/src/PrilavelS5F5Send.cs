@@ -115,8 +115,7 @@ namespace ObdeLia
              
 
             //  send
-            IntPtr saveptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
-            Marshal.StructureToPtr(save, saveptr, false);
+            IntPtr saveptr = DshLib.save_attr(save);
 
             int rt = prilavel_api.GemSendS5F5(this.eqid, this.alid_list, this.count,
                         save.erptr, cback_s5f5, saveptr);
@@ -125,7 +124,7 @@ namespace ObdeLia
             if (rt < 0)
             {
                 Marshal.FreeCoTaskMem(save.erptr);
-                Marshal.FreeCoTaskMem(saveptr);
+                DshLib.free_attr(saveptr);
             }
             return rt;
         }
@@ -139,8 +138,7 @@ namespace ObdeLia
         private static int callback_S5F5(int eqid, int end_status,
             ref TAL_S5F6_LIST allist, IntPtr save_ptr)
         {
-            TS5F5_attr_save save = (TS5F5_attr_save)Marshal.PtrToStructure(
-                save_ptr, typeof(TS5F5_attr_save));
+            TS5F5_attr_save save = (TS5F5_attr_save)DshLib.load_attr(save_ptr);
 
             // Entries are read and the native list freed only on success; on any other status the
             // callback gets the empty list.
@@ -174,7 +172,7 @@ namespace ObdeLia
             // or erptr.
             save.callback(eqid, end_status, ref save.al_list, save.upara);
             Marshal.FreeCoTaskMem(save.erptr);
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
             return 0;
         }
 

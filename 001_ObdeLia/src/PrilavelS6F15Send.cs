@@ -127,8 +127,7 @@ namespace ObdeLia
             save.erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(erinfo));
             Marshal.StructureToPtr(erinfo, save.erptr, false);
 
-            IntPtr saveptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
-            Marshal.StructureToPtr(save, saveptr, false);
+            IntPtr saveptr = DshLib.save_attr(save);
 
             int rt = prilavel_api.GemSendS6F15(this.eqid, this.ceid,
                         save.erptr, cback_s6f15, saveptr);
@@ -137,7 +136,7 @@ namespace ObdeLia
             if (rt < 0)
             {
                 Marshal.FreeCoTaskMem(save.erptr);
-                Marshal.FreeCoTaskMem(saveptr);
+                DshLib.free_attr(saveptr);
             }
             return rt;
         }
@@ -150,8 +149,7 @@ namespace ObdeLia
         private static int callback_S6F15(int eqid, int end_status,
             ref TCE_CONTENT einfo, IntPtr save_ptr)
         {
-            TS6F15_attr_save save = (TS6F15_attr_save)Marshal.PtrToStructure(
-                save_ptr, typeof(TS6F15_attr_save));
+            TS6F15_attr_save save = (TS6F15_attr_save)DshLib.load_attr(save_ptr);
 
             //  decode V_LIST
             if (end_status >= (int)0)
@@ -165,7 +163,7 @@ namespace ObdeLia
             if (end_status == (int)0) dsh_lib.DshFreeTCE_CONTENT(ref einfo);
             // Freed after the user callback returns, so the callback must not keep these pointers.
             Marshal.FreeCoTaskMem(save.erptr);
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
             return 0;
         }
 

@@ -125,8 +125,7 @@ namespace ObdeLia
             save.erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(erinfo));
             Marshal.StructureToPtr(erinfo, save.erptr, false);
 
-            IntPtr saveptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
-            Marshal.StructureToPtr(save, saveptr, false);
+            IntPtr saveptr = DshLib.save_attr(save);
 
             int rt = prilavel_api.GemSendS6F19(this.eqid, this.rpid,
                         save.erptr, cback_s6f19,  saveptr);
@@ -135,7 +134,7 @@ namespace ObdeLia
             if (rt < 0)
             {
                 Marshal.FreeCoTaskMem(save.erptr);
-                Marshal.FreeCoTaskMem(saveptr);
+                DshLib.free_attr(saveptr);
             }
             return rt;
         }
@@ -152,8 +151,7 @@ namespace ObdeLia
             ref TRP_CONTENT einfo, IntPtr save_ptr)
         {
             int z0 = end_status;
-            TS6F19_attr_save save = (TS6F19_attr_save)Marshal.PtrToStructure(
-                save_ptr, typeof(TS6F19_attr_save));
+            TS6F19_attr_save save = (TS6F19_attr_save)DshLib.load_attr(save_ptr);
 
             //  decode V_LIST
             if (end_status >= (int)0)
@@ -170,7 +168,7 @@ namespace ObdeLia
             // only for status 0.
             if (end_status == (int)0) dsh_lib.DshFreeTRP_CONTENT(ref einfo);
             Marshal.FreeCoTaskMem(save.erptr);
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
             return 0;
         }
 

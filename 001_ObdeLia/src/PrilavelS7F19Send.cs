@@ -118,8 +118,7 @@ namespace ObdeLia
             save.erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(erinfo));
             Marshal.StructureToPtr(erinfo, save.erptr, false);
 
-            IntPtr save_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
-            Marshal.StructureToPtr(save, save_ptr, false);
+            IntPtr save_ptr = DshLib.save_attr(save);
 			
             int status = prilavel_api.GemSendS7F19(eqid, save.erptr, cback_s7f19, save_ptr);
 
@@ -127,7 +126,7 @@ namespace ObdeLia
             if (status < 0)
             {
                 Marshal.FreeCoTaskMem(save.erptr);
-                Marshal.FreeCoTaskMem(save_ptr);
+                DshLib.free_attr(save_ptr);
             }
 
             return status;
@@ -138,8 +137,7 @@ namespace ObdeLia
         static int callback_S7F19(int eqid, int end_status, ref TPPID_LIST einfo, IntPtr save_ptr)
         {
             /* Marshalling Structure */
-            TS7F19_attr_save save = (TS7F19_attr_save)Marshal.PtrToStructure
-                (save_ptr, typeof(TS7F19_attr_save));
+            TS7F19_attr_save save = (TS7F19_attr_save)DshLib.load_attr(save_ptr);
 
             // Cleared again in the callback because the list object may have changed between send
             // and reply.
@@ -165,7 +163,7 @@ namespace ObdeLia
             // erptr and save_ptr are freed after the user callback, so the callback must not hold
             // on to them.
             Marshal.FreeCoTaskMem(save.erptr);
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
             return 0;
         }
 

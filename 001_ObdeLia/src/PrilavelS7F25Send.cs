@@ -138,8 +138,7 @@ namespace ObdeLia
             save.erptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(einfo));
             Marshal.StructureToPtr(einfo, save.erptr, false);
 
-            IntPtr save_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
-            Marshal.StructureToPtr(save, save_ptr, false);
+            IntPtr save_ptr = DshLib.save_attr(save);
 
 			int status = prilavel_api.GemSendS7F25(eqid, fppid, save.erptr, cback_s7f25, save_ptr);
 
@@ -147,7 +146,7 @@ namespace ObdeLia
             if (status < 0)
             {
                 Marshal.FreeCoTaskMem(save.erptr);
-                Marshal.FreeCoTaskMem(save_ptr);
+                DshLib.free_attr(save_ptr);
             }
 
             return status;
@@ -158,8 +157,7 @@ namespace ObdeLia
         static int callback_S7F25(int eqid, int end_status, ref TFPP_INFO einfo, IntPtr save_ptr)
         {
             /* Marshalling Structure */
-            TS7F25_attr_save save = (TS7F25_attr_save)Marshal.PtrToStructure
-                (save_ptr, typeof(TS7F25_attr_save));
+            TS7F25_attr_save save = (TS7F25_attr_save)DshLib.load_attr(save_ptr);
 
             // The caller's object is filled for any non-negative status, but the native info is
             // freed only for status 0.
@@ -173,7 +171,7 @@ namespace ObdeLia
 			
             // Both blocks are freed after the user callback, which must not keep them.
             Marshal.FreeCoTaskMem(save.erptr);
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
             return 0;
         }
 

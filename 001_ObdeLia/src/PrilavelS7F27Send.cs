@@ -112,8 +112,7 @@ namespace ObdeLia
             save.callback = callback;
             save.upara    = upara;
 
-            IntPtr save_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
-            Marshal.StructureToPtr(save, save_ptr, false);
+            IntPtr save_ptr = DshLib.save_attr(save);
 
 			/* ＰＶＳリストを作る */
 		    TPP_PVS_LIST list = new TPP_PVS_LIST();
@@ -130,7 +129,7 @@ namespace ObdeLia
             // have copied it.
             dsh_lib.DshFreeTPP_PVS_LIST(ref list);
             // On success save_ptr is freed by callback_S7F27 after the reply.
-            if (status < 0) Marshal.FreeCoTaskMem(save_ptr);
+            if (status < 0) DshLib.free_attr(save_ptr);
 
 			return status;
         }
@@ -143,11 +142,10 @@ namespace ObdeLia
         static int callback_S7F27(int eqid, int end_status, ref int dummy, IntPtr save_ptr)
         {
             /* Marshalling Structure */
-            TS7F27_attr_save save = (TS7F27_attr_save)Marshal.PtrToStructure
-                (save_ptr, typeof(TS7F27_attr_save));
+            TS7F27_attr_save save = (TS7F27_attr_save)DshLib.load_attr(save_ptr);
             // end_status and upara are passed on; the dummy value from the reply is dropped.
             save.callback(eqid, end_status, save.upara);
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
             return 0;
         }
         

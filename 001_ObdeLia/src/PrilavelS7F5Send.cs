@@ -180,9 +180,7 @@ namespace ObdeLia
             Marshal.StructureToPtr(erptr, save.erptr, false);
             
             // unmanagedメモリを確保する
-            IntPtr save_ptr=(IntPtr)Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
-            // unmanaged領域にデータをコピー
-            Marshal.StructureToPtr(save, save_ptr, false);
+            IntPtr save_ptr=DshLib.save_attr(save);
             
             // 送信
             int status=prilavel_api.GemSendS7F5(eqid,ppid,save.erptr,cback_s7f5, save_ptr);
@@ -191,7 +189,7 @@ namespace ObdeLia
             if(status<0){
                 // 送信エラーなら、送信コールバック関数は呼ばれないので、ここで消す
                 Marshal.FreeCoTaskMem(save.erptr);
-                Marshal.FreeCoTaskMem(save_ptr);
+                DshLib.free_attr(save_ptr);
             }
             return(status);
         }
@@ -203,7 +201,7 @@ namespace ObdeLia
         private static int callback_S7F5(int eqid,int end_status,ref TPP_INFO einfo, IntPtr save_ptr)
         {
             // unmanaged領域からデータを取り出す
-            TS7F5_attr_save save=(TS7F5_attr_save) Marshal.PtrToStructure(save_ptr, typeof(TS7F5_attr_save));
+            TS7F5_attr_save save=(TS7F5_attr_save) DshLib.load_attr(save_ptr);
 
             // The reply is copied into the managed object and its native strings freed only on
             // success; on failure the callback still runs with erinfo unchanged.
@@ -221,7 +219,7 @@ namespace ObdeLia
             Marshal.FreeCoTaskMem(save.erptr);
             
             // 送信コールバック関数通知が終了したので、保持ポインタ開放
-            Marshal.FreeCoTaskMem(save_ptr);
+            DshLib.free_attr(save_ptr);
 
             // Both blocks are freed after the user callback returns, so the callback must not keep
             // erinfo's native pointers.

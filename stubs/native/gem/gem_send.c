@@ -41,12 +41,6 @@ static int ack_reply(int eqid, int *ack, int val, cb_ptr_t cb, uintptr_t upara)
 	return 0;
 }
 
-/* reply struct: filled in *out for send_wait; for a callback the stand-in's own copy */
-void *reply_struct(void *out, size_t size, cb_ptr_t cb)
-{
-	return cb ? calloc(1, size) : out;
-}
-
 static char *ids_text(const uint32_t *ids, int n, char *out, size_t outn)
 {
 	size_t k = 0;
@@ -258,35 +252,6 @@ static void *value_of(eq_t *e, uint32_t vid, int *fmt, int *asize, int depth)
 	return l;
 }
 
-static int values(int eqid, const char *sf, char kind, const uint32_t *ids, int count, TV_VALUE_LIST *out, cb_ptr_t cb, uintptr_t upara)
-{
-	char t[4096], v[8192];
-	eq_t *e = eq_get(eqid);
-	TV_VALUE_LIST r;
-	int i;
-	memset(&r, 0, sizeof r);
-	lock();
-	for (i = 0; e && i < count; i++) {
-		TV_VALUE *x = calloc(1, sizeof *x);
-		var_t *w = var_find(e, ids[i], 'V');
-		if (w && (w->kind == kind || kind == 'V'))
-			x->value = value_of(e, ids[i], &x->format, &x->asize, 0);
-		else
-			x->format = F_L;
-		pushp(&r.vv_list, &r.count, x);
-	}
-	unlock();
-	if (!sending(eqid, "%s id=[%s] -> %s %s", sf, ids_text(ids, count, t, sizeof t), sf[1] == '1' ? "S1F4" : "S2F14",
-		sd_str(&d_TV_VALUE_LIST, &r, v, sizeof v))) {
-		sd_free(&d_TV_VALUE_LIST, &r);
-		return -1;
-	}
-	return answer(eqid, out, &r, sizeof r, cb, upara);
-}
-
-API int GemSendS1F3(int eqid, const uint32_t *ids, int count, TV_VALUE_LIST *out, cb_ptr_t cb, uintptr_t upara) { return values(eqid, "S1F3", 'S', ids, count, out, cb, upara); }
-API int GemSendS2F13(int eqid, const uint32_t *ids, int count, TV_VALUE_LIST *out, cb_ptr_t cb, uintptr_t upara) { return values(eqid, "S2F13", 'E', ids, count, out, cb, upara); }
-
 /* the ids asked for, or all of the kind when none is given */
 static int ids_or_all(eq_t *e, char kind, const uint32_t *ids, int count, uint32_t **out)
 {
@@ -298,6 +263,40 @@ static int ids_or_all(eq_t *e, char kind, const uint32_t *ids, int count, uint32
 	for (i = 0; kind == 'A' && i < e->als.n; i++) (*out)[n++] = ((alarm_t *)e->als.p[i])->id;
 	return n;
 }
+
+/* values of the ids asked for (none: all of the kind), unknown ones as empty items */
+static int values(int eqid, const char *sf, char kind, const uint32_t *ids, int count, TV_VALUE_LIST *out, cb_ptr_t cb, uintptr_t upara)
+{
+	char t[4096], v[8192];
+	eq_t *e = eq_get(eqid);
+	TV_VALUE_LIST r;
+	uint32_t *l = NULL;
+	int i, n = 0;
+	memset(&r, 0, sizeof r);
+	lock();
+	if (e) n = ids_or_all(e, kind, ids, count, &l);
+	for (i = 0; i < n; i++) {
+		TV_VALUE *x = calloc(1, sizeof *x);
+		var_t *w = var_find(e, l[i], 'V');
+		if (w && w->kind == kind)
+			x->value = value_of(e, l[i], &x->format, &x->asize, 0);
+		else
+			x->format = F_L;
+		pushp(&r.vv_list, &r.count, x);
+	}
+	unlock();
+	if (!sending(eqid, "%s id=[%s] -> %s %s", sf, ids_text(l, n, t, sizeof t), sf[1] == '1' ? "S1F4" : "S2F14",
+		sd_str(&d_TV_VALUE_LIST, &r, v, sizeof v))) {
+		sd_free(&d_TV_VALUE_LIST, &r);
+		free(l);
+		return -1;
+	}
+	free(l);
+	return answer(eqid, out, &r, sizeof r, cb, upara);
+}
+
+API int GemSendS1F3(int eqid, const uint32_t *ids, int count, TV_VALUE_LIST *out, cb_ptr_t cb, uintptr_t upara) { return values(eqid, "S1F3", 'S', ids, count, out, cb, upara); }
+API int GemSendS2F13(int eqid, const uint32_t *ids, int count, TV_VALUE_LIST *out, cb_ptr_t cb, uintptr_t upara) { return values(eqid, "S2F13", 'E', ids, count, out, cb, upara); }
 
 API int GemSendS1F11(int eqid, const uint32_t *ids, int count, TSV_NAME_LIST *out, cb_ptr_t cb, uintptr_t upara)
 {

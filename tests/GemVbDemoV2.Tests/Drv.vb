@@ -1,0 +1,104 @@
+Imports System.Collections.Generic
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' Drives the program's own forms: reaches their private controls and handlers by reflection,
+''' pumps messages, and answers the dialogs and message boxes a click opens.
+''' </summary>
+Module Drv
+    Const ANY As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.DeclaredOnly
+
+    ''' <summary>A type of the program by its name (root namespace or the GemVbDemoV2 folder's).</summary>
+    Function Typ(name As String) As Type
+        Dim a As Assembly = GetType(GemVbDemoV2.PrinoRix.formMain).Assembly
+        Return If(a.GetType("GemVbDemoV2.PrinoRix." & name), a.GetType("GemVbDemoV2." & name))
+    End Function
+
+    ''' <summary>A field or property (a WithEvents control is one) of owner, or a Shared one when owner is a Type.</summary>
+    Function [Get](Of T)(owner As Object, name As String) As T
+        Dim target As Object = If(TypeOf owner Is Type, Nothing, owner)
+        Dim tp As Type = If(TypeOf owner Is Type, DirectCast(owner, Type), owner.GetType())
+        While tp IsNot Nothing
+            Dim p As PropertyInfo = tp.GetProperty(name, ANY)
+            If p IsNot Nothing Then Return CType(p.GetValue(target, Nothing), T)
+            Dim f As FieldInfo = tp.GetField(name, ANY)
+            If f IsNot Nothing Then Return CType(f.GetValue(target), T)
+            tp = tp.BaseType
+        End While
+        Throw New MissingMemberException(name)
+    End Function
+
+    Sub [Set](owner As Object, name As String, value As Object)
+        Dim target As Object = If(TypeOf owner Is Type, Nothing, owner)
+        Dim tp As Type = If(TypeOf owner Is Type, DirectCast(owner, Type), owner.GetType())
+        tp.GetField(name, ANY).SetValue(target, value)
+    End Sub
+
+    Function Ctl(Of T As Control)(f As Form, name As String) As T
+        Return [Get](Of T)(f, name)
+    End Function
+
+    Sub Click(f As Form, button As String)
+        [Get](Of Button)(f, button).PerformClick()
+    End Sub
+
+    ''' <summary>The open window of that type name, Nothing when none.</summary>
+    Function Win(name As String) As Form
+        For Each f As Form In Application.OpenForms
+            If f.GetType().Name = name Then Return f
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Pumps messages until done() holds or the time runs out; returns done().</summary>
+    Function PumpUntil(done As Func(Of Boolean), ms As Integer) As Boolean
+        Dim t As DateTime = DateTime.Now.AddMilliseconds(ms)
+        While Not done() AndAlso DateTime.Now < t
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Return done()
+    End Function
+
+    Sub Pump(ms As Integer)
+        PumpUntil(Function() False, ms)
+    End Sub
+
+    ''' <summary>
+    ''' Runs action while answering what it opens: a message box is closed and its text returned; a
+    ''' formDLG gets text typed and OK (Cancel when text is Nothing); a formDlgOkcancel gets OK when
+    ''' confirm is True, else Cancel.
+    ''' </summary>
+    Function Answer(action As Action, Optional text As String = "", Optional confirm As Boolean = True) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim t As New Timer()
+        t.Interval = 100
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                                   Select Case f.GetType().Name
+                                       Case "MessageBoxForm"
+                                           texts.Add([Get](Of String)(f, "msgbox_text"))
+                                           f.Close()
+                                       Case "formDLG"
+                                           If text Is Nothing Then
+                                               Click(f, "btnCancel")
+                                           Else
+                                               Ctl(Of TextBox)(f, "txtMsg").Text = text
+                                               Click(f, "btnOk")
+                                           End If
+                                       Case "formDlgOkcancel"
+                                           Click(f, If(confirm, "btnOk", "btnCancel"))
+                                   End Select
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            action()
+        Finally
+            t.Stop()
+            t.Dispose()
+        End Try
+        Return texts
+    End Function
+End Module

@@ -1,0 +1,151 @@
+Imports System.Collections.Concurrent
+Imports System.IO
+Imports System.Runtime.InteropServices
+Imports System.Threading
+Imports System.Windows.Forms
+Imports GemVbDemoV2.PrinoRix
+Imports Xunit
+
+''' <summary>
+''' The simulator as it starts, on one thread of its own that runs every test body: formMain shown,
+''' the engine and the equipment started and communication enabled on the side a test asks for;
+''' the data folder (DSHGEM_ROOT) is a temp copy of stubs/data.
+''' </summary>
+Public Class Sim
+    Implements IDisposable
+
+    Public Shared ReadOnly Dir As String = AppDomain.CurrentDomain.BaseDirectory
+    Public ReadOnly Root As String
+    Public Main As formMain
+    Private ReadOnly jobs As New BlockingCollection(Of Action)
+    Private ReadOnly ui As Thread
+
+    <DllImport("libc", SetLastError:=True)>
+    Private Shared Function flock(fd As Integer, op As Integer) As Integer
+    End Function
+    <DllImport("libc", SetLastError:=True)>
+    Private Shared Function open(path As String, flags As Integer, mode As Integer) As Integer
+    End Function
+    <DllImport("libc")>
+    Private Shared Function close(fd As Integer) As Integer
+    End Function
+
+    Public Sub New()
+        Dim repo As String = Dir
+        While Not Directory.Exists(Path.Combine(repo, "stubs", "data"))
+            repo = Path.GetDirectoryName(repo.TrimEnd("/"c))
+        End While
+        Root = Path.Combine(Path.GetTempPath(), "gemvb_tests_" & Guid.NewGuid().ToString("N"))
+        Copy(Path.Combine(repo, "stubs", "data"), Root)
+        File.Delete(Path.Combine(Root, "dshgem_standin.log"))
+        Environment.SetEnvironmentVariable("DSHGEM_ROOT", Root)
+        Environment.CurrentDirectory = Dir
+        File.Delete(Path.Combine(Dir, "side.txt"))
+        WaitForSecondStartLock()
+
+        ui = New Thread(AddressOf [Loop])
+        ui.SetApartmentState(ApartmentState.STA)
+        ui.IsBackground = True
+        ui.Start()
+        Run(Sub()
+                Main = New formMain()
+                Main.Show()
+                Assert.True(PumpUntil(Function() Win("formLog") IsNot Nothing, 10000))
+            End Sub)
+    End Sub
+
+    ''' <summary>Another simulator of the suite running meanwhile holds the second-start lock: wait for it.</summary>
+    Private Shared Sub WaitForSecondStartLock()
+        Dim fd As Integer = open("/tmp/DSHGEMLIB_APP_MUTEX.lock", &H40 Or 2, &O666)
+        Dim t As DateTime = DateTime.Now.AddMinutes(10)
+        While flock(fd, 2 Or 4) <> 0 AndAlso DateTime.Now < t
+            Thread.Sleep(500)
+        End While
+        close(fd)
+    End Sub
+
+    Private Shared Sub Copy(src As String, dst As String)
+        Directory.CreateDirectory(dst)
+        For Each f As String In Directory.GetFiles(src)
+            File.Copy(f, Path.Combine(dst, Path.GetFileName(f)))
+        Next
+        For Each d As String In Directory.GetDirectories(src)
+            Copy(d, Path.Combine(dst, Path.GetFileName(d)))
+        Next
+    End Sub
+
+    Private Sub [Loop]()
+        While True
+            Dim a As Action = Nothing
+            If jobs.TryTake(a, 10) Then a()
+            Application.DoEvents()
+        End While
+    End Sub
+
+    ''' <summary>Runs body on the simulator's thread and rethrows what it throws.</summary>
+    Public Sub Run(body As Action)
+        Dim ex As Exception = Nothing
+        Dim done As New ManualResetEvent(False)
+        jobs.Add(Sub()
+                     Try
+                         body()
+                     Catch e As Exception
+                         ex = e
+                     Finally
+                         done.Set()
+                     End Try
+                 End Sub)
+        done.WaitOne()
+        If ex IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex).Throw()
+    End Sub
+
+    ''' <summary>
+    ''' Engine, equipment and communication running on side 0 (host) or 1 (equipment), as formMain's
+    ''' buttons start them; a change of side stops the engine first.
+    ''' </summary>
+    Public Sub Side(s As Integer)
+        Dim cbSide As ComboBox = Ctl(Of ComboBox)(Main, "cbSide")
+        If Not Ctl(Of Button)(Main, "btnStart").Enabled AndAlso cbSide.SelectedIndex = s Then Return
+        If Not Ctl(Of Button)(Main, "btnStart").Enabled Then Click(Main, "btnStop")
+        cbSide.SelectedIndex = s
+        Click(Main, "btnStart")
+        Click(Main, "btnEqStart")
+        Click(Main, "btnEnable")
+        Assert.True(PumpUntil(Function() Ctl(Of Control)(Main, "lampGEMconnection").BackColor = Drawing.Color.Lime, 5000), LogText())
+    End Sub
+
+XX
+    Public Function LogText() As String
+        Return Ctl(Of TextBox)(Win("formLog"), "txtLog").Text
+    End Function
+
+    ''' <summary>The log window's text written while action ran.</summary>
+    Public Function LogOf(action As Action) As String
+        Dim n As Integer = LogText().Length
+        action()
+        Pump(100)
+        Return LogText().Substring(n)
+    End Function
+
+    ''' <summary>Opens a window through formMain's button; the window of that type name.</summary>
+    Public Function Open(button As String, name As String) As Form
+        Click(Main, button)
+        Dim f As Form = Win(name)
+        Assert.NotNull(f)
+        Return f
+    End Function
+
+    ''' <summary>The engine stand-in's log file.</summary>
+    Public Function EngineLog() As String
+        Dim f As String = Path.Combine(Root, "dshgemlib", "logx", "common.log")
+        Return If(File.Exists(f), File.ReadAllText(f), "")
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+    End Sub
+End Class
+
+<CollectionDefinition("engine")>
+Public Class EngineCollection
+    Implements ICollectionFixture(Of Sim)
+End Class

@@ -1,0 +1,172 @@
+using System;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using PrinoRix;
+using Xunit;
+
+/// <summary>formMain: engine, equipment and communication control and the windows it opens.</summary>
+[Collection("engine")]
+public class MainTests
+{
+	readonly Sim sim;
+	public MainTests(Sim s) { sim = s; }
+
+	void Stop()
+	{
+		if (sim.Running)
+		{
+			sim.Click("btnStop");
+		}
+		sim.Mark();
+	}
+
+	[Fact]
+	public void EngineStartsOnEitherSide()
+	{
+		sim.Run(() => {
+			foreach (int side in new[] { Sim.HOST, Sim.EQUIP })
+			{
+				Stop();
+				sim.Combo("cbSide").SelectedIndex = side;
+				sim.Click("btnStart");
+				Assert.Contains("gem_class.start() ei = 0", sim.NewLog());
+				Assert.Contains("GemSetupLibrary max_tab=2 comm_file=c:\\dshgemlib-64\\cnf\\" + (side == Sim.HOST ? "comm_host.def" : "comm_eq.def"), sim.NewEngineLog());
+				Assert.True(sim.Btn("btnEqStart").Enabled && sim.Btn("btnStop").Enabled && !sim.Btn("btnStart").Enabled);
+			}
+		});
+	}
+
+	[Fact]
+	public void EquipmentStartLoadsTheSidesDefinitionAndRegistersMessages()
+	{
+		sim.Run(() => {
+			foreach (int side in new[] { Sim.HOST, Sim.EQUIP })
+			{
+				Stop();
+				sim.Combo("cbSide").SelectedIndex = side;
+				sim.Click("btnStart");
+				sim.Click("btnEqStart");
+				string log = sim.NewLog(), eng = sim.NewEngineLog();
+				Assert.Contains("eq_class[0].start = 0", log);
+				Assert.Contains("setup_eq_start() result = 0", log);
+				Assert.Contains("cnf/" + (side == Sim.HOST ? "host00.cnf" : "equip00.cnf") + " restore=0 -> 0", eng);
+				Assert.Contains("GemSetReservedSvid index=9 id=8253", eng);
+				Assert.Contains("GemRegSecsMsg S15F17", eng);
+				Assert.Equal(side == Sim.HOST, log.Contains("* JobList setup"));
+				Assert.True(sim.Btn("btnV").Enabled && sim.Btn("btnEqStop").Enabled && !sim.Btn("btnEqStart").Enabled);
+				Assert.Equal(1, formMain.active_eq_tab[0]);
+			}
+		});
+	}
+
+	[Fact]
+	public void CommunicationEnableCancelDisable()
+	{
+		sim.Run(() => {
+			sim.Ready(Sim.EQUIP);
+			sim.Click("btnDisable");
+			Assert.True(FormDriver.PumpUntil(() => sim.Lamp == Color.Black, 5000));
+			sim.WaitLog("disable callback() end_status = 0");
+			Assert.Contains("GemDisable", sim.NewEngineLog());
+			Assert.True(sim.Btn("btnEnable").Enabled && !sim.Btn("btnDisable").Enabled && !sim.Btn("btnCancel").Enabled);
+
+			sim.Mark();
+			sim.Click("btnEnable");
+			Assert.True(FormDriver.PumpUntil(() => sim.Lamp == Color.Lime, 5000));
+			sim.WaitLog("enable callback() end_status = 0");
+			Assert.Contains("GemEnable S1F13 -> S1F14 COMMACK=0, communicating", sim.NewEngineLog());
+			Assert.True(!sim.Btn("btnEnable").Enabled && sim.Btn("btnDisable").Enabled && !sim.Btn("btnCancel").Enabled);
+
+			sim.Mark();
+			sim.Click("btnDisable");
+			sim.Click("btnEnable");
+			sim.Click("btnCancel");
+			Assert.Contains("enbale cancel() ei=0", sim.NewLog());
+			Assert.Contains("GemCancelEnable", sim.NewEngineLog());
+			Assert.Equal(Color.Black, sim.Lamp);
+			Assert.True(sim.Btn("btnEnable").Enabled);
+		});
+	}
+
+	[Fact]
+	public void EngineStopEndsTheEquipmentFirstAndClosesItsWindows()
+	{
+		sim.Run(() => {
+			sim.Ready(Sim.EQUIP);
+			formV v = sim.Open<formV>("btnV");
+			sim.Click("btnStop");
+			string eng = sim.NewEngineLog();
+			Assert.True(eng.IndexOf("GemTerminateEquipment") >= 0 && eng.IndexOf("GemTerminateEquipment") < eng.IndexOf("GemTerminateLibrary"), eng);
+			Assert.Contains("gem_class.stop() done", sim.NewLog());
+			Assert.True(v.IsDisposed);
+			Assert.Equal(0, formMain.active_eq_tab[0]);
+			Assert.True(sim.Btn("btnStart").Enabled && !sim.Btn("btnEqStart").Enabled && !sim.Btn("btnV").Enabled);
+		});
+	}
+
+	[Fact]
+	public void RefusesWhatTheStateDoesNotAllow()
+	{
+		sim.Run(() => {
+			sim.Ready(Sim.EQUIP);
+			FormDriver.Call(sim.Main, "btnEqStart_Click", sim.Main, EventArgs.Empty);
+			Assert.Contains("!! EQ already active", sim.NewLog());
+
+			sim.Combo("cbEqid").SelectedIndex = 1;
+			sim.Click("btnEqStop");
+			Assert.Contains("!! EQ not active", sim.NewLog());
+			sim.Click("btnEnable");
+			Assert.Contains("装置が開始していません", sim.NewLog());
+			sim.Combo("cbEqid").SelectedIndex = 0;
+			sim.Main.eqid = 0;
+			Assert.DoesNotContain("GemEnable", sim.NewEngineLog());
+
+			Assert.Equal(new[] { "ｴﾝｼﾞﾝを停止してから終了してください。" }, FormDriver.AnswerBoxes(() => sim.Main.Close()));
+			Assert.True(sim.Main.Visible);
+
+			formMain second = new formMain();
+			Assert.Equal(new[] { "DshEngine APP二重起動です。\nｴﾝｼﾞﾝを起動できません。終了させてください。" }, FormDriver.AnswerBoxes(() => second.Show()));
+			sim.Mark();
+			FormDriver.Click(second, "btnStart");
+			Assert.Equal("", sim.NewEngineLog());
+			second.Close();
+			formMain.fm = sim.Main;
+			formMain.h_main = sim.Main.Handle;
+			FormDriver.Set(typeof(formMain), "sys_err", 0);
+		});
+	}
+
+	[Fact]
+	public void EveryWindowOpensFromItsButtonAndFreesItOnClose()
+	{
+		var windows = new (string, Type)[] {
+			("btnV", typeof(formV)), ("btnEc", typeof(formEC)), ("btnSv", typeof(formSV)), ("btnDv", typeof(formDV)),
+			("btnCe", typeof(formCE)), ("btnRp", typeof(formRP)), ("btnAl", typeof(formAL)), ("btnPp", typeof(formPP)),
+			("btnFpp", typeof(formFPP)), ("btnTrace", typeof(formTRACE)), ("btnSpool", typeof(formSPOOL)), ("btnLimit", typeof(formLIMIT)),
+			("btnCar", typeof(formCAR)), ("btnPrj", typeof(formPRJ)), ("btnCj", typeof(formCJ)), ("btnRcp", typeof(formRCP)),
+			("btnTermMsg", typeof(formS10F1)), ("btnSubst", typeof(formSUBST)), ("btnS2F41", typeof(formS2F41)), ("btnS2F49", typeof(formS2F49)),
+			("btnS3F17", typeof(formS3F17)), ("btnPort", typeof(formPort)), ("btnMsgSend", typeof(formSendReq)), ("btnAck", typeof(formAckSet)),
+			("btnMonitor", typeof(formMonitor)) };
+		sim.Run(() => {
+			sim.Ready(Sim.HOST);
+			foreach (var (button, type) in windows)
+			{
+				Button b = sim.Btn(button);
+				Assert.True(b.Enabled, button);
+				sim.Click(button);
+				Form f = Application.OpenForms.Cast<Form>().LastOrDefault(x => x.GetType() == type);
+				Assert.True(f != null && f.Visible, type.Name);
+				Assert.False(b.Enabled, button);
+				if (type != typeof(formMonitor))
+				{
+					f.Close();
+					Assert.True(b.Enabled, button + " after close");
+				}
+			}
+			sim.Click("btnDebug");
+			Assert.True(sim.Main.f_debug.Visible);
+		});
+	}
+}
