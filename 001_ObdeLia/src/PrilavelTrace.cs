@@ -1393,7 +1393,7 @@ namespace ObdeLia
                     // on them does nothing because of the disposed flag.
                     if (list[i].format == PRILAVEL_FMT.MESSAGE)
                     {
-                        list[i].v_L_list.Dispose();
+                        list[i].v_L_list?.Dispose();
                     }
                     list[i].Dispose();
                 }

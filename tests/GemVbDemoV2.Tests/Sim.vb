@@ -114,7 +114,7 @@ Public Class Sim
         Assert.True(PumpUntil(Function() Ctl(Of Control)(Main, "lampGEMconnection").BackColor = Drawing.Color.Lime, 5000), LogText())
     End Sub
 
-XX
+    ''' <summary>The log window's text.</summary>
     Public Function LogText() As String
         Return Ctl(Of TextBox)(Win("formLog"), "txtLog").Text
     End Function

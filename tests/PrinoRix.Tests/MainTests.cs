@@ -117,7 +117,7 @@ public class MainTests
 			sim.Combo("cbEqid").SelectedIndex = 1;
 			sim.Click("btnEqStop");
 			Assert.Contains("!! EQ not active", sim.NewLog());
-			sim.Click("btnEnable");
+			FormDriver.Call(sim.Main, "btnEnable_Click", sim.Main, EventArgs.Empty);
 			Assert.Contains("装置が開始していません", sim.NewLog());
 			sim.Combo("cbEqid").SelectedIndex = 0;
 			sim.Main.eqid = 0;

@@ -1,0 +1,103 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>formMain: engine, equipment and communication, the window buttons, the WP panel buttons.</summary>
+<Collection("engine")>
+Public Class MainTests
+    Private ReadOnly sim As Sim
+    Public Sub New(s As Sim)
+        sim = s
+    End Sub
+
+    <Fact>
+    Public Sub DisableAndEnableFollowTheEnginesCallbacks()
+        sim.Run(Sub()
+                    sim.Side(0)
+                    Dim lamp As Control = Ctl(Of Control)(sim.Main, "lampGEMconnection")
+                    Assert.Contains(" disable() ei=0", sim.LogOf(Sub() Click(sim.Main, "btnDisable")))
+                    Assert.True(PumpUntil(Function() lamp.BackColor = Color.Black, 3000))
+                    Assert.True(Ctl(Of Button)(sim.Main, "btnEnable").Enabled)
+                    Assert.False(Ctl(Of Button)(sim.Main, "btnDisable").Enabled)
+                    Assert.Contains("GemDisable", sim.EngineLog())
+
+                    Click(sim.Main, "btnEnable")
+                    Assert.Equal(Color.Yellow, lamp.BackColor)
+                    Assert.True(PumpUntil(Function() lamp.BackColor = Color.Lime, 3000))
+                    Assert.False(Ctl(Of Button)(sim.Main, "btnCancel").Enabled)
+                    Assert.True(Ctl(Of Button)(sim.Main, "btnDisable").Enabled)
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ClosingIsRefusedWhileTheEngineRunsAndStopClosesTheWindows()
+        sim.Run(Sub()
+                    sim.Side(0)
+                    Assert.Equal({"ｴﾝｼﾞﾝを停止してから終了してください。"}, Answer(Sub() sim.Main.Close()))
+                    Assert.True(sim.Main.Visible)
+
+                    sim.Open("btnSv", "formSV")
+                    sim.Open("btnV", "formV")
+                    Dim log As String = sim.LogOf(Sub() Click(sim.Main, "btnStop"))
+                    Assert.Contains("---- Equipment Stopped", log)
+                    Assert.Contains("---- Engine Stopped", log)
+                    Assert.Null(Win("formSV"))
+                    Assert.Null(Win("formV"))
+                    Assert.True(Ctl(Of Button)(sim.Main, "btnStart").Enabled)
+                    Assert.False(Ctl(Of Button)(sim.Main, "btnEqStart").Enabled)
+                    Assert.True(Ctl(Of Button)(sim.Main, "btnSv").Enabled)
+                    Assert.Contains("GemTerminateLibrary", sim.EngineLog())
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EachWindowOpensOnceFromItsButtonAndClosingFreesTheButton()
+        sim.Run(Sub()
+                    sim.Side(0)
+                    For Each w As String() In {
+                        ({"btnAl", "formAL"}), ({"btnCar", "formCAR"}), ({"btnCe", "formCE"}), ({"btnCj", "formCJ"}),
+                        ({"btnDv", "formDV"}), ({"btnEc", "formEC"}), ({"btnLimit", "formLIMIT"}), ({"btnPp", "formPP"}),
+                        ({"btnFpp", "formFPP"}), ({"btnPrj", "formPRJ"}), ({"btnRcp", "formRCP"}), ({"btnRp", "formRP"}),
+                        ({"btnSpool", "formSPOOL"}), ({"btnSubst", "formSUBST"}), ({"btnSv", "formSV"}), ({"btnV", "formV"}),
+                        ({"btnTrace", "formTRACE"}), ({"btnTermMsg", "formS10F1"}), ({"btnMsgSend", "formSendReq"}),
+                        ({"btnS2F41", "formS2F41"}), ({"btnS2F49", "formS2F49"}), ({"btnS3F17", "formS3F17"}),
+                        ({"btnPort", "formPort"}), ({"btnAck", "formAckSet"})}
+                        Dim f As Form = sim.Open(w(0), w(1))
+                        Assert.False(Ctl(Of Button)(sim.Main, w(0)).Enabled, w(0))
+                        f.Close()
+                        Assert.Null(Win(w(1)))
+                        Assert.True(Ctl(Of Button)(sim.Main, w(0)).Enabled, w(0))
+                    Next
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EquipmentSideLeavesTheHostOnlyWindowsOff()
+        sim.Run(Sub()
+                    sim.Side(1)
+                    For Each b As String In {"btnS2F41", "btnS2F49", "btnS3F17", "btnPort"}
+                        Assert.False(Ctl(Of Button)(sim.Main, b).Enabled, b)
+                    Next
+                    Assert.True(Ctl(Of Button)(sim.Main, "btnSv").Enabled)
+                    Assert.Contains("equip00.cnf", sim.EngineLog())
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StateButtonLogsTheWpStatesAndMonitorButtonOpensThePanelOnce()
+        sim.Run(Sub()
+                    sim.Side(0)
+                    Dim log As String = sim.LogOf(Sub() Click(sim.Main, "btnState"))
+                    Assert.Contains("***** WP state", log)
+                    Assert.Contains("  load    state    : ", log)
+                    Assert.Contains("  unload state     : ", log)
+
+                    Click(sim.Main, "btnMonitor")
+                    Dim m As Form = Win("formMonitor")
+                    Assert.NotNull(m)
+                    Assert.False(Ctl(Of Button)(sim.Main, "btnMonitor").Enabled)
+                    m.Close()
+                    Assert.True(Ctl(Of Button)(sim.Main, "btnMonitor").Enabled)
+                End Sub)
+    End Sub
+End Class
