@@ -161,4 +161,54 @@ public class DecodeErrorTests
 		DshMessage m = Message(5);
 		Assert.True(new PrilavelRCmd().decode(ref m) < 0);
 	}
+
+	static DshMessage Body(int stream, int function)
+	{
+		DshMessage m = new DshMessage();
+		m.stream = stream;
+		m.function = function;
+		m.buffer = System.Runtime.InteropServices.Marshal.AllocCoTaskMem(256);
+		m.length = 256;
+		HSMS.D_InitItemPut(ref m);
+		return m;
+	}
+
+	[Fact]
+	public void RemoteCommandWithTwoParametersIsDecoded()
+	{
+		DshMessage m = Body(2, 41);
+		int count = 25;
+		HSMS.D_PutItem(ref m, HSMS.F_L, IntPtr.Zero, 2);
+		HSMS.D_PutItem(ref m, HSMS.F_A, "START", 5);
+		HSMS.D_PutItem(ref m, HSMS.F_L, IntPtr.Zero, 2);
+		HSMS.D_PutItem(ref m, HSMS.F_L, IntPtr.Zero, 2);
+		HSMS.D_PutItem(ref m, HSMS.F_A, "LOTID", 5);
+		HSMS.D_PutItem(ref m, HSMS.F_A, "LOT-1", 5);
+		HSMS.D_PutItem(ref m, HSMS.F_L, IntPtr.Zero, 2);
+		HSMS.D_PutItem(ref m, HSMS.F_A, "COUNT", 5);
+		HSMS.D_PutItem(ref m, HSMS.F_U4, ref count, 1);
+		PrilavelRCmd r = new PrilavelRCmd();
+		Assert.Equal(0, r.decode(ref m));
+		Assert.Equal("START", r.cmd);
+		Assert.Equal(2, r.count);
+		Assert.Equal("LOTID", r.list[0].name);
+		Assert.Equal("LOT-1", DshLib.DshPtrToFmtDataString(r.list[0].value, r.list[0].format, r.list[0].size));
+		Assert.Equal("COUNT", r.list[1].name);
+		Assert.Equal(HSMS.F_U4, r.list[1].format);
+		Assert.Equal("25", DshLib.DshPtrToFmtDataString(r.list[1].value, r.list[1].format, r.list[1].size));
+	}
+
+	[Fact]
+	public void TerminalMessageIsDecoded()
+	{
+		DshMessage m = Body(10, 3);
+		int tid = 7;
+		HSMS.D_PutItem(ref m, HSMS.F_L, IntPtr.Zero, 2);
+		HSMS.D_PutItem(ref m, HSMS.F_B, ref tid, 1);
+		HSMS.D_PutItem(ref m, HSMS.F_A, "hello", 5);
+		DshTermMsg t = new DshTermMsg();
+		Assert.Equal(0, t.decode(ref m));
+		Assert.Equal(7, t.tid);
+		Assert.Equal("hello", t.text);
+	}
 }

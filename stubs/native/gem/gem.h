@@ -139,6 +139,10 @@ void *slots(int n, size_t size);
 API void DshInitTLIMIT_INFO(TLIMIT_INFO *l, uint32_t vid, int fmt, int asize, int count);
 API int DshPutTLIMIT_INFO(TLIMIT_INFO *l, int limit_id, const void *upper, const void *lower);
 API int DshDsperToBin(const char *dsper);
+API int DshGetCaActionIndex(const char *s);
+API int DshGetCaAttrIdIndex(const char *s);
+int name_index(const char **tab, int n, const char *s);
+extern const char *cj_attrs[11];
 
 /* gem_secs.c: SECS-II bodies */
 typedef struct { unsigned char *buf; int len, cap; } sx_t;

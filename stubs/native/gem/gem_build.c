@@ -318,7 +318,7 @@ static const char *ca_actions[] = { "Bind", "CancelBind", "CancelCarrier", "Canc
 static const char *ca_attrs[] = { "ObjType", "ObjID", "Capacity", "CarrierAccessingStatus", "CarrierIDStatus",
 	"ContentMap", "LocationID", "SlotMap", "SlotMapStatus", "SubstrateCount", "Usage" };
 
-static int name_index(const char **tab, int n, const char *s)
+int name_index(const char **tab, int n, const char *s)
 {
 	int i;
 	for (i = 0; s && i < n; i++)
@@ -574,7 +574,7 @@ API void DshInitCjInfo(TOBJ_INFO *o, const char *objid, const char *objspec, con
 	o->objtype = S(objtype);
 }
 
-static const char *cj_attrs[] = { "ObjID", "CarrierInputSpec", "MtrlOutSpec", "ProcessingCtrlSpec",
+const char *cj_attrs[11] = { "ObjID", "CarrierInputSpec", "CurrentPRJob", "DataCollectionPlan",
 	"MtrlOutByStatus", "MtrlOutSpec", "PauseEvent", "ProcessingCtrlSpec", "ProcessingOrderMgmt",
 	"PRJobStatusList", "StartMethod" };
 

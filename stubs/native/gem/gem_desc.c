@@ -50,6 +50,22 @@ static const sd_t *variant(const sd_t *d, const void *p)
 			NULL, NULL, &d_str };
 		return x >= 0 && x < 11 ? ca[x] : NULL;
 	}
+	if (d == &d_TPACT_PARA) {
+		static const sd_t *pa[] = { &d_str, &d_str, NULL, NULL, NULL, &d_TPACT_CONTENTMAP, &d_str, &d_TPACT_SLOTMAP,
+			NULL, NULL, &d_str };
+		x = ((const TPACT_PARA *)p)->attr_index;
+		return x >= 0 && x < 11 ? pa[x] : NULL;
+	}
+	if (d == &d_TRTC_ATTR_INFO) {
+		static const sd_t *rt[] = { &d_str, &d_str, NULL, NULL, NULL, &d_TPACT_CONTENTMAP, &d_str, NULL,
+			&d_TPACT_SLOTMAP, NULL };
+		x = ((const TRTC_ATTR_INFO *)p)->attr_index;
+		return x >= 0 && x < 10 ? rt[x] : NULL;
+	}
+	if (d == &d_TRACT_PARA) {
+		x = ((const TRACT_PARA *)p)->sp_index;
+		return x == 0 || x == 2 || x == 3 ? &d_str : NULL;
+	}
 	return NULL;
 }
 
