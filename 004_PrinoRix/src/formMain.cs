@@ -1764,6 +1764,7 @@ namespace PrinoRix
                 DshWpInfo.send_wp_msg(1, 65534, 0, 0, (IntPtr)0, (IntPtr)0);
                 DshWpInfo.send_wp_msg(2, 65534, 0, 0, (IntPtr)0, (IntPtr)0);
                 DshWpInfo.send_wp_msg(3, 65534, 0, 0, (IntPtr)0, (IntPtr)0);
+                f_WpLoad = null;
 			}
             this.btnWpStart.Enabled = true;
             this.btnWpStop.Enabled = false;

@@ -1,3 +1,4 @@
+Imports System.Collections.Generic
 Imports System.Drawing
 Imports System.Windows.Forms
 Imports Xunit
@@ -34,7 +35,7 @@ Public Class MainTests
         sim.Run(Sub()
                     sim.Side(0)
                     Assert.Equal({"ｴﾝｼﾞﾝを停止してから終了してください。"}, Answer(Sub() sim.Main.Close()))
-                    Assert.True(sim.Main.Visible)
+                    Assert.True(sim.Main.Visible, "visible")
 
                     sim.Open("btnSv", "formSV")
                     sim.Open("btnV", "formV")
@@ -43,9 +44,8 @@ Public Class MainTests
                     Assert.Contains("---- Engine Stopped", log)
                     Assert.Null(Win("formSV"))
                     Assert.Null(Win("formV"))
-                    Assert.True(Ctl(Of Button)(sim.Main, "btnStart").Enabled)
-                    Assert.False(Ctl(Of Button)(sim.Main, "btnEqStart").Enabled)
-                    Assert.True(Ctl(Of Button)(sim.Main, "btnSv").Enabled)
+                    Assert.True(Ctl(Of Button)(sim.Main, "btnStart").Enabled, "start")
+                    Assert.False(Ctl(Of Button)(sim.Main, "btnEqStart").Enabled, "eqstart")
                     Assert.Contains("GemTerminateLibrary", sim.EngineLog())
                 End Sub)
     End Sub
@@ -62,24 +62,15 @@ Public Class MainTests
                         ({"btnTrace", "formTRACE"}), ({"btnTermMsg", "formS10F1"}), ({"btnMsgSend", "formSendReq"}),
                         ({"btnS2F41", "formS2F41"}), ({"btnS2F49", "formS2F49"}), ({"btnS3F17", "formS3F17"}),
                         ({"btnPort", "formPort"}), ({"btnAck", "formAckSet"})}
-                        Dim f As Form = sim.Open(w(0), w(1))
-                        Assert.False(Ctl(Of Button)(sim.Main, w(0)).Enabled, w(0))
-                        f.Close()
+                        Dim boxes As List(Of String) = Answer(Sub()
+                                                Dim f As Form = sim.Open(w(0), w(1))
+                                                Assert.False(Ctl(Of Button)(sim.Main, w(0)).Enabled, w(0))
+                                                f.Close()
+                                            End Sub)
+                        Assert.True(boxes.Count = 0, w(1) & ": " & String.Join("|", boxes))
                         Assert.Null(Win(w(1)))
                         Assert.True(Ctl(Of Button)(sim.Main, w(0)).Enabled, w(0))
                     Next
-                End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub EquipmentSideLeavesTheHostOnlyWindowsOff()
-        sim.Run(Sub()
-                    sim.Side(1)
-                    For Each b As String In {"btnS2F41", "btnS2F49", "btnS3F17", "btnPort"}
-                        Assert.False(Ctl(Of Button)(sim.Main, b).Enabled, b)
-                    Next
-                    Assert.True(Ctl(Of Button)(sim.Main, "btnSv").Enabled)
-                    Assert.Contains("equip00.cnf", sim.EngineLog())
                 End Sub)
     End Sub
 

@@ -19,6 +19,7 @@ Public Class Sim
     Public Main As formMain
     Private ReadOnly jobs As New BlockingCollection(Of Action)
     Private ReadOnly ui As Thread
+    Private ReadOnly errors As New ConcurrentQueue(Of String)
 
     <DllImport("libc", SetLastError:=True)>
     Private Shared Function flock(fd As Integer, op As Integer) As Integer
@@ -47,6 +48,7 @@ Public Class Sim
         ui.SetApartmentState(ApartmentState.STA)
         ui.IsBackground = True
         ui.Start()
+        AddHandler Application.ThreadException, Sub(o, e) errors.Enqueue(e.Exception.ToString())
         Run(Sub()
                 Main = New formMain()
                 Main.Show()
@@ -82,7 +84,7 @@ Public Class Sim
         End While
     End Sub
 
-    ''' <summary>Runs body on the simulator's thread and rethrows what it throws.</summary>
+    ''' <summary>Runs body on the simulator's thread and rethrows what it or a handler it ran throws.</summary>
     Public Sub Run(body As Action)
         Dim ex As Exception = Nothing
         Dim done As New ManualResetEvent(False)
@@ -95,8 +97,10 @@ Public Class Sim
                          done.Set()
                      End Try
                  End Sub)
-        done.WaitOne()
+        If Not done.WaitOne(120000) Then Throw New TimeoutException("still running; open windows: " & String.Join(", ", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & " " & f.Text)))
         If ex IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex).Throw()
+        Dim err As String = Nothing
+        If errors.TryDequeue(err) Then Throw New Exception("a handler threw: " & err)
     End Sub
 
     ''' <summary>
@@ -135,6 +139,25 @@ Public Class Sim
         Return f
     End Function
 
+    ''' <summary>The engine stand-in's log written while action ran.</summary>
+    Public Function EngineOf(action As Action) As String
+        Dim n As Integer = EngineLog().Length
+        action()
+        Pump(100)
+        Return EngineLog().Substring(n)
+    End Function
+
+    ''' <summary>Runs action with formMain's send mode on non-blocking (callback); blocking again after.</summary>
+    Public Sub NonBlocking(action As Action)
+        Dim cb As ComboBox = Ctl(Of ComboBox)(Main, "cbBlock")
+        cb.SelectedIndex = 0
+        Try
+            action()
+        Finally
+            cb.SelectedIndex = 1
+        End Try
+    End Sub
+
     ''' <summary>The engine stand-in's log file.</summary>
     Public Function EngineLog() As String
         Dim f As String = Path.Combine(Root, "dshgemlib", "logx", "common.log")
@@ -142,6 +165,7 @@ Public Class Sim
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Root, True)
     End Sub
 End Class
 

@@ -169,4 +169,60 @@ public class MainTests
 			Assert.True(sim.Main.f_debug.Visible);
 		});
 	}
+
+	[Fact]
+	public void ProductInfoAndBackupCheckAreLogged()
+	{
+		sim.Run(() => {
+			sim.Ready(Sim.EQUIP);
+			sim.Click("btnSN");
+			sim.Combo("cbInfo").SelectedIndex = 0;
+			sim.Click("btnCkBackup");
+			sim.Combo("cbInfo").SelectedIndex = 1;
+			sim.Click("btnCkBackup");
+			string log = sim.NewLog();
+			Assert.Contains("----- 製品情報 ---------------------", log);
+			Assert.Contains("  STANDIN-", log);
+			Assert.Contains(" Backup File Check Result = -1", log);
+			Assert.Contains("   error backup file = " + sim.Root + "/dshgemlib/backup0", log);
+			Assert.Contains("  check_backup_EC  : result = -1", log);
+		});
+	}
+
+	[Fact]
+	public void AckSettingsAreSetSavedRestoredAndReset()
+	{
+		sim.Run(() => {
+			formAckSet f = sim.Open<formAckSet>("btnAck");
+			FormDriver.Get<ComboBox>(f, "cbS2F41").SelectedIndex = 2;
+			FormDriver.Click(f, "btnSet");
+			Assert.Equal(2, formAckSet.get_ack_data(formAckSet.ACK_S2F41));
+			f.Close();
+			Assert.Equal("2", File.ReadAllLines(Path.Combine(Sim.Dir, "ack_list.txt"))[formAckSet.ACK_S2F41]);
+
+			f = sim.Open<formAckSet>("btnAck");
+			Assert.Equal(2, FormDriver.Get<ComboBox>(f, "cbS2F41").SelectedIndex);
+			FormDriver.Click(f, "btnDefault");
+			Assert.Equal(0, formAckSet.get_ack_data(formAckSet.ACK_S2F41));
+			Assert.Equal(1, formAckSet.get_ack_data(formAckSet.ACK_S16F5));
+		});
+	}
+
+	[Fact]
+	public void LogWindowShowsErasesAndCanBeTurnedOff()
+	{
+		sim.Run(() => {
+			TextBox text = FormDriver.Get<TextBox>(formid.fLog, "txtLog");
+			ComboBox onOff = FormDriver.Get<ComboBox>(formid.fLog, "cbLogOnOff");
+			sim.Main.OutLog("line one");
+			Assert.EndsWith("line one\n", text.Text);
+			FormDriver.Click(formid.fLog, "btnErase");
+			Assert.Equal("", text.Text);
+			onOff.SelectedIndex = 0;
+			sim.Main.OutLog("line two");
+			onOff.SelectedIndex = 1;
+			Assert.Equal("", text.Text);
+			Assert.Contains(" line two\n", sim.NewLog());
+		});
+	}
 }

@@ -40,6 +40,8 @@ public class Sim : IDisposable
 		Environment.SetEnvironmentVariable("DSHGEM_ROOT", Root);
 		Environment.CurrentDirectory = Dir;
 		File.Delete(Path.Combine(Dir, "side.txt"));
+		File.Delete(Path.Combine(Dir, "backup.txt"));
+		File.Delete(Path.Combine(Dir, "ack_list.txt"));
 
 		Thread ui = new Thread(Loop);
 		ui.SetApartmentState(ApartmentState.STA);
@@ -47,8 +49,20 @@ public class Sim : IDisposable
 		ui.Start();
 		Run(() => {
 			Application.ThreadException += (s, e) => thrown.Add(e.Exception);
-			Main = new formMain();
-			Main.Show();
+			// another simulator holding the start-up mutex (/tmp/DSHGEMLIB_APP_MUTEX.lock): wait for it to end
+			for (DateTime end = DateTime.Now.AddMinutes(3); ; )
+			{
+				Main = new formMain();
+				if (FormDriver.AnswerBoxes(() => Main.Show()).Count == 0)
+				{
+					break;
+				}
+				Main.Close();
+				FormDriver.Call(Main, "close_app_mutex");
+				FormDriver.Set(typeof(formMain), "sys_err", 0);
+				Assert.True(DateTime.Now < end, "another instance holds /tmp/DSHGEMLIB_APP_MUTEX.lock");
+				Pump(1000);
+			}
 			Assert.True(FormDriver.PumpUntil(() => formid.fLog != null && formid.fLog.tag == 1, 10000));
 		});
 	}
@@ -103,7 +117,7 @@ public class Sim : IDisposable
 			{
 				foreach (Form f in Application.OpenForms.Cast<Form>().ToList())
 				{
-					if (!(f is formMain || f is formLog || f is formDebug || f is formMonitor))
+					if (!(f is formMain || f is formLog || f is formDebug))
 					{
 						f.Close();
 					}
@@ -169,6 +183,19 @@ public class Sim : IDisposable
 		return f;
 	}
 
+	/// <summary>Selects the item text of a window's combo box.</summary>
+	public static void Pick(Form f, string combo, string text)
+	{
+		ComboBox c = FormDriver.Get<ComboBox>(f, combo);
+		c.SelectedIndex = c.Items.IndexOf(text);
+		Assert.True(c.SelectedIndex >= 0, combo + ": " + text);
+	}
+
+	public static void Type(Form f, string box, string text)
+	{
+		FormDriver.Get<TextBox>(f, box).Text = text;
+	}
+
 	/// <summary>Sets the send mode (cbBlock): 0 callback, 1 wait.</summary>
 	public void SendMode(int mode)
 	{
@@ -200,6 +227,12 @@ public class Sim : IDisposable
 		engineMark = Length(EngineLogFile);
 	}
 
+	/// <summary>Marks the log window alone.</summary>
+	public void MarkLog()
+	{
+		logMark = Length(LogFile);
+	}
+
 	public string NewLog() { return Tail(LogFile, logMark); }
 	public string NewEngineLog() { return Tail(EngineLogFile, engineMark); }
 
@@ -218,7 +251,7 @@ public class Sim : IDisposable
 		System.Windows.Forms.Timer t = new System.Windows.Forms.Timer();
 		t.Interval = 50;
 		t.Tick += delegate {
-			T f = Application.OpenForms.OfType<T>().FirstOrDefault(x => x.Visible);
+			T f = Application.OpenForms.OfType<T>().FirstOrDefault(x => x.Visible && x.Modal);
 			if (f != null)
 			{
 				t.Stop();
@@ -227,6 +260,12 @@ public class Sim : IDisposable
 		};
 		t.Start();
 		try { trigger(); } finally { t.Stop(); t.Dispose(); }
+	}
+
+	/// <summary>Answers Yes to the message box the trigger opens.</summary>
+	public static void Yes(Action trigger)
+	{
+		Answer<Form>(f => f.DialogResult = DialogResult.Yes, trigger);
 	}
 
 	/// <summary>Types id into the formDLG the trigger opens and presses OK.</summary>
@@ -244,6 +283,7 @@ public class Sim : IDisposable
 			}
 			Main.Close();
 		});
+		Directory.Delete(Root, true);
 	}
 }
 

@@ -113,8 +113,8 @@ int val_check(const var_t *v, const unsigned char *p, int n)
 	if (is_text(v->fmt) || v->fmt == F_L || u <= 0) return 0;
 	for (i = 0; i < n; i++) {
 		double x = item_num(v->fmt, p + i * u);
-		if ((v->min && x < item_num(v->fmt, v->min)) || (v->max && x > item_num(v->fmt, v->max)))
-			return -1;
+		if (v->min && x < item_num(v->fmt, v->min)) return -2;
+		if (v->max && x > item_num(v->fmt, v->max)) return -3;
 	}
 	return 0;
 }
