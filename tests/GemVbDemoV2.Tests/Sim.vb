@@ -118,6 +118,12 @@ Public Class Sim
         Assert.True(PumpUntil(Function() Ctl(Of Control)(Main, "lampGEMconnection").BackColor = Drawing.Color.Lime, 5000), LogText())
     End Sub
 
+    ''' <summary>Stops the engine and starts it again on side s: the engine's tables read anew.</summary>
+    Public Sub Restart(s As Integer)
+        If Not Ctl(Of Button)(Main, "btnStart").Enabled Then Click(Main, "btnStop")
+        Side(s)
+    End Sub
+
     ''' <summary>The log window's text.</summary>
     Public Function LogText() As String
         Return Ctl(Of TextBox)(Win("formLog"), "txtLog").Text
@@ -165,7 +171,7 @@ Public Class Sim
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(Root, True)
+        If False Then Directory.Delete(Root, True)
     End Sub
 End Class
 
