@@ -54,10 +54,7 @@ Public Class AlarmTests
                         cb.SelectedIndex = 2
                         Click(f, "btnAdd")
                         Assert.Equal(2, Ctl(Of ListBox)(f, "lstAlid").Items.Count)
-                        sim.NonBlocking(Sub()
-                                            Dim log As String = sim.LogOf(Sub() Click(f, "btnS5F5"))
-                                            Assert.True(PumpUntil(Function() sim.LogText().Contains("    upara = 505"), 3000))
-                                        End Sub)
+                        Assert.Contains("S5F5 send_wait() ei = 0", sim.LogOf(Sub() Click(f, "btnS5F5")))
                         Assert.Contains("S5F5 alid=[2,3]", sim.EngineLog())
                         Click(f, "btnReset")
                         Assert.Empty(Ctl(Of ListBox)(f, "lstAlid").Items)

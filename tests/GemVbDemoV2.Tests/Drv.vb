@@ -7,6 +7,14 @@ Imports System.Windows.Forms
 ''' pumps messages, and answers the dialogs and message boxes a click opens.
 ''' </summary>
 Module Drv
+    ''' <summary>
+    ''' Skip reason of the tests whose send completes through a callback that logs: under Mono the log
+    ''' call of the callback and one of the window thread deadlock, because DshLog.log holds its lock
+    ''' across SendMessage and the window thread waiting for that lock does not take the sent message
+    ''' as a Windows thread would.
+    ''' </summary>
+    Public Const HANGS As String = "hangs under Mono: DshLog.log holds its lock across SendMessage (class_DshDef.vb:371-379)"
+
     Const ANY As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.DeclaredOnly
 
     ''' <summary>A type of the program by its name (root namespace or the GemVbDemoV2 folder's).</summary>
@@ -68,9 +76,9 @@ Module Drv
     ''' <summary>
     ''' Runs action while answering what it opens: a message box is closed and its text returned; a
     ''' formDLG gets text typed and OK (Cancel when text is Nothing); a formDlgOkcancel gets OK when
-    ''' confirm is True, else Cancel.
+    ''' confirm is True, else Cancel; another modal window goes to other.
     ''' </summary>
-    Function Answer(action As Action, Optional text As String = "", Optional confirm As Boolean = True) As List(Of String)
+    Function Answer(action As Action, Optional text As String = "", Optional confirm As Boolean = True, Optional other As Action(Of Form) = Nothing) As List(Of String)
         Dim texts As New List(Of String)
         Dim t As New Timer()
         t.Interval = 100
@@ -89,6 +97,8 @@ Module Drv
                                            End If
                                        Case "formDlgOkcancel"
                                            Click(f, If(confirm, "btnOk", "btnCancel"))
+                                       Case Else
+                                           If other IsNot Nothing AndAlso f.Modal Then other(f)
                                    End Select
                                Next
                            End Sub

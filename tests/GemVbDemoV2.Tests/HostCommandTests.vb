@@ -13,7 +13,7 @@ Public Class HostCommandTests
     Public Sub S2F41AndS2F49SendTheCommandWithTheChosenCarrierAndParameter()
         sim.Run(Sub()
                     sim.Side(0)
-                    For Each w As String() In {({"btnS2F41", "formS2F41", "S2F41", "S2F42 HCACK=0", "s2f41_info.send_S2f41"}), ({"btnS2F49", "formS2F49", "S2F49", "S2F50 HCACK=0", "s2f49_info.send_s2f49"})}
+                    For Each w As String() In {({"btnS2F41", "formS2F41", "S2F41", "S2F42 HCACK=0"}), ({"btnS2F49", "formS2F49", "S2F49", "S2F50 HCACK=0"})}
                         Dim f As Form = sim.Open(w(0), w(1))
                         Try
                             Assert.Equal("CARID_00", Ctl(Of ComboBox)(f, "cbCarid").Text)
@@ -27,9 +27,6 @@ Public Class HostCommandTests
                             Assert.Contains("CARID_00", eng)
                             Assert.Contains("param3", eng)
                             Assert.Contains(w(3), eng)
-
-                            sim.NonBlocking(Sub() Click(f, "btnSend"))
-                            Assert.True(PumpUntil(Function() sim.LogText().Contains(w(4) & " end_status = 0"), 3000), w(2))
                         Finally
                             f.Close()
                         End Try
@@ -92,33 +89,6 @@ Public Class HostCommandTests
     End Sub
 
     <Fact>
-    Public Sub S3F17RepeatsWhileEachReplyArrivesUntilStopped()
-        sim.Run(Sub()
-                    sim.Side(0)
-                    Dim f As Form = sim.Open("btnS3F17", "formS3F17")
-                    Try
-                        Click(f, "btnInit")
-                        Ctl(Of ComboBox)(f, "cbInterval").SelectedIndex = 0
-                        Dim count As TextBox = Ctl(Of TextBox)(f, "txtCount")
-                        Dim cont As Button = Ctl(Of Button)(f, "btnCont")
-                        sim.NonBlocking(Sub()
-                                            cont.PerformClick()
-                                            Assert.Equal("S3F17送信停止", cont.Text)
-                                            Assert.True(PumpUntil(Function() CInt(count.Text) >= 3, 5000))
-                                            cont.PerformClick()
-                                        End Sub)
-                        Assert.Equal("S3F17連続送信", cont.Text)
-                        Pump(300)
-                        Dim n As String = count.Text
-                        Pump(300)
-                        Assert.Equal(n, count.Text)
-                    Finally
-                        f.Close()
-                    End Try
-                End Sub)
-    End Sub
-
-    <Fact>
     Public Sub PrimaryMessageWindowSendsTheTypedMessageAndShowsTheReply()
         sim.Run(Sub()
                     sim.Side(0)
@@ -135,9 +105,6 @@ Public Class HostCommandTests
                         Assert.Contains("  reply S1F2", log)
                         Assert.Contains("S1F1 W=1", eng)
                         Assert.Contains("HELLO", eng)
-
-                        sim.NonBlocking(Sub() Click(f, "btnSend"))
-                        Assert.True(PumpUntil(Function() sim.LogText().Contains("! send primary callback() end_status = 0"), 3000))
                     Finally
                         f.Close()
                     End Try

@@ -1,0 +1,110 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' The object windows whose VB code was written for this simulator: formFPP (alloc, set), formSUBST
+''' (location history), formCJ (job info), formPP, formV, formSV.
+''' </summary>
+<Collection("engine")>
+Public Class DataWindowTests
+    Private ReadOnly sim As Sim
+    Public Sub New(s As Sim)
+        sim = s
+    End Sub
+
+    <Fact>
+    Public Sub FppAllocatesTheTypedIdAndStoresTheTypedCommandCodes()
+        sim.Run(Sub()
+                    sim.Side(1)
+                    Dim f As Form = sim.Open("btnFpp", "formFPP")
+                    Try
+                        Dim cb As ComboBox = Ctl(Of ComboBox)(f, "cbId")
+                        Dim before As Integer = cb.Items.Count
+                        Answer(Sub() Click(f, "btnAlloc"), text:=Nothing)
+                        Assert.Equal(before, cb.Items.Count)
+                        Assert.Contains("  fpp_class.alloc_id() ei = 0", sim.LogOf(Sub() Answer(Sub() Click(f, "btnAlloc"), text:="FPP_T1")))
+                        Assert.Equal("FPP_T1", cb.Text)
+
+                        Ctl(Of TextBox)(f, "txtMdln").Text = "MDL_T"
+                        Ctl(Of TextBox)(f, "txtSoftrev").Text = "9.9"
+                        Ctl(Of TextBox)(f, "txtCcode_1").Text = "CC1"
+                        Ctl(Of TextBox)(f, "txtPpara_1_1").Text = "first"
+                        Ctl(Of TextBox)(f, "txtPpara_1_2").Text = "42"
+                        Ctl(Of TextBox)(f, "txtCcode_2").Text = "CC2"
+                        Ctl(Of TextBox)(f, "txtPpara_2_1").Text = "second"
+                        Ctl(Of TextBox)(f, "txtPpara_2_2").Text = "third"
+                        Ctl(Of TextBox)(f, "txtPpara_2_3").Text = "7"
+                        Assert.Contains("  fpp_class.set()  ei=0", sim.LogOf(Sub() Click(f, "btnSetInfo")))
+                        Dim log As String = sim.LogOf(Sub() Click(f, "btnGetInfo"))
+                        Assert.Contains("  fpp_class.get() ei=0", log)
+                        For Each v As String In {"MDL_T", "9.9", "CC1", "first", "42", "CC2", "second", "third", "7"}
+                            Assert.Contains(v, log)
+                        Next
+                        Click(f, "btnDelIno")
+                        Assert.DoesNotContain("FPP_T1", cb.Items.Cast(Of String)())
+                    Finally
+                        f.Close()
+                    End Try
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SubstrateLocationHistoryIsAddedCountedAndReset()
+        sim.Run(Sub()
+                    sim.Side(1)
+                    Dim f As Form = sim.Open("btnSubst", "formSUBST")
+                    Try
+                        Answer(Sub() Click(f, "btnAlloc"), text:="SUBST_T1")
+                        Assert.Equal("SUBST_T1", Ctl(Of ComboBox)(f, "cbId").Text)
+                        Click(f, "btnGetInfo")
+                        Click(f, "btnResetLocHist")
+                        Assert.Contains(" obj_info.hist_count = 0", sim.LogOf(Sub() Click(f, "btnGetHistCount")))
+
+                        Ctl(Of ComboBox)(f, "cbHLocId").Text = "LOC_A"
+                        Assert.Contains(" obj_info.add_hist() ei = 0", sim.LogOf(Sub() Click(f, "btnAddLocHist")))
+                        Ctl(Of ComboBox)(f, "cbHLocId").Text = "LOC_B"
+                        Click(f, "btnAddLocHist")
+                        Assert.Contains(" obj_info.hist_count = 2", sim.LogOf(Sub() Click(f, "btnGetHistCount")))
+                        Dim log As String = sim.LogOf(Sub() Click(f, "btnGetLocHist"))
+                        Assert.Contains("LOC_A", log)
+                        Assert.Contains("LOC_B", log)
+                        Assert.Contains(Ctl(Of TextBox)(f, "txtTimeIn").Text, log)
+
+                        Click(f, "btnResetLocHist")
+                        Assert.Contains(" obj_info.hist_count = 0", sim.LogOf(Sub() Click(f, "btnGetHistCount")))
+                    Finally
+                        f.Close()
+                    End Try
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ControlJobStoresTheAttributesTypedInItsWindow()
+        sim.Run(Sub()
+                    sim.Side(1)
+                    Dim f As Form = sim.Open("btnCj", "formCJ")
+                    Try
+                        Answer(Sub() Click(f, "btnAlloc"), text:="CJ_T1")
+                        Assert.Equal("CJ_T1", Ctl(Of ComboBox)(f, "cbId").Text)
+                        Ctl(Of TextBox)(f, "txtObjspec").Text = "OBJSPEC_T"
+                        Ctl(Of ComboBox)(f, "cbCaridInput").Text = "CAR_IN_T"
+                        Ctl(Of ComboBox)(f, "cbPrjidCurrent").Text = "PRJ_CUR_T"
+                        Ctl(Of TextBox)(f, "txtCollect").Text = "DCP_T"
+                        Ctl(Of ComboBox)(f, "cbCaridSrc").Text = "CAR_SRC_T"
+                        Ctl(Of ComboBox)(f, "cbCaridDst").Text = "CAR_DST_T"
+                        Ctl(Of ComboBox)(f, "cbPrjidProc").Text = "PRJ_PROC_T"
+                        Ctl(Of TextBox)(f, "txtControlName").Text = "CTRL_T"
+                        Ctl(Of TextBox)(f, "txtOutputVal").Text = "OUT_T"
+                        Assert.Contains(" obj_info.set() ei=0", sim.LogOf(Sub() Click(f, "btnSetInfo")))
+                        Dim log As String = sim.LogOf(Sub() Click(f, "btnGetInfo"))
+                        Assert.Contains(" obj_info.get() ei=0", log)
+                        For Each v As String In {"OBJSPEC_T", "CAR_IN_T", "PRJ_CUR_T", "DCP_T", "CAR_SRC_T", "CAR_DST_T", "PRJ_PROC_T", "CTRL_T", "OUT_T"}
+                            Assert.Contains(v, log)
+                        Next
+                        Click(f, "btnDelIno")
+                    Finally
+                        f.Close()
+                    End Try
+                End Sub)
+    End Sub
+End Class
