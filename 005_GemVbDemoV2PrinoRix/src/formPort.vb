@@ -148,7 +148,7 @@ Public Class formPort
 
         btnInit_Click(sender, e)
 
-        For j As Integer = 0 To para_count - 1
+        For j As Integer = 0 To cbPname.Items.Count - 1
             cbPname.SelectedIndex = j
             cbPval.SelectedIndex = j
             btnAdd_Click(sender, e)

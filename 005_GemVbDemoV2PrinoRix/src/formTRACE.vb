@@ -258,8 +258,8 @@ Partial Public Class formTRACE
         If Not PrinoRix.dlg_id.DlgConfirm("トレース情報送信 [S2F23 Trace Initialize Send]", _
                 "トレース情報をEquipmentに送信します。" & vbLf & "よろしいですか。") Then Exit Sub
 
-        If set_trinfo() <> 0 Then Exit Sub
         Me.trace_class.set_id(id_list(cbId.SelectedIndex))
+        If set_trinfo() <> 0 Then Exit Sub
 
         Dim send_info As New ObdeLia.PrilavelS2F23Send(eqid)
         send_info.set_info(Me.trace_class)

@@ -15,33 +15,20 @@ Module Drv
     ''' </summary>
     Public Const HANGS As String = "hangs under Mono: DshLog.log holds its lock across SendMessage (class_DshDef.vb:371-379)"
 
-    Const ANY As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.DeclaredOnly
+    Const ANY As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.DeclaredOnly
 
-    ''' <summary>A type of the program by its name (root namespace or the GemVbDemoV2 folder's).</summary>
-    Function Typ(name As String) As Type
-        Dim a As Assembly = GetType(GemVbDemoV2.PrinoRix.formMain).Assembly
-        Return If(a.GetType("GemVbDemoV2.PrinoRix." & name), a.GetType("GemVbDemoV2." & name))
-    End Function
-
-    ''' <summary>A field or property (a WithEvents control is one) of owner, or a Shared one when owner is a Type.</summary>
+    ''' <summary>A field or property (a WithEvents control is one) of owner, private ones too.</summary>
     Function [Get](Of T)(owner As Object, name As String) As T
-        Dim target As Object = If(TypeOf owner Is Type, Nothing, owner)
-        Dim tp As Type = If(TypeOf owner Is Type, DirectCast(owner, Type), owner.GetType())
+        Dim tp As Type = owner.GetType()
         While tp IsNot Nothing
             Dim p As PropertyInfo = tp.GetProperty(name, ANY)
-            If p IsNot Nothing Then Return CType(p.GetValue(target, Nothing), T)
+            If p IsNot Nothing Then Return CType(p.GetValue(owner, Nothing), T)
             Dim f As FieldInfo = tp.GetField(name, ANY)
-            If f IsNot Nothing Then Return CType(f.GetValue(target), T)
+            If f IsNot Nothing Then Return CType(f.GetValue(owner), T)
             tp = tp.BaseType
         End While
         Throw New MissingMemberException(name)
     End Function
-
-    Sub [Set](owner As Object, name As String, value As Object)
-        Dim target As Object = If(TypeOf owner Is Type, Nothing, owner)
-        Dim tp As Type = If(TypeOf owner Is Type, DirectCast(owner, Type), owner.GetType())
-        tp.GetField(name, ANY).SetValue(target, value)
-    End Sub
 
     Function Ctl(Of T As Control)(f As Form, name As String) As T
         Return [Get](Of T)(f, name)

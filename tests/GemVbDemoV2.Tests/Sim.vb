@@ -21,10 +21,10 @@ Public Class Sim
     Private ReadOnly ui As Thread
     Private ReadOnly errors As New ConcurrentQueue(Of String)
 
-    <DllImport("libc", SetLastError:=True)>
+    <DllImport("libc")>
     Private Shared Function flock(fd As Integer, op As Integer) As Integer
     End Function
-    <DllImport("libc", SetLastError:=True)>
+    <DllImport("libc")>
     Private Shared Function open(path As String, flags As Integer, mode As Integer) As Integer
     End Function
     <DllImport("libc")>
@@ -38,10 +38,8 @@ Public Class Sim
         End While
         Root = Path.Combine(Path.GetTempPath(), "gemvb_tests_" & Guid.NewGuid().ToString("N"))
         Copy(Path.Combine(repo, "stubs", "data"), Root)
-        File.Delete(Path.Combine(Root, "dshgem_standin.log"))
         Environment.SetEnvironmentVariable("DSHGEM_ROOT", Root)
         Environment.CurrentDirectory = Dir
-        File.Delete(Path.Combine(Dir, "side.txt"))
         WaitForSecondStartLock()
 
         ui = New Thread(AddressOf [Loop])
@@ -171,7 +169,7 @@ Public Class Sim
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If False Then Directory.Delete(Root, True)
+        Directory.Delete(Root, True)
     End Sub
 End Class
 
