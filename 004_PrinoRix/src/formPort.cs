@@ -147,7 +147,7 @@ namespace PrinoRix
 
             btnInit_Click(sender, e);
 
-            for (int j = 0; j < para_count; j++)
+            for (int j = 0; j < cbPname.Items.Count; j++)
             {
                 cbPname.SelectedIndex = j;
                 cbPval.SelectedIndex = j;

@@ -491,8 +491,8 @@ namespace PrinoRix
 			if( ei != 0 ) return;
 
 			/* 作業用のトレース情報を設定する。 */
-			set_trinfo();
 			trace_class.set_id(id_list[cbId.SelectedIndex]);
+			set_trinfo();
 
 			// The completion result arrives through cback_s2f23, not through ei.
 			PrilavelS2F23Send s2f23_class = new PrilavelS2F23Send(eqid);

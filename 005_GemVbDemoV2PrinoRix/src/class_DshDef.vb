@@ -368,7 +368,6 @@ Public Class DshLog
         ' disp_car_act_info, disp_car_info and disp_ce_info.
         If dbg = 1 Then Exit Sub
         '----------------------
-        Monitor.Enter(syncObject)
         Try
             Dim tosend As IntPtr = Marshal.StringToCoTaskMemAnsi(str)
             ' The pointer is freed as soon as SendMessage returns, so the window that handles 3001
@@ -376,7 +375,6 @@ Public Class DshLog
             ObdeLia.dsh_lib.SendMessage(h, 3001, tosend, 0)
             Marshal.FreeCoTaskMem(tosend)
         Finally
-            Monitor.Exit(syncObject)
         End Try
 
     End Sub

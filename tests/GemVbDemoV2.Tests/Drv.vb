@@ -7,14 +7,6 @@ Imports System.Windows.Forms
 ''' pumps messages, and answers the dialogs and message boxes a click opens.
 ''' </summary>
 Module Drv
-    ''' <summary>
-    ''' Skip reason of the tests whose send completes through a callback that logs: under Mono the log
-    ''' call of the callback and one of the window thread deadlock, because DshLog.log holds its lock
-    ''' across SendMessage and the window thread waiting for that lock does not take the sent message
-    ''' as a Windows thread would.
-    ''' </summary>
-    Public Const HANGS As String = "hangs under Mono: DshLog.log holds its lock across SendMessage (class_DshDef.vb:371-379)"
-
     Const ANY As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.DeclaredOnly
 
     ''' <summary>A field or property (a WithEvents control is one) of owner, private ones too.</summary>

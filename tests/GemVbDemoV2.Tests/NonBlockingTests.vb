@@ -11,7 +11,7 @@ Public Class NonBlockingTests
         sim = s
     End Sub
 
-    <Fact(Skip:=HANGS)>
+    <Fact>
     Public Sub CallbacksReportTheReplies()
         sim.Run(Sub()
                     sim.Side(0)
@@ -33,7 +33,7 @@ Public Class NonBlockingTests
                 End Sub)
     End Sub
 
-    <Fact(Skip:=HANGS)>
+    <Fact>
     Public Sub S3F17RepeatsWhileEachReplyArrivesUntilStopped()
         sim.Run(Sub()
                     sim.Side(0)

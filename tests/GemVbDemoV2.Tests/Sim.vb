@@ -1,6 +1,5 @@
 Imports System.Collections.Concurrent
 Imports System.IO
-Imports System.Runtime.InteropServices
 Imports System.Threading
 Imports System.Windows.Forms
 Imports GemVbDemoV2.PrinoRix
@@ -21,16 +20,6 @@ Public Class Sim
     Private ReadOnly ui As Thread
     Private ReadOnly errors As New ConcurrentQueue(Of String)
 
-    <DllImport("libc")>
-    Private Shared Function flock(fd As Integer, op As Integer) As Integer
-    End Function
-    <DllImport("libc")>
-    Private Shared Function open(path As String, flags As Integer, mode As Integer) As Integer
-    End Function
-    <DllImport("libc")>
-    Private Shared Function close(fd As Integer) As Integer
-    End Function
-
     Public Sub New()
         Dim repo As String = Dir
         While Not Directory.Exists(Path.Combine(repo, "stubs", "data"))
@@ -40,7 +29,6 @@ Public Class Sim
         Copy(Path.Combine(repo, "stubs", "data"), Root)
         Environment.SetEnvironmentVariable("DSHGEM_ROOT", Root)
         Environment.CurrentDirectory = Dir
-        WaitForSecondStartLock()
 
         ui = New Thread(AddressOf [Loop])
         ui.SetApartmentState(ApartmentState.STA)
@@ -48,20 +36,22 @@ Public Class Sim
         ui.Start()
         AddHandler Application.ThreadException, Sub(o, e) errors.Enqueue(e.Exception.ToString())
         Run(Sub()
-                Main = New formMain()
-                Main.Show()
+                ' another simulator holding the start-up mutex (/tmp/DSHGEMLIB_APP_MUTEX.lock): wait for it to end
+                Dim t As DateTime = DateTime.Now.AddMinutes(10)
+                Do
+                    Main = New formMain()
+                    If Answer(Sub() Main.Show()).Count = 0 Then Exit Do
+                    Main.Close()
+                    ' the refused start saved side.txt and backup.txt unselected (-1: backup on at the next start)
+                    File.Delete(Path.Combine(Dir, "side.txt"))
+                    File.Delete(Path.Combine(Dir, "backup.txt"))
+                    GetType(formMain).GetMethod("close_app_mutex", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main, Nothing)
+                    GetType(formMain).GetField("sys_err", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, 0)
+                    Assert.True(DateTime.Now < t, "another instance holds /tmp/DSHGEMLIB_APP_MUTEX.lock")
+                    Pump(1000)
+                Loop
                 Assert.True(PumpUntil(Function() Win("formLog") IsNot Nothing, 10000))
             End Sub)
-    End Sub
-
-    ''' <summary>Another simulator of the suite running meanwhile holds the second-start lock: wait for it.</summary>
-    Private Shared Sub WaitForSecondStartLock()
-        Dim fd As Integer = open("/tmp/DSHGEMLIB_APP_MUTEX.lock", &H40 Or 2, &O666)
-        Dim t As DateTime = DateTime.Now.AddMinutes(10)
-        While flock(fd, 2 Or 4) <> 0 AndAlso DateTime.Now < t
-            Thread.Sleep(500)
-        End While
-        close(fd)
     End Sub
 
     Private Shared Sub Copy(src As String, dst As String)

@@ -215,7 +215,7 @@ Public Class WindowTests
                 End Sub)
     End Sub
 
-    <Fact(Skip:=HANGS)>
+    <Fact>
     Public Sub TraceInitializeSendsTheWindowsTrace()
         sim.Run(Sub()
                     sim.Side(0)
@@ -233,7 +233,7 @@ Public Class WindowTests
                 End Sub)
     End Sub
 
-    <Fact(Skip:=HANGS)>
+    <Fact>
     Public Sub LimitWindowSendsTheListedVariablesLimitsWithS2F45()
         sim.Run(Sub()
                     sim.Side(0)

@@ -88,6 +88,7 @@ public class HostSendTests
 			sim.Ready(Sim.HOST);
 			formPort f = sim.Open<formPort>("btnPort");
 			FormDriver.Click(f, "btnSetAll");
+			Assert.Equal(3, FormDriver.Get<ListBox>(f, "lstPara").Items.Count);
 			FormDriver.Click(f, "btnSend");
 			Assert.Contains(" s3f25_info.send_s3f25() ei = 0", sim.NewLog());
 			sim.WaitLog(" ! callback_s3f25() callback end_status = 0");
@@ -140,8 +141,7 @@ public class HostSendTests
 			FormDriver.Click(f, "btn_AllSet");
 			Sim.Yes(() => FormDriver.Click(f, "btnS2F23"));
 			Assert.Contains("  send_S2F23 send_TIA() ei = 0", sim.NewLog());
-			Assert.Contains("S2F23 ", sim.NewEngineLog());
-			Assert.Contains("TR001", sim.NewEngineLog());
+			Assert.Contains("S2F23 {trid=\"TR001\"", sim.NewEngineLog());
 		});
 	}
 

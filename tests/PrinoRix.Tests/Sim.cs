@@ -58,6 +58,9 @@ public class Sim : IDisposable
 					break;
 				}
 				Main.Close();
+				// the refused start saved side.txt and backup.txt unselected (-1: backup on at the next start)
+				File.Delete(Path.Combine(Dir, "side.txt"));
+				File.Delete(Path.Combine(Dir, "backup.txt"));
 				FormDriver.Call(Main, "close_app_mutex");
 				FormDriver.Set(typeof(formMain), "sys_err", 0);
 				Assert.True(DateTime.Now < end, "another instance holds /tmp/DSHGEMLIB_APP_MUTEX.lock");
