@@ -39,12 +39,12 @@ Public Class Sim
                 ' another simulator holding the start-up mutex (/tmp/DSHGEMLIB_APP_MUTEX.lock): wait for it to end
                 Dim t As DateTime = DateTime.Now.AddMinutes(10)
                 Do
+                    ' every try starts without saved choices: a refused start saves side.txt and backup.txt unselected (-1: backup on)
+                    File.Delete(Path.Combine(Dir, "side.txt"))
+                    File.Delete(Path.Combine(Dir, "backup.txt"))
                     Main = New formMain()
                     If Answer(Sub() Main.Show()).Count = 0 Then Exit Do
                     Main.Close()
-                    ' the refused start saved side.txt and backup.txt unselected (-1: backup on at the next start)
-                    File.Delete(Path.Combine(Dir, "side.txt"))
-                    File.Delete(Path.Combine(Dir, "backup.txt"))
                     GetType(formMain).GetMethod("close_app_mutex", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main, Nothing)
                     GetType(formMain).GetField("sys_err", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, 0)
                     Assert.True(DateTime.Now < t, "another instance holds /tmp/DSHGEMLIB_APP_MUTEX.lock")

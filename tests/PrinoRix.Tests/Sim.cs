@@ -39,9 +39,6 @@ public class Sim : IDisposable
 		File.Delete(EngineLogFile);
 		Environment.SetEnvironmentVariable("DSHGEM_ROOT", Root);
 		Environment.CurrentDirectory = Dir;
-		File.Delete(Path.Combine(Dir, "side.txt"));
-		File.Delete(Path.Combine(Dir, "backup.txt"));
-		File.Delete(Path.Combine(Dir, "ack_list.txt"));
 
 		Thread ui = new Thread(Loop);
 		ui.SetApartmentState(ApartmentState.STA);
@@ -52,15 +49,16 @@ public class Sim : IDisposable
 			// another simulator holding the start-up mutex (/tmp/DSHGEMLIB_APP_MUTEX.lock): wait for it to end
 			for (DateTime end = DateTime.Now.AddMinutes(3); ; )
 			{
+				// every try starts without saved choices: a refused start saves side.txt and backup.txt unselected (-1: backup on)
+				File.Delete(Path.Combine(Dir, "side.txt"));
+				File.Delete(Path.Combine(Dir, "backup.txt"));
+				File.Delete(Path.Combine(Dir, "ack_list.txt"));
 				Main = new formMain();
 				if (FormDriver.AnswerBoxes(() => Main.Show()).Count == 0)
 				{
 					break;
 				}
 				Main.Close();
-				// the refused start saved side.txt and backup.txt unselected (-1: backup on at the next start)
-				File.Delete(Path.Combine(Dir, "side.txt"));
-				File.Delete(Path.Combine(Dir, "backup.txt"));
 				FormDriver.Call(Main, "close_app_mutex");
 				FormDriver.Set(typeof(formMain), "sys_err", 0);
 				Assert.True(DateTime.Now < end, "another instance holds /tmp/DSHGEMLIB_APP_MUTEX.lock");
