@@ -1,11 +1,12 @@
-Imports System.Runtime.InteropServices
+Imports System.IO
+Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
-Imports ObdeLia
 Imports Xunit
 
 ''' <summary>
-''' Primary messages received: the stand-in's peer sends none, so each is handed to the poll
-''' dispatch (poll.do_poll_msg_proc) as the poll thread would; the reply goes out through the engine.
+''' Primary messages received: each is dropped as a file into the engine stand-in's folder for
+''' the other side (recv/eq0), which the program's poll takes and dispatches; the reply goes out
+''' through the engine.
 ''' </summary>
 <Collection("engine")>
 Public Class ProcTests
@@ -14,54 +15,40 @@ Public Class ProcTests
         sim = s
     End Sub
 
-    ''' <summary>A received message SxFy whose body the calls to A, U4 and L build.</summary>
-    Private Class Rcvd
-        Public m As DshMessage
-        Sub New(s As Integer, f As Integer)
-            m.stream = s
-            m.function = f
-            m.wbit = 1
-            m.length = 1024
-            m.buffer = Marshal.AllocCoTaskMem(1024)
-            HSMS.D_InitItemPut(m)
-        End Sub
-        Function L(n As Integer) As Rcvd
-            HSMS.D_PutItem(m, HSMS.F_L, "", n)
-            Return Me
-        End Function
-        Function A(t As String) As Rcvd
-            HSMS.D_PutItem(m, HSMS.F_A, t, t.Length)
-            Return Me
-        End Function
-        Function U4(v As Integer) As Rcvd
-            HSMS.D_PutItem(m, HSMS.F_U4, v, 1)
-            Return Me
-        End Function
-    End Class
-
-    ''' <summary>Dispatches msg as received with trid; the engine's log meanwhile.</summary>
-    Private Function Receive(msg As Rcvd, trid As UInteger) As String
-        Return sim.EngineOf(Sub()
-                                sim.Main.poll_class.do_poll_msg_proc(sim.Main.eqid, trid, msg.m)
-                                Marshal.FreeCoTaskMem(msg.m.buffer)
-                            End Sub)
+    ''' <summary>
+    ''' Drops msg ("SxFy W &lt;...&gt;") as received and waits for the program's reply to it, sent with
+    ''' the trid the message came with; the engine's log meanwhile.
+    ''' </summary>
+    Private Function Receive(msg As String) As String
+        Dim dir As String = Path.Combine(sim.Root, "recv", "eq" & sim.Main.eqid)
+        Dim sf As Match = Regex.Match(msg, "^S(\d+)F(\d+)")
+        Dim reply As String = "S" & sf.Groups(1).Value & "F" & (CInt(sf.Groups(2).Value) + 1) & " reply trid="
+        Dim n As Integer = sim.EngineLog().Length
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(Path.Combine(dir, ".new"), msg)
+        File.Move(Path.Combine(dir, ".new"), Path.Combine(dir, Guid.NewGuid().ToString("N")))
+        Assert.True(PumpUntil(Function() sim.EngineLog().Substring(n).Contains(reply), 5000), sim.EngineLog().Substring(n))
+        Pump(100)
+        Dim eng As String = sim.EngineLog().Substring(n)
+        Assert.Contains(reply & Regex.Match(eng, "received " & sf.Value & "( W)? trid=(\d+)").Groups(2).Value & " ", eng)
+        Return eng
     End Function
 
     <Fact>
     Public Sub EquipmentAnswersDateTimeProgramAndFormattedProgramRequests()
         sim.Run(Sub()
                     sim.Side(1)
-                    Dim eng As String = Receive(New Rcvd(2, 17), 201)
-                    Assert.Matches("S2F18 reply trid=201 <A """ & DateTime.Now.ToString("yyyyMMdd") & "\d{8}"">", eng)
+                    Dim eng As String = Receive("S2F17 W")
+                    Assert.Matches("S2F18 reply trid=\d+ <A """ & DateTime.Now.ToString("yyyyMMdd") & "\d{8}"">", eng)
 
-                    Dim log As String = sim.LogOf(Sub() eng = Receive(New Rcvd(7, 5).A("PPID001"), 202))
-                    Assert.Contains("-----> S7F5 trid = 202", log)
+                    Dim log As String = sim.LogOf(Sub() eng = Receive("S7F5 W <A ""PPID001"">"))
+                    Assert.Contains("-----> S7F5 trid = ", log)
                     Assert.Contains("    ppid   = PPID001", log)
-                    Assert.Contains("S7F6 reply trid=202 <L[2] <A ""PPID001""> <A ""pp body 001"">>", eng)
+                    Assert.Contains(" <L[2] <A ""PPID001""> <A ""pp body 001"">>", eng)
 
-                    log = sim.LogOf(Sub() eng = Receive(New Rcvd(7, 25).A("NO_FPP"), 203))
+                    log = sim.LogOf(Sub() eng = Receive("S7F25 W <A ""NO_FPP"">"))
                     Assert.Contains("    fppid   = NO_FPP", log)
-                    Assert.Contains("S7F26 reply trid=203 <L[4] <A ""NO_FPP"">", eng)
+                    Assert.Contains(" <L[4] <A ""NO_FPP"">", eng)
                 End Sub)
     End Sub
 
@@ -69,38 +56,54 @@ Public Class ProcTests
     Public Sub RemoteCommandIsAnsweredWithTheAckChosenInTheAckWindow()
         sim.Run(Sub()
                     sim.Side(1)
-                    Dim cmd As Func(Of Rcvd) = Function() New Rcvd(2, 41).L(2).A("PP-Start").L(1).L(2).A("CARRIERID").A("CAR_R1")
-                    Dim log As String = ""
+                    Const cmd As String = "S2F41 W <L[2] <A ""PP-Start""> <L[1] <L[2] <A ""CARRIERID""> <A ""CAR_R1"">>>>"
                     Dim eng As String = ""
-                    log = sim.LogOf(Sub() eng = Receive(cmd(), 211))
+                    Dim log As String = sim.LogOf(Sub() eng = Receive(cmd))
                     Assert.Contains(" S2F41 : Remote Host Command Received", log)
                     Assert.Contains("PP-Start", log)
                     Assert.Contains("CAR_R1", log)
-                    Assert.Contains("S2F42 reply trid=211 <L[4] <I4 0> <I4 0> <L[0]>", eng)
+                    Assert.Contains(" <L[4] <I4 0> <I4 0> <L[0]>", eng)
 
                     Dim ack As Form = sim.Open("btnAck", "formAckSet")
                     Try
                         Ctl(Of ComboBox)(ack, "cbS2F41").SelectedIndex = 2
                         Click(ack, "btnSet")
-                        eng = Receive(cmd(), 212)
+                        eng = Receive(cmd)
                         Click(ack, "btnDefault")
                     Finally
                         ack.Close()
                     End Try
-                    Assert.Contains("S2F42 reply trid=212 <L[4] <I4 2> <I4 3> <L[3] <A ""CARRIERID""> <A ""?????""> <A ""?????"">>", eng)
-                    Assert.Contains("S2F42 reply trid=213 <L[4] <I4 0> <I4 0> <L[0]>", Receive(cmd(), 213))
+                    Assert.Contains(" <L[4] <I4 2> <I4 3> <L[3] <A ""CARRIERID""> <A ""?????""> <A ""?????"">>", eng)
+                    Assert.Contains(" <L[4] <I4 0> <I4 0> <L[0]>", Receive(cmd))
                 End Sub)
     End Sub
 
     <Fact>
-    Public Sub HostAnswersAnEventReport()
+    Public Sub EquipmentTakesATraceRequest()
+        sim.Run(Sub()
+                    sim.Side(1)
+                    Dim eng As String = ""
+                    Dim log As String = sim.LogOf(Sub() eng = Receive("S2F23 W <L[5] <A ""TR9""> <A ""000001""> <U4 3> <U4 1> <L[1] <U4 8194>>>"))
+                    Assert.Contains("-----> S2F23 trid = ", log)
+                    Assert.Contains("TR9", log)
+                    Assert.Contains(" <B 0>", eng)
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub HostAnswersEventAndAlarmReports()
         sim.Run(Sub()
                     sim.Side(0)
                     Dim eng As String = ""
-                    Dim log As String = sim.LogOf(Sub() eng = Receive(New Rcvd(6, 11).L(3).U4(1).U4(15600).L(0), 221))
-                    Assert.Contains("-----> S6F11 trid = 221", log)
+                    Dim log As String = sim.LogOf(Sub() eng = Receive("S6F11 W <L[3] <U4 1> <U4 15600> <L[0]>>"))
+                    Assert.Contains("-----> S6F11 trid = ", log)
                     Assert.Contains("15600", log)
-                    Assert.Contains("S6F12 reply trid=221 <B 0>", eng)
+                    Assert.Contains(" <B 0>", eng)
+
+                    log = sim.LogOf(Sub() eng = Receive("S5F1 W <L[3] <B 129> <U4 1> <A ""Door open"">>"))
+                    Assert.Contains("  S5F1 : Alarm Report", log)
+                    Assert.Contains("Door open", log)
+                    Assert.Contains(" <B 0>", eng)
                 End Sub)
     End Sub
 End Class

@@ -3,7 +3,8 @@
  * libDshGemLib64.so). The real engine is a SECS/GEM communications engine that this machine
  * cannot have. This one keeps the equipment's objects in memory, loads them from a plain text
  * definition file, and answers every send as a host (or equipment) that accepts, writing one
- * log line per call. Nothing arrives unasked: no peer is connected.
+ * log line per call. No peer is connected: what the other side sends is read from files
+ * (gem_recv.c).
  * Shared declarations of the stand-in's C files.
  */
 #ifndef GEM_H
@@ -77,6 +78,7 @@ void later_msg(int eqid, cb_rsp_t cb, DshMessage *m);
 int unit_size(int fmt);
 const char *fmt_name(int fmt);
 int fmt_code(const char *name);
+int parse_item(int fmt, const char *t, unsigned char *d);
 char *sdup(const char *s);
 char *val_text(int fmt, const void *p, int n, char *out, size_t outn);
 int def_load(int eqid, const char *path, char *err, size_t errn);
@@ -153,6 +155,10 @@ int sx_id(sx_t *w, int kind, uint32_t x);
 int sx_get(const unsigned char **p, const unsigned char *end, int *fmt, int *count, const unsigned char **data);
 void sx_host(int fmt, const unsigned char *src, int n, unsigned char *dst);
 char *sx_text(const unsigned char *buf, int len, char *out, size_t n);
+
+/* gem_msg.c: message buffers that DshFreeMsg frees */
+void *msg_buffer(size_t n);
+API void DshFreeMsg(DshMessage *m);
 
 /* gem_obj.c: named objects (TR CAR SUBST PP FPP RCP PRJ CJ) */
 const char *obj_def(eq_t *e, char **t, int n);

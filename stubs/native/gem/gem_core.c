@@ -338,8 +338,7 @@ API void GemInitSecsMsgReq(int eqid, int count, uintptr_t evt)
 	slog(eqid, "GemInitSecsMsgReq count=%d", count);
 }
 
-/* no peer: no primary message is ever waiting */
-API int GemGetSecsMsgReq(int eqid, void *msg) { (void)eqid; (void)msg; return -1; }
+/* GemGetSecsMsgReq: gem_recv.c */
 
 /* ---- transactions ---- */
 API int GemAnySendReqTransaction(int eqid) { eq_t *e = eq_get(eqid); return e ? e->pending : -1; }

@@ -43,7 +43,7 @@ char *sdup(const char *s) { return strdup(s ? s : ""); }
 
 static int is_text(int fmt) { return fmt == F_A || fmt == F_J; }
 
-static int parse_item(int fmt, const char *t, unsigned char *d)
+int parse_item(int fmt, const char *t, unsigned char *d)
 {
 	char *end;
 	double f = 0;

@@ -38,6 +38,8 @@ static int disown(void *p)
 	return r;
 }
 
+void *msg_buffer(size_t n) { return own(n); }
+
 API void DshFreeMsg(DshMessage *m)
 {
 	if (m && disown(m->buffer)) {
