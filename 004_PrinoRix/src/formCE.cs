@@ -350,6 +350,7 @@ namespace PrinoRix
 
             rp_count = Convert.ToInt32(txtRpidCount.Text);
             uint ceid = id_list[cbId.SelectedIndex];
+            s2f35_info.add_ceid(ceid);
             // ここでは、RP数が0の場合チェックしない
             if (rp_count == 0)
             {
@@ -428,7 +429,7 @@ namespace PrinoRix
             if (ei == 0)
             {
                 DshCE ce_obj = new DshCE(eqid, s2f35_info.list[0].ceid);
-                for (int i = 0; i < rp_count; i++)
+                for (int i = 0; i < s2f35_info.count; i++)
                 {
                     ce_obj.ceid = s2f35_info.list[i].ceid;
                     int[] r_list = new int[s2f35_info.list[i].count];

@@ -385,6 +385,7 @@ Partial Public Class formCE
 
         rp_count = Convert.ToInt32(txtRpidCount.Text)
         Dim ceid As UInteger = id_list(cbId.SelectedIndex)
+        s2f35_info.add_ceid(ceid)
         ' ここでは、RP数が0の場合チェックしない
         If rp_count = 0 Then
             r_count = 0
@@ -455,7 +456,7 @@ Partial Public Class formCE
         ' request.
         If ei = 0 Then
             Dim ce_obj As ObdeLia.DshCE = New ObdeLia.DshCE(eqid, s2f35_info.list(0).ceid)
-            For i As Int32 = 0 To rp_count - 1
+            For i As Int32 = 0 To s2f35_info.count - 1
                 ce_obj.ceid = s2f35_info.list(i).ceid
                 ' With a count of 0, the array has no elements and the inner loop does not run.
                 Dim r_list(s2f35_info.list(i).count - 1) As Integer
