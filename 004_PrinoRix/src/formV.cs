@@ -553,40 +553,23 @@ namespace PrinoRix
 
         private void btnChangeSize_Click(object sender, EventArgs e)
         {
-            int s;
-            int var_size = v_class.size;
-                
-            if ((v_class.format == ObdeLia.HSMS.ICODE_B)
-             || (v_class.format == ObdeLia.HSMS.ICODE_A))
-            {
-                OutLog("!! this variable : L or A , no operation");
-            }
-            else
-            {
-                IntPtr value_ptr = Marshal.AllocCoTaskMem(1024*32);
-
-                s = v_class.get_value(value_ptr);
-                if (s < 0)
-                {
-                    OutLog("!! v_class.get_value() error");
-                }
-                else
-                {
-                    disp_data_item.disp_item_data(value_ptr, v_class.format, v_class.size);
-                }
-
-                Marshal.FreeCoTaskMem(value_ptr);
-            }
-        }
-        
-        private void btnChangeSizeZero_Click(object sender, EventArgs e)
-        {
             // Also changes new_asize, so a later array write copies 100 ints (400 bytes) instead
             // of 5000.
             new_asize = 100;
             uint my_id;
             my_id = get_id();
             int stat = v_class.resize_array(new_asize);
+            if (stat < 0)
+            {
+                OutLog("!! v_class.resize_array() error");
+            }
+        }
+        
+        private void btnChangeSizeZero_Click(object sender, EventArgs e)
+        {
+            uint my_id;
+            my_id = get_id();
+            int stat = v_class.resize_array(0);
             if (stat < 0)
             {
                 OutLog("!! v_class.resize_array() error");

@@ -420,31 +420,19 @@ Public Class formV
     End Sub
 
     Private Sub btnChangeSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangeSize.Click
-        Dim s As Integer
-        Dim var_size As Integer = v_class.size
-
-        If (v_class.format = ObdeLia.HSMS.ICODE_B) _
-         OrElse (v_class.format = ObdeLia.HSMS.ICODE_A) Then
-            OutLog("!! this variable : L or A , no operation")
-        Else
-            Dim value_ptr As IntPtr = Marshal.AllocCoTaskMem(1024 * 32)
-
-            s = v_class.get_value(value_ptr)
-            If s < 0 Then
-                OutLog("!! v_class.get_value() error")
-            Else
-                disp_data_item.disp_item_data(value_ptr, v_class.format, v_class.size)
-            End If
-
-            Marshal.FreeCoTaskMem(value_ptr)
-        End If
-    End Sub
-
-    Private Sub btnChangeSizeZero_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangeSizeZero.Click
         new_asize = 100
         Dim my_id As UInteger
         my_id = get_id()
         Dim stat As Integer = v_class.resize_array(new_asize)
+        If stat < 0 Then
+            OutLog("!! v_class.resize_array() error")
+        End If
+    End Sub
+
+    Private Sub btnChangeSizeZero_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangeSizeZero.Click
+        Dim my_id As UInteger
+        my_id = get_id()
+        Dim stat As Integer = v_class.resize_array(0)
         If stat < 0 Then
             OutLog("!! v_class.resize_array() error")
         End If
