@@ -798,14 +798,16 @@ namespace PrinoRix
 
 			switch(m.Msg) {
 
-				// LParam 0 disables the button named by WParam and any other value enables it; the
-				// callbacks always send 1.
-				case WM_btn:				//  [WM_btn] 送信Ctr UpDaTe
+				case 3009:				//  formDgv 終了
 					btnShowDgv.Enabled = true;
 					// Dropping the reference means post_closing will not flag the list form that
 					// was open when this message arrived.
 					f_dgv = null;
+					break;
 
+				// LParam 0 disables the button named by WParam and any other value enables it; the
+				// callbacks always send 1.
+				case WM_btn:				//  [WM_btn] 送信Ctr UpDaTe
 
 					ok = true;
 					if( (Int32)(IntPtr)m.LParam == 0 ) ok = false;
