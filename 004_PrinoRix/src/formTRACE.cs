@@ -492,7 +492,7 @@ namespace PrinoRix
 
 			/* 作業用のトレース情報を設定する。 */
 			trace_class.set_id(id_list[cbId.SelectedIndex]);
-			set_trinfo();
+			if( set_trinfo() != 0 ) return;
 
 			// The completion result arrives through cback_s2f23, not through ei.
 			PrilavelS2F23Send s2f23_class = new PrilavelS2F23Send(eqid);
