@@ -146,6 +146,19 @@ namespace ObdeLia
             return ret;
         }
 
+        /// <summary>
+        /// One value of the variable's format at val (as DshLib.StringToFormatData makes it); val
+        /// stays the caller's, a copy is set. Zero sets an empty value.
+        /// </summary>
+        public int set_value(System.IntPtr val)
+        {
+            if (!valid) return -1;
+            int vsize = 1;
+            if (val == System.IntPtr.Zero) vsize = 0;
+            else if (format == DshLib.FMT_STR || format == 17) vsize = Marshal.PtrToStringAnsi(val).Length;
+            return set_value(DshLib.PtrToFormatData(val, format, vsize), vsize);
+        }
+
         public int set_value(int val)
         {
             if (DshLib.num_format_check(format, 4) != 0) return -1;

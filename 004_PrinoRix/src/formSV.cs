@@ -112,8 +112,9 @@ namespace PrinoRix
         private void btnSetVal_Click(object sender, EventArgs e)
         {
             if (get_id() == UNDEFID) return;
-            int ret = (sv_class.format == HSMS.F_A) ? sv_class.set_value(txtVal.Text)
-                                                    : sv_class.set_value(Convert.ToInt32(txtVal.Text));
+            IntPtr pv = DshLib.StringToFormatData(txtVal.Text, sv_class.format);
+            int ret = sv_class.set_value(pv);
+            System.Runtime.InteropServices.Marshal.FreeCoTaskMem(pv);
             if (ret < 0) OutLog("  !! set error");
             else OutLog("  set OK");
         }

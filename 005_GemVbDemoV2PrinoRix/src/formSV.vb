@@ -84,12 +84,9 @@ Public Class formSV
 
     Private Sub btnSetVal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetVal.Click
         If get_id() = UNDEFID Then Return
-        Dim ret As Integer
-        If sv_class.format = HSMS.F_A Then
-            ret = sv_class.set_value(txtVal.Text)
-        Else
-            ret = sv_class.set_value(Convert.ToInt32(txtVal.Text))
-        End If
+        Dim ptr As IntPtr = DshLib.StringToFormatData(txtVal.Text, sv_class.format)
+        Dim ret As Integer = sv_class.set_value(ptr)
+        System.Runtime.InteropServices.Marshal.FreeCoTaskMem(ptr)
         If ret < 0 Then
             OutLog("  !! set error")
         Else
