@@ -193,6 +193,7 @@ namespace PrinoRix
         private void btnAddPort_Click(object sender, EventArgs e)
         {
             int port = cbPortA.SelectedIndex + 1;
+            acc_info.add_port(port);
             lstPort.Items.Add(cbPortA.Text);
         }
 

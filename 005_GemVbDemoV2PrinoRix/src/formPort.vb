@@ -202,6 +202,7 @@ Public Class formPort
 
     Private Sub btnAddPort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddPort.Click
         Dim port As Integer = cbPortA.SelectedIndex + 1
+        acc_info.add_port(port)
         lstPort.Items.Add(cbPortA.Text)
     End Sub
 
