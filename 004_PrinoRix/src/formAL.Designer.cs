@@ -45,6 +45,7 @@ namespace PrinoRix
             this.cbId = new System.Windows.Forms.ComboBox();
             this.btnGetList = new System.Windows.Forms.Button();
             this.label1 = new System.Windows.Forms.Label();
+            this.btnShowDgv = new System.Windows.Forms.Button();
             this.gbS5F3.SuspendLayout();
             this.gbS5F1.SuspendLayout();
             this.gbS5F5.SuspendLayout();
@@ -220,9 +221,18 @@ namespace PrinoRix
             this.label1.Size = new System.Drawing.Size(56, 16);
             this.label1.TabIndex = 86;
             this.label1.Text = "ALID選択";
+            this.btnShowDgv.BackColor = System.Drawing.Color.FromArgb(((int)(((byte)(192)))), ((int)(((byte)(255)))), ((int)(((byte)(192)))));
+            this.btnShowDgv.Location = new System.Drawing.Point(6, 408);
+            this.btnShowDgv.Name = "btnShowDgv";
+            this.btnShowDgv.Click += new System.EventHandler(this.btnShowDgv_Click);
+            this.btnShowDgv.Size = new System.Drawing.Size(104, 23);
+            this.btnShowDgv.TabIndex = 101;
+            this.btnShowDgv.Text = "情報一覧表";
+            this.btnShowDgv.UseVisualStyleBackColor = false;
             this.AutoScaleDimensions = new System.Drawing.SizeF(6.0F, 12.0F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
             this.ClientSize = new System.Drawing.Size(295, 435);
+            this.Controls.Add(this.btnShowDgv);
             this.Controls.Add(this.btnAlcd);
             this.Controls.Add(this.gbS5F3);
             this.Controls.Add(this.gbS5F1);
@@ -277,5 +287,6 @@ namespace PrinoRix
         internal System.Windows.Forms.ComboBox cbId;
         internal System.Windows.Forms.Button btnGetList;
         internal System.Windows.Forms.Label label1;
+        internal System.Windows.Forms.Button btnShowDgv;
     }
 }

@@ -32,6 +32,8 @@ namespace PrinoRix
         private static int s5f1_end_flag = 0;       // s5f1完了 0:not-end, 1:end
         private static int s5f1_count = 0;          // s5f1回数
 
+        private formDgv f_dgv = null;
+
         public formAL()
         {
             InitializeComponent();
@@ -76,6 +78,7 @@ namespace PrinoRix
             s5f1_loop_flag = 0;
             formid.fAL[eqid] = null;
             fm.btnAl.Enabled = true;
+            if (f_dgv != null) f_dgv.close_flag = 1;    // formDgv終了フラグ設定
         }
 
         private void btnQuit_Click(object sender, EventArgs e)
@@ -324,7 +327,21 @@ namespace PrinoRix
             {
                 txtS5F1Count.Text = s5f1_count.ToString();
             }
+            else if (m.Msg == 3009)   // formDgv 終了
+            {
+                btnShowDgv.Enabled = true;
+                f_dgv = null;
+            }
             base.WndProc(ref m);
+        }
+
+        private void btnShowDgv_Click(object sender, EventArgs e)
+        {
+            f_dgv = new formDgv();
+            f_dgv.f_caller = this;
+            f_dgv.set_XDGV(formDgv.XDGV_AL);
+            btnShowDgv.Enabled = false;
+            f_dgv.Show();
         }
     }
 }

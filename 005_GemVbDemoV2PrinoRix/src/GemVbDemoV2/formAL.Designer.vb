@@ -53,6 +53,7 @@ Partial Class formAL
         Me.cbId = New System.Windows.Forms.ComboBox()
         Me.btnGetList = New System.Windows.Forms.Button()
         Me.label1 = New System.Windows.Forms.Label()
+        Me.btnShowDgv = New System.Windows.Forms.Button()
         Me.gbS5F3.SuspendLayout()
         Me.gbS5F1.SuspendLayout()
         Me.gbS5F5.SuspendLayout()
@@ -295,11 +296,22 @@ Partial Class formAL
         Me.label1.TabIndex = 86
         Me.label1.Text = "ALID選択"
         '
+        'btnShowDgv
+        '
+        Me.btnShowDgv.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer))
+        Me.btnShowDgv.Location = New System.Drawing.Point(6, 408)
+        Me.btnShowDgv.Name = "btnShowDgv"
+        Me.btnShowDgv.Size = New System.Drawing.Size(104, 23)
+        Me.btnShowDgv.TabIndex = 101
+        Me.btnShowDgv.Text = "情報一覧表"
+        Me.btnShowDgv.UseVisualStyleBackColor = False
+        '
         'formAL
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(295, 435)
+        Me.Controls.Add(Me.btnShowDgv)
         Me.Controls.Add(Me.btnAlcd)
         Me.Controls.Add(Me.gbS5F3)
         Me.Controls.Add(Me.gbS5F1)
@@ -352,5 +364,6 @@ Partial Class formAL
     Friend WithEvents cbId As System.Windows.Forms.ComboBox
     Friend WithEvents btnGetList As System.Windows.Forms.Button
     Friend WithEvents label1 As System.Windows.Forms.Label
+    Friend WithEvents btnShowDgv As System.Windows.Forms.Button
 End Class
 End Namespace

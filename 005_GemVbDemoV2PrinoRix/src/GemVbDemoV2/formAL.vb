@@ -33,6 +33,8 @@ Partial Friend Class formAL
     Private Shared s5f1_end_flag As Integer = 0     ' s5f1完了 0:not-end, 1:end
     Private Shared s5f1_count As Integer = 0        ' s5f1回数
 
+    Private f_dgv As formDgv = Nothing              ' formDgv
+
     Private Sub formAL_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         fm = formMain.fm
         Me.Top = 0
@@ -63,6 +65,7 @@ Partial Friend Class formAL
         s5f1_loop_flag = 0
         formid.fAL(eqid) = Nothing
         fm.btnAl.Enabled = True
+        If f_dgv IsNot Nothing Then f_dgv.close_flag = 1    ' formDgv終了フラグ設定
     End Sub
 
     Private Sub btnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuit.Click
@@ -269,8 +272,19 @@ Partial Friend Class formAL
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         If m.Msg = 3005 Then        ' s5f1回数表示更新
             txtS5F1Count.Text = s5f1_count.ToString()
+        ElseIf m.Msg = 3019 Then    ' formDgv 終了
+            btnShowDgv.Enabled = True
+            f_dgv = Nothing
         End If
         MyBase.WndProc(m)
+    End Sub
+
+    Private Sub btnShowDgv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowDgv.Click
+        f_dgv = New formDgv
+        f_dgv.f_caller = Me
+        f_dgv.set_XDGV(formDgv.XDGV_AL)
+        btnShowDgv.Enabled = False
+        f_dgv.Show()
     End Sub
 End Class
 End Namespace
