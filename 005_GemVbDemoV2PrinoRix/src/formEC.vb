@@ -457,6 +457,7 @@ Partial Public Class formEC
             & end_status.ToString & vbLf)
         DshLog.log(" upara = " & upara.ToString & vbLf)
         If end_status = 0 Then
+            disp_v_info.disp_DshV_ValueList("----- EC value list -----", rsp_info)
         End If
         ' The response is disposed after each reply, so it must not be used after this callback.
         rsp_info.Dispose()
