@@ -73,10 +73,11 @@ namespace ObdeLia
             return 0;
         }
 
-        /// 0 when format is an integer format (B, BOOLEAN, I*, U*) of unitSize bytes, else -1.
-        public static int num_format_check(int format, int unitSize)
+        /// 0 when format is an integer format (B, BOOLEAN, I*, U*) of unitSize bytes, or with real
+        /// also a float format (F4, F8) of unitSize bytes (the value readers); else -1.
+        public static int num_format_check(int format, int unitSize, bool real = false)
         {
-            if (is_text(format) || format == FMT_FLOAT || format == FMT_DOUBLE) return -1;
+            if (is_text(format) || (!real && (format == FMT_FLOAT || format == FMT_DOUBLE))) return -1;
             int size = GetFormatUnitSize(format);
             return (size != 0 && size == unitSize) ? 0 : -1;
         }

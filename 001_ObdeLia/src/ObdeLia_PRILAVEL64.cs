@@ -582,7 +582,7 @@ namespace ObdeLia
 			{
 				if (format != DshLib.TDATA_ASCII)
 				{
-					if (DshLib.num_format_check(format, fsize) != 0)
+					if (DshLib.num_format_check(format, fsize, true) != 0)
 						return -1;
 				}
 

@@ -945,7 +945,7 @@ namespace ObdeLia
             {
                 if (this.format != PRILAVEL_FMT.TEXT)
                 {
-                    if (DshLib.num_format_check(this.format, unit_size) != 0) return -1;
+                    if (DshLib.num_format_check(this.format, unit_size, true) != 0) return -1;
                 }
 
                 IntPtr data = Marshal.AllocCoTaskMem(size * unit_size);

@@ -568,7 +568,7 @@ namespace ObdeLia
             {
                 if (format != DshLib.FMT_STR)
                 {
-                    if (DshLib.num_format_check(format, unit_size) != 0) return -1;
+                    if (DshLib.num_format_check(format, unit_size, true) != 0) return -1;
                 }
 
                 System.IntPtr v = Marshal.AllocCoTaskMem(size * unit_size);
