@@ -239,6 +239,7 @@ static const char *def_var(eq_t *e, char kind, char **t, int n)
 	v->name = sdup(t[2]);
 	v->fmt = fmt_code(t[3]);
 	v->max_asize = atoi(t[4]);
+	v->min_asize = is_text(v->fmt) || v->fmt == F_L ? 0 : 1;
 	v->units = sdup(opt(t[5]));
 	v->min = one_item(v->fmt, t[6], &bad);
 	v->max = one_item(v->fmt, t[7], &bad);
