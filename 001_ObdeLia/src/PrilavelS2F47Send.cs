@@ -134,6 +134,8 @@ namespace ObdeLia
                 {
                     TLIMIT_RSP_INFO ltmp = (TLIMIT_RSP_INFO)Marshal.PtrToStructure(limit_list_ptr[i], typeof(TLIMIT_RSP_INFO));
                     limit_rsp_list.list[i] = new DshLimit(eqid, ltmp.vid);
+                    // The constructor loads the equipment's own limits; the reply holds only its own.
+                    limit_rsp_list.list[i].clear();
                     limit_rsp_list.list[i].set_min_max(ltmp.limit_min, ltmp.limit_max);
                     // The units string is copied before the native reply is freed below.
                     limit_rsp_list.list[i].units = Marshal.PtrToStringAnsi(ltmp.units);
