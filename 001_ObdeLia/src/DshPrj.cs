@@ -82,7 +82,8 @@ namespace ObdeLia
         }
 
         /// <summary>
-        /// Appends a copy of the carrier with its slots.
+        /// A copy of the carrier with its slots: it fills in the carrier that carid has just
+        /// appended under the same id, else it is appended.
         /// </summary>
         public DshCar car_class
         {
@@ -90,7 +91,9 @@ namespace ObdeLia
             {
                 DshCar c = new DshCar(value.eqid);
                 value.copy(ref c);
-                add_car(value.carid, c);
+                if (carid_count > 0 && car_list[carid_count - 1] == null && carid_list[carid_count - 1] == value.carid)
+                    car_list[carid_count - 1] = c;
+                else add_car(value.carid, c);
             }
         }
 
@@ -231,7 +234,9 @@ namespace ObdeLia
             foreach (IntPtr p in ptr)
             {
                 TCAR_INFO c = (TCAR_INFO)Marshal.PtrToStructure(p, typeof(TCAR_INFO));
-                DshCar car = new DshCar(eqid, Marshal.PtrToStringAnsi(c.carid));
+                DshCar car = new DshCar(eqid);
+                car.init_set(Marshal.PtrToStringAnsi(c.carid), c.capacity, Marshal.PtrToStringAnsi(c.usage), c.map_status,
+                    c.id_status, c.acc_status, Marshal.PtrToStringAnsi(c.location));
                 IntPtr[] sp = new IntPtr[c.slot_count];
                 if (c.slot_count > 0) Marshal.Copy(c.slot_list, sp, 0, c.slot_count);
                 foreach (IntPtr q in sp)
@@ -253,6 +258,7 @@ namespace ObdeLia
                 TRCP_INFO r = (TRCP_INFO)Marshal.PtrToStructure(info.rcp, typeof(TRCP_INFO));
                 rcp = new DshRecipe(eqid, Marshal.PtrToStringAnsi(r.rcpspec) ?? "");
                 rcpid = rcp.rcpid;
+                rcp.set_rcpbody(Marshal.PtrToStringAnsi(r.rcpbody));
                 ptr = new IntPtr[r.para_count];
                 if (r.para_count > 0) Marshal.Copy(r.para_list, ptr, 0, r.para_count);
                 foreach (IntPtr p in ptr)
