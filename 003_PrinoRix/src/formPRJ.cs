@@ -447,6 +447,10 @@ namespace PrinoRix {
                     co.Dispose();
                 }
 
+                for (i = 0; i < count_mid; i++) {
+                    obj_info.mid = obj_info.mid + sMid[i];
+                }
+
                 for (i = 0; i < ceid_count; i++) {
                     obj_info.add_ceid(ceid_list[cbCeid.SelectedIndex]);
                 }
