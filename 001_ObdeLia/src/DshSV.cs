@@ -155,7 +155,7 @@ namespace ObdeLia
             if (!valid) return -1;
             int vsize = 1;
             if (val == System.IntPtr.Zero) vsize = 0;
-            else if (format == DshLib.FMT_STR || format == 17) vsize = Marshal.PtrToStringAnsi(val).Length;
+            else if (format == DshLib.FMT_STR || format == DshLib.TDATA_JIS8) vsize = Marshal.PtrToStringAnsi(val).Length;
             return set_value(DshLib.PtrToFormatData(val, format, vsize), vsize);
         }
 
