@@ -65,6 +65,7 @@ namespace PrinoRix
                         ObdeLia.DshSV sv = new ObdeLia.DshSV(eqid, 8229u);
                         ei = sv.set_value(req_cj.cjid);
                         DshWpInfo.v_cjid = req_cj.cjid;
+                        DshWpInfo.set_cjid(req_cj.cjid);
                         DshWpInfo.send_wp_msg(2, 0xe09, 0, 0, IntPtr.Zero, IntPtr.Zero);
                     }
                 }

@@ -64,6 +64,7 @@ namespace PrinoRix
                         ObdeLia.DshSV sv = new ObdeLia.DshSV(eqid, 8226u);
                         ei = sv.set_value(rdat.rcpid);
                         DshWpInfo.v_rcpid = rdat.rcpid;
+                        DshWpInfo.set_rcpid(rdat.rcpid);
                         DshWpInfo.send_wp_msg(2, 0xf0d, 0, 0, IntPtr.Zero, IntPtr.Zero);
                     }
                 }

@@ -70,6 +70,7 @@ namespace PrinoRix
                         ObdeLia.DshSV sv = new ObdeLia.DshSV(eqid, 8227u);
                         ei = sv.set_value(prj.prjid);
                         DshWpInfo.v_prjid = prj.prjid;
+                        DshWpInfo.set_prjid(prj.prjid);
                         DshWpInfo.send_wp_msg(2, 0x100b, 0, 0, IntPtr.Zero, IntPtr.Zero);
                     }
                 }

@@ -67,6 +67,7 @@ namespace PrinoRix
                     num2 = sv.set_value(prj.list[0].prjid);
                     DshWpInfo.set_proc_state(10);
                     DshWpInfo.v_prjid = prj.list[0].prjid;
+                    DshWpInfo.set_prjid(prj.list[0].prjid);
                     DshWpInfo.send_wp_msg(2, 0x100b, 0, 0, IntPtr.Zero, IntPtr.Zero);
                 }
             }
