@@ -447,7 +447,7 @@ Public Class WpUnload
 
         Dim str_ptr As IntPtr
         str_ptr = System.Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(str)
-        WinAPI.SendMessage(h_monitor, 3003, CType(str_ptr, Integer), 0)
+        WinAPI.SendMessage(h_monitor, 3003, str_ptr, 0)
         System.Runtime.InteropServices.Marshal.FreeCoTaskMem(str_ptr)
     End Sub
     '********************************************************************************

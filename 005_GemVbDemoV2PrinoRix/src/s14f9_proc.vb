@@ -75,6 +75,7 @@ Friend Class s14f9_proc
                     ' process reads the new job id.
                     ei = GSV.set_value(req_class.cjid)
                     DshWpInfo.v_cjid = req_class.cjid
+                    DshWpInfo.set_cjid(req_class.cjid)
 
                     DshWpInfo.send_wp_msg(2, 3593, 0, 0, IntPtr.Zero, IntPtr.Zero)
 

@@ -72,6 +72,7 @@ Friend Class s15f13_proc
                     ' process reads this recipe id.
                     ei = GSV.set_value(req_class.rcpid)
                     DshWpInfo.v_rcpid = req_class.rcpid
+                    DshWpInfo.set_rcpid(req_class.rcpid)
                     DshWpInfo.send_wp_msg(2, 3853, 0, 0, IntPtr.Zero, IntPtr.Zero)
                 End If
             End If

@@ -63,6 +63,7 @@ Class s16f11_proc
                     ret = s16f12_com.set_value(prj.prjid)
 
                     DshWpInfo.v_prjid = prj.prjid
+                    DshWpInfo.set_prjid(prj.prjid)
                     DshWpInfo.send_wp_msg(2, 4107, 0, 0, IntPtr.Zero, IntPtr.Zero)
                 End If
             End If

@@ -65,6 +65,7 @@ Class s16f15_proc
 
                     DshWpInfo.set_proc_state(10)
                     DshWpInfo.v_prjid = mprj.list(0).prjid
+                    DshWpInfo.set_prjid(mprj.list(0).prjid)
                     DshWpInfo.send_wp_msg(2, 4107, 0, 0, IntPtr.Zero, IntPtr.Zero)
                 End If
             End If

@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
+Imports GemVbDemoV2.PrinoRix
 Imports Xunit
 
 ''' <summary>
@@ -104,6 +105,47 @@ Public Class ProcTests
                     Assert.Contains("  S5F1 : Alarm Report", log)
                     Assert.Contains("Door open", log)
                     Assert.Contains(" <B 0>", eng)
+                End Sub)
+    End Sub
+
+    Private Shared Sub WaitFor(state As Func(Of Integer), value As Integer)
+        Assert.True(PumpUntil(Function() state() = value, 10000), "state " & state() & ", not " & value)
+    End Sub
+
+    ''' <summary>
+    ''' The equipment's wafer-processing cycle from WP開始, fed by the host's messages, runs through
+    ''' the unload to the next carrier, and its event reports carry the recipe and job ids.
+    ''' </summary>
+    <Fact>
+    Public Sub EquipmentCycleFromTheHostsMessagesReportsTheRecipeAndJobIdsAndReachesTheNextCarrier()
+        sim.Run(Sub()
+                    sim.Side(1)
+                    Dim n As Integer = sim.EngineLog().Length
+                    Click(sim.Main, "btnWpStart")
+                    Try
+                        WaitFor(AddressOf DshWpInfo.get_load_state, 4)
+                        Receive("S3F17 W <L[5] <U4 1> <A ""ProceedWithCarrier""> <A ""CARID_01""> <U1 1> <L[1] <L[2] <A ""ContentMap""> <L[2] <L[2] <A ""LOT1""> <A ""W01"">> <L[2] <A ""LOT1""> <A ""W02"">>>>>>")
+                        WaitFor(AddressOf DshWpInfo.get_load_state, 8)
+                        Receive("S3F17 W <L[5] <U4 2> <A ""ProceedWithCarrier""> <A ""CARID_01""> <U1 1> <L[1] <L[2] <A ""SlotMap""> <L[2] <U1 3> <U1 3>>>>>")
+                        WaitFor(AddressOf DshWpInfo.get_proc_state, 101)
+                        Receive("S15F13 W <L[5] <U4 3> <BOOL 0> <A ""RCP1""> <L[0]> <A ""step1 step2"">>")
+                        WaitFor(AddressOf DshWpInfo.get_proc_state, 9)
+                        Receive("S16F11 W <L[7] <U4 4> <A ""PRJ1""> <B 13> <L[1] <L[2] <A ""CARID_01""> <L[2] <U1 1> <U1 2>>>> <L[3] <U1 1> <A ""RCP1""> <L[0]>> <BOOL 1> <L[0]>>")
+                        WaitFor(AddressOf DshWpInfo.get_proc_state, 10)
+                        Receive("S14F9 W <L[3] <A ""CJ1""> <A ""ControlJob""> <L[2] <L[2] <A ""ObjID""> <A ""CJ1"">> <L[2] <A ""ProcessingCtrlSpec""> <L[1] <L[3] <A ""PRJ1""> <L[0]> <L[0]>>>>>>")
+                        WaitFor(AddressOf DshWpInfo.get_proc_state, 16)
+                        Receive("S14F11 W <L[2] <A ""CJ1""> <L[0]>>")
+                        Assert.True(PumpUntil(Function() DshWpInfo.get_load_state() = 4 AndAlso DshWpInfo.get_carid() = "CARID_02", 30000), sim.LogText())
+                        Dim eng As String = sim.EngineLog().Substring(n)
+                        Assert.Contains("8226=""RCP1""", eng)
+                        Assert.Contains("8227=""PRJ1""", eng)
+                        Assert.Contains("8229=""CJ1""", eng)
+                    Finally
+                        ' the engine's variables keep this cycle's values; a new start sets them afresh
+                        Click(sim.Main, "btnWpStop")
+                        Pump(300)
+                        Click(sim.Main, "btnStop")
+                    End Try
                 End Sub)
     End Sub
 End Class
