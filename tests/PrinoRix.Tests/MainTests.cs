@@ -219,11 +219,7 @@ public class MainTests
 			try
 			{
 				// the other side's message, dropped into the engine stand-in's folder for it
-				string dir = Path.Combine(sim.Root, "recv", "eq0");
-				Directory.CreateDirectory(dir);
-				File.WriteAllText(Path.Combine(dir, ".new"), "S2F41 W <L[2] <A \"PP-Start\"> <L[1] <L[2] <A \"CARRIERID\"> <A \"CAR_R1\">>>>");
-				File.Move(Path.Combine(dir, ".new"), Path.Combine(dir, "s2f41"));
-				string eng = sim.WaitLog("S2F42 reply trid=", true);
+				string eng = sim.Receive("S2F41 W <L[2] <A \"PP-Start\"> <L[1] <L[2] <A \"CARRIERID\"> <A \"CAR_R1\">>>>");
 				string trid = System.Text.RegularExpressions.Regex.Match(eng, @"received S2F41 W trid=(\d+)").Groups[1].Value;
 				Assert.Contains("S2F42 reply trid=" + trid + " <L[4] <I4 2>", eng);
 				sim.WaitLog("-----> S2F41 trid = " + trid);

@@ -1,5 +1,4 @@
 using System.Drawing;
-using System.IO;
 using System.Windows.Forms;
 using PrinoRix;
 using Xunit;
@@ -40,18 +39,6 @@ public class ScenarioTests
 		});
 	}
 
-	/// <summary>Drops the host's message into the stand-in's folder for it and waits for the reply.</summary>
-	void Receive(string msg)
-	{
-		string dir = Path.Combine(sim.Root, "recv", "eq0");
-		Directory.CreateDirectory(dir);
-		File.WriteAllText(Path.Combine(dir, ".new"), msg);
-		int n = sim.NewEngineLog().Length;
-		File.Move(Path.Combine(dir, ".new"), Path.Combine(dir, System.Guid.NewGuid().ToString("N")));
-		string reply = msg.Substring(0, msg.IndexOf('F') + 1) + (int.Parse(msg.Substring(msg.IndexOf('F') + 1, msg.IndexOf(' ') - msg.IndexOf('F') - 1)) + 1) + " reply trid=";
-		Assert.True(FormDriver.PumpUntil(() => sim.NewEngineLog().Substring(n).Contains(reply), 5000), reply);
-	}
-
 	static void Until(System.Func<int> state, int value)
 	{
 		Assert.True(FormDriver.PumpUntil(() => state() == value, 10000), "state " + state() + ", not " + value);
@@ -66,17 +53,17 @@ public class ScenarioTests
 			try
 			{
 				Until(DshWpInfo.get_load_state, 4);
-				Receive("S3F17 W <L[5] <U4 1> <A \"ProceedWithCarrier\"> <A \"CARID_01\"> <U1 1> <L[1] <L[2] <A \"ContentMap\"> <L[2] <L[2] <A \"LOT1\"> <A \"W01\">> <L[2] <A \"LOT1\"> <A \"W02\">>>>>>");
+				sim.Receive("S3F17 W <L[5] <U4 1> <A \"ProceedWithCarrier\"> <A \"CARID_01\"> <U1 1> <L[1] <L[2] <A \"ContentMap\"> <L[2] <L[2] <A \"LOT1\"> <A \"W01\">> <L[2] <A \"LOT1\"> <A \"W02\">>>>>>");
 				Until(DshWpInfo.get_load_state, 8);
-				Receive("S3F17 W <L[5] <U4 2> <A \"ProceedWithCarrier\"> <A \"CARID_01\"> <U1 1> <L[1] <L[2] <A \"SlotMap\"> <L[2] <U1 3> <U1 3>>>>>");
+				sim.Receive("S3F17 W <L[5] <U4 2> <A \"ProceedWithCarrier\"> <A \"CARID_01\"> <U1 1> <L[1] <L[2] <A \"SlotMap\"> <L[2] <U1 3> <U1 3>>>>>");
 				Until(DshWpInfo.get_proc_state, 101);
-				Receive("S15F13 W <L[5] <U4 3> <BOOL 0> <A \"RCP1\"> <L[0]> <A \"step1 step2\">>");
+				sim.Receive("S15F13 W <L[5] <U4 3> <BOOL 0> <A \"RCP1\"> <L[0]> <A \"step1 step2\">>");
 				Until(DshWpInfo.get_proc_state, 9);
-				Receive("S16F11 W <L[7] <U4 4> <A \"PRJ1\"> <B 13> <L[1] <L[2] <A \"CARID_01\"> <L[2] <U1 1> <U1 2>>>> <L[3] <U1 1> <A \"RCP1\"> <L[0]>> <BOOL 1> <L[0]>>");
+				sim.Receive("S16F11 W <L[7] <U4 4> <A \"PRJ1\"> <B 13> <L[1] <L[2] <A \"CARID_01\"> <L[2] <U1 1> <U1 2>>>> <L[3] <U1 1> <A \"RCP1\"> <L[0]>> <BOOL 1> <L[0]>>");
 				Until(DshWpInfo.get_proc_state, 10);
-				Receive("S14F9 W <L[3] <A \"CJ1\"> <A \"ControlJob\"> <L[2] <L[2] <A \"ObjID\"> <A \"CJ1\">> <L[2] <A \"ProcessingCtrlSpec\"> <L[1] <L[3] <A \"PRJ1\"> <L[0]> <L[0]>>>>>>");
+				sim.Receive("S14F9 W <L[3] <A \"CJ1\"> <A \"ControlJob\"> <L[2] <L[2] <A \"ObjID\"> <A \"CJ1\">> <L[2] <A \"ProcessingCtrlSpec\"> <L[1] <L[3] <A \"PRJ1\"> <L[0]> <L[0]>>>>>>");
 				Until(DshWpInfo.get_proc_state, 16);
-				Receive("S14F11 W <L[2] <A \"CJ1\"> <L[0]>>");
+				sim.Receive("S14F11 W <L[2] <A \"CJ1\"> <L[0]>>");
 				Assert.True(FormDriver.PumpUntil(() => DshWpInfo.get_load_state() == 4 && DshWpInfo.get_carid() == "CARID_02", 30000), "next carrier");
 				string eng = sim.NewEngineLog();
 				Assert.Contains("8226=\"RCP1\"", eng);

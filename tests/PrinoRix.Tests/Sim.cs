@@ -246,6 +246,23 @@ public class Sim : IDisposable
 		return log();
 	}
 
+	/// <summary>
+	/// Drops the other side's message ("SxFy W &lt;...&gt;") into the stand-in's folder for it, waits
+	/// for the program's reply and returns the stand-in's log written meanwhile.
+	/// </summary>
+	public string Receive(string msg)
+	{
+		string dir = Path.Combine(Root, "recv", "eq0");
+		Directory.CreateDirectory(dir);
+		File.WriteAllText(Path.Combine(dir, ".new"), msg);
+		int n = NewEngineLog().Length;
+		File.Move(Path.Combine(dir, ".new"), Path.Combine(dir, Guid.NewGuid().ToString("N")));
+		System.Text.RegularExpressions.Match sf = System.Text.RegularExpressions.Regex.Match(msg, @"^S(\d+)F(\d+)");
+		string reply = "S" + sf.Groups[1].Value + "F" + (int.Parse(sf.Groups[2].Value) + 1) + " reply trid=";
+		Assert.True(FormDriver.PumpUntil(() => NewEngineLog().Substring(n).Contains(reply), 5000), reply);
+		return NewEngineLog().Substring(n);
+	}
+
 	/// <summary>Answers the next modal window of type T (formDLG, formDlgOkCancel, a message box) with answer while trigger runs.</summary>
 	public static void Answer<T>(Action<T> answer, Action trigger) where T : Form
 	{
