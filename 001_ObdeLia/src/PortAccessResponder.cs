@@ -97,8 +97,8 @@ namespace ObdeLia
                         callback_def.cback_rsp);
 			dsh_lib.DshFreeTACCESS_ERR_INFO(ref einfo);
 
-			// Always returns 0; the result of PrilavelResponseSxFy is not passed on.
-			return 0;
+			// Returns the result of PrilavelResponseSxFy.
+			return ret;
 		}
 	}
 }
