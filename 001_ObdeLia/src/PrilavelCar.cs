@@ -158,11 +158,11 @@ namespace ObdeLia
         }
 
         /// <summary>
-        /// Stores a copy of the slot, not the caller's object, and grows the array to exactly
-        /// slot_count+1, which can shrink it below capacity.
+        /// Stores a copy of the slot, not the caller's object, and grows the array to at least
+        /// slot_count+1, never below capacity.
         /// </summary>
         public void add(PrilavelCarSlot sinfo) {
-            Array.Resize<PrilavelCarSlot>(ref slot_list, slot_count+1);
+            Array.Resize<PrilavelCarSlot>(ref slot_list, Math.Max(capacity, slot_count+1));
             slot_list[slot_count++] = new PrilavelCarSlot(sinfo.id, sinfo.substid,
                                                         sinfo.mid, sinfo.location);
         }
