@@ -107,7 +107,7 @@ namespace ObdeLia
 		/// sub_list.
 		/// </summary>
 		public int decode(ref DshMessage smsg) {
-			free();
+			clear();
 			TRCMD_INFO	info = new TRCMD_INFO();
 			if(dsh_lib.DshDecodeS2F41(ref smsg,ref info) < 0) return -1;
 			cmd = Marshal.PtrToStringAnsi(info.rcmd);
