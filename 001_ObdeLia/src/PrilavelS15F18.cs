@@ -106,12 +106,13 @@ public class RecipeSectionResponse : IDisposable {
         rcpbody = ""; rmack = 0;
     }
     /// <summary>
-    /// q_count outside 1..3 returns -1 and changes nothing; the accepted value goes into q_countx,
-    /// not q_count.
+    /// q_count outside 1..3 returns -1 and changes nothing; the accepted value goes into q_count
+    /// and q_countx.
     /// </summary>
     public int set_init_info(int q_count, string rcpbody, int rmack) {
         if(q_count < 1 || q_count > 3) return -1;
         q_countx = q_count;
+        this.q_count = q_count;
         this.rcpbody = rcpbody;
         this.rmack = rmack;
         return 0;
