@@ -72,6 +72,7 @@ public class PrilavelS16F11Send : IDisposable {
         // When the project lookup fails, -1 is returned and no unmanaged memory has been allocated
         // yet.
         if(ret < 0) return -1;
+        if(prj_class == null) prj_class = new DshPrj();
         return send_s16f11(ref pinfo, rsp_info, 
             callback, upara);
     }
@@ -182,6 +183,7 @@ public class PrilavelS16F11Send : IDisposable {
         int ret;
         ret = prilavel_api.GemGetPrjInfo(eqid, prjid, ref pinfo);
         if(ret < 0) return -1;
+        if(prj_class == null) prj_class = new DshPrj();
         return send_wait(ref pinfo, rsp_info);
     }
     public int send_wait(ref DshPrj prj_class, ref DshS16Rsp rsp_info) {
