@@ -430,7 +430,7 @@ namespace ObdeLia
                         {
                             IntPtr[] list_svptr = new IntPtr[count];
                             Marshal.Copy(sinfo.sv_list, list_svptr, 0, count);
-                            for (int j = 0; j < trace_class.group_size; j++)
+                            for (int j = 0; j < trace_class.group_size && sysrc >= 0; j++)
                             {
                                 for (int i = 0; i < vid_count; i++)
                                 {
@@ -461,9 +461,8 @@ namespace ObdeLia
                                         sysrc = decode_trace_L_data(class_data, trace_class.svid_list[i], sttinfo);
                                         if (sysrc < 0)
                                         {
-                                            // This break leaves only the inner loop; the outer
-                                            // loop still goes on to the next group and sysrc is
-                                            // kept only if a later call does not overwrite it.
+                                            // This break leaves the inner loop, and the outer
+                                            // loop stops too because its condition checks sysrc.
                                             break;
                                         }
                                         add_data(class_data);
@@ -508,8 +507,8 @@ namespace ObdeLia
             }
 
             // The element count from the variable definition replaces the count the caller took
-            // from the report.
-            int count = class_vval.count = class_sv.list_vcount;
+            // from the report, but never exceeds it.
+            int count = class_vval.count = Math.Min(class_sv.list_vcount, tinfo.asize);
             if (count > 0)
             {
                 UInt32[] list_vid = new UInt32[count];
@@ -1192,7 +1191,7 @@ namespace ObdeLia
             if (!valid || this.format != PRILAVEL_FMT.TF) return -1;
             byte v = 0;
             if (val == true) v = 1;
-            return check_value((Byte)v);
+            return do_check_value(DshLib.DataToPtr((Byte)v));
         }
 
         public int check_value(Int16 val)
@@ -1249,7 +1248,8 @@ namespace ObdeLia
             int sysrc;
             if (val == null) val = "";
             IntPtr intp = Marshal.StringToCoTaskMemAnsi(val);
-            sysrc = do_check_value(intp);
+            sysrc = prilavel_api.GemCheckVVal(eqid, id, intp, val.Length);
+            Marshal.FreeCoTaskMem(intp);
             return sysrc;
         }
 
@@ -1389,6 +1389,7 @@ namespace ObdeLia
             {
                 for (int i = 0; i < count; i++)
                 {
+                    if (list[i] == null) continue;
                     // Nested lists of list-format entries are disposed first; the second Dispose
                     // on them does nothing because of the disposed flag.
                     if (list[i].format == PRILAVEL_FMT.MESSAGE)
