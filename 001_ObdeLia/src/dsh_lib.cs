@@ -4194,7 +4194,7 @@ namespace ObdeLia
         [DllImport("kernel32.dll")]
         public static extern Int32 GetLastError();
 
-        [DllImport("Kernel32.Dll")]
+        [DllImport("Kernel32.Dll", EntryPoint = "RtlMoveMemory")]
         public static extern void CopyMemory(IntPtr outDest, IntPtr inSrc, UInt32 inNumOfBytes);
 
     }
