@@ -130,7 +130,7 @@ namespace ObdeLia
 
         /// <summary>
         /// A null value is sent as an empty string. The string is copied to unmanaged ANSI memory
-        /// with format 0x10 and its .NET length, then freed right after the call. DshObjPara must
+        /// with format 0x10 and its ANSI byte length, then freed right after the call. DshObjPara must
         /// therefore copy the bytes and not keep the pointer.
         /// </summary>
         public void add_para(string pname, string pval)
@@ -141,7 +141,7 @@ namespace ObdeLia
                 pval = "";
             }
             zero = Marshal.StringToCoTaskMemAnsi(pval);
-            this.add_para(pname, 0x10, pval.Length, zero);
+            this.add_para(pname, 0x10, DshLib.GetStrByteLength(pval), zero);
             Marshal.FreeCoTaskMem(zero);
         }
 
@@ -342,7 +342,7 @@ namespace ObdeLia
                 value = "";
             }
             zero = Marshal.StringToCoTaskMemAnsi(value);
-            this.add_para(pname, 0x10, value.Length, zero);
+            this.add_para(pname, 0x10, DshLib.GetStrByteLength(value), zero);
             Marshal.FreeCoTaskMem(zero);
         }
 
