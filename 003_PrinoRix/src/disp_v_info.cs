@@ -272,12 +272,12 @@ namespace PrinoRix
             for (int i = 0; i < v_count; i++)
             {
                 DshV dv = new DshV(eqid, (int)v_list[i]);
-                // An invalid vid is reported, yet execution still falls through and reads the
-                // disposed object.
+                // An invalid vid is reported and skipped.
                 if (!dv.valid)
                 {
                     OutLog(" !! vid : " + v_list[i].ToString() + " invalid id");
                     dv.Dispose();
+                    continue;
                 }
 
                 // Recursive
