@@ -115,6 +115,7 @@ namespace PrinoRix {
         /// and every later dv_class property read (value, format, size, limits) refers to that id.
         /// </summary>
         private uint get_id() {
+            if (cbId.SelectedIndex < 0) return UNDEFID;
             uint id = id_list[cbId.SelectedIndex];
             dv_class.set_id(id);
             if (!dv_class.valid) {
@@ -438,6 +439,11 @@ namespace PrinoRix {
                     break;
                 case 4:
                     System.Runtime.InteropServices.Marshal.Copy(int4_list,0,pp,dv_class.size);
+                    break;
+                case 8:
+                    long[] int8_list = new long[dv_class.size];
+                    for (int i = 0; i < dv_class.size; i++) int8_list[i] = int4_list[i];
+                    System.Runtime.InteropServices.Marshal.Copy(int8_list,0,pp,dv_class.size);
                     break;
             }
 
