@@ -188,8 +188,8 @@ namespace PrinoRix
 //**********************************
 		private uint get_id()
 		{
-			// SelectedIndex is used without a range check, so a combo box with no selection gives
-			// -1 here.
+			// A combo box with no selection gives -1 here, and UNDEFID is returned for it.
+			if( cbId.SelectedIndex < 0 ) return(UNDEFID);
 			uint ecid = id_list[cbId.SelectedIndex];
 			ec_class.set_id(ecid);		// *Eng4Class*
 			if(!ec_class.valid){
@@ -624,6 +624,7 @@ namespace PrinoRix
 
 			if( vid_count == 0 ) {
 				OutLog("  !! no ID setting");
+				go_flag = 0;
 				return;
 			}
 
