@@ -376,13 +376,13 @@ namespace PrinoRix {
             int Pr = Convert.ToInt32(this.cbPr.Text);
             int Start = Convert.ToInt32(this.cbStart.Text);
 
-            // This local hides the field of the same name, so exactly one CEID, the selected one,
-            // is appended.
-            int ceid_count = 1;
+            // This local hides the field of the same name, so at most one CEID, the selected one,
+            // is appended, and none when no CEID is selected.
+            int ceid_count = (cbCeid.SelectedIndex == -1) ? 0 : 1;
 
             // cbCeid lists names, not IDs, in the same order as ceid_list, so the selected index
             // picks the numeric CEID.
-            uint ceid = this.ceid_list[cbCeid.SelectedIndex];
+            uint ceid = (cbCeid.SelectedIndex == -1) ? 0u : this.ceid_list[cbCeid.SelectedIndex];
 
             int MF = get_MF();
 
@@ -568,7 +568,7 @@ namespace PrinoRix {
         }
 
         private void btnS16F11_Click(object sender, System.EventArgs e) {
-            if (id_count == 0) return;
+            if (id_count == 0) { go_flag = 0; return; }
 
             ObdeLia.DshPrj pj = new ObdeLia.DshPrj(this.eqid);
 
@@ -577,6 +577,7 @@ namespace PrinoRix {
             int i = pj.get(this.cbId.Text);
             if (i < 0) {
                 OutLog("prj_class.get error");
+                go_flag = 0;
                 return;
             }
 
@@ -589,9 +590,11 @@ namespace PrinoRix {
             if (formMain.fm.get_send_mode() == 0) {
                 ei = obj.send(ref erinfo11, cback_s16f11, 1611u);
                 OutLog("  send_class.send_S16F11() ei = " + ei.ToString());
+                if (ei != 0) go_flag = 0;
             }
             else {
                 ei = obj.send_wait(ref erinfo11);
+                go_flag = 0;
                 OutLog("  S16F11 send_wait() ei = " + ei.ToString());
                 if (ei == 0) {
                     disp_prj_info.disp_DshS16Rsp(12, ref erinfo11);
