@@ -125,9 +125,11 @@ namespace PrinoRix {
             t_info.set_info(cbTid.SelectedIndex + 1, txtMsg.Text);
             //
             if(formMain.fm.get_send_mode() == 1) {
-                // In mode 1 the blocking send runs on a worker thread, which reads t_info, txtMsg
-                // and ackc10 while the UI thread may change them.
-                Thread th = new Thread(s10f3_thread);
+                // In mode 1 the blocking send runs on a worker thread with its own copy of the
+                // message, text and ack, so the UI thread may change or dispose its fields.
+                DshTermMsg th_info = new DshTermMsg(cbTid.SelectedIndex + 1, txtMsg.Text);
+                string th_text = txtMsg.Text;
+                Thread th = new Thread(() => s10f3_thread(th_info, th_text));
                 th.Start();
             } else {
                 // Unlike S10F1, here mode 0 sends with callback and every other mode except 1 does
@@ -140,14 +142,16 @@ namespace PrinoRix {
             }
         }
         //
-        void s10f3_thread() {
-            DshS10F3Send s10f3_info = new DshS10F3Send(eqid, t_info);
-            int rc = s10f3_info.send_wait(ref ackc10);
+        void s10f3_thread(DshTermMsg info, string text) {
+            DshS10F3Send s10f3_info = new DshS10F3Send(eqid, info);
+            int ack = 0;
+            int rc = s10f3_info.send_wait(ref ack);
             OutLog("  S10F3 send_wait() ei = " + rc);
             if(rc == 0) {
-                OutLog("    ackc10 = " + ackc10);
-                OutLog("    [text] = " + txtMsg.Text);
+                OutLog("    ackc10 = " + ack);
+                OutLog("    [text] = " + text);
             }
+            info.Dispose();
         }
         //
         static int callback_s10f3(int eqid, int end_status, ref int ackc10, uint upara) { 
