@@ -140,14 +140,18 @@ namespace PrinoRix
         // ========================================================================
         private void btnAdd_Click(object sender, System.EventArgs e)
         {
-            lstFunction.Items.Add(cbFunction.Text);
-
             int s = Convert.ToInt32(cbStream.Text, 10);
             int f = Convert.ToInt32(cbFunction.Text, 10);
 
             // f_count is both the number of entries and the next free slot. With 16 slots, a
             // stream holds at most 16 functions. The same function can be added twice.
             int j = s_f_list[s].f_count;
+            if (j >= s_f_list[s].f_list.Length)
+            {
+                OutLog("  !! function list full S=" + s.ToString());
+                return;
+            }
+            lstFunction.Items.Add(cbFunction.Text);
             s_f_list[s].f_list[j] = f;
             s_f_list[s].f_count++;
 
