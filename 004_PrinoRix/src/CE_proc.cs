@@ -169,9 +169,8 @@ namespace PrinoRix
       // pointing to a DshV_Value.
       if( vinfo.format == 0 ) {
         int count = vinfo.size  ;
-        // An empty list returns 0, which counts as found and stops the search of the rest of the
-        // event even though nothing was stored.
-        if( count == 0 ) return 0 ;
+        // An empty list holds nothing to search, so it returns -1 and the search goes on.
+        if( count == 0 ) return -1 ;
         IntPtr[] ptr = new IntPtr[count] ;
         System.Runtime.InteropServices.Marshal.Copy( vinfo.value , ptr , 0 , count ) ;
         for( int i=0 ; i < count ; i++ ) {
