@@ -109,7 +109,7 @@ namespace PrinoRix
         [DllImport("kernel32.dll")]
         public static extern Boolean ResetEvent(IntPtr hevent);
         [DllImport("kernel32.dll")]
-        public static extern uint WaitForSingleObject(IntPtr h, ulong t);
+        public static extern uint WaitForSingleObject(IntPtr h, uint t);
         [DllImport("kernel32.dll")]
         public static extern void ReleaseMutex(IntPtr h);
         [DllImport("kernel32.dll")]
