@@ -727,8 +727,9 @@ namespace PrinoRix
                 if (ei < 0)
                 {
                     OutLog(" !!!! rcpがjob_listに登録されておりません。");
-                    // A missing recipe ID stops the setup but leaves abort_flag unchanged, so the
-                    // return value may be 0 in that case.
+                    // A missing recipe ID stops the setup and sets abort_flag, as for the other
+                    // fields.
+                    abort_flag = 1;
                     break;
                 }
                 DshWpInfo.v_rcpid = Marshal.PtrToStringAnsi(val_ptr);
