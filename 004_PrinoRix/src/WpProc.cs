@@ -818,7 +818,7 @@ namespace PrinoRix {
 				OutLog("  !! S14F9 Send error");
 			}
 			cobj.attr_count = ac_bk;
-			return 0;
+			return (rt == 0) ? 0 : -1;
 		}
 		/// <summary>
 		/// Same as send_cj_info, but sends S14F11 for the control job id read from the job list.
@@ -863,7 +863,7 @@ namespace PrinoRix {
 				OutLog("  !! S14F11 Send error");
 			}
 			cobj.attr_count = ac_bk;
-			return 0;
+			return (rt == 0) ? 0 : -1;
 		}
 
 	}
