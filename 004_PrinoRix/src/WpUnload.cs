@@ -83,6 +83,7 @@ namespace PrinoRix
             h_main = fm.Handle;
             h_monitor = DshWpInfo.get_monitor_handle();
             set_state(ST_WAIT_LOAD);  /* 搬出完了まで待機ステートに遷移 */
+            abort_flag = 0;
             // get_side() returns 0 for HOST mode; any other value selects EQ mode.
             if (fm.get_side() == 0)    /* HOSTモード */
             {
@@ -258,8 +259,9 @@ namespace PrinoRix
             }
 
             // The event is closed only on the EQ path, and only after the loop has ended.
-            trigEvent.Close();      /* トリガー用変数終了処理 */
-            trigEvent = null;       /* トリガー用変数クリア */
+            System.Threading.AutoResetEvent old_event = trigEvent;
+            trigEvent = new System.Threading.AutoResetEvent(false);       /* トリガー用変数再生成 */
+            old_event.Close();      /* トリガー用変数終了処理 */
             active_flag = 0;
         }
 
