@@ -165,6 +165,7 @@ namespace PrinoRix
                 {
                     OutLog(" !! vid : " + v_list[i].ToString() + " invalid id");
                     v_item.Dispose();
+                    continue;
                 }
                 // A list member is shown by its element count instead of a decoded value, and its
                 // own members are dumped one level deeper.
