@@ -201,7 +201,7 @@ namespace PrinoRix
 			// Convert.ToInt32 throws on non-numeric text. A count of zero returns before
 			// obj_info.clear(), so earlier limit data is kept.
 			cnt = Convert.ToInt32(cbCount.Text, 10);
-			if (cnt <= 0) return -1;
+			if (cnt <= 0 || cnt > MAX_LMTID) return -1;
 
 			obj_info.clear();
 			format = obj_info.format;
