@@ -198,8 +198,12 @@ namespace PrinoRix {
         private void btnSetInfo_Click(object sender, EventArgs e) {
             string id = get_id();
             if( id == "") return;
-            // No ID is passed to set(). It stores whatever ID pp_class currently holds, together
-            // with the typed body.
+            // No ID is passed to set(). The selected ID is loaded first, so set() stores it
+            // together with the typed body.
+            if( pp_class.get(id) < 0) {
+                OutLog("  ?? "+id+" not found");
+                return;
+            }
             pp_class.ppbody = txtPpbody.Text;
             int ei = pp_class.set();
             OutLog("  pp_class.set()  ei="+ei);
