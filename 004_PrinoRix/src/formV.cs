@@ -533,8 +533,9 @@ namespace PrinoRix
             }
             else
             {
-                // A fixed 32 KB (32768-byte) buffer holds the value that get_value writes.
-                IntPtr value_ptr = Marshal.AllocCoTaskMem(1024*32);
+                // A buffer of at least 32 KB (32768 bytes), enlarged to fit var_size elements of up
+                // to 8 bytes each, holds the value that get_value writes.
+                IntPtr value_ptr = Marshal.AllocCoTaskMem(Math.Max(1024*32, var_size * 8));
 
                 s = v_class.get_value(value_ptr);
                 if (s < 0)
@@ -653,9 +654,9 @@ namespace PrinoRix
             uint my_id;
             my_id = get_id();
 
-            // The count must be 8 or less, the length of list_vid. Entry i goes into list position
+            // The count is capped at 8, the length of list_vid. Entry i goes into list position
             // i.
-            int my_loop = int.Parse(txtVidCount.Text.Trim());
+            int my_loop = Math.Min(int.Parse(txtVidCount.Text.Trim()), list_vid.Length);
             for (int i = 0; i < my_loop; i++)
             {
                 stat = v_class.set_L_VidList(list_vid[i], i);
