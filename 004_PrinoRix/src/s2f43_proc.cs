@@ -44,7 +44,7 @@ namespace PrinoRix
                     while (num7 < list.count)
                     {
                         sdataPara.stream = list.list[num7].stream;
-                        if (list.list[num7].count > 0)
+                        if ((list.list[num7].count > 0) && (list.list[num7].func_list == null))
                         {
                             list.list[num7].func_list = new int[list.list[num7].count];
                         }
