@@ -141,7 +141,7 @@ namespace ObdeLia
             // The temporary ANSI buffer can be freed right after the call because the new
             // parameter copies the data while it is being built.
             IntPtr ptr = Marshal.StringToCoTaskMemAnsi(para);
-            this.add_para(16, para.Length, ptr);
+            this.add_para(16, DshLib.GetStrByteLength(para), ptr);
             Marshal.FreeCoTaskMem(ptr);
         }
 

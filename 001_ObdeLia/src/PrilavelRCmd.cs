@@ -82,7 +82,7 @@ namespace ObdeLia
 			// The string is copied to unmanaged memory only for the duration of the call and freed
 			// straight after it, so the parameter object must keep its own copy.
 			IntPtr tmp = Marshal.StringToCoTaskMemAnsi(value);
-			add_para(pname,DshLib.PRILAVEL_FMT_TEXT,value.Length,tmp);
+			add_para(pname,DshLib.PRILAVEL_FMT_TEXT,DshLib.GetStrByteLength(value),tmp);
 			Marshal.FreeCoTaskMem(tmp);
 		}
 
@@ -96,7 +96,7 @@ namespace ObdeLia
 		public int add_sub_para(int pos, string value) {
 			if(value == null) value = "";
 			IntPtr tmp = Marshal.StringToCoTaskMemAnsi(value);
-			int rc = add_sub_para(pos,DshLib.PRILAVEL_FMT_TEXT,value.Length,tmp);
+			int rc = add_sub_para(pos,DshLib.PRILAVEL_FMT_TEXT,DshLib.GetStrByteLength(value),tmp);
 			Marshal.FreeCoTaskMem(tmp);
 			return rc;
 		}

@@ -107,7 +107,7 @@ namespace ObdeLia
 		public void add_attr(string name, string value) {
 			if(value == null) value = "";
 			IntPtr tmp = Marshal.StringToCoTaskMemAnsi(value);
-			add_attr(name,DshLib.PRILAVEL_FMT_TEXT,value.Length,tmp);
+			add_attr(name,DshLib.PRILAVEL_FMT_TEXT,DshLib.GetStrByteLength(value),tmp);
 			Marshal.FreeCoTaskMem(tmp);
 		}
 		public int get() { return get_info(rcpid); }
