@@ -209,7 +209,7 @@ Class CE_proc
     Else
       If vinfo.format = 0 Then ' list
         size = vinfo.size
-        If size = 0 Then Return 0
+        If size = 0 Then Return -1
         ReDim result(size - 1)
         ' Copies the size element pointers out of the list before each one is read.
         System.Runtime.InteropServices.Marshal.Copy(vinfo.value, result, 0, size)
