@@ -4180,7 +4180,7 @@ namespace ObdeLia
         public static extern Boolean ResetEvent(IntPtr hevent);
 
         [DllImport("kernel32.dll")]
-        public static extern UInt32 WaitForSingleObject(IntPtr h, UInt64 t);
+        public static extern UInt32 WaitForSingleObject(IntPtr h, UInt32 t);
 
         [DllImport("kernel32.dll")]
         public static extern void ReleaseMutex(IntPtr h);

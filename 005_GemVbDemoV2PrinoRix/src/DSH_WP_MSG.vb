@@ -119,7 +119,7 @@ Public Class WinAPI
        (ByVal hevent As IntPtr) As Boolean
 
     Declare Function WaitForSingleObject Lib "kernel32.dll" _
-    (ByVal h As IntPtr, ByVal t As ULong) As UInteger
+    (ByVal h As IntPtr, ByVal t As UInteger) As UInteger
 
     Declare Sub ReleaseMutex Lib "kernel32.dll" _
       (ByVal h As IntPtr)

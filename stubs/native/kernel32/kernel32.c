@@ -91,9 +91,9 @@ int ResetEvent(struct handle *h)
 	return set_state(h, 0);
 }
 
-uint32_t WaitForSingleObject(struct handle *h, uint64_t t)
+uint32_t WaitForSingleObject(struct handle *h, uint32_t t)
 {
-	uint32_t ms = (uint32_t)t;
+	uint32_t ms = t;
 	struct timespec end;
 	uint32_t ret;
 	int rc = 0;
