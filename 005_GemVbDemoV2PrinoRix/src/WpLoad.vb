@@ -621,6 +621,7 @@ Public Class WpLoad
             ret = JOB_get_rcpid(job_index, ptr)
             If ret < 0 Then
                 OutLog(" !!!! rcpがjob_listに登録されておりません。")
+                abort_flag = 1
                 Exit While
             End If
             DshWpInfo.v_rcpid = Marshal.PtrToStringAnsi(ptr)
@@ -666,8 +667,8 @@ Public Class WpLoad
             Exit While
         End While
 
-        ' Returns abort_flag, so the caller sees nonzero when a prj, cj, usage or location lookup
-        ' failed, or when the flag was already set.
+        ' Returns abort_flag, so the caller sees nonzero when a rcp, prj, cj, usage or location
+        ' lookup failed, or when the flag was already set.
         Return abort_flag
 
     End Function
