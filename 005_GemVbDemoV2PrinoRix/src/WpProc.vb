@@ -758,7 +758,7 @@ Public Class WpProc
             OutLog("  !! S14F9 Send error")
         End If
         cj.attr_count = cnt
-        Return 0
+        Return If(ret = 0, 0, -1)
     End Function
 
     ''' <summary>
@@ -807,7 +807,7 @@ Public Class WpProc
             OutLog("  !! S14F11 Send error")
         End If
         cj.attr_count = cnt
-        Return 0
+        Return If(ret = 0, 0, -1)
     End Function
 
 End Class
