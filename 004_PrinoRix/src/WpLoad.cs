@@ -555,8 +555,9 @@ namespace PrinoRix
 
             }
             //--スレッドの終了
-            trigEvent.Close();
-            trigEvent = null;
+            System.Threading.AutoResetEvent old_event = trigEvent;
+            trigEvent = new System.Threading.AutoResetEvent(false);
+            old_event.Close();
             active_flag = 0;
         }
 

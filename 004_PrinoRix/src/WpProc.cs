@@ -391,10 +391,11 @@ namespace PrinoRix {
 						break;
 				}
 			}
-			// The event is closed and dropped when the tool-side thread ends, so this instance
-			// cannot be started or stopped again afterwards.
-			trigEvent.Close();
-			trigEvent = null;
+			// The event is closed and replaced by a new one when the tool-side thread ends, so a
+			// later stop of this instance still finds an event to set.
+			System.Threading.AutoResetEvent old_event = trigEvent;
+			trigEvent = new System.Threading.AutoResetEvent(false);
+			old_event.Close();
 			active_flag = 0;
 		}
 		/// <summary>
