@@ -123,7 +123,7 @@ Public Partial Class formLIMIT
         ' Convert.ToInt32 throws FormatException on non-numeric text. A count of zero or less
         ' returns -1 before obj_info is cleared, so the earlier contents stay.
         Dim count As Integer = CInt(Convert.ToInt32(cbCount.Text, 10))
-        If (count <= 0) Then
+        If (count <= 0 Or count > MAX_LMTID) Then
             Return -1
         End If
 
