@@ -102,6 +102,11 @@ Public Class formPP
     Private Sub btnSetInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetInfo.Click
         Dim id As String = get_id()
         If id = "" Then Return
+        ' The selected ID is loaded first, so set() stores it together with the typed body.
+        If pp_class.get(id) < 0 Then
+            OutLog("  ?? " + id + " not found")
+            Return
+        End If
         pp_class.ppbody = txtPpbody.Text
         Dim ei As Integer = pp_class.set()
         OutLog("  pp_class.set()  ei=" + ei.ToString)
