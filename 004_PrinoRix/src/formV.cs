@@ -676,7 +676,7 @@ namespace PrinoRix
         
         private void btnSetListAll_Click(object sender, EventArgs e)
         {
-            int my_loop = int.Parse(txtVidCount.Text.Trim());
+            int my_loop = Math.Min(int.Parse(txtVidCount.Text.Trim()), list_vid.Length);
             setup_vid_list();
 
             uint my_id;

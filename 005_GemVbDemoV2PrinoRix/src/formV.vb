@@ -497,7 +497,7 @@ Public Class formV
         Dim my_id As UInteger
         my_id = get_id()
 
-        Dim my_loop As Integer = Integer.Parse(txtVidCount.Text.Trim())
+        Dim my_loop As Integer = Math.Min(Integer.Parse(txtVidCount.Text.Trim()), list_vid.Length)
         For i As Integer = 0 To my_loop - 1
             stat = v_class.set_L_VidList(list_vid(i), i)
 
@@ -512,7 +512,7 @@ Public Class formV
     End Sub
 
     Private Sub btnSetListAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetListAll.Click
-        Dim my_loop As Integer = Integer.Parse(txtVidCount.Text.Trim())
+        Dim my_loop As Integer = Math.Min(Integer.Parse(txtVidCount.Text.Trim()), list_vid.Length)
         setup_vid_list()
 
         Dim my_id As UInteger
