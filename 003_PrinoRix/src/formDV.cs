@@ -466,9 +466,10 @@ namespace PrinoRix {
                  OutLog("!! this variable : L or A , no operation");
                  return;
             }
-            // A fixed 32768-byte buffer receives the array. It is freed after display on both the
-            // error and success paths.
-            IntPtr pp = System.Runtime.InteropServices.Marshal.AllocCoTaskMem(1024 * 32);
+            // A buffer of at least 32768 bytes, enlarged to fit the array's elements of up to 8
+            // bytes each, receives the array. It is freed after display on both the error and
+            // success paths.
+            IntPtr pp = System.Runtime.InteropServices.Marshal.AllocCoTaskMem(Math.Max(1024 * 32, dv_class.size * 8));
 
             irc = dv_class.get_value(pp);
 

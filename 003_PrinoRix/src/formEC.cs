@@ -953,8 +953,9 @@ namespace PrinoRix
 				OutLog("!! this variable : L or A , no operation");
 				return;
 			}
-			// Fixed buffer of 8*1024*4 = 32768 bytes, whatever the current array size.
-			IntPtr ptr1 = Marshal.AllocCoTaskMem(8*1024*4);
+			// A buffer of at least 8*1024*4 = 32768 bytes, enlarged to fit the array's elements of
+			// up to 8 bytes each.
+			IntPtr ptr1 = Marshal.AllocCoTaskMem(Math.Max(8*1024*4, ec_class.size * 8));
 
 			ret = ec_class.get_value(ptr1);
 			if(ret<0) {

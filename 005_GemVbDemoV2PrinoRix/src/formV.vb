@@ -406,7 +406,7 @@ Public Class formV
          OrElse (v_class.format = ObdeLia.HSMS.ICODE_A) Then
             OutLog("!! this variable : L or A , no operation")
         Else
-            Dim value_ptr As IntPtr = Marshal.AllocCoTaskMem(1024 * 32)
+            Dim value_ptr As IntPtr = Marshal.AllocCoTaskMem(Math.Max(1024 * 32, var_size * 8))
 
             s = v_class.get_value(value_ptr)
             If s < 0 Then
