@@ -45,7 +45,7 @@ Class s2f43_proc
                 rsp_unit.strack = 1
                 For i As Integer = 0 To (list.count - 1)
                     rsp_unit.stream = list.list(i).stream
-                    If list.list(i).count > 0 Then
+                    If list.list(i).count > 0 AndAlso list.list(i).func_list Is Nothing Then
                         ReDim list.list(i).func_list(list.list(i).count - 1)
                     End If
 
