@@ -275,11 +275,11 @@ Partial Public Class formPRJ
         ' cbPr and cbStart offer "0" and "1". Typed non-numeric text throws.
         pr = Convert.ToInt32(cbPr.Text)
         start = Convert.ToInt32(cbStart.Text)
-        ' Fixed at 1, so the loop below adds the selected CEID exactly once.
-        ceid_c = 1
+        ' 1 when a CEID is selected, so the loop below adds it exactly once, and 0 when none is.
+        ceid_c = If(cbCeid.SelectedIndex = -1, 0, 1)
         ' cbCeid shows names, but its items were added in ceid_list order, so the same index gives
-        ' the numeric CEID. If the list is empty, the index is -1 and this throws.
-        ceid = ceid_list(cbCeid.SelectedIndex)
+        ' the numeric CEID.
+        ceid = If(cbCeid.SelectedIndex = -1, 0UI, ceid_list(cbCeid.SelectedIndex))
         mf = get_MF()
 
         carcount = 0
