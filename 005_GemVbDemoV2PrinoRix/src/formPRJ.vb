@@ -443,7 +443,10 @@ Partial Public Class formPRJ
         Dim send_info As PrilavelS16F11Send
         Dim _obj As DshPrj
 
-        If id_count = 0 Then Exit Sub
+        If id_count = 0 Then
+            go_flag = 0
+            Exit Sub
+        End If
 
         ' A fresh DshPrj is read from stored data, so S16F11 sends the saved job, not unsaved form
         ' fields.
@@ -451,6 +454,7 @@ Partial Public Class formPRJ
         ei = _obj.get(cbId.Text)
         If ei < 0 Then
             OutLog("prj_class.get error")
+            go_flag = 0
             Exit Sub
         End If
 
@@ -461,6 +465,7 @@ Partial Public Class formPRJ
         'S16F11送信
         ei = send_info.send_s16f11(erinfo11, cback_s16f11, 1611)
         OutLog(" send_info.send_S16F11() ei = " & ei.ToString())
+        If ei <> 0 Then go_flag = 0
 
     End Sub
     Private Shared Function callback_S16F11(ByVal eqid As Integer, ByVal end_status As Integer, ByRef errinfo As DshS16Rsp, ByVal upara As UInt32) As Integer
@@ -468,9 +473,7 @@ Partial Public Class formPRJ
         If end_status = 0 Then disp_prj_info.disp_DshS16Rsp(12, errinfo)
         errinfo.Dispose()
 
-        ' This runs whatever end_status is and reopens the timer gate for the next S16F11. If
-        ' btnS16F11_Click exits before sending, nothing resets go_flag and later ticks send
-        ' nothing.
+        ' This runs whatever end_status is and reopens the timer gate for the next S16F11.
         go_flag = 0
         Return 0
     End Function
