@@ -79,14 +79,17 @@ Public Class formSPOOL
            ByVal sender As System.Object, _
            ByVal e As System.EventArgs _
            ) Handles btnAdd.Click
-        lstFunction.Items.Add(cbFunction.Text)
-
         ' These combos accept typed text. A non-numeric entry makes Convert.ToInt32 throw.
         Dim c As Integer = Convert.ToInt32(cbStream.Text, 10)
         Dim f As Integer = Convert.ToInt32(cbFunction.Text, 10)
         ' The new function goes into the next free slot, and the same function is also added to
         ' req_class.
         Dim n As Integer = Me.s_f_list(c).f_count
+        If n >= Me.s_f_list(c).f_list.Length Then
+            OutLog("  !! function list full S=" & c.ToString())
+            Return
+        End If
+        lstFunction.Items.Add(cbFunction.Text)
         Me.s_f_list(c).f_list(n) = f
         Me.s_f_list(c).f_count = Me.s_f_list(c).f_count + 1
 

@@ -106,8 +106,11 @@ Public Class formS10F1
         t_info.set_info(cbTid.SelectedIndex + 1, txtMsg.Text)
         If formMain.fm.get_send_mode() = 1 Then
             ' In wait mode send_wait blocks, so it runs on its own thread to keep the form
-            ' responsive and the repeating timer ticking.
-            Dim th As New Thread(AddressOf s10f3_thread)
+            ' responsive and the repeating timer ticking. The thread gets its own copy of the
+            ' message and text, so the form may change or dispose its fields meanwhile.
+            Dim th_info As New DshTermMsg(cbTid.SelectedIndex + 1, txtMsg.Text)
+            Dim th_text As String = txtMsg.Text
+            Dim th As New Thread(Sub() s10f3_thread(th_info, th_text))
             th.Start()
         Else
             Dim ei As Integer
@@ -119,14 +122,16 @@ Public Class formS10F1
         End If
     End Sub
 
-    Private Sub s10f3_thread() '１スレッド内の同期式関数の場合
-        Dim s10f3_class As New DshS10F3Send(eqid, t_info)
-        Dim ei As Integer = s10f3_class.send_wait(ackc10)
+    Private Sub s10f3_thread(ByVal info As DshTermMsg, ByVal text As String) '１スレッド内の同期式関数の場合
+        Dim s10f3_class As New DshS10F3Send(eqid, info)
+        Dim ack As Integer = 0
+        Dim ei As Integer = s10f3_class.send_wait(ack)
         OutLog("  S10F3 send_wait() ei = " & ei.ToString)
         If ei = 0 Then
-            OutLog("    ackc10 = " & ackc10.ToString)
-            OutLog("    [text] = " & txtMsg.Text)
+            OutLog("    ackc10 = " & ack.ToString)
+            OutLog("    [text] = " & text)
         End If
+        info.Dispose()
     End Sub
 
     Private Shared cback_s10f3 As New PrilavelCallback.callback_s10f3(AddressOf callback_s10f3)
