@@ -93,12 +93,13 @@ namespace ObdeLia
             save.upara = upara;
             // The memory is owned by the pending call: it is freed here if the send fails, or by
             // callback_S2F31 otherwise.
-            IntPtr ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
+            IntPtr ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
             Marshal.StructureToPtr(save, ptr, false);
+            Marshal.WriteIntPtr(ptr, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
             int rtn = prilavel_api.GemSendS2F31(this.eqid, this.date_time, ref tiack, cback_s2f31, ptr);
             // A negative return means no callback will come, so the memory is freed at once to
             // avoid a leak.
-            if (rtn < 0) Marshal.FreeCoTaskMem(ptr);
+            if (rtn < 0) { DshLib.free_attr(Marshal.ReadIntPtr(ptr, Marshal.SizeOf(save))); Marshal.FreeCoTaskMem(ptr); }
             return rtn;
         }
 
@@ -116,6 +117,7 @@ namespace ObdeLia
             TS2F31_attr_save save = (TS2F31_attr_save)Marshal.PtrToStructure(save_ptr, typeof(TS2F31_attr_save));
             save.callback(eqid, end_status, ref tiack, save.upara);
             // The free comes after the user callback; an exception there would skip it.
+            DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS2F31_attr_save))));
             Marshal.FreeCoTaskMem(save_ptr);
             return 0;
         }

@@ -106,8 +106,9 @@ namespace ObdeLia
 
             // Saved state goes to unmanaged memory for the static callback; on success the
             // callback frees it.
-            IntPtr save_ptr = Marshal.AllocCoTaskMem (Marshal.SizeOf(save));
+            IntPtr save_ptr = Marshal.AllocCoTaskMem (Marshal.SizeOf(save) + IntPtr.Size);
             Marshal.StructureToPtr(save, save_ptr, false);
+            Marshal.WriteIntPtr(save_ptr, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
 
             dsh_lib.DshInitTRP_LIST (ref trp_list, count);
             if (count > 0) {
@@ -123,7 +124,7 @@ namespace ObdeLia
                         cback_s2f33, save_ptr);
 
             // No callback follows a failed send, so the block is freed here.
-            if (ret < 0) Marshal.FreeCoTaskMem (save_ptr);
+            if (ret < 0) { DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(save))); Marshal.FreeCoTaskMem(save_ptr); }
             dsh_lib.DshFreeTRP_LIST(ref trp_list);
             return ret;            
         }
@@ -146,6 +147,7 @@ namespace ObdeLia
                                 save_ptr, typeof(TS2F33_attr_save));
             
             save.callback.Invoke (eqid, end_status, ref drack, save.upara);
+            DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS2F33_attr_save))));
             Marshal.FreeCoTaskMem (save_ptr);
             return 0;
         }

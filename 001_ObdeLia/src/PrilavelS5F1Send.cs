@@ -117,8 +117,9 @@ namespace ObdeLia
             sv.alid = alid;
             // The saved state is copied into unmanaged memory so the native driver can carry it to
             // the completion callback; that callback frees it.
-            IntPtr saveptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(sv));
+            IntPtr saveptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(sv) + IntPtr.Size);
             Marshal.StructureToPtr(sv, saveptr, false);
+            Marshal.WriteIntPtr(saveptr, Marshal.SizeOf(sv), GCHandle.ToIntPtr(GCHandle.Alloc(sv.callback)));
 
 
             int rt = prilavel_api.GemNotifyAlarm(this.eqid, this.alid, alflag,
@@ -126,7 +127,7 @@ namespace ObdeLia
 
             // A negative result means the callback will not come, so the block is freed here; on
             // zero or positive results ownership stays with the callback.
-            if (rt < 0) Marshal.FreeCoTaskMem(saveptr);
+            if (rt < 0) { DshLib.free_attr(Marshal.ReadIntPtr(saveptr, Marshal.SizeOf(sv))); Marshal.FreeCoTaskMem(saveptr); }
             return rt;
         }
 
@@ -145,6 +146,7 @@ namespace ObdeLia
             // The caller's delegate and upara come back from the saved block; the block is freed
             // only after the callback returns.
             sv.callback(eqid, end_status, alid, sv.upara);
+            DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS5F1_attr_save))));
             Marshal.FreeCoTaskMem(save_ptr);
             return 0;
         }

@@ -94,14 +94,15 @@ namespace ObdeLia
             save.upara = upara;
             // Unmanaged copy of the callback and upara; callback_s5f3 frees it after calling the
             // user delegate.
-            IntPtr saveptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
+            IntPtr saveptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
             Marshal.StructureToPtr(save, saveptr, false);
+            Marshal.WriteIntPtr(saveptr, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
 
             int rt = prilavel_api.GemSendS5F3(this.eqid, this.alid,
                 this.aled, this.all_flag, ref ackc5, cback_s5f3, saveptr);
 
             // On failure no callback will run, so the block is released here to avoid a leak.
-            if (rt < 0) Marshal.FreeCoTaskMem(saveptr);
+            if (rt < 0) { DshLib.free_attr(Marshal.ReadIntPtr(saveptr, Marshal.SizeOf(save))); Marshal.FreeCoTaskMem(saveptr); }
             return rt;
         }
 
@@ -118,6 +119,7 @@ namespace ObdeLia
                 save_ptr, typeof(TS5F3_attr_save));
 
             save.callback(eqid, end_status, ref ackc5, save.upara);
+            DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS5F3_attr_save))));
             Marshal.FreeCoTaskMem(save_ptr);
             return 0;
         }

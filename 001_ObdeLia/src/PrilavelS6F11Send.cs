@@ -118,15 +118,16 @@ namespace ObdeLia
             save.ceid = ceid;
             // Unmanaged copy handed to native code; callback_NotifyEvent frees it after calling
             // the user delegate.
-            IntPtr saveptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
+            IntPtr saveptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
             Marshal.StructureToPtr(save, saveptr, false);
+            Marshal.WriteIntPtr(saveptr, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
 
             int rt = prilavel_api.GemNotifyEvent(this.eqid, this.ceid,
                         cback_s6f11, saveptr);
 
             // A negative result means the callback will not run, so the block is freed here;
             // otherwise the callback owns it.
-            if (rt < 0) Marshal.FreeCoTaskMem(saveptr);
+            if (rt < 0) { DshLib.free_attr(Marshal.ReadIntPtr(saveptr, Marshal.SizeOf(save))); Marshal.FreeCoTaskMem(saveptr); }
             return rt;
         }
 
@@ -144,6 +145,7 @@ namespace ObdeLia
             // The user callback runs before the block is freed; the ceid passed on is the one from
             // native code.
             save.callback(eqid, end_status, ceid, save.upara);
+            DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS6F11_attr_save))));
             Marshal.FreeCoTaskMem(save_ptr);
             return 0;
         }

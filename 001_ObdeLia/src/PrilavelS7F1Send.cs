@@ -103,15 +103,16 @@ namespace ObdeLia
             TS7F1_attr_save save = new TS7F1_attr_save ();
             // Allocated before the fields are set; the structure is only copied after callback and
             // upara are filled in.
-            IntPtr save_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
+            IntPtr save_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
             save.callback = callback;
             save.upara = upara;
             Marshal.StructureToPtr(save, save_ptr, false);
+            Marshal.WriteIntPtr(save_ptr, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
 
 			int status = prilavel_api.GemSendS7F1(eqid, ppid, length, ref ppgnt, cback_s7f1, save_ptr);
             // Freed here only when the send fails; otherwise callback_S7F1 frees it after the
             // reply.
-            if (status < 0) Marshal.FreeCoTaskMem(save_ptr);
+            if (status < 0) { DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(save))); Marshal.FreeCoTaskMem(save_ptr); }
             return status;
         }
 
@@ -128,6 +129,7 @@ namespace ObdeLia
                 (save_ptr, typeof(TS7F1_attr_save));
             save.callback(eqid, end_status, ref ppgnt, save.upara);
             // Released after the user callback returns, so the callback must not keep the pointer.
+            DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS7F1_attr_save))));
             Marshal.FreeCoTaskMem(save_ptr);
             return 0;
         }

@@ -151,8 +151,9 @@ namespace ObdeLia
 		    save.callback = callback;
 		    save.upara    = upara;
 		    
-            save_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
+            save_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
             Marshal.StructureToPtr(save, save_ptr, false);
+            Marshal.WriteIntPtr(save_ptr, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
             
             TFPP_INFO info = new TFPP_INFO();
 
@@ -162,6 +163,7 @@ namespace ObdeLia
             // follow.
             if (status < 0)
             {
+                DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(save)));
                 Marshal.FreeCoTaskMem(save_ptr);
                 return status;
             }
@@ -171,7 +173,7 @@ namespace ObdeLia
             // have copied it.
             dsh_lib.DshFreeTFPP_INFO(ref info);
             // On success save_ptr is freed by callback_S7F23 instead.
-            if (status < 0) Marshal.FreeCoTaskMem(save_ptr);
+            if (status < 0) { DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(save))); Marshal.FreeCoTaskMem(save_ptr); }
             return status;
         }
 
@@ -182,6 +184,7 @@ namespace ObdeLia
             /* Marshalling Structure */
             TS7F23_para_save save = (TS7F23_para_save)Marshal.PtrToStructure(save_ptr, typeof(TS7F23_para_save));
             save.callback(eqid, end_status, ref ackc7, save.upara);
+            DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS7F23_para_save))));
             Marshal.FreeCoTaskMem(save_ptr);
             return 0;
         }

@@ -112,9 +112,10 @@ namespace ObdeLia
             save.upara=upara;
 
             // unmanaged領域の確保
-            IntPtr save_ptr=(IntPtr)Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
+            IntPtr save_ptr=(IntPtr)Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
             // unmanaged領域にデータをコピー
             Marshal.StructureToPtr(save, save_ptr, false);
+            Marshal.WriteIntPtr(save_ptr, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
 
             // 送信
             int status=prilavel_api.GemSendS7F29(eqid,length,ref ppgnt, cback_s7f29, save_ptr);
@@ -122,6 +123,7 @@ namespace ObdeLia
             // only callback_S7F29 frees it, exactly once.
             if(status<0){
                 // 送信エラーなら、送信コールバック関数は呼ばれないので、ここで消す
+                DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(save)));
                 Marshal.FreeCoTaskMem(save_ptr);
             }
             return(status);
@@ -140,6 +142,7 @@ namespace ObdeLia
             save.callback(eqid,end_status,ref ppgnt,save.upara);
 
             // 送信時のコールバック関数通知が終了したので、unmanagedメモリを開放する
+            DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS7F29_attr_save))));
             Marshal.FreeCoTaskMem(save_ptr);
 
             // The native side always receives 0, whatever the user callback did.

@@ -163,9 +163,10 @@ namespace ObdeLia
             save.upara=upara;
 
             // unmanagedメモリを確保する
-            save_ptr=(IntPtr)Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
+            save_ptr=(IntPtr)Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
             // unmanaged領域にデータをコピー
             Marshal.StructureToPtr(save, save_ptr, false);
+            Marshal.WriteIntPtr(save_ptr, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
 
             // PP情報変換
             TPP_INFO ppptr=new TPP_INFO();
@@ -187,6 +188,7 @@ namespace ObdeLia
             // ppptr was already freed above whatever the status.
             if(status<0){
                 // 送信エラーなら、送信コールバック関数は呼ばれないので、ここで消す
+                DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(save)));
                 Marshal.FreeCoTaskMem(save_ptr);
             }
             return(status);
@@ -206,6 +208,7 @@ namespace ObdeLia
             save.callback(eqid,end_status,ref ackc7,save.upara);
 
             // 送信時のコールバック関数通知が終了したので、unmanagedメモリを開放する
+            DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS7F3_para_save))));
             Marshal.FreeCoTaskMem(save_ptr);
 
             // 0 is always returned to the native caller once the user callback is done.

@@ -109,15 +109,17 @@ namespace ObdeLia
             int num = 0;
             save.callback = callback;
             save.upara = upara;
-            IntPtr destination = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
-            // Marshaling a delegate field this way stores a function pointer, not a GC reference.
-            // The managed callback must stay reachable elsewhere until the reply arrives.
+            IntPtr destination = Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
+            // Marshaling a delegate field this way stores a function pointer, not a GC reference,
+            // so a GC handle to the callback is kept after the struct until the reply arrives.
             Marshal.StructureToPtr(save, destination, false);
+            Marshal.WriteIntPtr(destination, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
             num = prilavel_api.GemSendS10F1(this.eqid, this.t_info.tid, this.t_info.text, ref ackc10, cback_s10f1, destination);
             // A negative result means no callback will fire, so the save block must be freed here
             // or it leaks. On success, ownership passes to callback_S10F1.
             if (num < 0)
             {
+                DshLib.free_attr(Marshal.ReadIntPtr(destination, Marshal.SizeOf(save)));
                 Marshal.FreeCoTaskMem(destination);
             }
             return num;
@@ -130,6 +132,7 @@ namespace ObdeLia
             // memory.
             TS10F1_attr_save save = (TS10F1_attr_save) Marshal.PtrToStructure(save_ptr, typeof(TS10F1_attr_save));
             save.callback(eqid, end_status, ref ackc10, save.upara);
+            DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS10F1_attr_save))));
             Marshal.FreeCoTaskMem(save_ptr);
             return 0;
         }
@@ -305,11 +308,13 @@ namespace ObdeLia
             int num = 0;
             save.callback = callback;
             save.upara = upara;
-            IntPtr destination = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
+            IntPtr destination = Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
             Marshal.StructureToPtr(save, destination, false);
+            Marshal.WriteIntPtr(destination, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
             num = prilavel_api.GemSendS10F3(this.eqid, this.t_info.tid, this.t_info.text, ref ackc10, cback_s10f3, destination);
             if (num < 0)
             {
+                DshLib.free_attr(Marshal.ReadIntPtr(destination, Marshal.SizeOf(save)));
                 Marshal.FreeCoTaskMem(destination);
             }
             return num;
@@ -319,6 +324,7 @@ namespace ObdeLia
         {
             TS10F3_attr_save save = (TS10F3_attr_save) Marshal.PtrToStructure(save_ptr, typeof(TS10F3_attr_save));
             save.callback(eqid, end_status, ref ackc10, save.upara);
+            DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS10F3_attr_save))));
             Marshal.FreeCoTaskMem(save_ptr);
             return 0;
         }
@@ -488,8 +494,9 @@ namespace ObdeLia
             int num = 0;
             save.callback = callback;
             save.upara = upara;
-            IntPtr destination = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
+            IntPtr destination = Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
             Marshal.StructureToPtr(save, destination, false);
+            Marshal.WriteIntPtr(destination, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
             TTERMTEXT_INFO ttermtext_info = new TTERMTEXT_INFO();
             dsh_lib.DshInitTTERMTEXT_INFO(ref ttermtext_info, this.t_info.tid, this.t_info.count);
             for (num2 = 0; num2 < this.t_info.count; num2++)
@@ -502,6 +509,7 @@ namespace ObdeLia
             dsh_lib.DshFreeTTERMTEXT_INFO(ref ttermtext_info);
             if (num < 0)
             {
+                DshLib.free_attr(Marshal.ReadIntPtr(destination, Marshal.SizeOf(save)));
                 Marshal.FreeCoTaskMem(destination);
             }
             return num;
@@ -511,6 +519,7 @@ namespace ObdeLia
         {
             TS10F5_attr_save save = (TS10F5_attr_save) Marshal.PtrToStructure(save_ptr, typeof(TS10F5_attr_save));
             save.callback(eqid, end_status, ref ackc10, save.upara);
+            DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS10F5_attr_save))));
             Marshal.FreeCoTaskMem(save_ptr);
             return 0;
         }
