@@ -196,6 +196,9 @@ public class DecodeErrorTests
 		Assert.Equal("COUNT", r.list[1].name);
 		Assert.Equal(HSMS.F_U4, r.list[1].format);
 		Assert.Equal("25", DshLib.DshPtrToFmtDataString(r.list[1].value, r.list[1].format, r.list[1].size));
+		Assert.Equal(0, r.decode(ref m));
+		Assert.Equal(2, r.count);
+		Assert.Equal("LOT-1", DshLib.DshPtrToFmtDataString(r.list[0].value, r.list[0].format, r.list[0].size));
 	}
 
 	[Fact]

@@ -67,6 +67,10 @@ public class SettingTests
 			count.SelectedIndex = 0;
 			FormDriver.Click(f, "btnSetVLimit");
 			Assert.Contains("  !! set error", sim.NewLog());
+			count.SelectedIndex = 4;
+			sim.MarkLog();
+			FormDriver.Click(f, "btnSetVLimit");
+			Assert.Contains("  !! set error", sim.NewLog());
 
 			count.SelectedIndex = 1;
 			id.Text = "7";
@@ -123,6 +127,10 @@ public class SettingTests
 			FormDriver.Click(f, "btnGet");
 			Assert.Contains("    f count   = 0", sim.NewLog());
 			Assert.Empty(funcs.Items);
+
+			for (int i = 0; i < 17; i++) FormDriver.Click(f, "btnAdd");
+			Assert.Contains("  !! function list full S=6", sim.NewLog());
+			Assert.Equal(16, funcs.Items.Count);
 		});
 	}
 }
