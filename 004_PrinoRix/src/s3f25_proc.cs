@@ -13,37 +13,37 @@ namespace PrinoRix
         {
             OutLog("  S3F25 : Port  Action  Received");
             int ack = 0;
-            int num2 = 0;
+            int err_count = 0;
             ObdeLia.PrilavelPortActionRsp sdata;
             ObdeLia.DshPortAction info = new ObdeLia.DshPortAction();
-            int num3 = info.decode(ref smsg);
-            if (num3 == 0)
+            int ei = info.decode(ref smsg);
+            if (ei == 0)
             {
                 disp_port.disp_DshPortAction(ref info);
                 ack = formAckSet.get_ack_data(9);
                 if (ack != 0)
                 {
-                    num2 = 1;
+                    err_count = 1;
                 }
                 sdata = new ObdeLia.PrilavelPortActionRsp(ack);
-                int index = 0;
-                while (index < num2)
+                int i = 0;
+                while (i < err_count)
                 {
-                    sdata.add_error(index + 3, "ErrText-" + index.ToString());
-                    index++;
+                    sdata.add_error(i + 3, "ErrText-" + i.ToString());
+                    i++;
                 }
             }
             else
             {
                 OutLog("  !! S3F25 decode error");
                 ack = 5;
-                num2 = 1;
+                err_count = 1;
                 sdata = new ObdeLia.PrilavelPortActionRsp(ack);
-                int num6 = 0;
-                while (num6 < num2)
+                int i = 0;
+                while (i < err_count)
                 {
-                    sdata.add_error(num6 + 3, "DecodeError");
-                    num6++;
+                    sdata.add_error(i + 3, "DecodeError");
+                    i++;
                 }
             }
             ObdeLia.PortActionResponder response = new ObdeLia.PortActionResponder(eqid);
