@@ -13,37 +13,37 @@ namespace PrinoRix
         {
             OutLog(" S3F23 : Port Group Action  Received");
             int ack = 0;
-            int num2 = 0;
+            int err_count = 0;
             ObdeLia.PrilavelPortActionRsp sdata;
             ObdeLia.DshPortGroupAction info = new ObdeLia.DshPortGroupAction();
-            int num3 = info.decode(ref smsg);
-            if (num3 == 0)
+            int ei = info.decode(ref smsg);
+            if (ei == 0)
             {
                 disp_port.disp_DshPortGroupAction(ref info);
                 ack = formAckSet.get_ack_data(8);
                 if (ack != 0)
                 {
-                    num2 = 1;
+                    err_count = 1;
                 }
                 sdata = new ObdeLia.PrilavelPortActionRsp(ack);
-                int index = 0;
-                while (index < num2)
+                int i = 0;
+                while (i < err_count)
                 {
-                    sdata.add_error(index + 3, "ErrText-" + index.ToString());
-                    index++;
+                    sdata.add_error(i + 3, "ErrText-" + i.ToString());
+                    i++;
                 }
             }
             else
             {
                 OutLog("  !! S3F23 decode error");
                 ack = 5;
-                num2 = 1;
+                err_count = 1;
                 sdata = new ObdeLia.PrilavelPortActionRsp(ack);
-                int num6 = 0;
-                while (num6 < num2)
+                int i = 0;
+                while (i < err_count)
                 {
-                    sdata.add_error(num6 + 3, "DecodeError");
-                    num6++;
+                    sdata.add_error(i + 3, "DecodeError");
+                    i++;
                 }
             }
             ObdeLia.PrilavelS3F24Response response = new ObdeLia.PrilavelS3F24Response(eqid);
