@@ -12,49 +12,49 @@ namespace PrinoRix
             OutLog("  S2F49 : Enhanced Remote Command Received");
             ObdeLia.PrilavelERCmd data = new ObdeLia.PrilavelERCmd();
             ObdeLia.PrilavelRCmdRsp sdata;
-            int num = 0;
-            int num2 = 0;
-            int num3 = data.decode(ref smsg);
-            if (num3 == 0)
+            int ack = 0;
+            int ack_count = 0;
+            int ei = data.decode(ref smsg);
+            if (ei == 0)
             {
                 disp_erc_info.disp_DshERCmd(ref data);
-                num = formAckSet.get_ack_data(6);
-                if (num != 0)
+                ack = formAckSet.get_ack_data(6);
+                if (ack != 0)
                 {
-                    num2 = data.count;
+                    ack_count = data.count;
                 }
-                sdata = new ObdeLia.PrilavelRCmdRsp(num);
-                if (num2 > 0)
+                sdata = new ObdeLia.PrilavelRCmdRsp(ack);
+                if (ack_count > 0)
                 {
-                    int index = 0;
-                    while (index < num2)
+                    int i = 0;
+                    while (i < ack_count)
                     {
-                        string str = "?????";
-                        if (data.list[index].count == 1)
+                        string cp_name = "?????";
+                        if (data.list[i].count == 1)
                         {
-                            if (data.count > index)
+                            if (data.count > i)
                             {
-                                str = data.list[index].para_list[0].name;
+                                cp_name = data.list[i].para_list[0].name;
                             }
-                            sdata.add_ack(str, index + 2);
+                            sdata.add_ack(cp_name, i + 2);
                         }
                         else
                         {
-                            if (data.count > index)
+                            if (data.count > i)
                             {
-                                str = data.list[index].cp_name;
+                                cp_name = data.list[i].cp_name;
                             }
-                            sdata.add_ack(str, index + 2);
+                            sdata.add_ack(cp_name, i + 2);
                         }
-                        index++;
+                        i++;
                     }
                 }
             }
             else
             {
                 OutLog("  !! S2F49 decode error");
-                num = 5;
-                sdata = new ObdeLia.PrilavelRCmdRsp(num);
+                ack = 5;
+                sdata = new ObdeLia.PrilavelRCmdRsp(ack);
             }
             ObdeLia.PrilavelS2F50Response response = new ObdeLia.PrilavelS2F50Response(eqid);
             response.response(trid, ref sdata);
