@@ -12,31 +12,31 @@ namespace PrinoRix
             OutLog("  S16F5 : PRJob Command Requeset");
             ObdeLia.DshPrjCmd cmdinfo = new ObdeLia.DshPrjCmd();
             ObdeLia.DshS16Rsp sdata;
-            int num = 0;
-            int num2 = 0;
-            int num3 = cmdinfo.decode(ref smsg);
-            if (num3 == 0)
+            int ack = 0;
+            int err_count = 0;
+            int ei = cmdinfo.decode(ref smsg);
+            if (ei == 0)
             {
                 disp_prj_info.disp_DshPrjCmd(ref cmdinfo);
-                num = formAckSet.get_ack_data(0x16);
-                if (num == 0)
+                ack = formAckSet.get_ack_data(0x16);
+                if (ack == 0)
                 {
-                    num2 = 2;
+                    err_count = 2;
                 }
-                sdata = new ObdeLia.DshS16Rsp(cmdinfo.prjid, num);
-                int index = 0;
-                while (index < num2)
+                sdata = new ObdeLia.DshS16Rsp(cmdinfo.prjid, ack);
+                int i = 0;
+                while (i < err_count)
                 {
-                    sdata.add_error(index + 1, "err_text-" + index.ToString());
-                    index++;
+                    sdata.add_error(i + 1, "err_text-" + i.ToString());
+                    i++;
                 }
             }
             else
             {
                 OutLog("  !! S16F5 decode error");
-                num = 0;
-                num2 = 1;
-                sdata = new ObdeLia.DshS16Rsp(cmdinfo.prjid, num);
+                ack = 0;
+                err_count = 1;
+                sdata = new ObdeLia.DshS16Rsp(cmdinfo.prjid, ack);
                 sdata.add_error(5, "decode error");
             }
             ObdeLia.PrilavelS16F6Response response = new ObdeLia.PrilavelS16F6Response(eqid);
