@@ -11,16 +11,16 @@ namespace PrinoRix
         {
             OutLog(" S2F41 : Remote Host Command Received");
             int ack = 0;
-            int num2 = 0;
+            int ack_count = 0;
             ObdeLia.PrilavelRCmd cmdinfo = new ObdeLia.PrilavelRCmd();
-            int num3 = cmdinfo.decode(ref smsg);
-            if (num3 >= 0)
+            int ei = cmdinfo.decode(ref smsg);
+            if (ei >= 0)
             {
                 disp_rc_info.disp_DshRCmd(ref cmdinfo);
                 ack = formAckSet.get_ack_data(3);
                 if (ack != 0)
                 {
-                    num2 = 3;
+                    ack_count = 3;
                 }
             }
             else
@@ -28,24 +28,24 @@ namespace PrinoRix
                 OutLog("  !! S2F41 decode error");
                 ack = 1;
             }
-            ObdeLia.PrilavelRCmdRsp response = new ObdeLia.PrilavelRCmdRsp(ack);
-            int index = 0;
-            while (index < num2)
+            ObdeLia.PrilavelRCmdRsp sdata = new ObdeLia.PrilavelRCmdRsp(ack);
+            int i = 0;
+            while (i < ack_count)
             {
-                string str = "?????";
+                string cp_name = "?????";
                 OutLog(" s2f41 count=" + cmdinfo.count.ToString());
-                if (cmdinfo.count > index)
+                if (cmdinfo.count > i)
                 {
-                    str = cmdinfo.list[index].name;
+                    cp_name = cmdinfo.list[i].name;
                 }
-                response.add_ack(str, index + 1);
-                index++;
+                sdata.add_ack(cp_name, i + 1);
+                i++;
             }
-            ObdeLia.PrilavelS2F42Response response2 = new ObdeLia.PrilavelS2F42Response(eqid);
-            response2.response(trid, ref response);
+            ObdeLia.PrilavelS2F42Response response = new ObdeLia.PrilavelS2F42Response(eqid);
+            response.response(trid, ref sdata);
             cmdinfo.Dispose();
+            sdata.Dispose();
             response.Dispose();
-            response2.Dispose();
         }
     }
 }
