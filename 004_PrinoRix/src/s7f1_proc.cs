@@ -12,8 +12,8 @@ namespace PrinoRix
             int ack = 0;
             OutLog(" S7F1 : Process Program Inquire");
             ObdeLia.DshPPI data = new ObdeLia.DshPPI();
-            int num2 = data.decode(ref smsg);
-            if (num2 == 0)
+            int ei = data.decode(ref smsg);
+            if (ei == 0)
             {
                 disp_pp_info.disp_DshPPI(ref data);
             }
