@@ -11,21 +11,21 @@ namespace PrinoRix
         {
             OutLog("  S6F1 : Trace Data");
             ObdeLia.DshTraceData data = new ObdeLia.DshTraceData(eqid);
-            int num = 0;
-            int num2 = data.decode(ref smsg);
-            if (num2 == 0)
+            int ack = 0;
+            int ei = data.decode(ref smsg);
+            if (ei == 0)
             {
                 disp_trace_info.disp_DshTraceData(eqid, ref data);
-                num = 0;
+                ack = 0;
             }
             else
             {
                 OutLog("  !! S6F1 decode error");
-                num = 1;
+                ack = 1;
             }
-            OutLog("  S6F2 ackc6 = " + num.ToString());
+            OutLog("  S6F2 ackc6 = " + ack.ToString());
             ObdeLia.PrilavelS6F2Response response = new ObdeLia.PrilavelS6F2Response(eqid);
-            response.response(trid, num);
+            response.response(trid, ack);
             data.Dispose();
             response = null;
         }
