@@ -12,8 +12,8 @@ namespace PrinoRix
             OutLog("  S5F1 : Alarm Report");
             int ack = 0;
             ObdeLia.DshAlarm info = new ObdeLia.DshAlarm(eqid);
-            int num2 = info.decode(ref smsg);
-            if (num2 == 0)
+            int ei = info.decode(ref smsg);
+            if (ei == 0)
             {
                 disp_alarm.disp_S5F1(ref info);
                 if (formMain.f_monitor != null)
