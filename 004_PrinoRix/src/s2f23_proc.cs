@@ -7,8 +7,8 @@ namespace PrinoRix
             DshLog.log(" S2F23 : Trace Condition Received***\n");
             int ack = 0;
             ObdeLia.PrilavelTrace traceinfo = new ObdeLia.PrilavelTrace(eqid);
-            int num2 = traceinfo.decode(ref smsg);
-            if (num2 >= 0)
+            int ei = traceinfo.decode(ref smsg);
+            if (ei >= 0)
             {
                 traceinfo.SetTraceInfo();
                 traceinfo.enable();
