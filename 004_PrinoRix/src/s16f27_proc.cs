@@ -12,26 +12,26 @@ namespace PrinoRix
             OutLog("  S16F27 : Control Command Request");
             ObdeLia.PrilavelCjCmd data = new ObdeLia.PrilavelCjCmd();
             ObdeLia.DshS16F27Rsp sdata;
-            int num = 0;
-            int num2 = data.decode(ref smsg);
-            if (num2 == 0)
+            int ack = 0;
+            int ei = data.decode(ref smsg);
+            if (ei == 0)
             {
                 disp_cj_info.disp_DshCjCmd(ref data);
-                num = formAckSet.get_ack_data(0x19);
-                if (num == 0)
+                ack = formAckSet.get_ack_data(0x19);
+                if (ack == 0)
                 {
-                    sdata = new ObdeLia.DshS16F27Rsp(num, 1, "errtext");
+                    sdata = new ObdeLia.DshS16F27Rsp(ack, 1, "errtext");
                 }
                 else
                 {
-                    sdata = new ObdeLia.DshS16F27Rsp(num);
+                    sdata = new ObdeLia.DshS16F27Rsp(ack);
                 }
             }
             else
             {
                 OutLog("  !! S16F27 decode error");
-                num = 0;
-                sdata = new ObdeLia.DshS16F27Rsp(num, 5, "decode error");
+                ack = 0;
+                sdata = new ObdeLia.DshS16F27Rsp(ack, 5, "decode error");
             }
             ObdeLia.PrilavelS16F28Response response = new ObdeLia.PrilavelS16F28Response(eqid);
             response.response(trid, ref sdata);
