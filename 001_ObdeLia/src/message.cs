@@ -106,7 +106,7 @@ namespace ObdeLia
         {
             TS10F1_attr_save save;
             save = new TS10F1_attr_save();
-            int num = 0;
+            int ret = 0;
             save.callback = callback;
             save.upara = upara;
             IntPtr destination = Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
@@ -114,15 +114,15 @@ namespace ObdeLia
             // so a GC handle to the callback is kept after the struct until the reply arrives.
             Marshal.StructureToPtr(save, destination, false);
             Marshal.WriteIntPtr(destination, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
-            num = prilavel_api.GemSendS10F1(this.eqid, this.t_info.tid, this.t_info.text, ref ackc10, cback_s10f1, destination);
+            ret = prilavel_api.GemSendS10F1(this.eqid, this.t_info.tid, this.t_info.text, ref ackc10, cback_s10f1, destination);
             // A negative result means no callback will fire, so the save block must be freed here
             // or it leaks. On success, ownership passes to callback_S10F1.
-            if (num < 0)
+            if (ret < 0)
             {
                 DshLib.free_attr(Marshal.ReadIntPtr(destination, Marshal.SizeOf(save)));
                 Marshal.FreeCoTaskMem(destination);
             }
-            return num;
+            return ret;
         }
 
         private static int callback_S10F1(int eqid, int end_status, ref int ackc10, IntPtr save_ptr)
@@ -219,11 +219,11 @@ namespace ObdeLia
             // Item format 8 with one element carries the ackc10 code. The reply is built fresh on
             // every call because DshSetupMsgForSend resets prmsg into text_ptr.
             HSMS.D_PutItem(ref this.prmsg, 8, ref ackc10, 1);
-            int num = dsh_lib.DshResponseSxFy(this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
+            int ret = dsh_lib.DshResponseSxFy(this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
             // The call waits until the engine reports this trid as sent, so text_ptr and prmsg are
             // not reused or collected while the reply is still going out.
             DshEngine.wait_rsp_sent(trid);
-            return num;
+            return ret;
         }
     }
 
@@ -305,19 +305,19 @@ namespace ObdeLia
         public int send_s10f3(ref int ackc10, PrilavelCallback.callback_s10f3 callback, uint upara)
         {
             TS10F3_attr_save save = new TS10F3_attr_save();
-            int num = 0;
+            int ret = 0;
             save.callback = callback;
             save.upara = upara;
             IntPtr destination = Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
             Marshal.StructureToPtr(save, destination, false);
             Marshal.WriteIntPtr(destination, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
-            num = prilavel_api.GemSendS10F3(this.eqid, this.t_info.tid, this.t_info.text, ref ackc10, cback_s10f3, destination);
-            if (num < 0)
+            ret = prilavel_api.GemSendS10F3(this.eqid, this.t_info.tid, this.t_info.text, ref ackc10, cback_s10f3, destination);
+            if (ret < 0)
             {
                 DshLib.free_attr(Marshal.ReadIntPtr(destination, Marshal.SizeOf(save)));
                 Marshal.FreeCoTaskMem(destination);
             }
-            return num;
+            return ret;
         }
 
         private static int callback_S10F3(int eqid, int end_status, ref int ackc10, IntPtr save_ptr)
@@ -403,9 +403,9 @@ namespace ObdeLia
         {
             dsh_lib.DshSetupMsgForSend(ref this.prmsg, 10, 4, 0, this.text_ptr, 0x22);
             HSMS.D_PutItem(ref this.prmsg, 8, ref ackc10, 1);
-            int num = dsh_lib.DshResponseSxFy(this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
+            int ret = dsh_lib.DshResponseSxFy(this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
             DshEngine.wait_rsp_sent(trid);
-            return num;
+            return ret;
         }
     }
 
@@ -488,10 +488,10 @@ namespace ObdeLia
         /// </summary>
         public int send_s10f5(ref int ackc10, PrilavelCallback.callback_s10f5 callback, uint upara)
         {
-            int num2;
+            int i;
             TS10F5_attr_save save;
             save = new TS10F5_attr_save();
-            int num = 0;
+            int ret = 0;
             save.callback = callback;
             save.upara = upara;
             IntPtr destination = Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
@@ -499,20 +499,20 @@ namespace ObdeLia
             Marshal.WriteIntPtr(destination, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
             TTERMTEXT_INFO ttermtext_info = new TTERMTEXT_INFO();
             dsh_lib.DshInitTTERMTEXT_INFO(ref ttermtext_info, this.t_info.tid, this.t_info.count);
-            for (num2 = 0; num2 < this.t_info.count; num2++)
+            for (i = 0; i < this.t_info.count; i++)
             {
-                dsh_lib.DshAddTTERMTEXT_INFO(ref ttermtext_info, this.t_info.list[num2]);
+                dsh_lib.DshAddTTERMTEXT_INFO(ref ttermtext_info, this.t_info.list[i]);
             }
             // The save block follows the same rule as the other sends: freed here only when the
             // call fails at once, and otherwise by callback_S10F5.
-            num = prilavel_api.GemSendS10F5(this.eqid, ref ttermtext_info, ref ackc10, cback_s10f5, destination);
+            ret = prilavel_api.GemSendS10F5(this.eqid, ref ttermtext_info, ref ackc10, cback_s10f5, destination);
             dsh_lib.DshFreeTTERMTEXT_INFO(ref ttermtext_info);
-            if (num < 0)
+            if (ret < 0)
             {
                 DshLib.free_attr(Marshal.ReadIntPtr(destination, Marshal.SizeOf(save)));
                 Marshal.FreeCoTaskMem(destination);
             }
-            return num;
+            return ret;
         }
 
         private static int callback_S10F5(int eqid, int end_status, ref int ackc10, IntPtr save_ptr)
@@ -526,16 +526,16 @@ namespace ObdeLia
 
         public int send_wait(ref int ackc10)
         {
-            int num;
+            int i;
             TTERMTEXT_INFO ttermtext_info = new TTERMTEXT_INFO();
             dsh_lib.DshInitTTERMTEXT_INFO(ref ttermtext_info, this.t_info.tid, this.t_info.count);
-            for (num = 0; num < this.t_info.count; num++)
+            for (i = 0; i < this.t_info.count; i++)
             {
-                dsh_lib.DshAddTTERMTEXT_INFO(ref ttermtext_info, this.t_info.list[num]);
+                dsh_lib.DshAddTTERMTEXT_INFO(ref ttermtext_info, this.t_info.list[i]);
             }
-            int num2 = prilavel_api.GemSendS10F5(this.eqid, ref ttermtext_info, ref ackc10, null, IntPtr.Zero);
+            int ret = prilavel_api.GemSendS10F5(this.eqid, ref ttermtext_info, ref ackc10, null, IntPtr.Zero);
             dsh_lib.DshFreeTTERMTEXT_INFO(ref ttermtext_info);
-            return num2;
+            return ret;
         }
 
         public struct TS10F5_attr_save
@@ -600,9 +600,9 @@ namespace ObdeLia
         {
             dsh_lib.DshSetupMsgForSend(ref this.prmsg, 10, 6, 0, this.text_ptr, 0x20);
             HSMS.D_PutItem(ref this.prmsg, 8, ref ackc10, 1);
-            int num = dsh_lib.DshResponseSxFy(this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
+            int ret = dsh_lib.DshResponseSxFy(this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
             DshEngine.wait_rsp_sent(trid);
-            return num;
+            return ret;
         }
     }
 
@@ -676,14 +676,14 @@ namespace ObdeLia
                 dsh_lib.DshPutTOBJ_ERR_INFO(ref tobj_err_info, rsp_class.list[i].errcode, rsp_class.list[i].errtext);
             }
             dsh_lib.DshMakeS14F9Response(ref cj_class, ref tobj_err_info, ref this.prmsg, this.text_ptr, 0x1000);
-            int num2 = dsh_lib.DshResponseSxFy(this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
+            int ret = dsh_lib.DshResponseSxFy(this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
             // Both unmanaged structures are freed only after the engine reports the reply sent.
             // Freeing them before wait_rsp_sent could release data the outgoing message still
             // uses.
             DshEngine.wait_rsp_sent(trid);
             dsh_lib.DshFreeTOBJ_INFO(ref cj_class);
             dsh_lib.DshFreeTOBJ_ERR_INFO(ref tobj_err_info);
-            return num2;
+            return ret;
         }
     }
 
@@ -754,11 +754,11 @@ namespace ObdeLia
                 dsh_lib.DshPutTOBJ_ERR_INFO(ref tobj_err_info, rsp_class.list[i].errcode, rsp_class.list[i].errtext);
             }
             dsh_lib.DshMakeS14F11Response(ref cj_class, ref tobj_err_info, ref this.prmsg, this.text_ptr, 0x1000);
-            int num2 = dsh_lib.DshResponseSxFy(this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
+            int ret = dsh_lib.DshResponseSxFy(this.eqid, trid, ref this.prmsg, callback_def.cback_rsp);
             DshEngine.wait_rsp_sent(trid);
             dsh_lib.DshFreeTOBJ_INFO(ref cj_class);
             dsh_lib.DshFreeTOBJ_ERR_INFO(ref tobj_err_info);
-            return num2;
+            return ret;
         }
     }
 }
