@@ -107,16 +107,16 @@ namespace ObdeLia
         /// </summary>
         public int alloc_id(string ppid)
         {
-            int num = 0;
+            int index = 0;
             this.init();
-            int num2 = prilavel_api.GemAllocPpInfo(this.eqid, ppid, ref num);
-            if (num2 >= 0)
+            int ret = prilavel_api.GemAllocPpInfo(this.eqid, ppid, ref index);
+            if (ret >= 0)
             {
                 this.ppid = ppid;
                 this.name = ppid;
                 this.valid = true;
             }
-            return num2;
+            return ret;
         }
 
         /// <summary>
@@ -125,7 +125,7 @@ namespace ObdeLia
         /// </summary>
         public int set()
         {
-            int num = 0;
+            int ret = 0;
             if ((this.ppid == null) || (this.ppid == ""))
             {
                 return -1;
@@ -135,9 +135,9 @@ namespace ObdeLia
             {
                 return -1;
             }
-            num = prilavel_api.GemSetPpInfo(this.eqid, ref info);
+            ret = prilavel_api.GemSetPpInfo(this.eqid, ref info);
             dsh_lib.DshFreeTPP_INFO(ref info);
-            return num;
+            return ret;
         }
 
         /// <summary>
@@ -146,9 +146,9 @@ namespace ObdeLia
         /// </summary>
         public int prepare(ref TPP_INFO info)
         {
-            int num = 0;
+            int ret = 0;
             dsh_lib.DshInitPpInfo(ref info, this.ppid, this.ppbody);
-            return num;
+            return ret;
         }
 
         public int get(string ppid)
@@ -165,8 +165,8 @@ namespace ObdeLia
             this.ppid = ppid;
             this.name = ppid;
             TPP_INFO info = new TPP_INFO();
-            int num = prilavel_api.GemGetPpInfo(this.eqid, ppid, ref info);
-            if (num < 0)
+            int ret = prilavel_api.GemGetPpInfo(this.eqid, ppid, ref info);
+            if (ret < 0)
             {
                 this.valid = false;
             }
@@ -178,7 +178,7 @@ namespace ObdeLia
                 dsh_lib.DshFreeTPP_INFO(ref info);
                 this.valid = true;
             }
-            return num;
+            return ret;
         }
 
         public int delete()
@@ -218,13 +218,13 @@ namespace ObdeLia
             this.ppid = "";
             this.ppbody = "";
             zero = Marshal.AllocCoTaskMem(0x100);
-            int num = dsh_lib.DshDecodeS7F5(ref smsg, zero, 0x100);
-            if (num == 0)
+            int ret = dsh_lib.DshDecodeS7F5(ref smsg, zero, 0x100);
+            if (ret == 0)
             {
                 this.ppid = Marshal.PtrToStringAnsi(zero);
             }
             Marshal.FreeCoTaskMem(zero);
-            return num;
+            return ret;
         }
 
         /// <summary>
@@ -251,12 +251,12 @@ namespace ObdeLia
         /// </summary>
         public int get_id_count()
         {
-            int num = prilavel_api.GemGetPpCount(this.eqid);
-            if (num < 0)
+            int count = prilavel_api.GemGetPpCount(this.eqid);
+            if (count < 0)
             {
-                num = 0;
+                count = 0;
             }
-            return num;
+            return count;
         }
 
         /// <summary>
@@ -265,14 +265,14 @@ namespace ObdeLia
         /// </summary>
         public int get_id_list(string[] id_list, string[] name_list, int list_size)
         {
-            int num = 0;
+            int ret = 0;
             IntPtr menu = new IntPtr();
-            num = prilavel_api.GemGetPpList(this.eqid, ref menu);
-            if (num == 0)
+            ret = prilavel_api.GemGetPpList(this.eqid, ref menu);
+            if (ret == 0)
             {
-                num = PrilavelIdList.StoreText_DLIST(menu, id_list, name_list, list_size);
+                ret = PrilavelIdList.StoreText_DLIST(menu, id_list, name_list, list_size);
             }
-            return num;
+            return ret;
         }
     }
 }
