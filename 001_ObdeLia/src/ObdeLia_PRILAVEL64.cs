@@ -828,7 +828,7 @@ namespace ObdeLia
 			{
 				PrilavelPtrToData    p_data  = new PrilavelPtrToData();
 	            p_data.ptr_to_value(value, format);
-				val     = (float)p_data.f_32;
+				val     = p_data.f_32;
 			}
 
 			return ret;
@@ -847,7 +847,7 @@ namespace ObdeLia
 			{
 				PrilavelPtrToData    p_data  = new PrilavelPtrToData();
 	            p_data.ptr_to_value(value, format);
-				val     = (double)p_data.f_64;
+				val     = p_data.f_64;
 			}
 
 			return ret;

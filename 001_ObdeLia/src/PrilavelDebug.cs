@@ -49,13 +49,13 @@ namespace ObdeLia
         /// The counter arrays are sized by DBG_PrilavelCount when the type loads, so they exist
         /// before init_PrilavelDebug. Every DBG_ index must stay below DBG_PrilavelCount.
         /// </summary>
-        private static int[] new_count = new int[(int)DBG_PrilavelCount];          // 지금까지 생성된 n번째 객체의 개수
-        private static int[] dis_count = new int[(int)DBG_PrilavelCount];           // 지금까지 파괴된 n번째 객체의 개수
+        private static int[] new_count = new int[DBG_PrilavelCount];          // 지금까지 생성된 n번째 객체의 개수
+        private static int[] dis_count = new int[DBG_PrilavelCount];           // 지금까지 파괴된 n번째 객체의 개수
         /// <summary>
         /// Incremented when OutLogN gets flag -1. dis_count is incremented for any flag other than
         /// 1 or -1.
         /// </summary>
-        private static int[] fin_count = new int[(int)DBG_PrilavelCount];          // 지금까지 마지막으로 파괴된 n번째 객체의 개수
+        private static int[] fin_count = new int[DBG_PrilavelCount];          // 지금까지 마지막으로 파괴된 n번째 객체의 개수
 
         public const int DBG_PrilavelAccessError = 0;
         public const int DBG_PrilavelAlarm = 1;
@@ -273,7 +273,7 @@ namespace ObdeLia
             if (PrilavelDebug.active)
                 return;
 
-            int count = (int)DBG_PrilavelCount;
+            int count = DBG_PrilavelCount;
             PrilavelDebug.trace_flag_count = count;
             // Array.Resize allocates the array when the reference is still null. The loop below
             // then clears every flag, so each class starts with tracing off.
@@ -361,7 +361,7 @@ namespace ObdeLia
             String cn = PrilavelDebug.class_name[x];
             // The pad width is the value of DBG_PrilavelCjCmd, 16. "PrilavelCj" (10 chars) gets 6
             // trailing spaces. Longer names are left unchanged, so their columns shift.
-            cn = cn.PadRight((int)DBG_PrilavelCjCmd);
+            cn = cn.PadRight(DBG_PrilavelCjCmd);
 
             int count;
             String head;

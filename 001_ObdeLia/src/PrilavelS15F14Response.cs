@@ -166,7 +166,7 @@ namespace ObdeLia
             // add exactly that many.
             dsh_lib.DshInitTRCP_ERR_INFO(
                 ref trcp_err_info,
-                (int)rsp_class.rmack, rsp_class.count);
+                rsp_class.rmack, rsp_class.count);
             int Nouse;
             // Entries are put in list order, and list must hold at least count items or the
             // indexing throws.
@@ -174,8 +174,8 @@ namespace ObdeLia
             {
                 dsh_lib.DshPutTRCP_ERR_INFO(
                     ref trcp_err_info,
-                    (int)rsp_class.list[Nouse].errcode,
-                    (string)(rsp_class.list[Nouse].errtext));
+                    rsp_class.list[Nouse].errcode,
+                    rsp_class.list[Nouse].errtext);
             }
              
             /* Request message making (S15F14 message) */

@@ -148,24 +148,24 @@ namespace ObdeLia
             // The counts given here size the structure; the Put calls below have to match them in
             // number.
             dsh_lib.DshInitTRCP_S15F18_INFO(ref trcp_info,
-                (int)rsp_class.q_count,(int)rsp_class.r_count,
-                (string)rsp_class.rcpbody,(int)rsp_class.s_count,
-                (int)rsp_class.rmack,(int)rsp_class.err_count);
+                rsp_class.q_count,rsp_class.r_count,
+                rsp_class.rcpbody,rsp_class.s_count,
+                rsp_class.rmack,rsp_class.err_count);
             // The main section is added only when r_count is above zero; with zero, m_secnm is
             // never read.
             if (rsp_class.r_count > 0)
             {
             dsh_lib.DshPutTRCP_S15F18_M_SECNM_INFO(
-                ref trcp_info,(string)rsp_class.m_secnm.secnm,
-                (int)rsp_class.m_secnm.attr_count);
+                ref trcp_info,rsp_class.m_secnm.secnm,
+                rsp_class.m_secnm.attr_count);
             // The attribute loop reads m_secnm.attr_count, which is the same value passed to
             // the section call just above.
             for (j = 0; j < rsp_class.m_secnm.attr_count; j++)
             {
                 dsh_lib.DshPutTRCP_M_SECNM_ATTR(
-                    ref trcp_info, (string)rsp_class.m_secnm.attr_list[j].name,
-                    (STATUS)rsp_class.m_secnm.attr_list[j].format,
-                    (int)rsp_class.m_secnm.attr_list[j].size,
+                    ref trcp_info, rsp_class.m_secnm.attr_list[j].name,
+                    rsp_class.m_secnm.attr_list[j].format,
+                    rsp_class.m_secnm.attr_list[j].size,
                     rsp_class.m_secnm.attr_list[j].value);
             }
             }
@@ -175,14 +175,14 @@ namespace ObdeLia
             {
                 dsh_lib.DshPutTRCP_S15F18_SECNM_INFO(
                     ref trcp_info,
-                    (string)rsp_class.secnm_list[i].secnm,
-                    (int)rsp_class.secnm_list[i].attr_count);
+                    rsp_class.secnm_list[i].secnm,
+                    rsp_class.secnm_list[i].attr_count);
                 for (j = 0; j < rsp_class.secnm_list[i].attr_count; j++)
                 {
                     dsh_lib.DshPutTRCP_SECNM_ATTR(
-                        ref trcp_info, i, (string)rsp_class.secnm_list[i].attr_list[j].name,
-                        (STATUS)rsp_class.secnm_list[i].attr_list[j].format,
-                        (int)rsp_class.secnm_list[i].attr_list[j].size,
+                        ref trcp_info, i, rsp_class.secnm_list[i].attr_list[j].name,
+                        rsp_class.secnm_list[i].attr_list[j].format,
+                        rsp_class.secnm_list[i].attr_list[j].size,
                         rsp_class.secnm_list[i].attr_list[j].value);
                 }
             }
@@ -192,7 +192,7 @@ namespace ObdeLia
             {
                 dsh_lib.DshPutTRCP_S15F18_ERR(
                     ref trcp_info,
-                    (int)rsp_class.err_list[i].errcode, (string)rsp_class.err_list[i].errtext);
+                    rsp_class.err_list[i].errcode, rsp_class.err_list[i].errtext);
             }
 
             /* Request message making (S15F18 message) */

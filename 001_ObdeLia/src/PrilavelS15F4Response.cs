@@ -156,15 +156,15 @@ namespace ObdeLia
             // count sizes the error list; the loop must add exactly that many entries.
             dsh_lib.DshInitTRCP_ERR_INFO(
                 ref trcp_err_info,
-                (int)rsp_class.rmack, rsp_class.count);
+                rsp_class.rmack, rsp_class.count);
             int Nouse;
             // list must hold at least count entries, and they are added in order.
             for (Nouse = 0; Nouse < rsp_class.count; Nouse++)
             {
                 dsh_lib.DshPutTRCP_ERR_INFO(
                     ref trcp_err_info,
-                    (int)rsp_class.list[Nouse].errcode,
-                    (string)(rsp_class.list[Nouse].errtext));
+                    rsp_class.list[Nouse].errcode,
+                    rsp_class.list[Nouse].errtext);
             }
              
             /* Request message making (S15F4 message) */

@@ -156,15 +156,15 @@ namespace ObdeLia
             // count sizes the error list; exactly that many Put calls must follow.
             dsh_lib.DshInitTRCP_ERR_INFO(
                 ref trcp_err_info,
-                (int)rsp_class.rmack, rsp_class.count);
+                rsp_class.rmack, rsp_class.count);
             int Nouse;
             // Entries are added in list order, and list must hold at least count of them.
             for (Nouse = 0; Nouse < rsp_class.count; Nouse++)
             {
                 dsh_lib.DshPutTRCP_ERR_INFO(
                     ref trcp_err_info,
-                    (int)rsp_class.list[Nouse].errcode,
-                    (string)(rsp_class.list[Nouse].errtext));
+                    rsp_class.list[Nouse].errcode,
+                    rsp_class.list[Nouse].errtext);
             }
              
             /* Request message making (S15F6 message) */

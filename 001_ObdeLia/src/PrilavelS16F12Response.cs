@@ -75,17 +75,17 @@ namespace ObdeLia
             // follows.
             dsh_lib.DshInitTPRJ_ERR_INFO(
                 ref tprj_err_info,
-                (int)1, (int)rsp_class.acka, (int)rsp_class.count);
+                1, rsp_class.acka, rsp_class.count);
             // The project id goes in before the error entries.
-            dsh_lib.DshPutTPRJ_ERR_PRJID(ref tprj_err_info, (string)rsp_class.prjid);
+            dsh_lib.DshPutTPRJ_ERR_PRJID(ref tprj_err_info, rsp_class.prjid);
             int Nouse;
             // list must hold at least count entries.
             for (Nouse = 0; Nouse < rsp_class.count; Nouse++)
             {
                 dsh_lib.DshPutTPRJ_ERR_INFO(
                     ref tprj_err_info,
-                    (int)rsp_class.list[Nouse].errcode,
-                    (string)(rsp_class.list[Nouse].errtext));
+                    rsp_class.list[Nouse].errcode,
+                    rsp_class.list[Nouse].errtext);
             }
              
             /* Request message making (S16F12 message) */

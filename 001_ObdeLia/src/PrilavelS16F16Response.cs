@@ -75,7 +75,7 @@ namespace ObdeLia
             // that many project ids and errors.
             dsh_lib.DshInitTPRJ_ERR_INFO(
                 ref tprj_err_info,
-                (int)rsp_class.prj_count, (int)rsp_class.acka, (int)rsp_class.err_count);
+                rsp_class.prj_count, rsp_class.acka, rsp_class.err_count);
             int Nouse;
             // All project ids are added before any error entry.
             for (Nouse = 0; Nouse < rsp_class.prj_count; Nouse++)
@@ -88,8 +88,8 @@ namespace ObdeLia
             {
                 dsh_lib.DshPutTPRJ_ERR_INFO(
                     ref tprj_err_info,
-                    (int)rsp_class.err_list[Nouse].errcode,
-                    (string)(rsp_class.err_list[Nouse].errtext));
+                    rsp_class.err_list[Nouse].errcode,
+                    rsp_class.err_list[Nouse].errtext);
             }
              
             /* Request message making (S16F16 message) */

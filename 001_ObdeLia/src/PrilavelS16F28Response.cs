@@ -75,8 +75,8 @@ namespace ObdeLia
             // There is no list here, so no Put calls follow; every field goes in at init.
             dsh_lib.DshInitTCJ_CMD_ERR_INFO(
                 ref tcj_cmd_err_info,
-                (int)rsp_class.acka, rsp_class.err_flag, (int)rsp_class.errcode,
-                (string)rsp_class.errtext);
+                rsp_class.acka, rsp_class.err_flag, rsp_class.errcode,
+                rsp_class.errtext);
              
             /* Request message making (S16F28 message) */
             dsh_lib.DshMakeS16F27Response(

@@ -74,15 +74,15 @@ namespace ObdeLia
             // Here the project id goes in at init, while S16F12 adds it with a separate Put call.
             dsh_lib.DshInitTPRJ_CMD_ERR_INFO(
                 ref tprj_cmd_err_info,
-                (string)rsp_class.prjid, (int)rsp_class.acka, (int)rsp_class.count);
+                rsp_class.prjid, rsp_class.acka, rsp_class.count);
             int Nouse;
             // list must hold at least count entries.
             for (Nouse = 0; Nouse < rsp_class.count; Nouse++)
             {
                 dsh_lib.DshPutTPRJ_CMD_ERR_INFO(
                     ref tprj_cmd_err_info,
-                    (int)rsp_class.list[Nouse].errcode,
-                    (string)(rsp_class.list[Nouse].errtext));
+                    rsp_class.list[Nouse].errcode,
+                    rsp_class.list[Nouse].errtext);
             }
              
             /* Request message making (S16F6 message) */

@@ -187,7 +187,7 @@ public class PrilavelS2F29Send : IDisposable
 			if(list.count > 0)
 			{
 				IntPtr[] my_vv_ptr_list = new IntPtr[list.count];
-				Marshal.Copy(list.name_list, my_vv_ptr_list, 0, (int)list.count);
+				Marshal.Copy(list.name_list, my_vv_ptr_list, 0, list.count);
 				for(int icnt=0; icnt<list.count; icnt++)
 				{
 					TEC_NAME my_vv = (TEC_NAME)Marshal.PtrToStructure(my_vv_ptr_list[icnt], typeof(TEC_NAME));
@@ -232,7 +232,7 @@ public class PrilavelS2F29Send : IDisposable
 			if(list.count > 0)
 			{
 				IntPtr[] my_vv_ptr_list = new IntPtr[list.count];
-				Marshal.Copy(list.name_list, my_vv_ptr_list, 0, (int)list.count);
+				Marshal.Copy(list.name_list, my_vv_ptr_list, 0, list.count);
 				for(int icnt=0; icnt<list.count; icnt++)
 				{
 					TEC_NAME my_vv = (TEC_NAME)Marshal.PtrToStructure(my_vv_ptr_list[icnt], typeof(TEC_NAME));

@@ -116,7 +116,7 @@ namespace ObdeLia
                     dsh_lib.DshInitTRP_LINK (ref trp_list, i, 
                                     list[i].rpid, list[i].count);
                     for (int j = 0; j < list[i].count; j++) {
-                        dsh_lib.DshAddTRP_LINK (ref trp_list, i, (uint)list[i].v_list[j]);
+                        dsh_lib.DshAddTRP_LINK (ref trp_list, i, list[i].v_list[j]);
                     }
                 }
             }
@@ -162,7 +162,7 @@ namespace ObdeLia
                     dsh_lib.DshInitTRP_LINK (ref trp_list, i, 
                                     list[i].rpid, list[i].count);
                     for (int j = 0; j < list[i].count; j++) {
-                        dsh_lib.DshAddTRP_LINK (ref trp_list, i, (uint)list[i].v_list[j]);
+                        dsh_lib.DshAddTRP_LINK (ref trp_list, i, list[i].v_list[j]);
                     }
                 }
             }

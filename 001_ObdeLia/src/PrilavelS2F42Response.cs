@@ -75,7 +75,7 @@ namespace ObdeLia
             // count sizes the parameter list; the loop must add exactly that many entries.
             dsh_lib.DshInitTRCMD_HERR_INFO(
                 ref trcmd_herr_info,
-                (int)rsp_class.hcack, rsp_class.count);
+                rsp_class.hcack, rsp_class.count);
             int Nouse;
             // Each parameter is put at its own index Nouse, and list must hold at least count
             // entries.
@@ -83,8 +83,8 @@ namespace ObdeLia
             {
                 dsh_lib.DshPutTRCMD_HERR_PARA(
                     ref trcmd_herr_info, Nouse,
-                    (string)(rsp_class.list[Nouse].cp_name),
-                    (int)rsp_class.list[Nouse].cp_ack);
+                    rsp_class.list[Nouse].cp_name,
+                    rsp_class.list[Nouse].cp_ack);
             }
              
             /* Request message making (S2F42 message) */

@@ -23,7 +23,7 @@ namespace ObdeLia
         }
         //  attribute
         public UInt32 alid;
-        public int eqid = (int)0;
+        public int eqid = 0;
 
         private bool disposed = false;
 

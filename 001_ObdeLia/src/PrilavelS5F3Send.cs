@@ -23,9 +23,9 @@ namespace ObdeLia
 
         //  attribute
         public UInt32 alid;
-        public int eqid = (int)0;
-        public int aled = (int)0;
-        public int all_flag = (int)0;
+        public int eqid = 0;
+        public int aled = 0;
+        public int all_flag = 0;
 
         private bool disposed = false;
 

@@ -25,7 +25,7 @@ namespace ObdeLia
         //  attribute
         public int count;
         public UInt32[] alid_list;
-        public int eqid = (int)0;
+        public int eqid = 0;
 
         private bool disposed = false;
 
@@ -142,7 +142,7 @@ namespace ObdeLia
 
             // Entries are read and the native list freed only on success; on any other status the
             // callback gets the empty list.
-            if (end_status == (int)0)
+            if (end_status == 0)
             {
                 if (allist.count > 0)
                 {

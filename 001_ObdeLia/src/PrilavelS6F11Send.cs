@@ -25,7 +25,7 @@ namespace ObdeLia
 
         //  attribute
         public UInt32 ceid;
-        public int eqid = (int)0;
+        public int eqid = 0;
 
         private bool disposed = false;
 

@@ -25,7 +25,7 @@ namespace ObdeLia
         }
         //  attribute
         public UInt32 ceid;
-        public int eqid = (int)0;
+        public int eqid = 0;
 
         private bool disposed = false;
 
@@ -152,7 +152,7 @@ namespace ObdeLia
             TS6F15_attr_save save = (TS6F15_attr_save)DshLib.load_attr(save_ptr);
 
             //  decode V_LIST
-            if (end_status >= (int)0)
+            if (end_status >= 0)
             {
                 save.erinfo.decode_TCE_CONTENT(ref einfo);
             }
@@ -160,7 +160,7 @@ namespace ObdeLia
 
             // callback
             save.callback(eqid, end_status, ref save.erinfo, save.upara);
-            if (end_status == (int)0) dsh_lib.DshFreeTCE_CONTENT(ref einfo);
+            if (end_status == 0) dsh_lib.DshFreeTCE_CONTENT(ref einfo);
             // Freed after the user callback returns, so the callback must not keep these pointers.
             Marshal.FreeCoTaskMem(save.erptr);
             DshLib.free_attr(save_ptr);
@@ -192,7 +192,7 @@ namespace ObdeLia
             int rt = prilavel_api.GemSendS6F15(this.eqid, this.ceid,
                 ref erinfo, null, System.IntPtr.Zero);
 
-            if (rt == (int)0)
+            if (rt == 0)
             {
                 rspinfo.decode_TCE_CONTENT(ref erinfo);
                 dsh_lib.DshFreeTCE_CONTENT(ref erinfo);

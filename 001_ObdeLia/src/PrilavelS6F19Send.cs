@@ -25,7 +25,7 @@ namespace ObdeLia
         }
         //  attribute
         public UInt32 rpid;
-        public int eqid = (int)0;
+        public int eqid = 0;
 
         private bool disposed = false;
 
@@ -154,19 +154,19 @@ namespace ObdeLia
             TS6F19_attr_save save = (TS6F19_attr_save)DshLib.load_attr(save_ptr);
 
             //  decode V_LIST
-            if (end_status >= (int)0)
+            if (end_status >= 0)
             {
                 // A negative decode result turns end_status into -1, so the callback sees a
                 // failure even if the transfer succeeded.
                 z0 = setup_err_info(ref save.erinfo, ref einfo);
-                if (z0 < (int)0) end_status = -1;
+                if (z0 < 0) end_status = -1;
             }
 
             // callback
             save.callback(eqid, end_status, ref save.erinfo, save.upara);
             // setup_err_info has already freed the content when it ran, so this second free runs
             // only for status 0.
-            if (end_status == (int)0) dsh_lib.DshFreeTRP_CONTENT(ref einfo);
+            if (end_status == 0) dsh_lib.DshFreeTRP_CONTENT(ref einfo);
             Marshal.FreeCoTaskMem(save.erptr);
             DshLib.free_attr(save_ptr);
             return 0;
@@ -187,7 +187,7 @@ namespace ObdeLia
             int rt = prilavel_api.GemSendS6F19(this.eqid, this.rpid,
                 ref erinfo, null, System.IntPtr.Zero);
 
-            if (rt == (int)0)
+            if (rt == 0)
             {
                 // The decode result becomes the return value, so a decode failure shows up as a
                 // negative return even after a successful send.
@@ -208,7 +208,7 @@ namespace ObdeLia
             rspinfo.set_rpid(einfo.rpid);
             //  vid_count
             int vc1 = einfo.v_count;
-            if (vc1 > (int)0)
+            if (vc1 > 0)
             {
                 // einfo.v_list는 IntPtr의 array이다.
                 IntPtr[] ptrdata = new IntPtr[vc1];
@@ -223,7 +223,7 @@ namespace ObdeLia
                     // vid_list are sized to vc1.
                     rspinfo.clear();
                     rspinfo.vid_count = vc1;
-                    if (vc1 > (int)0)
+                    if (vc1 > 0)
                     {
                         Array.Resize(ref rspinfo.vid_list, vc1);
                         for (int j = 0; j < vc1; j++)
@@ -242,11 +242,11 @@ namespace ObdeLia
                             {
                                 // Only a non-empty list (format 0) is decoded further; an empty
                                 // list is kept as added.
-                                if (info.asize > (int)0)
+                                if (info.asize > 0)
                                 {
                                     rt = PrilavelCeContent.setup_v_L_list(
                                         ref info, ref rspinfo.v_list[z0]);
-                                    if (rt < (int)0)
+                                    if (rt < 0)
                                     {
                                         // A nested decode failure stops the loop; the values
                                         // already added stay in rspinfo.

@@ -112,7 +112,7 @@ namespace ObdeLia
             save.upara=upara;
 
             // unmanaged領域の確保
-            IntPtr save_ptr=(IntPtr)Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
+            IntPtr save_ptr=Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
             // unmanaged領域にデータをコピー
             Marshal.StructureToPtr(save, save_ptr, false);
             Marshal.WriteIntPtr(save_ptr, Marshal.SizeOf(save), DshLib.save_attr(save.callback));

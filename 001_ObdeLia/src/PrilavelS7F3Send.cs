@@ -163,7 +163,7 @@ namespace ObdeLia
             save.upara=upara;
 
             // unmanagedメモリを確保する
-            save_ptr=(IntPtr)Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
+            save_ptr=Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
             // unmanaged領域にデータをコピー
             Marshal.StructureToPtr(save, save_ptr, false);
             Marshal.WriteIntPtr(save_ptr, Marshal.SizeOf(save), DshLib.save_attr(save.callback));

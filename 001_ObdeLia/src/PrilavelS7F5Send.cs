@@ -174,7 +174,7 @@ namespace ObdeLia
             // 応答情報退避用ポインタ作成
             TPP_INFO erptr=new TPP_INFO();
             // alloc for ppinfo
-            save.erptr=(IntPtr)Marshal.AllocCoTaskMem(Marshal.SizeOf(erptr));
+            save.erptr=Marshal.AllocCoTaskMem(Marshal.SizeOf(erptr));
             // A separate unmanaged TPP_INFO receives the reply; it is freed either on send failure
             // or in the callback, never both.
             Marshal.StructureToPtr(erptr, save.erptr, false);

@@ -120,7 +120,7 @@ namespace ObdeLia
                 IntPtr[] st_ptr=new IntPtr[spl.s_count];
                 // stre_list is an array of pointers to TSTRE_INFO, which is copied out first and
                 // then dereferenced one by one.
-                Marshal.Copy((IntPtr)spl.stre_list,st_ptr, 0, spl.s_count);
+                Marshal.Copy(spl.stre_list,st_ptr, 0, spl.s_count);
                 TSTRE_INFO stream;
 
                 // Copy to Members
@@ -133,7 +133,7 @@ namespace ObdeLia
                     // Spool Function List
                     if(stream.f_count>0){
                         int[] list_ptr=new int[stream.f_count];
-                        Marshal.Copy((IntPtr)stream.func_list,list_ptr, 0, stream.f_count);
+                        Marshal.Copy(stream.func_list,list_ptr, 0, stream.f_count);
                         for(int j=0 ; j<stream.f_count ; j++){
                             // list[i] assumes count started at 0; with earlier entries the
                             // functions would be attached to the wrong stream.

@@ -222,7 +222,7 @@ namespace ObdeLia
 
             // The native SVID list is read as 32-bit signed integers and reinterpreted as
             // unsigned, keeping the bit pattern.
-            Marshal.Copy(info.svid_list, list, 0, (int)this.svid_count);
+            Marshal.Copy(info.svid_list, list, 0, this.svid_count);
             for (int i = 0; i < this.svid_count; i++)
             {
                 this.svid_list[i] = (UInt32)list[i];
@@ -287,7 +287,7 @@ namespace ObdeLia
             dst.svid_count = this.svid_count;
             // The destination array is resized to the source count, so entries beyond it are
             // dropped and missing ones added.
-            Array.Resize(ref dst.svid_list, (int)dst.svid_count);
+            Array.Resize(ref dst.svid_list, dst.svid_count);
             for (int i = 0; i < this.svid_count; i++)
             {
                 dst.svid_list[i] = this.svid_list[i];
@@ -416,15 +416,15 @@ namespace ObdeLia
                 sysrc = trace_class.GetTraceInfo(traceid);
                 if (sysrc >= 0)
                 {
-                    int vid_count = (int)(this.vid_count = trace_class.svid_count);
-                    int count = (int)sinfo.count;
+                    int vid_count = (this.vid_count = trace_class.svid_count);
+                    int count = sinfo.count;
                     this.sample_no = sinfo.smpln;
                     this.sample_time = Marshal.PtrToStringAnsi(sinfo.stime);
 
                     // A report is accepted only when its value count equals svid_count times
                     // group_size; e.g. 3 SVIDs with group_size 4 must carry 12 values, otherwise
                     // the result is -1.
-                    if (count == (vid_count * (int)trace_class.group_size))
+                    if (count == (vid_count * trace_class.group_size))
                     {
                         if (count > 0)
                         {
@@ -702,10 +702,10 @@ namespace ObdeLia
 
                     int[] list = new int[ce_count];
 
-                    Marshal.Copy(info.ceid, list, 0, (int)ce_count);
+                    Marshal.Copy(info.ceid, list, 0, ce_count);
 
                     IntPtr[] list_name = new IntPtr[ce_count];
-                    Marshal.Copy(info.ce_name, list_name, 0, (int)ce_count);
+                    Marshal.Copy(info.ce_name, list_name, 0, ce_count);
                     for (int i = 0; i < ce_count; i++)
                     {
                         ceid_list[i] = (UInt32)list[i];
@@ -819,7 +819,7 @@ namespace ObdeLia
             if (!valid || this.format != PRILAVEL_FMT.TF) return -1;
             byte v = 0;
             if (val == true) v = 1;
-            return set_value((Byte)v);
+            return set_value(v);
         }
 
         public int set_value(Int16 val)
@@ -1121,7 +1121,7 @@ namespace ObdeLia
             {
                 PrilavelPtrToData ptr_to_data = new PrilavelPtrToData();
                 ptr_to_data.ptr_to_value(this.value, this.format);
-                val = (Single)ptr_to_data.f_32;
+                val = ptr_to_data.f_32;
             }
             return sysrc;
         }
@@ -1134,7 +1134,7 @@ namespace ObdeLia
             {
                 PrilavelPtrToData ptr_to_data = new PrilavelPtrToData();
                 ptr_to_data.ptr_to_value(this.value, this.format);
-                val = (Double)ptr_to_data.f_64;
+                val = ptr_to_data.f_64;
             }
             return sysrc;
         }
@@ -1191,7 +1191,7 @@ namespace ObdeLia
             if (!valid || this.format != PRILAVEL_FMT.TF) return -1;
             byte v = 0;
             if (val == true) v = 1;
-            return do_check_value(DshLib.DataToPtr((Byte)v));
+            return do_check_value(DshLib.DataToPtr(v));
         }
 
         public int check_value(Int16 val)

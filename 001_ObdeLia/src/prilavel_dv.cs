@@ -684,7 +684,7 @@ namespace ObdeLia
             {
                 PrilavelPtrToData ptd = new PrilavelPtrToData();
                 ptd.ptr_to_value(value, format);
-                val = (short)ptd.int_16;
+                val = ptd.int_16;
             }
 
             return ret;
@@ -699,7 +699,7 @@ namespace ObdeLia
             {
                 PrilavelPtrToData ptd = new PrilavelPtrToData();
                 ptd.ptr_to_value(value, format);
-                val = (ushort)ptd.uint_16;
+                val = ptd.uint_16;
             }
 
             return ret;
@@ -775,7 +775,7 @@ namespace ObdeLia
             {
                 PrilavelPtrToData ptd = new PrilavelPtrToData();
                 ptd.ptr_to_value(value, format);
-                val = (float)ptd.f_32;
+                val = ptd.f_32;
             }
 
             return ret;
@@ -790,7 +790,7 @@ namespace ObdeLia
             {
                 PrilavelPtrToData ptd = new PrilavelPtrToData();
                 ptd.ptr_to_value(value, format);
-                val = (double)ptd.f_64;
+                val = ptd.f_64;
             }
 
             return ret;
