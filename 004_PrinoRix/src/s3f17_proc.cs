@@ -11,9 +11,9 @@ namespace PrinoRix
 
         public static void s3f17(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
         {
-            int num = ObdeLia.dsh_lib.DshGetS3F17ActionObjectIndex(ref smsg);
-            OutLog(" action_obj=" + num.ToString());
-            if (num == 0)
+            int action_obj = ObdeLia.dsh_lib.DshGetS3F17ActionObjectIndex(ref smsg);
+            OutLog(" action_obj=" + action_obj.ToString());
+            if (action_obj == 0)
             {
                 s3f17_CarrierAction(eqid, trid, ref smsg);
             }
@@ -27,11 +27,11 @@ namespace PrinoRix
         {
             OutLog("  S3F17 : Carrier Action Control");
             int ack = 0;
-            int num2 = 0;
+            int err_count = 0;
             ObdeLia.DshCarActionRsp sdata = new ObdeLia.DshCarActionRsp(eqid);
             ObdeLia.PrilavelCarAction info = new ObdeLia.PrilavelCarAction(eqid);
-            int num3 = info.decode(ref smsg);
-            if (num3 == 0)
+            int ei = info.decode(ref smsg);
+            if (ei == 0)
             {
                 ack = formAckSet.get_ack_data(7);
                 switch (info.caction_index)
@@ -61,31 +61,31 @@ namespace PrinoRix
                 }
                 if (ack != 0)
                 {
-                    num2 = 3;
+                    err_count = 3;
                 }
                 sdata = new ObdeLia.DshCarActionRsp(ack);
-                int index = 0;
-                while (index < num2)
+                int i = 0;
+                while (i < err_count)
                 {
-                    sdata.add_error((2 * index) + 1, "err_text" + index.ToString());
-                    index++;
+                    sdata.add_error((2 * i) + 1, "err_text" + i.ToString());
+                    i++;
                 }
             }
             else
             {
                 ack = 1;
-                num2 = 1;
+                err_count = 1;
                 sdata = new ObdeLia.DshCarActionRsp(ack);
                 sdata.add_error(0x63, "Msg Format Error");
             }
             ObdeLia.PrilavelS3F18Response response = new ObdeLia.PrilavelS3F18Response(eqid);
-            num3 = response.response(trid, ref sdata);
+            ei = response.response(trid, ref sdata);
             if (ack == 0)
             {
                 if (DshWpInfo.wp_load != null)
                 {
-                    int num4 = DshWpInfo.get_load_state();
-                    if ((num4 == 4) || (num4 == 8))
+                    int state = DshWpInfo.get_load_state();
+                    if ((state == 4) || (state == 8))
                     {
                         DshWpInfo.send_wp_msg(1, 0x311, 0, 0, IntPtr.Zero, IntPtr.Zero);
                     }
@@ -102,94 +102,94 @@ namespace PrinoRix
 
         public static void S3F17_ProceedWithCarrier(int eqid, ref ObdeLia.PrilavelCarAction info)
         {
-            int num = 0;
+            int ei = 0;
             int count = 0;
             string carid = info.carid;
-            int num3 = 0;
-            int num4 = 0;
+            int port_associated = 0;
+            int read_slotmap = 0;
             ObdeLia.DshCar car = new ObdeLia.DshCar(eqid, carid);
             ObdeLia.DshSubst subst = new ObdeLia.DshSubst(eqid);
             car.get(carid);
             car.capacity = info.default_capacity;
             OutLog("   s3f17 carid=" + carid);
-            num = DoS3F17Proc(eqid, ref info, ref car);
+            ei = DoS3F17Proc(eqid, ref info, ref car);
             count = car.slot_count;
             if (DshWpInfo.wp_load != null)
             {
-                int num5 = DshWpInfo.get_load_state();
-                if (num5 == 4)
+                int state = DshWpInfo.get_load_state();
+                if (state == 4)
                 {
-                    num3 = 1;
+                    port_associated = 1;
                 }
-                if (num5 == 7)
+                if (state == 7)
                 {
-                    num4 = 1;
+                    read_slotmap = 1;
                 }
-                if (num3 == 1)
+                if (port_associated == 1)
                 {
-                    num3 = 1;
+                    port_associated = 1;
                     DshWpInfo.v_slot_count = count;
                     DshWpInfo.v_location = car.location;
                     DshWpInfo.v_usage = car.usage;
                 }
             }
-            int index = info.get_attr_pos(5);
-            OutLog(" info.get_attr_pos(dsh_const.CA_ContentMap)=" + index.ToString());
-            if (index < 0)
+            int map_pos = info.get_attr_pos(5);
+            OutLog(" info.get_attr_pos(dsh_const.CA_ContentMap)=" + map_pos.ToString());
+            if (map_pos < 0)
             {
                 return;
             }
             ObdeLia.DshSV sv;
             DshWpInfo.v_subst_count = 0;
-            int mapCount = Math.Min(ListCount(info.list[index].content_map.subst_list), ListCount(info.list[index].content_map.lotid_list));
-            int num7 = 0;
-            while ((num7 < count) && (num7 < mapCount))
+            int mapCount = Math.Min(ListCount(info.list[map_pos].content_map.subst_list), ListCount(info.list[map_pos].content_map.lotid_list));
+            int i = 0;
+            while ((i < count) && (i < mapCount))
             {
-                string str = info.list[index].content_map.subst_list[num7];
-                subst = new ObdeLia.DshSubst(eqid, str);
-                num = subst.get(str);
-                if (num != 0)
+                string subst_id = info.list[map_pos].content_map.subst_list[i];
+                subst = new ObdeLia.DshSubst(eqid, subst_id);
+                ei = subst.get(subst_id);
+                if (ei != 0)
                 {
-                    subst.alloc_id(str);
+                    subst.alloc_id(subst_id);
                 }
-                subst.lot_id = info.list[index].content_map.lotid_list[num7];
-                if (num3 == 1)
+                subst.lot_id = info.list[map_pos].content_map.lotid_list[i];
+                if (port_associated == 1)
                 {
                     DshWpInfo.v_subst_count++;
                 }
                 subst.set();
-                car.slot_list[num7].mid = str;
-                num7++;
+                car.slot_list[i].mid = subst_id;
+                i++;
             }
-            ObdeLia.DshSV sv2 = new ObdeLia.DshSV(eqid, 0x200f);
-            if (ListCount(info.list[index].content_map.lotid_list) > 0)
+            ObdeLia.DshSV map_sv = new ObdeLia.DshSV(eqid, 0x200f);
+            if (ListCount(info.list[map_pos].content_map.lotid_list) > 0)
             {
-                sv2.set_value(info.list[index].content_map.lotid_list[0]);
+                map_sv.set_value(info.list[map_pos].content_map.lotid_list[0]);
             }
-            sv2 = new ObdeLia.DshSV(eqid, 0x2010);
-            if (ListCount(info.list[index].content_map.subst_list) > 0)
+            map_sv = new ObdeLia.DshSV(eqid, 0x2010);
+            if (ListCount(info.list[map_pos].content_map.subst_list) > 0)
             {
-                sv2.set_value(info.list[index].content_map.subst_list[0]);
+                map_sv.set_value(info.list[map_pos].content_map.subst_list[0]);
             }
-            int num8 = info.get_attr_pos(10);
-            if (num8 >= 0)
+            int attr_pos = info.get_attr_pos(10);
+            if (attr_pos >= 0)
             {
                 sv = new ObdeLia.DshSV(eqid, 0x2013);
-                sv.set_value(info.list[num8].usage);
+                sv.set_value(info.list[attr_pos].usage);
             }
-            num8 = info.get_attr_pos(6);
-            if (num8 >= 0)
+            attr_pos = info.get_attr_pos(6);
+            if (attr_pos >= 0)
             {
                 sv = new ObdeLia.DshSV(eqid, 0x2014);
-                sv.set_value(info.list[num8].location);
+                sv.set_value(info.list[attr_pos].location);
             }
             car.set();
             OutLog("  check_sim_state-1 ");
-            if (num3 == 1)
+            if (port_associated == 1)
             {
                 DshWpInfo.v_slot_count = count;
             }
-            if (num4 == 1)
+            if (read_slotmap == 1)
             {
                 OutLog("  check_sim_state-SOPE_READ_SLOTMAP ");
             }
@@ -197,27 +197,27 @@ namespace PrinoRix
 
         public static int DoS3F17Proc(int eqid, ref ObdeLia.PrilavelCarAction info, ref ObdeLia.DshCar car_class)
         {
-            int num = 0;
-            int num2 = 0;
-            while ((num == 0) && (num2 < info.count))
+            int ret = 0;
+            int i = 0;
+            while ((ret == 0) && (i < info.count))
             {
-                num |= DoProceedWithCarrier(eqid, ref info, ref info.list[num2], ref car_class);
-                num2++;
+                ret |= DoProceedWithCarrier(eqid, ref info, ref info.list[i], ref car_class);
+                i++;
             }
-            if (num == 0)
+            if (ret == 0)
             {
                 car_class.set();
             }
-            return num;
+            return ret;
         }
 
         public static int DoProceedWithCarrier(int eqid, ref ObdeLia.PrilavelCarAction info, ref ObdeLia.PrilavelCarActionPara pinfo, ref ObdeLia.DshCar car_class)
         {
-            int num = 0;
+            int ret = 0;
             switch (pinfo.attr_index)
             {
                 case 1:
-                    return num;
+                    return ret;
 
                 case 2:
                     car_class.capacity = pinfo.capacity;
@@ -236,14 +236,14 @@ namespace PrinoRix
                     car_class.capacity = pinfo.capacity;
                     OutLog("Do_ProceedWithCarrier capacity=" + car_class.capacity.ToString());
                     int slotLimit = Math.Min(ListCount(pinfo.slot_map.slotid_list), Math.Min(ListCount(pinfo.content_map.lotid_list), ListCount(pinfo.content_map.subst_list)));
-                    int index = 0;
-                    while ((index < pinfo.capacity) && (index < slotLimit))
+                    int i = 0;
+                    while ((i < pinfo.capacity) && (i < slotLimit))
                     {
-                        ObdeLia.PrilavelCarSlot slot = new ObdeLia.PrilavelCarSlot(pinfo.slot_map.slotid_list[index], pinfo.content_map.lotid_list[index], pinfo.content_map.subst_list[index], pinfo.location) {
-                            state = pinfo.slot_map.slotid_list[index]
+                        ObdeLia.PrilavelCarSlot slot = new ObdeLia.PrilavelCarSlot(pinfo.slot_map.slotid_list[i], pinfo.content_map.lotid_list[i], pinfo.content_map.subst_list[i], pinfo.location) {
+                            state = pinfo.slot_map.slotid_list[i]
                         };
                         car_class.add(slot);
-                        index++;
+                        i++;
                     }
                     break;
                 }
@@ -252,7 +252,7 @@ namespace PrinoRix
                     break;
 
                 case 7:
-                    return num;
+                    return ret;
 
                 case 8:
                     car_class.map_status = pinfo.map_status;
@@ -265,7 +265,7 @@ namespace PrinoRix
                     car_class.usage = pinfo.usage;
                     break;
             }
-            return num;
+            return ret;
         }
 
         public static void s3f17_PodAction(int eqid, uint trid, ref ObdeLia.DshMessage smsg)
