@@ -12,113 +12,113 @@ namespace PrinoRix
             OutLog("  S16F17 : PRJob Dequeue");
             ObdeLia.DshS16MultiPrjRsp sdata;
             ObdeLia.DshPrjIdList prlist = new ObdeLia.DshPrjIdList();
-            int num = 0;
-            int num2 = 0;
-            int[] numArray = new int[0x100];
-            string[] strArray = new string[0x100];
-            int num3 = 0;
-            string[] strArray2 = new string[0x100];
-            int num5 = prlist.decode(ref smsg);
-            if (num5 == 0)
+            int ack = 0;
+            int err_count = 0;
+            int[] err_codes = new int[0x100];
+            string[] err_texts = new string[0x100];
+            int deleted_count = 0;
+            string[] deleted_ids = new string[0x100];
+            int ei = prlist.decode(ref smsg);
+            if (ei == 0)
             {
-                int index;
+                int i;
                 disp_prj_info.disp_DshPrjIdList(ref prlist);
                 if (prlist.count > 0)
                 {
-                    index = 0;
-                    while (index < prlist.count)
+                    i = 0;
+                    while (i < prlist.count)
                     {
                         ObdeLia.DshPrj prj = new ObdeLia.DshPrj(eqid);
-                        num5 = prj.delete(prlist.list[index]);
-                        if (num5 < 0)
+                        ei = prj.delete(prlist.list[i]);
+                        if (ei < 0)
                         {
-                            numArray[num2] = index;
-                            strArray[num2] = prlist.list[index];
-                            num2++;
+                            err_codes[err_count] = i;
+                            err_texts[err_count] = prlist.list[i];
+                            err_count++;
                         }
                         else
                         {
-                            strArray2[num3++] = prlist.list[index];
+                            deleted_ids[deleted_count++] = prlist.list[i];
                         }
-                        index++;
+                        i++;
                     }
-                    if (num2 == 0)
+                    if (err_count == 0)
                     {
-                        num = formAckSet.get_ack_data(0x18);
-                        if (num == 0)
+                        ack = formAckSet.get_ack_data(0x18);
+                        if (ack == 0)
                         {
-                            num2 = 1;
-                            numArray[0] = 5;
-                            strArray[0] = "TestError";
+                            err_count = 1;
+                            err_codes[0] = 5;
+                            err_texts[0] = "TestError";
                         }
                     }
-                    sdata = new ObdeLia.DshS16MultiPrjRsp(num);
-                    OutLog("**** err_count=" + num2.ToString());
-                    if (num2 > 0)
+                    sdata = new ObdeLia.DshS16MultiPrjRsp(ack);
+                    OutLog("**** err_count=" + err_count.ToString());
+                    if (err_count > 0)
                     {
-                        index = 0;
-                        while (index < num2)
+                        i = 0;
+                        while (i < err_count)
                         {
-                            sdata.add_error(numArray[index], strArray[index]);
-                            index++;
+                            sdata.add_error(err_codes[i], err_texts[i]);
+                            i++;
                         }
                     }
-                    index = 0;
-                    while (index < num3)
+                    i = 0;
+                    while (i < deleted_count)
                     {
-                        sdata.prjid = sdata.prjid + strArray2[index];
-                        index++;
+                        sdata.prjid = sdata.prjid + deleted_ids[i];
+                        i++;
                     }
                 }
                 else
                 {
-                    string[] strArray3;
-                    int num8;
+                    string[] name_list;
+                    int j;
                     OutLog("  delete all prj");
-                    ObdeLia.DshPrj prj2 = new ObdeLia.DshPrj(eqid);
+                    ObdeLia.DshPrj prj = new ObdeLia.DshPrj(eqid);
                     string[] prjid = new string[0x100];
-                    strArray3 = new string[0x100];
-                    index = prj2.get_id_list(prjid, strArray3, 0x100);
-                    num8 = 0;
-                    while (num8 < index)
+                    name_list = new string[0x100];
+                    int id_count = prj.get_id_list(prjid, name_list, 0x100);
+                    j = 0;
+                    while (j < id_count)
                     {
-                        num5 = prj2.delete(prjid[num8]);
-                        if (num5 < 0)
+                        ei = prj.delete(prjid[j]);
+                        if (ei < 0)
                         {
-                            numArray[num2] = 1;
-                            strArray[num2++] = prjid[num8];
+                            err_codes[err_count] = 1;
+                            err_texts[err_count++] = prjid[j];
                         }
                         else
                         {
-                            strArray2[num3++] = prjid[num8];
+                            deleted_ids[deleted_count++] = prjid[j];
                         }
-                        num8++;
+                        j++;
                     }
-                    if (num2 == 0)
+                    if (err_count == 0)
                     {
-                        num = 1;
+                        ack = 1;
                     }
                 }
-                sdata = new ObdeLia.DshS16MultiPrjRsp(num);
-                int num9 = 0;
-                while (num9 < num3)
+                sdata = new ObdeLia.DshS16MultiPrjRsp(ack);
+                int del_index = 0;
+                while (del_index < deleted_count)
                 {
-                    sdata.prjid = sdata.prjid + strArray2[num9];
-                    num9++;
+                    sdata.prjid = sdata.prjid + deleted_ids[del_index];
+                    del_index++;
                 }
-                int num10 = 0;
-                while (num10 < num2)
+                int err_index = 0;
+                while (err_index < err_count)
                 {
-                    sdata.add_error(numArray[num10], strArray[num10]);
-                    num10++;
+                    sdata.add_error(err_codes[err_index], err_texts[err_index]);
+                    err_index++;
                 }
             }
             else
             {
                 OutLog("  !! S16F17 decode error");
-                num = 0;
-                num2 = 1;
-                sdata = new ObdeLia.DshS16MultiPrjRsp(num);
+                ack = 0;
+                err_count = 1;
+                sdata = new ObdeLia.DshS16MultiPrjRsp(ack);
                 sdata.add_error(5, "decode error");
             }
             disp_prj_info.disp_DshS16MultiPrjRsp(0x12, ref sdata);
