@@ -14,23 +14,23 @@ namespace PrinoRix
             ObdeLia.PrilavelSpoolList list = new ObdeLia.PrilavelSpoolList();
             int ack = 0;
             ObdeLia.DshSpoolRsp sdata;
-            int num2 = list.decode(ref smsg);
-            if (num2 == 0)
+            int ei = list.decode(ref smsg);
+            if (ei == 0)
             {
-                int index = 0;
-                while (index < list.count)
+                int i = 0;
+                while (i < list.count)
                 {
-                    int stream = list.list[index].stream;
+                    int stream = list.list[i].stream;
                     OutLog(" s2f43() s=" + stream.ToString());
                     spool.clear_stream(stream);
-                    int num6 = 0;
-                    while (num6 < list.list[index].count)
+                    int j = 0;
+                    while (j < list.list[i].count)
                     {
-                        spool.add_func(stream, list.list[index].func_list[num6]);
-                        num6++;
+                        spool.add_func(stream, list.list[i].func_list[j]);
+                        j++;
                     }
                     spool.SetSpoolInfo(stream);
-                    index++;
+                    i++;
                 }
                 disp_spool.disp_DshSpool(ref spool);
                 ack = formAckSet.get_ack_data(4);
@@ -40,21 +40,21 @@ namespace PrinoRix
                     ObdeLia.PrilavelSpoolRspUnit sdataPara = new ObdeLia.PrilavelSpoolRspUnit {
                         strack = 1
                     };
-                    int num7 = 0;
-                    while (num7 < list.count)
+                    int k = 0;
+                    while (k < list.count)
                     {
-                        sdataPara.stream = list.list[num7].stream;
-                        if ((list.list[num7].count > 0) && (list.list[num7].func_list == null))
+                        sdataPara.stream = list.list[k].stream;
+                        if ((list.list[k].count > 0) && (list.list[k].func_list == null))
                         {
-                            list.list[num7].func_list = new int[list.list[num7].count];
+                            list.list[k].func_list = new int[list.list[k].count];
                         }
-                        int num8 = 0;
-                        while (num8 < list.list[num7].count)
+                        int j = 0;
+                        while (j < list.list[k].count)
                         {
-                            sdataPara.add_func(list.list[num7].func_list[num8]);
-                            num8++;
+                            sdataPara.add_func(list.list[k].func_list[j]);
+                            j++;
                         }
-                        num7++;
+                        k++;
                     }
                     sdata.Add(sdataPara);
                 }
