@@ -11,17 +11,17 @@ namespace PrinoRix
         {
             OutLog(" S3F27 : Port  Access Change  Received");
             int ack = 0;
-            int num2 = 0;
+            int err_count = 0;
             ObdeLia.DshPortAccessRsp sdata;
             ObdeLia.PrilavelPortAccess info = new ObdeLia.PrilavelPortAccess();
-            int num3 = info.decode(ref smsg);
-            if (num3 == 0)
+            int ei = info.decode(ref smsg);
+            if (ei == 0)
             {
                 disp_port.disp_DshPortAccess(ref info);
                 ack = formAckSet.get_ack_data(10);
                 if (ack != 0)
                 {
-                    num2 = 1;
+                    err_count = 1;
                 }
                 if (ack == 0)
                 {
@@ -30,29 +30,29 @@ namespace PrinoRix
                         WinAPI.SendMessage(formMain.f_monitor.Handle, 0xbc6, info.mode, 0);
                     }
                 }
-                sdata = new ObdeLia.DshPortAccessRsp(ack, num2);
-                int index = 0;
-                while (index < num2)
+                sdata = new ObdeLia.DshPortAccessRsp(ack, err_count);
+                int i = 0;
+                while (i < err_count)
                 {
-                    int num5 = 0;
-                    if (index < info.count)
+                    int port = 0;
+                    if (i < info.count)
                     {
-                        num5 = info.port_list[index];
+                        port = info.port_list[i];
                     }
-                    sdata.add_error(num5, index + 3, "ErrText-" + index.ToString());
-                    index++;
+                    sdata.add_error(port, i + 3, "ErrText-" + i.ToString());
+                    i++;
                 }
             }
             else
             {
                 ack = 5;
-                num2 = 1;
-                sdata = new ObdeLia.DshPortAccessRsp(ack, num2);
-                int num7 = 0;
-                while (num7 < num2)
+                err_count = 1;
+                sdata = new ObdeLia.DshPortAccessRsp(ack, err_count);
+                int i = 0;
+                while (i < err_count)
                 {
-                    sdata.add_error(0, num7 + 3, "DecodeError");
-                    num7++;
+                    sdata.add_error(0, i + 3, "DecodeError");
+                    i++;
                 }
             }
             ObdeLia.PortAccessResponder response = new ObdeLia.PortAccessResponder(eqid);
