@@ -14,38 +14,38 @@ namespace PrinoRix
             OutLog("  S16F15 : Multi PRJob Create");
             ObdeLia.DshMultiPrj prj = new ObdeLia.DshMultiPrj(eqid);
             ObdeLia.DshS16MultiPrjRsp sdata = null;
-            int num = 0;
+            int err_count = 0;
             int ack = 0;
-            int num2 = prj.decode(ref smsg);
-            if (num2 == 0)
+            int ei = prj.decode(ref smsg);
+            if (ei == 0)
             {
                 OutLog("---- S16F15 - prj count = " + prj.count.ToString() + "----");
                 if (prj.count > 0)
                 {
-                    int index = 0;
-                    while (index < prj.count)
+                    int i = 0;
+                    while (i < prj.count)
                     {
-                        disp_prj_info.disp_DshPrj(ref prj.list[index]);
-                        index++;
+                        disp_prj_info.disp_DshPrj(ref prj.list[i]);
+                        i++;
                     }
                 }
                 ack = formAckSet.get_ack_data(0x17);
                 if (ack == 0)
                 {
-                    num = 5;
+                    err_count = 5;
                 }
                 sdata = new ObdeLia.DshS16MultiPrjRsp(ack);
-                int num6 = 0;
-                while (num6 < prj.count)
+                int j = 0;
+                while (j < prj.count)
                 {
-                    sdata.prjid = sdata.prjid + prj.list[num6].prjid;
-                    num6++;
+                    sdata.prjid = sdata.prjid + prj.list[j].prjid;
+                    j++;
                 }
-                int num7 = 0;
-                while (num7 < num)
+                int k = 0;
+                while (k < err_count)
                 {
-                    sdata.add_error(num7 + 3, "errtext-" + num7.ToString());
-                    num7++;
+                    sdata.add_error(k + 3, "errtext-" + k.ToString());
+                    k++;
                 }
             }
             else
@@ -60,11 +60,10 @@ namespace PrinoRix
             response.response(trid, ref sdata);
             if ((ack == 1) && (DshWpInfo.wp_proc != null))
             {
-                int num8 = DshWpInfo.get_proc_state();
-                if (num8 == 9)
+                if (DshWpInfo.get_proc_state() == 9)
                 {
                     ObdeLia.DshSV sv = new ObdeLia.DshSV(eqid, 0x2023);
-                    num2 = sv.set_value(prj.list[0].prjid);
+                    ei = sv.set_value(prj.list[0].prjid);
                     DshWpInfo.set_proc_state(10);
                     DshWpInfo.v_prjid = prj.list[0].prjid;
                     DshWpInfo.set_prjid(prj.list[0].prjid);
