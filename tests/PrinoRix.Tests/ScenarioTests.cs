@@ -3,7 +3,7 @@ using System.Windows.Forms;
 using PrinoRix;
 using Xunit;
 
-/// <summary>The wafer-processing scenario (WP開始 / WP停止) on the equipment side.</summary>
+/// <summary>The wafer-processing scenario (WP開始 / WP停止) on the equipment side and the host side.</summary>
 [Collection("engine")]
 public class ScenarioTests
 {
@@ -74,6 +74,38 @@ public class ScenarioTests
 			{
 				// the engine's variables keep this cycle's values; a new start sets them afresh
 				sim.Click("btnWpStop");
+				Sim.Pump(300);
+				sim.Click("btnStop");
+			}
+		});
+	}
+
+	[Fact]
+	public void HostWpStopWorksAfterTheLoadThreadEndedOnItsOwn()
+	{
+		sim.Run(() => {
+			sim.Ready(Sim.HOST);
+			sim.Click("btnWpStart");
+			try
+			{
+				// the equipment's load events, LoadPortReport (8199..8205) naming a carrier of the job list
+				string rp = "<L[1] <L[2] <U4 10> <L[7] <U4 0> <U4 1> <A \"CARID_01\"> <U4 0> <U4 0> <U4 0> <U4 0>>>>";
+				sim.Receive("S6F11 W <L[3] <U4 1> <U4 15792> " + rp + ">");
+				Until(DshWpInfo.get_load_state, 1);
+				sim.Receive("S6F11 W <L[3] <U4 2> <U4 15793> " + rp + ">");
+				Until(DshWpInfo.get_load_state, 2);
+				sim.Receive("S6F11 W <L[3] <U4 3> <U4 15794> " + rp + ">");
+				// communication goes down before the thread sends its S3F17 ContentMap: it aborts and ends
+				sim.Click("btnDisable");
+				sim.WaitLog("!! S3F17 cmd_index = 0 send error");
+				Assert.True(FormDriver.PumpUntil(() => WpLoad.active_flag == 0, 5000), "load thread ended");
+				Sim.Pump(100);
+
+				sim.Click("btnWpStop");
+				Assert.True(sim.Btn("btnWpStart").Enabled && !sim.Btn("btnWpStop").Enabled);
+			}
+			finally
+			{
 				Sim.Pump(300);
 				sim.Click("btnStop");
 			}
