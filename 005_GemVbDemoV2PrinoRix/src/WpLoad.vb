@@ -160,7 +160,7 @@ Public Class WpLoad
             If initial_state = 0 Then
                 trigEvent.WaitOne()
                 ret = wp_func.wait_msg(abort_flag, msg_queue, qmsg)
-                If qmsg.code = 65534 Then
+                If qmsg.code = DshWpInfo.REQ_STOP Then
                     abort_flag = 1
                 End If
 
@@ -175,17 +175,17 @@ Public Class WpLoad
             state = DshWpInfo.get_load_state()
             Select Case state
                 Case K_INTERVAL
-                    If qmsg.code <> 32768 Then Continue While
+                    If qmsg.code <> DshWpInfo.REQ_LOAD Then Continue While
 
                     init_monitor_display()
                     Threading.Thread.Sleep(1000)
-                    WinAPI.SendMessage(h_main, 3020, 1, 0)
+                    WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 1, 0)
                     port = next_port
                     ' Alternates ports between loads. next_port starts at 1, so the first load
                     ' uses port 1, the next port 2, then port 1 again.
                     If next_port = 1 Then next_port = 2 Else next_port = 1
-                    send_monitor_msg(3029, 0)
-                    send_monitor_msg(3020, port)
+                    send_monitor_msg(wm_msg.WM_btnResetAll, 0)
+                    send_monitor_msg(wm_msg.WM_btnLoad, port)
                     DshWpInfo.set_port(port)
                     sv_class.set_id(8200UI)
                     sv_class.set_value(port)
@@ -214,8 +214,8 @@ Public Class WpLoad
                     initial_state = 1
 
                 Case 2
-                    send_monitor_msg(3021, 0)
-                    WinAPI.SendMessage(h_monitor, 3001, 1, port)
+                    send_monitor_msg(wm_msg.WM_btnLoadEnd, 0)
+                    WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 1, port)
                     send_monitor_pt_dock(port, "???", " ", " ")
 
                     ret = send_s6f11_wait(15793UI)
@@ -232,12 +232,12 @@ Public Class WpLoad
                     Dim ix As Integer = 0
                     carid = get_next_carid(ix)
                     DshWpInfo.set_carid(carid)
-                    send_monitor_msg(3022, 0)
+                    send_monitor_msg(wm_msg.WM_btnVerifyId, 0)
                     send_monitor_pt_dock(port, carid, "", "")
 
                     sv_class.set_id(8201UI)
                     sv_class.set_value(carid)
-                    send_monitor_msg(3007, ix)
+                    send_monitor_msg(wm_msg.WM_carid, ix)
 
                     ret = send_s6f11_wait(15794UI)
                     If ret <> 0 Then
@@ -248,11 +248,11 @@ Public Class WpLoad
                     disp_state("ID照合完了, FOUP ｵｰﾌﾟﾝ待ち")
 
                 Case 4
-                    If qmsg.code <> 785 Then Continue While
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S3F17 Then Continue While
 
                     car_class = New ObdeLia.DshCar(carid)
-                    send_monitor_msg(3012, car_class.location)
-                    send_monitor_msg(3011, car_class.usage)
+                    send_monitor_msg(wm_msg.WM_location, car_class.location)
+                    send_monitor_msg(wm_msg.WM_usage, car_class.usage)
                     car_class.Dispose()
                     ' This flag is set before set_SV_value so that SV 8204 already reads 1 when
                     ' CE_LoadAssociated is sent.
@@ -290,7 +290,7 @@ Public Class WpLoad
                     set_state(6)
                     initial_state = 1
                 Case 6
-                    send_monitor_msg(3023, 0)
+                    send_monitor_msg(wm_msg.WM_btnOpenFoup, 0)
                     ret = send_s6f11_wait(15797UI)
                     If ret <> 0 Then
                         error_abort("S6F11 send error CEID = CE_OpenFoup")
@@ -301,7 +301,7 @@ Public Class WpLoad
                     initial_state = 1
 
                 Case 7
-                    send_monitor_msg(3024, 0)
+                    send_monitor_msg(wm_msg.WM_btnSlotMap, 0)
 
                     ' CE_LoadWaitingForHost is sent a second time here, now for the slot map check
                     ' rather than the carrier ID.
@@ -314,7 +314,7 @@ Public Class WpLoad
                     disp_state(" SlotMap照合開始, ﾎｽﾄ S3F17 Proceed待ち")
 
                 Case 8
-                    If qmsg.code <> 785 Then Continue While
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S3F17 Then Continue While
 
                     ret = send_s6f11_wait(15798UI)
                     If ret <> 0 Then
@@ -324,7 +324,7 @@ Public Class WpLoad
                     ' Returning to 100 makes the thread idle until the next start message, code
                     ' 32768.
                     set_state(K_INTERVAL)
-                    WinAPI.SendMessage(h_main, 3020, 0, 0)
+                    WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0)
                     disp_state(" SlotMap照合完了, ﾎｽﾄ Process Program待ち")
             End Select
         End While
@@ -348,7 +348,7 @@ Public Class WpLoad
             If initial_state = 0 Then
                 trigEvent.WaitOne()
                 ret = wp_func.wait_msg(abort_flag, msg_queue, qmsg)
-                If qmsg.code = 65534 Then
+                If qmsg.code = DshWpInfo.REQ_STOP Then
                     abort_flag = 1
                 End If
 
@@ -365,7 +365,7 @@ Public Class WpLoad
             Select Case state
                 Case 0
 
-                    If qmsg.code <> 32768 Then Continue While
+                    If qmsg.code <> DshWpInfo.REQ_LOAD Then Continue While
                     ' initial_state = 1 lets the K_INTERVAL case run on the next pass without
                     ' waiting for a message, which resets the monitor display.
                     set_state(K_INTERVAL)
@@ -373,23 +373,23 @@ Public Class WpLoad
                 Case K_INTERVAL
                     init_monitor_display()
                 Case 1
-                    If qmsg.code <> 1547 Then Continue While
-                    WinAPI.SendMessage(h_main, 3020, 1, 0)
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then Continue While
+                    WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 1, 0)
                     port = DshWpInfo.get_port()
-                    send_monitor_msg(3020, port)
+                    send_monitor_msg(wm_msg.WM_btnLoad, port)
                     DshLib.StartPerformanceTimer(0)
                     disp_state(" Load 開始, ﾛｰﾄﾞ終了待ち")
                 Case 2
-                    If qmsg.code <> 1547 Then Continue While
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then Continue While
 
-                    send_monitor_msg(3021, 0)
-                    WinAPI.SendMessage(h_monitor, 3001, 1, port)
+                    send_monitor_msg(wm_msg.WM_btnLoadEnd, 0)
+                    WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 1, port)
                     send_monitor_pt_dock(port, "???", " ", " ")
                     disp_state(" CardID照合開始, ﾎｽﾄ S3F17 ContentMap待ち")
 
                     Threading.Thread.Sleep(K_INTERVAL)
                 Case 3
-                    If qmsg.code <> 1547 Then Continue While
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then Continue While
                     ' On the host side the carrier ID comes from SV 8201 as an ANSI string, not
                     ' from the local rotation.
                     Dim sv As New DshSV(eqid, 8201UI)
@@ -408,13 +408,13 @@ Public Class WpLoad
                         Continue While
                     End If
 
-                    send_monitor_msg(3022, 0)
+                    send_monitor_msg(wm_msg.WM_btnVerifyId, 0)
                     send_monitor_pt_dock(port, carid, "", "")
 
                     sv_class.set_id(8201UI)
                     sv_class.set_value(carid)
 
-                    send_monitor_msg(3007, DshWpInfo.job_index)
+                    send_monitor_msg(wm_msg.WM_carid, DshWpInfo.job_index)
                     Threading.Thread.Sleep(K_INTERVAL)
                     'ヘルプ参照 1-b)
                     ret = send_S3F17_info_content(carid)
@@ -425,41 +425,41 @@ Public Class WpLoad
                         abort_flag = 1
                         Continue While
                     End If
-                    send_monitor_msg(3011, DshWpInfo.get_usage())
-                    send_monitor_msg(3012, DshWpInfo.get_location())
+                    send_monitor_msg(wm_msg.WM_usage, DshWpInfo.get_usage())
+                    send_monitor_msg(wm_msg.WM_location, DshWpInfo.get_location())
 
                     set_state(4)
                     disp_state("ID照合完了, FOUP ｵｰﾌﾟﾝ待ち")
 
                 Case 4
-                    If qmsg.code <> 1547 Then Continue While
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then Continue While
                     DshWpInfo.set_load_state(5)
                 Case 5
-                    If qmsg.code <> 1547 Then Continue While
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then Continue While
 
                     disp_state("ID照合完了, FOUP ｵｰﾌﾟﾝ待ち")
                     send_monitor_pt_dock(port, "", carid, "")
                 Case 6
-                    If qmsg.code <> 1547 Then Continue While
-                    send_monitor_msg(3023, 0)
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then Continue While
+                    send_monitor_msg(wm_msg.WM_btnOpenFoup, 0)
                     disp_state(" FOUPｵｰﾌﾟﾝ完了, SlotMap照合待ち")
                 Case 7
-                    If qmsg.code <> 1547 Then Continue While
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then Continue While
 
-                    send_monitor_msg(3024, 0)
+                    send_monitor_msg(wm_msg.WM_btnSlotMap, 0)
                     disp_state(" SlotMap照合開始, ﾎｽﾄ S3F17 Proceed待ち")
                     Threading.Thread.Sleep(K_INTERVAL)
                     ret = send_S3F17_info_proceed()
                 Case 8
-                    If qmsg.code <> 1547 Then Continue While
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then Continue While
                     ' The state goes back to 0 rather than 100, so the host side needs another
                     ' 32768 message before a new load.
                     set_state(0)
-                    WinAPI.SendMessage(h_main, 3020, 0, 0)
-                    WinAPI.SendMessage(h_monitor, 3001, 0, port)
+                    WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0)
+                    WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 0, port)
                     disp_state(" SlotMap照合完了, ﾎｽﾄ Process Program待ち")
-                    WinAPI.SendMessage(h_main, 3020, 0, 0)
-                    DshWpInfo.send_wp_msg(2, 32769, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                    WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0)
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_PROC, 0, 0, IntPtr.Zero, IntPtr.Zero)
             End Select
         End While
 
@@ -468,18 +468,18 @@ Public Class WpLoad
 
 
     Private Sub init_monitor_display()
-        send_monitor_msg(3007, -1)
-        send_monitor_msg(3008, "")
-        send_monitor_msg(3009, "")
-        send_monitor_msg(3010, "")
-        send_monitor_msg(3011, "")
-        send_monitor_msg(3012, "")
+        send_monitor_msg(wm_msg.WM_carid, -1)
+        send_monitor_msg(wm_msg.WM_rcpid, "")
+        send_monitor_msg(wm_msg.WM_prjid, "")
+        send_monitor_msg(wm_msg.WM_cjid, "")
+        send_monitor_msg(wm_msg.WM_usage, "")
+        send_monitor_msg(wm_msg.WM_location, "")
 
-        send_monitor_msg(3029, 0)
-        send_monitor_msg(3020, 0)
+        send_monitor_msg(wm_msg.WM_btnResetAll, 0)
+        send_monitor_msg(wm_msg.WM_btnLoad, 0)
 
         send_monitor_pt_dock(0, " ", " ", " ")
-        WinAPI.SendMessage(h_monitor, 3001, 1, 0)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 1, 0)
     End Sub
 
     ''' <summary>
@@ -525,15 +525,15 @@ Public Class WpLoad
         Dim ptr As IntPtr
 
         ptr = Marshal.StringToCoTaskMemAnsi(pt_txt)
-        WinAPI.SendMessage(h_monitor, 3030, ptr, port)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_txtPt, ptr, port)
         Marshal.FreeCoTaskMem(ptr)
 
         ptr = Marshal.StringToCoTaskMemAnsi(dock_txt)
-        WinAPI.SendMessage(h_monitor, 3031, ptr, port)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_txtDock, ptr, port)
         Marshal.FreeCoTaskMem(ptr)
 
         ptr = Marshal.StringToCoTaskMemAnsi(work_txt)
-        WinAPI.SendMessage(h_monitor, 3032, ptr, port)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_txtWork, ptr, port)
         Marshal.FreeCoTaskMem(ptr)
 
     End Sub
@@ -543,7 +543,7 @@ Public Class WpLoad
 
         Dim ptr As IntPtr
         ptr = Marshal.StringToCoTaskMemAnsi(str)
-        WinAPI.SendMessage(h_monitor, 3003, ptr, 0)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_state, ptr, 0)
         Marshal.FreeCoTaskMem(ptr)
     End Sub
 
