@@ -129,12 +129,12 @@ Public Class WpProc
                 Case 101
                     ' A message with any other code is dropped in this state and the thread
                     ' waits again.
-                    If qmsg.code <> 3853 Then
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S15F13 Then
                         Continue While
                     End If
                     ' wParam 1 is sent here, and wParam 0 is sent to the same message when the
                     ' cycle ends in state 16.
-                    WinAPI.SendMessage(h_main, 3021, 1, 0)
+                    WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 1, 0)
                     port = DshWpInfo.get_port()
                     carid = DshWpInfo.get_carid()
                     send_monitor_pt_dock("", "", carid)
@@ -143,17 +143,17 @@ Public Class WpProc
                     sv_class.set_id(8226)
                     sv_class.set_value(rcpid)
 
-                    send_monitor_msg(3008, rcpid)
+                    send_monitor_msg(wm_msg.WM_rcpid, rcpid)
                     set_state(9)
                 Case 9
-                    If qmsg.code <> 4107 Then
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S16F11 Then
                         Continue While
                     End If
                     prjid = DshWpInfo.get_prjid()
                     sv_class.set_id(8227)
                     sv_class.set_value(prjid)
 
-                    send_monitor_msg(3009, prjid)
+                    send_monitor_msg(wm_msg.WM_prjid, prjid)
 
                     ' Each status value is set before the event that reports it, so the S6F11
                     ' report carries the new value. The same order holds in every state below.
@@ -171,7 +171,7 @@ Public Class WpProc
 
                     disp_state(" Process Job Ready, ﾎｽﾄ Control Job待ち")
                 Case 10
-                    If qmsg.code <> 3593 Then
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S14F9 Then
                         Continue While
                     End If
                     cjid = DshWpInfo.get_cjid()
@@ -185,7 +185,7 @@ Public Class WpProc
                     sv_class.set_id(8229)
                     sv_class.set_value(cjid)
 
-                    send_monitor_msg(3010, cjid)
+                    send_monitor_msg(wm_msg.WM_cjid, cjid)
 
                     sv_class.set_id(8230)
                     sv_class.set_value(cj_state)
@@ -203,7 +203,7 @@ Public Class WpProc
                     Thread.Sleep(100)
                     bypass_wait_flag = 1
                 Case 12
-                    send_monitor_msg(3025, 0)
+                    send_monitor_msg(wm_msg.WM_btnProcStart, 0)
                     cj_state = 3
                     sv_class.set_id(8230)
                     sv_class.set_value(cj_state)
@@ -249,8 +249,8 @@ Public Class WpProc
 
                     bypass_wait_flag = 1
                 Case 13
-                    send_monitor_msg(3026, 0)
-                    WinAPI.SendMessage(h_monitor, 3001, 2, port)
+                    send_monitor_msg(wm_msg.WM_btnProcEnd, 0)
+                    WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 2, port)
                     ' Value 2 is placed in SV 8221 before CE_SubstProcessingComplete so that
                     ' the report includes it.
                     load_car_access_status = 2
@@ -311,7 +311,7 @@ Public Class WpProc
                     set_state(16)                ' 状態 16 Host CE 送信 CJC待ち
                     disp_state(" CJ COMPLETE, ﾎｽﾄ CJ削除要求待ち")
                 Case 16
-                    If qmsg.code <> 3595 Then
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S14F11 Then
                         Continue While
                     End If
                     Dim cj As New ControlJob
@@ -328,8 +328,8 @@ Public Class WpProc
 
                     ' This clears the flag raised with wParam 1 in state 101. The return to
                     ' 101 then readies the loop for the next carrier.
-                    WinAPI.SendMessage(h_main, 3021, 0, 0)
-                    DshWpInfo.send_wp_msg(3, 32770, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                    WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 0, 0)
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_UNLOAD, DshWpInfo.REQ_UNLOAD, 0, 0, IntPtr.Zero, IntPtr.Zero)
 
                     disp_state(" CJ 削除完了, FOUP閉待ち")
 
@@ -372,10 +372,10 @@ Public Class WpProc
                 Case 101
                     ' The host cycle starts only on message code 32769; every other code is
                     ' ignored in this state.
-                    If qmsg.code <> 32769 Then
+                    If qmsg.code <> DshWpInfo.REQ_PROC Then
                         Continue While
                     End If
-                    WinAPI.SendMessage(h_main, 3021, 1, 0)
+                    WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 1, 0)
 
                     port = DshWpInfo.get_port()
                     carid = DshWpInfo.get_carid()
@@ -386,7 +386,7 @@ Public Class WpProc
                     sv_class.set_id(8226)
                     sv_class.set_value(rcpid)
 
-                    send_monitor_msg(3008, rcpid)
+                    send_monitor_msg(wm_msg.WM_rcpid, rcpid)
 
                     ' A negative result sets abort_flag, and the loop ends at its next check.
                     ' The state stays at 101.
@@ -408,7 +408,7 @@ Public Class WpProc
                     sv_class.set_id(8227)
                     sv_class.set_value(prjid)
 
-                    send_monitor_msg(3009, prjid)
+                    send_monitor_msg(wm_msg.WM_prjid, prjid)
                     ' State 10 is stored before send_prj_info so that a message arriving
                     ' during its blocking send is handled as state 10.
                     set_state(10)
@@ -423,7 +423,7 @@ Public Class WpProc
                         disp_state(" Process Job Ready, ﾎｽﾄ Control Job待ち")
                     End If
                 Case 10
-                    If qmsg.code <> 1547 Then
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then
                         Continue While
                     End If
                     cjid = DshWpInfo.get_cjid()
@@ -438,7 +438,7 @@ Public Class WpProc
                     sv_class.set_id(8229)
                     sv_class.set_value(cjid)
 
-                    send_monitor_msg(3010, cjid)
+                    send_monitor_msg(wm_msg.WM_cjid, cjid)
                     ret = send_cj_info()
                     If ret < 0 Then
                         abort_flag = 1
@@ -451,16 +451,16 @@ Public Class WpProc
                 Case 11
                     ' States 11 and 14 only update the display and never advance. The next
                     ' state has to come from DshWpInfo.
-                    If qmsg.code <> 1547 Then
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then
                         Continue While
                     End If
                     disp_state(" Control Job Ready, 処理開始待ち")
 
                 Case 12
-                    If qmsg.code <> 1547 Then
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then
                         Continue While
                     End If
-                    send_monitor_msg(3025, 0)
+                    send_monitor_msg(wm_msg.WM_btnProcStart, 0)
 
                     cj_state = 3
                     sv_class.set_id(8230)
@@ -479,12 +479,12 @@ Public Class WpProc
                     sv_class.set_id(8228)
                     sv_class.set_value(prj_state)
                 Case 13
-                    If qmsg.code <> 1547 Then
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then
                         Continue While
                     End If
                     disp_state(" 処理終了")
-                    send_monitor_msg(3026, 1)
-                    WinAPI.SendMessage(h_monitor, 3001, 2, port)
+                    send_monitor_msg(wm_msg.WM_btnProcEnd, 1)
+                    WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 2, port)
 
                     load_car_access_status = 2
                     sv_class.set_id(8221)
@@ -500,13 +500,13 @@ Public Class WpProc
 
                     set_state(14)
                 Case 14
-                    If qmsg.code <> 1547 Then
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then
                         Continue While
                     End If
                     disp_state(" PRJ COMPLETE")
 
                 Case 15
-                    If qmsg.code <> 1547 Then
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then
                         Continue While
                     End If
                     cj_state = 5
@@ -528,7 +528,7 @@ Public Class WpProc
                         disp_state(" CJ COMPLETE, ﾎｽﾄ CJ削除要求待ち")
                     End If
                 Case 16
-                    If qmsg.code <> 1547 Then
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then
                         Continue While
                     End If
                     Dim cj As New ControlJob
@@ -536,9 +536,9 @@ Public Class WpProc
                     sv_class.set_id(8230)
                     sv_class.set_value(cj_state)
 
-                    WinAPI.SendMessage(h_main, 3021, 0, 0)
+                    WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 0, 0)
 
-                    DshWpInfo.send_wp_msg(3, 32770, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_UNLOAD, DshWpInfo.REQ_UNLOAD, 0, 0, IntPtr.Zero, IntPtr.Zero)
 
                     disp_state(" CJ 削除完了, FOUP閉待ち")
 
@@ -597,14 +597,14 @@ Public Class WpProc
         Dim ptr As IntPtr
 
         ptr = Marshal.StringToCoTaskMemAnsi(pt_txt)
-        WinAPI.SendMessage(h_monitor, 3030, ptr, port)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_txtPt, ptr, port)
         Marshal.FreeCoTaskMem(ptr)
 
         ptr = Marshal.StringToCoTaskMemAnsi(dock_txt)
-        WinAPI.SendMessage(h_monitor, 3031, ptr, port)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_txtDock, ptr, port)
         Marshal.FreeCoTaskMem(ptr)
         ptr = Marshal.StringToCoTaskMemAnsi(work_txt)
-        WinAPI.SendMessage(h_monitor, 3032, ptr, port)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_txtWork, ptr, port)
         Marshal.FreeCoTaskMem(ptr)
 
     End Sub
@@ -616,7 +616,7 @@ Public Class WpProc
             Exit Sub
         End If
         Dim ptr As IntPtr = Marshal.StringToCoTaskMemAnsi(str)
-        WinAPI.SendMessage(h_monitor, 3003, ptr, 0)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_state, ptr, 0)
         Marshal.FreeCoTaskMem(ptr)
 
     End Sub
