@@ -153,7 +153,7 @@ Public Class WpUnload
                 '
                 ei = wp_func.wait_msg(abort_flag, msg_queue, qmsg)
                 ' Message code 65534 ends the thread the same way an abort does.
-                If qmsg.code = 65534 Then
+                If qmsg.code = DshWpInfo.REQ_STOP Then
                     abort_flag = 1
                 End If
                 If abort_flag <> 0 Then
@@ -170,11 +170,11 @@ Public Class WpUnload
             'システム共通処理
             Select Case state
                 Case 102
-                    If qmsg.code = 32770 Then
+                    If qmsg.code = DshWpInfo.REQ_UNLOAD Then
                         port = DshWpInfo.v_portid
                         ' 3022 is sent with 1 when an unload begins and with 0 when it finishes.
                         ' Keep the two matched on both sides.
-                        WinAPI.SendMessage(h_main, 3022, 1, 0)
+                        WinAPI.SendMessage(h_main, wm_msg.WM_unload_lamp, 1, 0)
                         carid = DshWpInfo.get_carid()
                         port = DshWpInfo.get_port()
 
@@ -189,7 +189,7 @@ Public Class WpUnload
                     End If
 
                 Case 17
-                    send_monitor_msg(3027, 0) 'OK
+                    send_monitor_msg(wm_msg.WM_btnCloseFoup, 0) 'OK
                     ' These three events go out in this order, and the first failure aborts the
                     ' sequence before the later ones are sent.
                     ei = send_s6f11_wait(15828UI)
@@ -220,7 +220,7 @@ Public Class WpUnload
 
                 Case 18
                     ' ＥＣとの通信中
-                    send_monitor_msg(3028, 0) 'OK
+                    send_monitor_msg(wm_msg.WM_btnUnload, 0) 'OK
                     send_monitor_pt_dock(carid, "", "")
                     disp_substate = 1
                     ' Each status variable is set before the event that follows it is sent, so the
@@ -251,19 +251,19 @@ Public Class WpUnload
 
                                 ' At completion the monitor gets 3001 with 0 for this port. The
                                 ' host side sends 3001 with 2 when a carrier arrives.
-                                WinAPI.SendMessage(h_monitor, 3001, 0, port)
+                                WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 0, port)
                                 send_monitor_pt_dock("", "", "")
                                 disp_cycle_time()
                                 disp_state(" 搬出完了, Ready to load")
                                 set_state(102)
-                                WinAPI.SendMessage(h_main, 3022, 0, 0)
+                                WinAPI.SendMessage(h_main, wm_msg.WM_unload_lamp, 0, 0)
 
 
                                 'reservation exist?
                                 If DshWpInfo.get_end_reservation() = 0 Then
-                                    DshWpInfo.send_wp_msg(1, 32768, 0, 0, System.IntPtr.Zero, System.IntPtr.Zero)
+                                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_LOAD, 0, 0, System.IntPtr.Zero, System.IntPtr.Zero)
                                 Else
-                                    WinAPI.SendMessage(h_main, 3013, 0, 0) 'quit=maual
+                                    WinAPI.SendMessage(h_main, wm_msg.WM_wp_end, 0, 0) 'quit=maual
                                     abort_flag = 1
                                 End If
                             End If
@@ -303,7 +303,7 @@ Public Class WpUnload
                 trigEvent.WaitOne()
                 '
                 ei = wp_func.wait_msg(abort_flag, msg_queue, qmsg)
-                If qmsg.code = 65534 Then
+                If qmsg.code = DshWpInfo.REQ_STOP Then
                     abort_flag = 1
                 End If
                 If abort_flag <> 0 Then
@@ -320,22 +320,22 @@ Public Class WpUnload
             'システム共通処理
             Select Case state
                 Case 102
-                    If qmsg.code = 32770 Then
-                        WinAPI.SendMessage(h_main, 3022, 1, 0)
+                    If qmsg.code = DshWpInfo.REQ_UNLOAD Then
+                        WinAPI.SendMessage(h_main, wm_msg.WM_unload_lamp, 1, 0)
                         carid = DshWpInfo.get_carid()
                         port = DshWpInfo.get_port()
                         send_monitor_pt_dock("", carid, "")
-                        WinAPI.SendMessage(h_monitor, 3001, 2, port)
+                        WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 2, port)
                     End If
 
                 Case 17
                     ' Any other message skips this state. com_substate is already 0, so the loop
                     ' goes back to waiting.
-                    If qmsg.code <> 1547 Then
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then
                         Continue Do
                     End If
                     disp_state(" FOUPｸﾛｰｽﾞ完了, 搬出待ち")
-                    send_monitor_msg(3027, 0) 'OK
+                    send_monitor_msg(wm_msg.WM_btnCloseFoup, 0) 'OK
                     '機内化要求
                     native_unload_state = 3
                     sv_class.set_id(8206UI)
@@ -344,12 +344,12 @@ Public Class WpUnload
                 Case 18
                     ' ＥＣとの通信中
 
-                    If qmsg.code <> 1547 Then
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then
                         Continue Do
                     End If
 
                     disp_state(" 搬出開始")
-                    send_monitor_msg(3028, 0) 'OK
+                    send_monitor_msg(wm_msg.WM_btnUnload, 0) 'OK
                     send_monitor_pt_dock(carid, "", "")
 
                     disp_substate = 1
@@ -358,7 +358,7 @@ Public Class WpUnload
 
                 Case 19
 
-                    If qmsg.code <> 1547 Then
+                    If qmsg.code <> DshWpInfo.REQ_MSG_S6F11 Then
                         Continue Do
                     End If
 
@@ -368,14 +368,14 @@ Public Class WpUnload
                     sv_class.set_value(load_port_association_status)
                     '*********
                     '
-                    WinAPI.SendMessage(h_monitor, 3001, 0, port)
+                    WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 0, port)
                     send_monitor_pt_dock("", "", "")
                     disp_cycle_time()
                     disp_state(" 搬出完了, Ready to load")
                     set_state(102)
 
-                    DshWpInfo.send_wp_msg(1, 32768, 0, 0, System.IntPtr.Zero, System.IntPtr.Zero)
-                    WinAPI.SendMessage(h_main, 3022, 0, 0)
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_LOAD, 0, 0, System.IntPtr.Zero, System.IntPtr.Zero)
+                    WinAPI.SendMessage(h_main, wm_msg.WM_unload_lamp, 0, 0)
             End Select
         Loop
         '正常終了/ABORT終了
@@ -426,13 +426,13 @@ Public Class WpUnload
         ' SendMessage waits until the monitor has handled the message, so the memory is still
         ' valid while the monitor reads it. This order only holds for a synchronous send.
         str_ptr = System.Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(pt_txt)
-        WinAPI.SendMessage(h_monitor, 3030, str_ptr, port)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_txtPt, str_ptr, port)
         System.Runtime.InteropServices.Marshal.FreeCoTaskMem(str_ptr)
         str_ptr = System.Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(dock_txt)
-        WinAPI.SendMessage(h_monitor, 3031, str_ptr, port)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_txtDock, str_ptr, port)
         System.Runtime.InteropServices.Marshal.FreeCoTaskMem(str_ptr)
         str_ptr = System.Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(work_txt)
-        WinAPI.SendMessage(h_monitor, 3032, str_ptr, port)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_txtWork, str_ptr, port)
         System.Runtime.InteropServices.Marshal.FreeCoTaskMem(str_ptr)
     End Sub
     '********************************************************************************
@@ -447,7 +447,7 @@ Public Class WpUnload
 
         Dim str_ptr As IntPtr
         str_ptr = System.Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(str)
-        WinAPI.SendMessage(h_monitor, 3003, str_ptr, 0)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_state, str_ptr, 0)
         System.Runtime.InteropServices.Marshal.FreeCoTaskMem(str_ptr)
     End Sub
     '********************************************************************************
@@ -460,11 +460,11 @@ Public Class WpUnload
         ' shown as "12.5 sec".
         cycle_time_str = ObdeLia.DshLib.StopPerformanceTimer(0).ToString & " sec"
         str_ptr = System.Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(cycle_time_str)
-        WinAPI.SendMessage(h_monitor, 3006, str_ptr, 0)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_cycle_time, str_ptr, 0)
         System.Runtime.InteropServices.Marshal.FreeCoTaskMem(str_ptr)
         ' The count goes up once per finished unload, and the new total is sent to the monitor.
         DshWpInfo.bump_wp_count()
-        WinAPI.SendMessage(h_monitor, 3004, DshWpInfo.get_wp_count, 0)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_wp_count, DshWpInfo.get_wp_count, 0)
     End Sub
     '********************************************************************************
     'Name of OutLog function
