@@ -276,9 +276,9 @@ Class class_wp_ope
         Dim hWnd As IntPtr = fm.Handle
         ' SendMessage does not return until formMain has handled each message, so all three are
         ' processed before the end reservation is reset.
-        WinAPI.SendMessage(hWnd, 3020, 0, 0)
-        WinAPI.SendMessage(hWnd, 3021, 0, 0)
-        WinAPI.SendMessage(hWnd, 3022, 0, 0)
+        WinAPI.SendMessage(hWnd, wm_msg.WM_load_lamp, 0, 0)
+        WinAPI.SendMessage(hWnd, wm_msg.WM_proc_lamp, 0, 0)
+        WinAPI.SendMessage(hWnd, wm_msg.WM_unload_lamp, 0, 0)
 
         '------------------------------------------------------------------------------------------------------
         ' reset wp end reservation---------------------------------------------
@@ -312,7 +312,7 @@ Class class_wp_ope
         Thread.Sleep(10)
         ' All three workers are created and started above before the first worker message is sent
         ' and load's trigEvent is set, so f_WpLoad is never Nothing here.
-        DshWpInfo.send_wp_msg(1, 32768, 0, 0, IntPtr.Zero, IntPtr.Zero)
+        DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_LOAD, 0, 0, IntPtr.Zero, IntPtr.Zero)
         '//trig load wp_msg to check wp init state
         f_WpLoad.trigEvent.Set()
     End Sub
@@ -332,7 +332,7 @@ Class class_wp_ope
         sv.set_value(control_mode)
         ' f_monitor must already exist because its handle is used here, so init_control_access
         ' only runs after the monitor form is created above.
-        WinAPI.SendMessage(f_monitor.Handle, 3013, control_mode, 0)
+        WinAPI.SendMessage(f_monitor.Handle, wm_msg.WM_control, control_mode, 0)
         '==================================================================================
         '//init access mode ( S2F43 read access mode )
         'e_all_equipment_concurrent_access = 0x01
@@ -342,7 +342,7 @@ Class class_wp_ope
         sv.set_value(access_mode)
         sv.set_id(8222UI)
         sv.set_value(access_mode)
-        WinAPI.SendMessage(f_monitor.Handle, 3014, access_mode, 0)
+        WinAPI.SendMessage(f_monitor.Handle, wm_msg.WM_access, access_mode, 0)
         sv.Dispose()
     End Sub
     ''' <summary>
@@ -357,9 +357,9 @@ Class class_wp_ope
             f_WpUnload.stop_unload()
             ' The stop message goes to workers 1, 2 and 3 only after every stop call has been
             ' issued.
-            DshWpInfo.send_wp_msg(1, 65534, 0, 0, IntPtr.Zero, IntPtr.Zero)
-            DshWpInfo.send_wp_msg(2, 65534, 0, 0, IntPtr.Zero, IntPtr.Zero)
-            DshWpInfo.send_wp_msg(3, 65534, 0, 0, IntPtr.Zero, IntPtr.Zero)
+            DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero)
+            DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero)
+            DshWpInfo.send_wp_msg(DshWpInfo.ATTR_UNLOAD, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero)
         End If
     End Sub
 End Class
@@ -384,7 +384,7 @@ Public Class DshLog
             Dim tosend As IntPtr = Marshal.StringToCoTaskMemAnsi(str)
             ' The pointer is freed as soon as SendMessage returns, so the window that handles 3001
             ' must copy the text before returning and never keep the pointer.
-            ObdeLia.dsh_lib.SendMessage(h, 3001, tosend, 0)
+            ObdeLia.dsh_lib.SendMessage(h, wm_msg.WM_log, tosend, 0)
             Marshal.FreeCoTaskMem(tosend)
         Finally
         End Try
