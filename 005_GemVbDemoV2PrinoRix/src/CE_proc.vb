@@ -36,11 +36,11 @@ Class CE_proc
 
     ' ---- トリガー要求コマンドの判定 -----------
     If WP_MSG.scan_ce_for_load(info.ceid) = 1 Then
-      trig_request = 1
+      trig_request = DshWpInfo.ATTR_LOAD
     ElseIf WP_MSG.scan_ce_for_proc(info.ceid) = 1 Then
-      trig_request = 2
+      trig_request = DshWpInfo.ATTR_PROC
     ElseIf WP_MSG.scan_ce_for_unload(info.ceid) = 1 Then
-      trig_request = 3
+      trig_request = DshWpInfo.ATTR_UNLOAD
     End If
 
     Dim ce As New DshCE(eqid, info.ceid)
