@@ -118,7 +118,7 @@ Class s3f17_proc
                 If load_sts = 4 OrElse _
            load_sts = 8 Then
 
-                    DshWpInfo.send_wp_msg(1, 785, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_MSG_S3F17, 0, 0, IntPtr.Zero, IntPtr.Zero)
 
                 End If
             Else
