@@ -31,7 +31,7 @@ Class s6f11_proc
         rsp.response(trid, ceack)
         cp_ack = CE_proc.S6F11_Process(eqid, data)
         If cp_ack <> 0 Then
-            DshWpInfo.send_wp_msg(cp_ack, &H60B, 0, 0, IntPtr.Zero, IntPtr.Zero)
+            DshWpInfo.send_wp_msg(cp_ack, DshWpInfo.REQ_MSG_S6F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
         End If
         data.Dispose()
         rsp.Dispose()
