@@ -77,7 +77,7 @@ Friend Class s14f9_proc
                     DshWpInfo.v_cjid = req_class.cjid
                     DshWpInfo.set_cjid(req_class.cjid)
 
-                    DshWpInfo.send_wp_msg(2, 3593, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S14F9, 0, 0, IntPtr.Zero, IntPtr.Zero)
 
                 Else
                     '/*----------------------------------------*/
