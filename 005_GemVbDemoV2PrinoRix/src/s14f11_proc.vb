@@ -70,7 +70,7 @@ Friend Class s14f11_proc
                 ' silent.
                 If pstate = 16 Then
                     ' MSG.SV_CJID_DEL
-                    DshWpInfo.send_wp_msg(2, 3595, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S14F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
                 End If
             End If
         End If
