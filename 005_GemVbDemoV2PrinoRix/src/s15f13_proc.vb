@@ -73,7 +73,7 @@ Friend Class s15f13_proc
                     ei = GSV.set_value(req_class.rcpid)
                     DshWpInfo.v_rcpid = req_class.rcpid
                     DshWpInfo.set_rcpid(req_class.rcpid)
-                    DshWpInfo.send_wp_msg(2, 3853, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S15F13, 0, 0, IntPtr.Zero, IntPtr.Zero)
                 End If
             End If
 
