@@ -64,7 +64,7 @@ Class s16f11_proc
 
                     DshWpInfo.v_prjid = prj.prjid
                     DshWpInfo.set_prjid(prj.prjid)
-                    DshWpInfo.send_wp_msg(2, 4107, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S16F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
                 End If
             End If
         End If
