@@ -66,7 +66,7 @@ Class s16f15_proc
                     DshWpInfo.set_proc_state(10)
                     DshWpInfo.v_prjid = mprj.list(0).prjid
                     DshWpInfo.set_prjid(mprj.list(0).prjid)
-                    DshWpInfo.send_wp_msg(2, 4107, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S16F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
                 End If
             End If
         End If
