@@ -35,7 +35,7 @@ Class s3f27_proc
             ' message 3014. If there is no monitor window, nothing is notified.
             If (err_code = 0) Then
                 If class_wp_ope.f_monitor IsNot Nothing Then
-                    WinAPI.SendMessage(class_wp_ope.f_monitor.Handle, 3014, rinfo.mode, 0)
+                    WinAPI.SendMessage(class_wp_ope.f_monitor.Handle, wm_msg.WM_access, rinfo.mode, 0)
                 End If
 
             End If
