@@ -326,7 +326,7 @@ Public Class formMonitor
         sv.Dispose()
         ' Sent to this form's own handle, so WndProc updates the buttons and text before the host
         ' is notified below.
-        WinAPI.SendMessage(Me.Handle, 3013, mode, 0)
+        WinAPI.SendMessage(Me.Handle, wm_msg.WM_control, mode, 0)
 
         ' 状態変化を通知する
         'Send S1,F17
@@ -357,7 +357,7 @@ Public Class formMonitor
             OutLog("  !! SV_ControlState change fail. ei=" & ei.ToString)
         End If
         sv.Dispose()
-        WinAPI.SendMessage(Me.Handle, 3013, mode, 0)
+        WinAPI.SendMessage(Me.Handle, wm_msg.WM_control, mode, 0)
     End Sub
 
     Private Sub btnOffline_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
@@ -374,7 +374,7 @@ Public Class formMonitor
             OutLog("  !! SV_ControlState change fail. ei=" & ei.ToString)
         End If
         sv.Dispose()
-        WinAPI.SendMessage(Me.Handle, 3013, mode, 0)
+        WinAPI.SendMessage(Me.Handle, wm_msg.WM_control, mode, 0)
 
         ' 状態変化を通知する
         'Send S1,F15
@@ -411,7 +411,7 @@ Public Class formMonitor
             OutLog("  !! SV_Access2Mode change fail. ei=" & ei.ToString)
         End If
         sv.Dispose()
-        WinAPI.SendMessage(Me.Handle, 3014, mode, 0)
+        WinAPI.SendMessage(Me.Handle, wm_msg.WM_access, mode, 0)
         Call send_s3f27()
 
     End Sub
@@ -433,7 +433,7 @@ Public Class formMonitor
             OutLog("  !! SV_Access2Mode change fail. ei=" & ei.ToString)
         End If
         sv.Dispose()
-        WinAPI.SendMessage(Me.Handle, 3014, mode, 0)
+        WinAPI.SendMessage(Me.Handle, wm_msg.WM_access, mode, 0)
         Call send_s3f27()
 
     End Sub
