@@ -76,7 +76,7 @@ Public Class formLog
         Dim addrStr As IntPtr
         ' WParam is read as the address of a null-terminated ANSI string, so the text must stay
         ' valid until this handler returns.
-        If m.Msg = 3001 Then
+        If m.Msg = wm_msg.WM_log Then
             ''メッセージ送信
             If exitFlag = 1 Then
                 GoTo EXIT_MSG
