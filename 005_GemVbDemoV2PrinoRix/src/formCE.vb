@@ -559,7 +559,7 @@ Partial Public Class formCE
             s6f11_count = s6f11_count + 1
             ' The count is changed on a worker thread. Message 3005 is handled in WndProc, which
             ' writes txtS6F11Count on the form's own thread.
-            dsh_lib.SendMessage(h_ce, 3005, 0, 0)
+            dsh_lib.SendMessage(h_ce, wm_msg.WM_s6f11_count, 0, 0)
 
             If formMain.fm.get_ce_disp_mode() = 1 Then      ' 0:イベント通知なし 1:情報を出力 
                 Dim ce_content As ObdeLia.PrilavelCeContent = New ObdeLia.PrilavelCeContent()
@@ -594,7 +594,7 @@ Partial Public Class formCE
 
         If end_status = 0 Then
             s6f11_count = s6f11_count + 1
-            dsh_lib.SendMessage(h_ce, 3005, 0, 0)
+            dsh_lib.SendMessage(h_ce, wm_msg.WM_s6f11_count, 0, 0)
 
             If formMain.fm.get_ce_disp_mode() = 1 Then    ' 0:イベント通知なし 1:情報を出力
                 Dim ce_content As ObdeLia.PrilavelCeContent = New ObdeLia.PrilavelCeContent()
@@ -689,13 +689,13 @@ Partial Public Class formCE
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         Select Case m.Msg
             '  オリジナルのメッセージを追加
-            Case 3006        ' select next ceid
+            Case wm_msg.WM_bump_ceid_index        ' select next ceid
                 ' Advances the selection with wraparound and publishes the new CEID and name for
                 ' RCMD use.
                 Call bump_ceid_index()
                 next_ceid = id_list(Me.cbId.SelectedIndex)
                 next_ce_name = name_list(Me.cbId.SelectedIndex)
-            Case 3005          ' s6f11情報 dataGridView更新  
+            Case wm_msg.WM_s6f11_count          ' s6f11情報 dataGridView更新  
                 txtS6F11Count.Text = s6f11_count.ToString()
             ' formDgv is closing, so a new table window may be opened again.
             Case 3019        ' formDgv 終了
