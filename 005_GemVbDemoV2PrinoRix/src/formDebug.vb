@@ -41,7 +41,7 @@ Public Class formDebug
 
         ' Reading Me.Handle here gives the libraries the window that WndProc listens on.
         PrilavelDebug.set_trace_form_handle(Me.Handle)
-        PrilavelDebug.set_trace_WM(3002)
+        PrilavelDebug.set_trace_WM(wm_msg.WM_trace_log)
 
         If Not System.IO.File.Exists(log_file) Then
             ' Both branches open debug.log for writing; when the file exists it is appended to, so
@@ -735,7 +735,7 @@ Public Class formDebug
             ' The message number must stay equal to the trace_WM value set in formDebug_Load, or
             ' trace messages from the libraries fall through to Case Else and are not shown or
             ' recorded.
-            Case 3002
+            Case wm_msg.WM_trace_log
                 ' Use the message parameters
                 Dim p As IntPtr = m.WParam
                 Dim dt As DateTime = DateTime.Now
