@@ -48,7 +48,7 @@ namespace PrinoRix
 
         public WpLoad()
         {
-            set_state(0);
+            set_state(DshWpInfo.SOPE_IDLE);
             fm = formMain.fm;
             h_main = fm.Handle;
 
@@ -185,7 +185,7 @@ namespace PrinoRix
                     err_index = wp_func.wait_msg(ref abort_flag, ref msg_queue, ref qmsg);
                     // A message code of 65534 ends the thread in the same way as an abort request,
                     // so a message alone can stop the loop.
-                    if (qmsg.code == 65534) abort_flag = 1;
+                    if (qmsg.code == DshWpInfo.REQ_STOP) abort_flag = 1;
                     if (abort_flag != 0)
                         break;
                 }
@@ -202,14 +202,14 @@ namespace PrinoRix
                 state = DshWpInfo.get_load_state();
                 switch(state)
                 {
-                case 100:   //-- Load待機中     S2F41 TransferPort  待ち
+                case DshWpInfo.SOPE_LOAD_IDLE:   //-- Load待機中     S2F41 TransferPort  待ち
                     // In the idle state only message code 32768 starts a load; every other message
                     // is dropped and the thread waits again.
-                    if (qmsg.code != 32768)
+                    if (qmsg.code != DshWpInfo.REQ_LOAD)
                         continue;
                     this.init_monitor_display();
                     System.Threading.Thread.Sleep(1000);
-                    WinAPI.SendMessage(h_main, 3020, 1, 0);
+                    WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 1, 0);
                     // Ports alternate between 1 and 2 on each load, starting from 1, so the first
                     // carrier goes to port 1, the second to port 2 and the third to port 1 again.
                     port = next_port;
@@ -217,8 +217,8 @@ namespace PrinoRix
                         next_port = 2;
                     else
                         next_port = 1;
-                    this.send_monitor_msg(3029, 0);
-                    this.send_monitor_msg(3020, port);
+                    this.send_monitor_msg(wm_msg.WM_btnResetAll, 0);
+                    this.send_monitor_msg(wm_msg.WM_btnLoad, port);
                     // The chosen port is stored in DshWpInfo and as the PORTID value before
                     // ReadyToLoad is reported, so the event carries this port.
                     DshWpInfo.set_port(port);
@@ -236,7 +236,7 @@ namespace PrinoRix
                     }
                     //--タイマ開始
                     ObdeLia.DshLib.StartPerformanceTimer(0);
-                    this.set_state(1);
+                    this.set_state(DshWpInfo.SOPE_LOAD_START);
 
                     this.disp_state(" Load 開始, ﾛｰﾄﾞ終了待ち");
                     // Setting pre_msg_read makes the next pass run state 1 straight away, without
@@ -244,7 +244,7 @@ namespace PrinoRix
                     // back.
                     pre_msg_read = 1;
                     break;
-                case 1:     //-- ロードポートにカセットを注入した時  S2F41 TransferComplete 待ち
+                case DshWpInfo.SOPE_LOAD_START:     //-- ロードポートにカセットを注入した時  S2F41 TransferComplete 待ち
                     sv_class.set_id(ObdeLia.DshSVID.PORTID);
                     sv_class.set_value(port);
                     ei = this.send_s6f11_wait(ObdeLia.DshCEID.LoadTransferBlocked);
@@ -253,15 +253,15 @@ namespace PrinoRix
                         this.error_abort("S6F11 send error CEID = CE_LoadTransferBlocked");
                         continue;
                     }
-                    this.set_state(2);
+                    this.set_state(DshWpInfo.SOPE_LOAD_END);
                     this.disp_state(" Load 終了, CarID照合待ち");
                     pre_msg_read = 1;
                     break;
 
-                case 2:     //-- ID照合前                                       //-- CED 3) Transfer開始
+                case DshWpInfo.SOPE_LOAD_END:     //-- ID照合前                                       //-- CED 3) Transfer開始
 
-                    this.send_monitor_msg(3021, 0);
-                    WinAPI.SendMessage(h_monitor, 3001, 1, port);
+                    this.send_monitor_msg(wm_msg.WM_btnLoadEnd, 0);
+                    WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 1, port);
                     this.send_monitor_pt_dock(port, "???", " ", " ");
                     ei = this.send_s6f11_wait(ObdeLia.DshCEID.LoadMaterialArrived);
                     if (ei != 0)
@@ -269,12 +269,12 @@ namespace PrinoRix
                         this.error_abort("S6F11 send error CEID = CE_LoadMaterialArrived");
                         continue;
                     }
-                    this.set_state(3);
+                    this.set_state(DshWpInfo.SOPE_READ_CARID);
                     this.disp_state(" CardID照合開始, ﾎｽﾄ S3F17 ContentMap待ち");
                     System.Threading.Thread.Sleep(K_INTERVAL);
                     pre_msg_read = 1;
                     break;
-                case 3:     //--  ID照合完了                                      //-- CED 4) Start Map
+                case DshWpInfo.SOPE_READ_CARID:     //--  ID照合完了                                      //-- CED 4) Start Map
                     int job_index = 0;
                     // On the equipment side the carrier ID is not read from a device; it cycles
                     // through three fixed IDs, and job_index receives the position used (0, 1 or
@@ -282,31 +282,31 @@ namespace PrinoRix
                     carid = this.get_next_carid(ref job_index);
                     DshWpInfo.set_carid(carid);
 
-                    this.send_monitor_msg(3022, 0);
+                    this.send_monitor_msg(wm_msg.WM_btnVerifyId, 0);
                     this.send_monitor_pt_dock(port, carid, "", "");
 
                     sv_class.set_id(ObdeLia.DshSVID.CARRIERID);
                     sv_class.set_value(carid);
-                    this.send_monitor_msg(3007, job_index);
+                    this.send_monitor_msg(wm_msg.WM_carid, job_index);
                     ei = this.send_s6f11_wait(ObdeLia.DshCEID.LoadWaitingForHost);
                     if (ei != 0)
                     {
                         this.error_abort("S6F11 send error CEID = CE_LoadWaitingForHost");
                         continue;
                     }
-                    this.set_state(4);
+                    this.set_state(DshWpInfo.SOPE_PORT_ASSOCIATED);
                     this.disp_state("ID照合完了, FOUP ｵｰﾌﾟﾝ待ち");
                     // pre_msg_read stays 0, so the thread now blocks until a host message arrives
                     // before handling state 4.
                     break;
-                case 4:     //-- FOUPオープン待ち                                //-- CED 7) Start FOUPOpen
+                case DshWpInfo.SOPE_PORT_ASSOCIATED:     //-- FOUPオープン待ち                                //-- CED 7) Start FOUPOpen
                     // Only message code 785 opens the FOUP; any other message leaves the state at
                     // 4.
-                    if (qmsg.code != 785) continue;
+                    if (qmsg.code != DshWpInfo.REQ_MSG_S3F17) continue;
 
                     car_class = new ObdeLia.DshCar(carid);
-                    this.send_monitor_msg(3012, car_class.location);
-                    this.send_monitor_msg(3011, car_class.usage);
+                    this.send_monitor_msg(wm_msg.WM_location, car_class.location);
+                    this.send_monitor_msg(wm_msg.WM_usage, car_class.usage);
                     car_class.Dispose();
 
                     // The port association status must be 1 before set_SV_value copies it into the
@@ -319,11 +319,11 @@ namespace PrinoRix
                         this.error_abort("S6F11 send error CEID = CE_LoadAssociated");
                         continue;
                     }
-                    this.set_state(5);
+                    this.set_state(DshWpInfo.SOPE_ID_VERIFY_END);
                     pre_msg_read = 1;
                     break;
 
-                case 5:     //-- FOUPオープン完了                                //-- CED 5) Start CarrierIDVerify
+                case DshWpInfo.SOPE_ID_VERIFY_END:     //-- FOUPオープン完了                                //-- CED 5) Start CarrierIDVerify
                     this.send_monitor_pt_dock(port, "", carid, "");
                     ei = this.send_s6f11_wait(ObdeLia.DshCEID.IdVerifyOK);
                     if (ei != 0)
@@ -343,39 +343,39 @@ namespace PrinoRix
                         this.error_abort("S6F11 send error CEID = CE_SubstOccupied");
                         continue;
                     }
-                    this.set_state(6);
+                    this.set_state(DshWpInfo.SOPE_OPEN_FOUP);
                     pre_msg_read = 1;
                     break;
 
-                case 6:     //-- CassetteIDVerify完了                              //-- CED 8) Start Foupopen
-                    this.send_monitor_msg(3023, 0);
+                case DshWpInfo.SOPE_OPEN_FOUP:     //-- CassetteIDVerify完了                              //-- CED 8) Start Foupopen
+                    this.send_monitor_msg(wm_msg.WM_btnOpenFoup, 0);
                     ei = this.send_s6f11_wait(ObdeLia.DshCEID.OpenFoup);
                     if (ei != 0)
                     {
                         this.error_abort("S6F11 send error CEID = CE_OpenFoup");
                         continue;
                     }
-                    this.set_state(7);
+                    this.set_state(DshWpInfo.SOPE_READ_SLOTMAP);
                     this.disp_state(" FOUPｵｰﾌﾟﾝ完了, SlotMap照合待ち");
                     pre_msg_read = 1;
                     break;
 
-                case 7:     //-- FOUPオープン完了、マッピング開始                   //-- CED 9) Start ContentMap
-                    this.send_monitor_msg(3024, 0);
+                case DshWpInfo.SOPE_READ_SLOTMAP:     //-- FOUPオープン完了、マッピング開始                   //-- CED 9) Start ContentMap
+                    this.send_monitor_msg(wm_msg.WM_btnSlotMap, 0);
                     ei = this.send_s6f11_wait(ObdeLia.DshCEID.LoadWaitingForHost);
                     if (ei != 0)
                     {
                         this.error_abort("S6F11 send error CEID = CE_LoadWaitingForHost");
                         continue;
                     }
-                    this.set_state(8);
+                    this.set_state(DshWpInfo.SOPE_SLOTMAP_VERIFY_END);
                     this.disp_state(" SlotMap照合開始, ﾎｽﾄ S3F17 Proceed待ち");
                     // As in state 3, the thread waits here for a new host message, and only code
                     // 785 in state 8 completes the slot map.
                     break;
 
-                case 8:     //-- マッピング開始 OK                               //-- CED 11) 終了
-                    if (qmsg.code != 785) continue;
+                case DshWpInfo.SOPE_SLOTMAP_VERIFY_END:     //-- マッピング開始 OK                               //-- CED 11) 終了
+                    if (qmsg.code != DshWpInfo.REQ_MSG_S3F17) continue;
                     ei = this.send_s6f11_wait(ObdeLia.DshCEID.SlotMapVerifyOK);
                     if (ei != 0)
                     {
@@ -384,8 +384,8 @@ namespace PrinoRix
                     }
                     // The state returns to 100 rather than 0, because the equipment thread treats
                     // 100 as idle and waits for the next 32768.
-                    this.set_state(100);
-                    WinAPI.SendMessage(h_main, 3020, 0, 0);
+                    this.set_state(DshWpInfo.SOPE_LOAD_IDLE);
+                    WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0);
                     this.disp_state(" SlotMap照合完了, ﾎｽﾄ Process Program待ち");
                     // continue skips nothing more than break would; the state is already idle.
                     continue;
@@ -424,7 +424,7 @@ namespace PrinoRix
                     // Unlike the equipment thread, abort_flag is not checked between WaitOne and
                     // wait_msg, so a stop request is seen only after wait_msg returns.
                     err_index = wp_func.wait_msg(ref abort_flag, ref msg_queue, ref qmsg);
-                    if (qmsg.code == 65534) abort_flag = 1;
+                    if (qmsg.code == DshWpInfo.REQ_STOP) abort_flag = 1;
                     if (abort_flag != 0)
                         break;
                 }
@@ -438,41 +438,41 @@ namespace PrinoRix
                 {
                 // On the host side state 0 is idle; 32768 moves it to K_INTERVAL (100), and
                 // pre_msg_read sends it straight to the port-selection case.
-                case 0:     //-- Load待機中     S2F41 TransferPort  待ち
-                    if (qmsg.code != 32768)
+                case DshWpInfo.SOPE_IDLE:     //-- Load待機中     S2F41 TransferPort  待ち
+                    if (qmsg.code != DshWpInfo.REQ_LOAD)
                         continue;
                     set_state(K_INTERVAL);
                     pre_msg_read = 1;
                     break;
                 // After the display is cleared the thread waits for the next message; it does not
                 // leave state 100 here, so the state must be changed through DshWpInfo.
-                case 100:    //--  Loadポート選択
+                case DshWpInfo.SOPE_LOAD_IDLE:    //--  Loadポート選択
                     this.init_monitor_display();
                     break;
-                case 1:     //-- ロードポートにカセットを注入した時  S2F41 TransferComplete 待ち
+                case DshWpInfo.SOPE_LOAD_START:     //-- ロードポートにカセットを注入した時  S2F41 TransferComplete 待ち
                     // In states 1 to 8 the host acts only on message code 1547, and every other
                     // code is ignored.
-                    if (qmsg.code != 1547)
+                    if (qmsg.code != DshWpInfo.REQ_MSG_S6F11)
                         continue;
-                    WinAPI.SendMessage(h_main, 3020, 1, 0);
+                    WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 1, 0);
                     port = DshWpInfo.get_port();
-                    this.send_monitor_msg(3020, port);
+                    this.send_monitor_msg(wm_msg.WM_btnLoad, port);
                     //--タイマ開始
                     ObdeLia.DshLib.StartPerformanceTimer(0);
 
                     this.disp_state(" Load 開始, ﾛｰﾄﾞ終了待ち");
                     break;
-                case 2:     //-- ID照合前                                       //-- CED 3) Transfer開始
-                    if (qmsg.code != 1547) 
+                case DshWpInfo.SOPE_LOAD_END:     //-- ID照合前                                       //-- CED 3) Transfer開始
+                    if (qmsg.code != DshWpInfo.REQ_MSG_S6F11) 
                         continue;
-                    this.send_monitor_msg(3021, 0);
-                    WinAPI.SendMessage(h_monitor, 3001, 1, port);
+                    this.send_monitor_msg(wm_msg.WM_btnLoadEnd, 0);
+                    WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 1, port);
                     this.send_monitor_pt_dock(port, "???", " ", " ");
                     this.disp_state(" CardID照合開始, ﾎｽﾄ S3F17 ContentMap待ち");
                     System.Threading.Thread.Sleep(K_INTERVAL);
                     break;
-                case 3:     //-- ID照合                                         //-- CED 4) Start Map
-                    if (qmsg.code != 1547) 
+                case DshWpInfo.SOPE_READ_CARID:     //-- ID照合                                         //-- CED 4) Start Map
+                    if (qmsg.code != DshWpInfo.REQ_MSG_S6F11) 
                         continue;
                     ObdeLia.DshSV sv = new ObdeLia.DshSV(eqid, ObdeLia.DshSVID.CARRIERID);
                     // The carrier ID is read as an ANSI string from the equipment's CARRIERID
@@ -492,12 +492,12 @@ namespace PrinoRix
                         abort_flag = 1;
                         continue;
                     }
-                    this.send_monitor_msg(3022, 0);
+                    this.send_monitor_msg(wm_msg.WM_btnVerifyId, 0);
                     this.send_monitor_pt_dock(port, carid, "", "");
 
                     sv_class.set_id(ObdeLia.DshSVID.CARRIERID);
                     sv_class.set_value(carid);
-                    this.send_monitor_msg(3007, DshWpInfo.job_index);
+                    this.send_monitor_msg(wm_msg.WM_carid, DshWpInfo.job_index);
                     System.Threading.Thread.Sleep(K_INTERVAL);
                     err_index = send_S3F17_info_content(carid);
                     // A negative result, from a failed carrier read, a send failure or a nonzero
@@ -507,49 +507,49 @@ namespace PrinoRix
                         abort_flag = 1;
                         continue;
                     }
-                    this.send_monitor_msg(3011, DshWpInfo.get_usage());
-                    this.send_monitor_msg(3012, DshWpInfo.get_location());
-                    this.set_state(4);
+                    this.send_monitor_msg(wm_msg.WM_usage, DshWpInfo.get_usage());
+                    this.send_monitor_msg(wm_msg.WM_location, DshWpInfo.get_location());
+                    this.set_state(DshWpInfo.SOPE_PORT_ASSOCIATED);
                     this.disp_state("ID照合完了, FOUP ｵｰﾌﾟﾝ待ち");
                     break;
-                case 4:     //-- FOUPオープン待ち                                //-- CED 7) Start FOUPOpen
-                    if (qmsg.code != 1547) 
+                case DshWpInfo.SOPE_PORT_ASSOCIATED:     //-- FOUPオープン待ち                                //-- CED 7) Start FOUPOpen
+                    if (qmsg.code != DshWpInfo.REQ_MSG_S6F11) 
                         continue;
                     // State 4 moves straight to 5 without any other action, and continue waits for
                     // the next 1547 message before case 5 runs.
-                    DshWpInfo.set_load_state(5);
+                    DshWpInfo.set_load_state(DshWpInfo.SOPE_ID_VERIFY_END);
                     continue;
-                case 5:     //-- FOUPオープン完了                                //-- CED 5) Start CarrierIDVerify
-                    if (qmsg.code != 1547) 
+                case DshWpInfo.SOPE_ID_VERIFY_END:     //-- FOUPオープン完了                                //-- CED 5) Start CarrierIDVerify
+                    if (qmsg.code != DshWpInfo.REQ_MSG_S6F11) 
                         continue;
                     this.disp_state("ID照合完了, FOUP ｵｰﾌﾟﾝ待ち");
                     this.send_monitor_pt_dock(port, "", carid, "");
                     break;
-                case 6:     //-- CassetteIDVerify完了                              //-- CED 8) Start Foupopen
-                    if (qmsg.code != 1547) 
+                case DshWpInfo.SOPE_OPEN_FOUP:     //-- CassetteIDVerify完了                              //-- CED 8) Start Foupopen
+                    if (qmsg.code != DshWpInfo.REQ_MSG_S6F11) 
                         continue;
-                    this.send_monitor_msg(3023, 0);
+                    this.send_monitor_msg(wm_msg.WM_btnOpenFoup, 0);
                     this.disp_state(" FOUPｵｰﾌﾟﾝ完了, SlotMap照合待ち");
                     break;
-                case 7:     //-- FOUPオープン完了、マッピング開始                   //-- CED 9) Start ContentMap
-                    if (qmsg.code != 1547) 
+                case DshWpInfo.SOPE_READ_SLOTMAP:     //-- FOUPオープン完了、マッピング開始                   //-- CED 9) Start ContentMap
+                    if (qmsg.code != DshWpInfo.REQ_MSG_S6F11) 
                         continue;
-                    this.send_monitor_msg(3024, 0);
+                    this.send_monitor_msg(wm_msg.WM_btnSlotMap, 0);
                     this.disp_state(" SlotMap照合開始, ﾎｽﾄ S3F17 Proceed待ち");
                     System.Threading.Thread.Sleep(K_INTERVAL);
                     err_index = send_S3F17_info_proceed();
                     break;
-                case 8:     //-- マッピング開始 OK                               //-- CED 11) 終了
-                    if (qmsg.code != 1547) 
+                case DshWpInfo.SOPE_SLOTMAP_VERIFY_END:     //-- マッピング開始 OK                               //-- CED 11) 終了
+                    if (qmsg.code != DshWpInfo.REQ_MSG_S6F11) 
                         continue;
-                    set_state(0);
-                    WinAPI.SendMessage(h_main, 3020, 0, 0);
-                    WinAPI.SendMessage(h_monitor, 3001, 0, port);
+                    set_state(DshWpInfo.SOPE_IDLE);
+                    WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0);
+                    WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 0, port);
                     this.disp_state(" SlotMap照合完了, ﾎｽﾄ Process Program待ち");
-                    WinAPI.SendMessage(h_main, 3020, 0, 0);
+                    WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0);
                     // After the host returns to state 0 it posts message 32769, which would be
                     // another thread's cue to go on to processing.
-                    DshWpInfo.send_wp_msg(2, 32769, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_PROC, 0, 0, IntPtr.Zero, IntPtr.Zero);
                     continue;
                 }
 
@@ -565,17 +565,17 @@ namespace PrinoRix
         {
             // -1 clears the job index shown on the monitor, and the empty strings clear the text
             // fields.
-            send_monitor_msg(3007, -1);
-            send_monitor_msg(3008, "");
-            send_monitor_msg(3009, "");
-            send_monitor_msg(3010, "");
-            send_monitor_msg(3011, "");
-            send_monitor_msg(3012, "");
-            send_monitor_msg(3029, 0);
-            send_monitor_msg(3020, 0);
+            send_monitor_msg(wm_msg.WM_carid, -1);
+            send_monitor_msg(wm_msg.WM_rcpid, "");
+            send_monitor_msg(wm_msg.WM_prjid, "");
+            send_monitor_msg(wm_msg.WM_cjid, "");
+            send_monitor_msg(wm_msg.WM_usage, "");
+            send_monitor_msg(wm_msg.WM_location, "");
+            send_monitor_msg(wm_msg.WM_btnResetAll, 0);
+            send_monitor_msg(wm_msg.WM_btnLoad, 0);
 
             send_monitor_pt_dock(0, " ", " ", " ");
-            WinAPI.SendMessage(h_monitor, 3001, 1, 0);
+            WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 1, 0);
         }
 
         int send_s6f11_wait(UInt32 ceid)
@@ -617,13 +617,13 @@ namespace PrinoRix
         void send_monitor_pt_dock(int port, string pt_txt, string dock_txt, string work_txt)
         {
             IntPtr str = Marshal.StringToCoTaskMemAnsi(pt_txt);
-            WinAPI.SendMessage(h_monitor, 3030, str, port);
+            WinAPI.SendMessage(h_monitor, wm_msg.WM_txtPt, str, port);
             Marshal.FreeCoTaskMem(str);
             str = Marshal.StringToCoTaskMemAnsi(dock_txt);
-            WinAPI.SendMessage(h_monitor, 3031, str, port);
+            WinAPI.SendMessage(h_monitor, wm_msg.WM_txtDock, str, port);
             Marshal.FreeCoTaskMem(str);
             str = Marshal.StringToCoTaskMemAnsi(work_txt);
-            WinAPI.SendMessage(h_monitor, 3032, str, port);
+            WinAPI.SendMessage(h_monitor, wm_msg.WM_txtWork, str, port);
             Marshal.FreeCoTaskMem(str);
         }
         //-------------------------------------------------------------------------------
@@ -636,7 +636,7 @@ namespace PrinoRix
             if (DshWpInfo.get_monitor_state() == -1)
                 return;
             IntPtr ustr = Marshal.StringToCoTaskMemAnsi(str);
-            WinAPI.SendMessage(h_monitor, 3003, ustr, 0);
+            WinAPI.SendMessage(h_monitor, wm_msg.WM_state, ustr, 0);
             Marshal.FreeCoTaskMem(ustr);
         }
 
