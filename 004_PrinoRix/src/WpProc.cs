@@ -48,7 +48,7 @@ namespace PrinoRix {
 
 		public WpProc() {
 			// Stays at 0 until start_proc moves the machine to 101, where it waits for a carrier.
-			set_state(0);
+			set_state(DshWpInfo.SOPE_IDLE);
 			fm = formMain.fm;
 			h_main = fm.Handle;
 			trigEvent	= new AutoResetEvent(false);
@@ -67,7 +67,7 @@ namespace PrinoRix {
 			h_main  = fm.Handle;
 			h_monitor = DshWpInfo.get_monitor_handle();
 
-			set_state(101);
+			set_state(DshWpInfo.SOPE_PROC_IDLE);
 
 			// get_side() == 0 selects the host-side thread. Any other value runs the tool side.
 			if (fm.get_side() == 0) {
@@ -108,7 +108,7 @@ namespace PrinoRix {
 			active_flag = 1;
 
 			int rt = 0;
-			state = 101;
+			state = DshWpInfo.SOPE_PROC_IDLE;
 			int no_wait = 0;
 
 			sv_class	= new DshSV();
@@ -142,9 +142,9 @@ namespace PrinoRix {
 				// before the switch.
 				state = DshWpInfo.get_proc_state();
 				switch (state) {
-					case 101:
-						if (this.qmsg.code == 3853) {
-							WinAPI.SendMessage(h_main, 3021, 1, 0);
+					case DshWpInfo.SOPE_PROC_IDLE:
+						if (this.qmsg.code == DshWpInfo.REQ_MSG_S15F13) {
+							WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 1, 0);
 							port = DshWpInfo.get_port();
 
 							carid = DshWpInfo.get_carid();
@@ -154,19 +154,19 @@ namespace PrinoRix {
 							sv_class.set_id(8226u);
 							sv_class.set_value(rcpid);
 
-							send_monitor_msg(3008, rcpid);
+							send_monitor_msg(wm_msg.WM_rcpid, rcpid);
 
-							set_state(9);
+							set_state(DshWpInfo.SOPE_PPID_READY);
 						}
 						break;
 
-					case 9:
-						if (this.qmsg.code == 4107) {
+					case DshWpInfo.SOPE_PPID_READY:
+						if (this.qmsg.code == DshWpInfo.REQ_MSG_S16F11) {
 							prjid = DshWpInfo.get_prjid();
 							sv_class.set_id(8227u);
 							sv_class.set_value(prjid);
 
-							send_monitor_msg(3009, prjid);
+							send_monitor_msg(wm_msg.WM_prjid, prjid);
 
 							prj_state = "PRJOBPOOLED";
 							sv_class.set_id(8228u);
@@ -180,16 +180,16 @@ namespace PrinoRix {
 								this.error_abort("S6F11 send error CEID = CE_PrJobPooled");
 								break;
 							}
-							set_state(10);
+							set_state(DshWpInfo.SOPE_PRJ_READY);
 							disp_state(" Process Job Ready, ﾎｽﾄ Control Job待ち");
 						}
 						break;
 
-					case 10:
-						if (this.qmsg.code == 3593) {
+					case DshWpInfo.SOPE_PRJ_READY:
+						if (this.qmsg.code == DshWpInfo.REQ_MSG_S14F9) {
 							cjid = DshWpInfo.get_cjid();
 							ControlJob co = new ControlJob(cjid);
-							cj_state = 0;   //QUEUEED
+							cj_state = sim_const.ST_CJ_Queued;   //QUEUEED
 							co.state = cj_state;
 							co.set();
 							co.Dispose();
@@ -197,7 +197,7 @@ namespace PrinoRix {
 							sv_class.set_id(8229u);
 							sv_class.set_value(cjid);
 
-							send_monitor_msg(3010, cjid);
+							send_monitor_msg(wm_msg.WM_cjid, cjid);
 
 							sv_class.set_id(8230u);
 							sv_class.set_value(cj_state);
@@ -207,15 +207,15 @@ namespace PrinoRix {
 								this.error_abort("S6F11 send error CEID = CE_CJobSelected");
 								break;
 							}
-							set_state(11);
+							set_state(DshWpInfo.SOPE_CJ_READY);
 
 							// Goes on to state 11 without waiting for another message.
 							no_wait = 1;
 						}
 						break;
-					case 11:
+					case DshWpInfo.SOPE_CJ_READY:
 						disp_state(" Control Job Ready, 処理開始待ち");
-						set_state(12);
+						set_state(DshWpInfo.SOPE_WAIT_FOR_PROC_START);
 						// States 11, 12, 13, 14 and 15 chain through no_wait passes, so on the
 						// tool side the whole run from job start to control job completion needs
 						// no further trigger.
@@ -223,11 +223,11 @@ namespace PrinoRix {
 						no_wait = 1;
 						break;
 
-					case 12:
-						send_monitor_msg(3025, 0);
+					case DshWpInfo.SOPE_WAIT_FOR_PROC_START:
+						send_monitor_msg(wm_msg.WM_btnProcStart, 0);
 
 						//----//作業開始
-						cj_state = 3;
+						cj_state = sim_const.ST_CJ_Executing;
 						sv_class.set_id(8230u);
 						sv_class.set_value(cj_state);
 
@@ -283,15 +283,15 @@ namespace PrinoRix {
 						System.Threading.Thread.Sleep(1000);
 
 						//----//作業完了
-						set_state(13);
+						set_state(DshWpInfo.SOPE_WAIT_FOR_PROC_END);
 						disp_state(" 処理終了");
 						no_wait = 1;
 						break;
 
-					case 13:
-							send_monitor_msg(3026, 0);
+					case DshWpInfo.SOPE_WAIT_FOR_PROC_END:
+							send_monitor_msg(wm_msg.WM_btnProcEnd, 0);
 
-							WinAPI.SendMessage(h_monitor, 3001, 2, port);
+							WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 2, port);
 
 							load_car_access_status = 2; //inaccessed 
 							sv_class.set_id(8221u);
@@ -329,22 +329,22 @@ namespace PrinoRix {
 							}
 							////----PRJOB COMPLETE
 
-							set_state(14);
+							set_state(DshWpInfo.SOPE_PRJ_COMPLETE);
 							disp_state(" PRJ COMPLETE");
 							no_wait = 1;
 						break;
-					case 14:
+					case DshWpInfo.SOPE_PRJ_COMPLETE:
 						DshPrj proj = new DshPrj();
 						proj.delete(prjid);
 						proj.Dispose();
 
-						set_state(15);
+						set_state(DshWpInfo.SOPE_CJ_COMPLETE);
 
 						no_wait = 1;
 						break;
 
-					case 15:
-						cj_state = 5;
+					case DshWpInfo.SOPE_CJ_COMPLETE:
+						cj_state = sim_const.ST_CJ_Completed;
 						sv_class.set_id(8230u);
 						sv_class.set_value(cj_state);
 
@@ -360,12 +360,12 @@ namespace PrinoRix {
 						}
 						// State 16 takes no no_wait pass. It waits for the host's control job
 						// delete message.
-						set_state(16);
+						set_state(DshWpInfo.SOPE_WAIT_FOR_CJ_DELETE);
 						disp_state(" CJ COMPLETE, ﾎｽﾄ CJ削除要求待ち");
 						break;
 
-					case 16:
-						if (this.qmsg.code == 3595) {
+					case DshWpInfo.SOPE_WAIT_FOR_CJ_DELETE:
+						if (this.qmsg.code == DshWpInfo.REQ_MSG_S14F11) {
 							ControlJob cobj2 = new ControlJob();
 							cobj2.delete(cjid);
 
@@ -380,13 +380,13 @@ namespace PrinoRix {
 							}
 							// The main window gets wParam 0 here at the end of the job, matching
 							// the 1 it gets when a carrier arrives in state 101.
-							WinAPI.SendMessage(h_main, 3021, 0, 0);
-							DshWpInfo.send_wp_msg(3, 32770, 0, 0,
+							WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 0, 0);
+							DshWpInfo.send_wp_msg(DshWpInfo.ATTR_UNLOAD, DshWpInfo.REQ_UNLOAD, 0, 0,
 																		 IntPtr.Zero, IntPtr.Zero);
 							disp_state(" CJ 削除完了, FOUP閉待ち");
 
 							// Back to 101, so the same thread can take the next carrier.
-							set_state(101);
+							set_state(DshWpInfo.SOPE_PROC_IDLE);
 						}
 						break;
 				}
@@ -409,7 +409,7 @@ namespace PrinoRix {
 			active_flag = 1;
 
 			int rt = 0;
-			state = 101;
+			state = DshWpInfo.SOPE_PROC_IDLE;
 			int no_wait = 0;
 
 			sv_class	= new DshSV();
@@ -432,11 +432,11 @@ namespace PrinoRix {
 				no_wait = 0;
 				state = DshWpInfo.get_proc_state();
 				switch (state) {
-					case 101:
+					case DshWpInfo.SOPE_PROC_IDLE:
 
-						if (this.qmsg.code == 32769) {
+						if (this.qmsg.code == DshWpInfo.REQ_PROC) {
 
-							WinAPI.SendMessage(h_main, 3021, 1, 0);
+							WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 1, 0);
 
 							port = DshWpInfo.get_port();
 
@@ -448,7 +448,7 @@ namespace PrinoRix {
 							sv_class.set_id(8226u);
 							sv_class.set_value(rcpid);
 
-							send_monitor_msg(3008, rcpid);
+							send_monitor_msg(wm_msg.WM_rcpid, rcpid);
 
 							rt = send_rcp_info();
 							if (rt < 0) {
@@ -456,24 +456,24 @@ namespace PrinoRix {
 								break;
 							}
 
-							set_state(9);
+							set_state(DshWpInfo.SOPE_PPID_READY);
 							disp_state(" Process Program Ready, ﾎｽﾄ Process Job待ち");
 							System.Threading.Thread.Sleep(100);
 							no_wait = 1;
 						}
 						break;
 
-					case 9:
+					case DshWpInfo.SOPE_PPID_READY:
 						prjid = DshWpInfo.get_prjid();
 
 						sv_class.set_id(8227u);
 						sv_class.set_value(prjid);
 
-						send_monitor_msg(3009, prjid);
+						send_monitor_msg(wm_msg.WM_prjid, prjid);
 
 						// The state moves to 10 before the process job is sent. If the send fails,
 						// the thread aborts with the state left at 10.
-						set_state(10);
+						set_state(DshWpInfo.SOPE_PRJ_READY);
 						rt = send_prj_info();
 						if (rt < 0) {
 							this.abort_flag = 1;
@@ -488,13 +488,13 @@ namespace PrinoRix {
 						disp_state(" Process Job Ready, ﾎｽﾄ Control Job待ち");
 						break;
 
-					case 10:
-						if (this.qmsg.code == 1547) {
+					case DshWpInfo.SOPE_PRJ_READY:
+						if (this.qmsg.code == DshWpInfo.REQ_MSG_S6F11) {
 							cjid = DshWpInfo.get_cjid();
 
 							ControlJob cobj = new ControlJob(cjid);
 							cobj.get();
-							cj_state = 0;   //QUEUEED
+							cj_state = sim_const.ST_CJ_Queued;   //QUEUEED
 							cobj.state = cj_state;
 							cobj.set();
 							cobj.Dispose();
@@ -502,7 +502,7 @@ namespace PrinoRix {
 							sv_class.set_id(8229u);
 							sv_class.set_value(cjid);
 
-							send_monitor_msg(3010, cjid);
+							send_monitor_msg(wm_msg.WM_cjid, cjid);
 
 							rt = send_cj_info();
 							if (rt < 0) {
@@ -513,33 +513,33 @@ namespace PrinoRix {
 							sv_class.set_id(8230u);
 							sv_class.set_value(cj_state);
 
-							set_state(11);
+							set_state(DshWpInfo.SOPE_CJ_READY);
 							disp_state(" Control Job Ready");
 						}
 						break;
 
-					case 11:
+					case DshWpInfo.SOPE_CJ_READY:
 						// On the host side, states 11 to 16 advance only when a message with this
 						// code arrives. States 11 and 14 only update the display, so something
 						// outside this switch must move them on.
-						if (this.qmsg.code == 1547) {
+						if (this.qmsg.code == DshWpInfo.REQ_MSG_S6F11) {
 							disp_state(" Control Job Ready, 処理開始待ち");
 						}
 						break;
 
-					case 12:
-						if (this.qmsg.code == 1547) {
+					case DshWpInfo.SOPE_WAIT_FOR_PROC_START:
+						if (this.qmsg.code == DshWpInfo.REQ_MSG_S6F11) {
 
 							//----//作業開始
-							send_monitor_msg(3025, 0);
+							send_monitor_msg(wm_msg.WM_btnProcStart, 0);
 
-							cj_state = 3;
+							cj_state = sim_const.ST_CJ_Executing;
 							sv_class.set_id(8230u);
 							sv_class.set_value(cj_state);
 
 							disp_state(" 処理中, 処理終了待ち");
 
-							set_state(13);
+							set_state(DshWpInfo.SOPE_WAIT_FOR_PROC_END);
 
 							// Both values are written back to back, so only PROCESSING remains in
 							// the state variable when this step ends.
@@ -553,13 +553,13 @@ namespace PrinoRix {
 						}
 						break;
 
-					case 13:
-						if (this.qmsg.code == 1547) {
+					case DshWpInfo.SOPE_WAIT_FOR_PROC_END:
+						if (this.qmsg.code == DshWpInfo.REQ_MSG_S6F11) {
 							disp_state(" 処理終了");
 
-							send_monitor_msg(3026, 1);
+							send_monitor_msg(wm_msg.WM_btnProcEnd, 1);
 
-							WinAPI.SendMessage(h_monitor, 3001, 2, port);
+							WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 2, port);
 
 							load_car_access_status = 2; //inaccessed 
 							sv_class.set_id(8221u);
@@ -573,19 +573,19 @@ namespace PrinoRix {
 							sv_class.set_id(8228u);
 							sv_class.set_value(prj_state);
 
-							set_state(14);
+							set_state(DshWpInfo.SOPE_PRJ_COMPLETE);
 						}
 						break;
 
-					case 14:
-						if (this.qmsg.code == 1547) {
+					case DshWpInfo.SOPE_PRJ_COMPLETE:
+						if (this.qmsg.code == DshWpInfo.REQ_MSG_S6F11) {
 							disp_state(" PRJ COMPLETE");
 						}
 						break;
 
-					case 15:
-						if (this.qmsg.code == 1547) {
-							cj_state = 5;
+					case DshWpInfo.SOPE_CJ_COMPLETE:
+						if (this.qmsg.code == DshWpInfo.REQ_MSG_S6F11) {
+							cj_state = sim_const.ST_CJ_Completed;
 							sv_class.set_id(8230u);
 							sv_class.set_value(cj_state);
 
@@ -605,8 +605,8 @@ namespace PrinoRix {
 						}
 						break;
 
-					case 16:
-						if (this.qmsg.code == 1547) {
+					case DshWpInfo.SOPE_WAIT_FOR_CJ_DELETE:
+						if (this.qmsg.code == DshWpInfo.REQ_MSG_S6F11) {
 							ControlJob cobj3 = new ControlJob();
 
 							cj_state = 0;
@@ -614,14 +614,14 @@ namespace PrinoRix {
 							sv_class.set_id(8230u);
 							sv_class.set_value(cj_state);
 
-							WinAPI.SendMessage(h_main, 3021, 0, 0);
+							WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 0, 0);
 
-							DshWpInfo.send_wp_msg(3, 32770, 0, 0,
+							DshWpInfo.send_wp_msg(DshWpInfo.ATTR_UNLOAD, DshWpInfo.REQ_UNLOAD, 0, 0,
 																		 IntPtr.Zero, IntPtr.Zero);
 
 							disp_state(" CJ 削除完了, FOUP閉待ち");
 
-							set_state(101);
+							set_state(DshWpInfo.SOPE_PROC_IDLE);
 						}
 						break;
 
@@ -666,15 +666,15 @@ namespace PrinoRix {
 		/// </summary>
 		private void send_monitor_pt_dock(string pt_txt, string dock_txt, string work_txt) {
 			IntPtr p0 = Marshal.StringToCoTaskMemAnsi(pt_txt);
-			WinAPI.SendMessage(h_monitor, 3030, p0, port);
+			WinAPI.SendMessage(h_monitor, wm_msg.WM_txtPt, p0, port);
 			Marshal.FreeCoTaskMem(p0);
 
 			p0 = Marshal.StringToCoTaskMemAnsi(dock_txt);
-			WinAPI.SendMessage(h_monitor, 3031, p0, port);
+			WinAPI.SendMessage(h_monitor, wm_msg.WM_txtDock, p0, port);
 			Marshal.FreeCoTaskMem(p0);
 
 			p0 = Marshal.StringToCoTaskMemAnsi(work_txt);
-			WinAPI.SendMessage(h_monitor, 3032, p0, port);
+			WinAPI.SendMessage(h_monitor, wm_msg.WM_txtWork, p0, port);
 			Marshal.FreeCoTaskMem(p0);
 		}
 		private void disp_state(string str) {
@@ -682,7 +682,7 @@ namespace PrinoRix {
 			// sent regardless.
 			if (DshWpInfo.get_monitor_state() == -1) return;
 			IntPtr p0 = Marshal.StringToCoTaskMemAnsi(str);
-			WinAPI.SendMessage(h_monitor, 3003, p0, 0);
+			WinAPI.SendMessage(h_monitor, wm_msg.WM_state, p0, 0);
 			Marshal.FreeCoTaskMem(p0);
 		}
 
