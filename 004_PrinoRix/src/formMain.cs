@@ -1578,35 +1578,35 @@ namespace PrinoRix
                         this.lampGEMconnection.BackColor = Color.Lime;
                     }
                     break;
-                case 3013: // communication error
+                case wm_msg.WM_wp_end: // communication error
                     // This case uses f_WpLoad, f_WpProc and f_WpUnload, which are set only by
                     // btnWpStart_Click.
                     f_WpLoad.stop_load();
                     f_WpProc.stop_proc();
                     f_WpUnload.stop_unload();
-                    DshWpInfo.send_wp_msg(1, 65534, 0, 0, (IntPtr)0, (IntPtr)0);
-                    DshWpInfo.send_wp_msg(2, 65534, 0, 0, (IntPtr)0, (IntPtr)0);
-                    DshWpInfo.send_wp_msg(3, 65534, 0, 0, (IntPtr)0, (IntPtr)0);
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_STOP, 0, 0, (IntPtr)0, (IntPtr)0);
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_STOP, 0, 0, (IntPtr)0, (IntPtr)0);
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_UNLOAD, DshWpInfo.REQ_STOP, 0, 0, (IntPtr)0, (IntPtr)0);
 
                     this.btnWpStart.Enabled = true;
                     this.btnWpStop.Enabled = false;
                     break;
 
-                case 3020:
+                case wm_msg.WM_load_lamp:
                     if (m.WParam == (IntPtr)0)
                     {
                         lampLoad.BackColor = Color.Black;
                     }
                     else this.lampLoad.BackColor = Color.Lime;
                     break;
-                case 3021:
+                case wm_msg.WM_proc_lamp:
                     if (m.WParam == (IntPtr)0)
                     {
                         lampProc.BackColor = Color.Black;
                     }
                     else this.lampProc.BackColor = Color.Lime;
                     break;
-                case 3022:
+                case wm_msg.WM_unload_lamp:
                     if (m.WParam == (IntPtr)0)
                     {
                         lampUnload.BackColor = Color.Black;
@@ -1691,9 +1691,9 @@ namespace PrinoRix
             this.btnLoadStop.Enabled = true;
 
             // All three busy lamps are reset before the threads start.
-            WinAPI.SendMessage(h_main, 3020, 0, 0);
-            WinAPI.SendMessage(h_main, 3021, 0, 0);
-            WinAPI.SendMessage(h_main, 3022, 0, 0);
+            WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0);
+            WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 0, 0);
+            WinAPI.SendMessage(h_main, wm_msg.WM_unload_lamp, 0, 0);
 
             DshWpInfo.reset_end_reservation();
 
@@ -1721,7 +1721,7 @@ namespace PrinoRix
             // The pause lets the worker threads start before the first message and trigger are
             // sent to load.
             Thread.Sleep(10);
-            DshWpInfo.send_wp_msg(1, 32768, 0, 0, (IntPtr)0, (IntPtr)0);
+            DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_LOAD, 0, 0, (IntPtr)0, (IntPtr)0);
             f_WpLoad.trigEvent.Set();
 		}
 		
@@ -1737,7 +1737,7 @@ namespace PrinoRix
 
             DshSV sv = new DshSV(eqid, 8235);
             sv.set_value(mode);
-			WinAPI.SendMessage( f_monitor.Handle, 3013, mode, 0 );
+			WinAPI.SendMessage( f_monitor.Handle, wm_msg.WM_control, mode, 0 );
 		
 			
 			mode = (int)WP_ACCESS_MODE.AUTO;
@@ -1746,7 +1746,7 @@ namespace PrinoRix
             sv.set_value(mode);
             sv.set_id(8222);
             sv.set_value(mode);
-			WinAPI.SendMessage( f_monitor.Handle, 3014, mode, 0 );
+			WinAPI.SendMessage( f_monitor.Handle, wm_msg.WM_access, mode, 0 );
 			sv.Dispose();
 		}
 
@@ -1761,9 +1761,9 @@ namespace PrinoRix
                 f_WpUnload.stop_unload();
 
      			// disable
-                DshWpInfo.send_wp_msg(1, 65534, 0, 0, (IntPtr)0, (IntPtr)0);
-                DshWpInfo.send_wp_msg(2, 65534, 0, 0, (IntPtr)0, (IntPtr)0);
-                DshWpInfo.send_wp_msg(3, 65534, 0, 0, (IntPtr)0, (IntPtr)0);
+                DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_STOP, 0, 0, (IntPtr)0, (IntPtr)0);
+                DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_STOP, 0, 0, (IntPtr)0, (IntPtr)0);
+                DshWpInfo.send_wp_msg(DshWpInfo.ATTR_UNLOAD, DshWpInfo.REQ_STOP, 0, 0, (IntPtr)0, (IntPtr)0);
                 f_WpLoad = null;
 			}
             this.btnWpStart.Enabled = true;
