@@ -50,7 +50,7 @@ namespace PrinoRix
         public int stop_flag = 0;               /* 停止フラグ 1なら強制終了 */
         public WpUnload()
         {
-            set_state(0);
+            set_state(DshWpInfo.SOPE_IDLE);
             fm = formMain.fm; /* formMainのインスタンスを取得して設定する。 */
             h_main = fm.Handle;    /* formMainWindowのハンドルをスクリーンレジスタに保存 */
             trigEvent = new System.Threading.AutoResetEvent(false);
@@ -247,7 +247,7 @@ namespace PrinoRix
                         // and this thread exits through abort_flag.
                         if (DshWpInfo.get_end_reservation() == 0)
                         {/* 搬出完了：搬入予約でないなら */
-                            DshWpInfo.send_wp_msg(1, wp_msg.MSG_ALL_END, 0, 0, IntPtr.Zero, IntPtr.Zero);  //ステートを終了へ
+                            DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, wp_msg.MSG_ALL_END, 0, 0, IntPtr.Zero, IntPtr.Zero);  //ステートを終了へ
                         }
                         else
                         {/* 搬出完了：搬入予約なら */
@@ -357,7 +357,7 @@ namespace PrinoRix
                             set_state(ST_WAIT_LOAD);
                             // Ends the whole sequence. The state has already been reset to
                             // ST_WAIT_LOAD, so a restart begins by waiting for a dock.
-                            DshWpInfo.send_wp_msg(1, wp_msg.MSG_ALL_END, 0, 0, IntPtr.Zero, IntPtr.Zero);  //ステートを終了へ
+                            DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, wp_msg.MSG_ALL_END, 0, 0, IntPtr.Zero, IntPtr.Zero);  //ステートを終了へ
 
                             //重なり判定を下げ、Foup持ち込みを受け付け可能にしておく
                             WinAPI.SendMessage(h_main, wp_msg.WM_WP_SETPREASS_ANKER2, 0, 0);
