@@ -32,7 +32,7 @@ namespace PrinoRix
           trig_request = PT_2 ;
       }      
       else if( WP_MSG.scan_ce_for_unload( info.ceid) == 1 ) {
-          trig_request = 3 ;
+          trig_request = DshWpInfo.ATTR_UNLOAD ;
       }      
            
       int ei ;
@@ -90,7 +90,7 @@ namespace PrinoRix
              // The carrier ID is read back from VID 8201 after RP_LoadPortProc has stored the
              // values from the report.
              if( trig_request != 0 ) {             
-               v = new DshV( eqid , 8201 ) ;
+               v = new DshV( eqid , DshSVID.CARRIERID ) ;
                sv = System.Runtime.InteropServices.Marshal.PtrToStringAnsi( v.value ) ;                                          
                DshWpInfo.set_carid(sv);             
              }             
@@ -103,7 +103,7 @@ namespace PrinoRix
         
              ei = RP_LoadPortProc( eqid , ref info ) ;
              if( trig_request != 0 ) {             
-               v = new DshV( eqid , 8201 ) ;
+               v = new DshV( eqid , DshSVID.CARRIERID ) ;
                sv = System.Runtime.InteropServices.Marshal.PtrToStringAnsi( v.value ) ;                                          
                DshWpInfo.set_carid(sv);                 
                if( trig_request!= 0 ) { 
@@ -194,7 +194,7 @@ namespace PrinoRix
       int result = 0 ;
       DshV v = new DshV( eqid ) ;                
                   
-      tv_vid = 8199 ; // TransferStatus
+      tv_vid = DshSVID.TRANSFERSTATUS ; // TransferStatus
       ei = scan_ce_link( eqid , ref info , tv_vid ) ;
       if( ei == 0 ) {
         // set_id re-reads the variable that scan_ce_link stored just before, so its format and
@@ -204,7 +204,7 @@ namespace PrinoRix
       }
       else result = -1 ;
       
-      tv_vid = 8200 ; // PortID
+      tv_vid = DshSVID.PORTID ; // PortID
       ei = scan_ce_link( eqid , ref info , tv_vid ) ;
       if( ei == 0 ) {
         v.set_id( tv_vid ) ;
@@ -213,7 +213,7 @@ namespace PrinoRix
       }  
       else result = -1 ;   
       
-      tv_vid = 8201 ; // CarrierID
+      tv_vid = DshSVID.CARRIERID ; // CarrierID
       ei = scan_ce_link( eqid , ref info , tv_vid ) ;
       if( ei == 0 ) {
         v.set_id( tv_vid ) ;
@@ -221,28 +221,28 @@ namespace PrinoRix
         DshWpInfo.v_carid = System.Runtime.InteropServices.Marshal.PtrToStringAnsi( v.value ) ;
       }  
       else result = -1 ;     
-      tv_vid = 8202 ; // Load Carrier ID Status
+      tv_vid = DshSVID.CARIDSTATUS ; // Load Carrier ID Status
       ei = scan_ce_link( eqid , ref info , tv_vid ) ;
       if( ei == 0 ) {
         v.set_id( tv_vid ) ;
         DshWpInfo.v_load_carid_status = DshLib.DshPtrFmtDataInt( v.format , v.value ) ;          
       }  
       else result = -1 ;
-      tv_vid = 8203 ; // Slotmap Status
+      tv_vid = DshSVID.SLOTMAPSTATUS ; // Slotmap Status
       ei = scan_ce_link( eqid , ref info , tv_vid ) ;
       if( ei == 0 ) {
         v.set_id( tv_vid ) ;
         DshWpInfo.v_slotmap_status = DshLib.DshPtrFmtDataInt( v.format , v.value ) ;                               
       }  
       else result = -1 ;
-      tv_vid = 8204 ; // Association Status
+      tv_vid = DshSVID.PORTASSOCIATION ; // Association Status
       ei = scan_ce_link( eqid , ref info , tv_vid ) ;
       if( ei == 0 ) {
         v.set_id( tv_vid ) ;
         DshWpInfo.v_association_status = DshLib.DshPtrFmtDataInt( v.format , v.value ) ;            
       }  
       else result = -1 ;      
-      tv_vid = 8205 ; // Carrier Handling Status
+      tv_vid = DshSVID.CARACCESSINGSTATUS ; // Carrier Handling Status
       ei = scan_ce_link( eqid , ref info , tv_vid ) ;
       if( ei == 0 ) {
         v.set_id( tv_vid ) ;
