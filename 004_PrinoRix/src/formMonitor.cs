@@ -279,7 +279,7 @@ namespace PrinoRix
             if (ei < 0)
                 OutLog("  !! SV_ControlState change fail. ei=" + ei.ToString());
             sv.Dispose();
-            WinAPI.SendMessage(this.Handle, 3013, mode, 0);
+            WinAPI.SendMessage(this.Handle, wm_msg.WM_control, mode, 0);
         }
 
         private void btnOnline_Click(object sender, EventArgs e)
@@ -348,7 +348,7 @@ namespace PrinoRix
             if (ei < 0)
                 OutLog("  !! SV_Access2Mode change fail. ei=" + ei.ToString());
             sv.Dispose();
-            WinAPI.SendMessage(this.Handle, 3014, mode, 0);
+            WinAPI.SendMessage(this.Handle, wm_msg.WM_access, mode, 0);
             send_s3f27();
         }
 
