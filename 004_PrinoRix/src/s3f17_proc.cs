@@ -85,9 +85,9 @@ namespace PrinoRix
                 if (DshWpInfo.wp_load != null)
                 {
                     int state = DshWpInfo.get_load_state();
-                    if ((state == 4) || (state == 8))
+                    if ((state == DshWpInfo.SOPE_PORT_ASSOCIATED) || (state == DshWpInfo.SOPE_SLOTMAP_VERIFY_END))
                     {
-                        DshWpInfo.send_wp_msg(1, 0x311, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                        DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_MSG_S3F17, 0, 0, IntPtr.Zero, IntPtr.Zero);
                     }
                 }
                 else
@@ -117,11 +117,11 @@ namespace PrinoRix
             if (DshWpInfo.wp_load != null)
             {
                 int state = DshWpInfo.get_load_state();
-                if (state == 4)
+                if (state == DshWpInfo.SOPE_PORT_ASSOCIATED)
                 {
                     port_associated = 1;
                 }
-                if (state == 7)
+                if (state == DshWpInfo.SOPE_READ_SLOTMAP)
                 {
                     read_slotmap = 1;
                 }
