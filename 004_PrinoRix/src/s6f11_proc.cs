@@ -48,7 +48,7 @@ namespace PrinoRix
             cp_ack = CE_proc.S6F11_Process(eqid, ref data);
             if (cp_ack != 0)
             {
-                DshWpInfo.send_wp_msg(cp_ack, 0x60b, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                DshWpInfo.send_wp_msg(cp_ack, DshWpInfo.REQ_MSG_S6F11, 0, 0, IntPtr.Zero, IntPtr.Zero);
             }
             data.Dispose();
             response.Dispose();
