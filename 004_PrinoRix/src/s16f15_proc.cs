@@ -60,14 +60,14 @@ namespace PrinoRix
             response.response(trid, ref sdata);
             if ((ack == 1) && (DshWpInfo.wp_proc != null))
             {
-                if (DshWpInfo.get_proc_state() == 9)
+                if (DshWpInfo.get_proc_state() == DshWpInfo.SOPE_WAIT_FOR_PRJ)
                 {
                     ObdeLia.DshSV sv = new ObdeLia.DshSV(eqid, 0x2023);
                     ei = sv.set_value(prj.list[0].prjid);
-                    DshWpInfo.set_proc_state(10);
+                    DshWpInfo.set_proc_state(DshWpInfo.SOPE_PRJ_READY);
                     DshWpInfo.v_prjid = prj.list[0].prjid;
                     DshWpInfo.set_prjid(prj.list[0].prjid);
-                    DshWpInfo.send_wp_msg(2, 0x100b, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S16F11, 0, 0, IntPtr.Zero, IntPtr.Zero);
                 }
             }
             prj.Dispose();
