@@ -63,7 +63,7 @@ namespace PrinoRix
                 if (DshWpInfo.wp_proc != null)
                 {
                     int val = DshWpInfo.get_proc_state();
-                    if (val == 9)
+                    if (val == DshWpInfo.SOPE_WAIT_FOR_PRJ)
                     {
                         // The job id goes into status variable 8227 before the workflow message is
                         // sent.
@@ -71,7 +71,7 @@ namespace PrinoRix
                         ei = sv.set_value(prj.prjid);
                         DshWpInfo.v_prjid = prj.prjid;
                         DshWpInfo.set_prjid(prj.prjid);
-                        DshWpInfo.send_wp_msg(2, 0x100b, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                        DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S16F11, 0, 0, IntPtr.Zero, IntPtr.Zero);
                     }
                 }
             }
