@@ -61,9 +61,9 @@ namespace PrinoRix
                     int val = DshWpInfo.get_proc_state();
                     // The workflow advances only when its state is 16 and the reply acknowledged
                     // success.
-                    if (val == 16)
+                    if (val == DshWpInfo.SOPE_WAIT_FOR_CJ_DELETE)
                     {
-                        DshWpInfo.send_wp_msg(2, 0xe0b, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                        DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S14F11, 0, 0, IntPtr.Zero, IntPtr.Zero);
                     }
                 }
 
