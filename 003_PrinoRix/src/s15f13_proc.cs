@@ -59,13 +59,13 @@ namespace PrinoRix
                     int val = DshWpInfo.get_proc_state();
                     // Only workflow state 101 takes the recipe id; it is written to status
                     // variable 8226 first.
-                    if (val == 101)
+                    if (val == DshWpInfo.SOPE_WAIT_FOR_RCP)
                     {
                         ObdeLia.DshSV sv = new ObdeLia.DshSV(eqid, 8226u);
                         ei = sv.set_value(rdat.rcpid);
                         DshWpInfo.v_rcpid = rdat.rcpid;
                         DshWpInfo.set_rcpid(rdat.rcpid);
-                        DshWpInfo.send_wp_msg(2, 0xf0d, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                        DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S15F13, 0, 0, IntPtr.Zero, IntPtr.Zero);
                     }
                 }
             }
