@@ -58,7 +58,7 @@ namespace PrinoRix
                 if (DshWpInfo.wp_proc != null)
                 {
                     int val = DshWpInfo.get_proc_state();
-                    if (val == 10)
+                    if (val == DshWpInfo.SOPE_WAIT_FOR_CJ)
                     {
                         // The new job id goes into status variable 8229 before the workflow reads
                         // it.
@@ -66,7 +66,7 @@ namespace PrinoRix
                         ei = sv.set_value(req_cj.cjid);
                         DshWpInfo.v_cjid = req_cj.cjid;
                         DshWpInfo.set_cjid(req_cj.cjid);
-                        DshWpInfo.send_wp_msg(2, 0xe09, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                        DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S14F9, 0, 0, IntPtr.Zero, IntPtr.Zero);
                     }
                 }
                 else
