@@ -242,69 +242,69 @@ namespace PrinoRix
             sp = 0;
             //
             load_ce_wp_tab[sp].ceid = 15792;        // ToAccessing?R-15 [ * ]
-            load_ce_wp_tab[sp].state = 100;         // L-100
+            load_ce_wp_tab[sp].state = DshWpInfo.SOPE_LOAD_IDLE;         // L-100
             load_ce_wp_tab[sp].sub_state = -1;
-            load_ce_wp_tab[sp].next_state = 1;      // L-1
+            load_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_LOAD_START;      // L-1
             sp += 1;
             //
             load_ce_wp_tab[sp].ceid = 15793;        // ToAccessing->InAccess.R-25 [1:L-1/3:L-3->L-2]
-            load_ce_wp_tab[sp].state = 1;           // L-1 state
+            load_ce_wp_tab[sp].state = DshWpInfo.SOPE_LOAD_START;           // L-1 state
             load_ce_wp_tab[sp].sub_state = -1;
-            load_ce_wp_tab[sp].next_state = 2;      // L-2
+            load_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_LOAD_END;      // L-2
             sp += 1;
             //
             load_ce_wp_tab[sp].ceid = 15794;        // InAccess (CADATA)->Complete.R-26
-            load_ce_wp_tab[sp].state = 3;           // L-3 state for default
+            load_ce_wp_tab[sp].state = DshWpInfo.SOPE_READ_CARID;           // L-3 state for default
             load_ce_wp_tab[sp].sub_state = -1;
             load_ce_wp_tab[sp].next_state = -1;     // L-3
             sp += 1;
             //
             load_ce_wp_tab[sp].ceid = 15794;        // for Bypass
-            load_ce_wp_tab[sp].state = 2;           // L-2 state
+            load_ce_wp_tab[sp].state = DshWpInfo.SOPE_LOAD_END;           // L-2 state
             load_ce_wp_tab[sp].sub_state = -1;
-            load_ce_wp_tab[sp].next_state = 3;      // L-3
+            load_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_READ_CARID;      // L-3
             sp += 1;
             //
             load_ce_wp_tab[sp].ceid = 15794;        // for Bypass
-            load_ce_wp_tab[sp].state = 7;           // L-7 state
+            load_ce_wp_tab[sp].state = DshWpInfo.SOPE_READ_SLOTMAP;           // L-7 state
             load_ce_wp_tab[sp].sub_state = -1;
             load_ce_wp_tab[sp].next_state = -1;     // no change
             sp += 1;
             //
             load_ce_wp_tab[sp].ceid = 15795;        // NeedsProcessiong->InProcess.R-27 [1:L-4->L-5]
-            load_ce_wp_tab[sp].state = 4;           // L-4 state
+            load_ce_wp_tab[sp].state = DshWpInfo.SOPE_PORT_ASSOCIATED;           // L-4 state
             load_ce_wp_tab[sp].sub_state = -1;
-            load_ce_wp_tab[sp].next_state = 5;      // L-5
+            load_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_ID_VERIFY_END;      // L-5
             sp += 1;
             //
             load_ce_wp_tab[sp].ceid = 15796;        // NeedsProcessiong->Processded.R-28
-            load_ce_wp_tab[sp].state = 4;           // L-4 state
+            load_ce_wp_tab[sp].state = DshWpInfo.SOPE_PORT_ASSOCIATED;           // L-4 state
             load_ce_wp_tab[sp].sub_state = -1;
             load_ce_wp_tab[sp].next_state = -1;     // no change
             sp += 1;
             //
             load_ce_wp_tab[sp].ceid = 15800;        // Rejectted->Processded.R-29
-            load_ce_wp_tab[sp].state = 4;           // L-4 state
+            load_ce_wp_tab[sp].state = DshWpInfo.SOPE_PORT_ASSOCIATED;           // L-4 state
             load_ce_wp_tab[sp].sub_state = -1;
-            load_ce_wp_tab[sp].next_state = 5;      // L-5
+            load_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_ID_VERIFY_END;      // L-5
             sp += 1;
             //
             load_ce_wp_tab[sp].ceid = 15797;        // InProcess->Processded.R-30
-            load_ce_wp_tab[sp].state = 5;           // L-5 state
+            load_ce_wp_tab[sp].state = DshWpInfo.SOPE_ID_VERIFY_END;           // L-5 state
             load_ce_wp_tab[sp].sub_state = -1;
-            load_ce_wp_tab[sp].next_state = 6;      // L-6
+            load_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_OPEN_FOUP;      // L-6
             sp += 1;
             //
             load_ce_wp_tab[sp].ceid = 15794;        // Processded (CADATA)->Completed.R-31
-            load_ce_wp_tab[sp].state = 6;           // L-6 state
+            load_ce_wp_tab[sp].state = DshWpInfo.SOPE_OPEN_FOUP;           // L-6 state
             load_ce_wp_tab[sp].sub_state = -1;
-            load_ce_wp_tab[sp].next_state = 7;      // L-7
+            load_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_READ_SLOTMAP;      // L-7
             sp += 1;
             //
             load_ce_wp_tab[sp].ceid = 15798;        // Processed->Rejected.R-32
-            load_ce_wp_tab[sp].state = 7;           // L-7 state
+            load_ce_wp_tab[sp].state = DshWpInfo.SOPE_READ_SLOTMAP;           // L-7 state
             load_ce_wp_tab[sp].sub_state = -1;
-            load_ce_wp_tab[sp].next_state = 8;      // L-8
+            load_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_SLOTMAP_VERIFY_END;      // L-8
             sp += 1;
             //
             load_ce_wp_tab[sp].ceid = 0;            // end of table
@@ -318,45 +318,45 @@ namespace PrinoRix
             sp = 0;
             //
             proc_ce_wp_tab[sp].ceid = 15801;        // Pooled->Setting R-8
-            proc_ce_wp_tab[sp].state = 10;          // P-10 state
+            proc_ce_wp_tab[sp].state = DshWpInfo.SOPE_PRJ_READY;          // P-10 state
             proc_ce_wp_tab[sp].sub_state = -1;
             proc_ce_wp_tab[sp].next_state = -1;     // no change
             sp += 1;
             //
             proc_ce_wp_tab[sp].ceid = 15809;        // Setup->WatingForHost R-10
-            proc_ce_wp_tab[sp].state = 11;          // P-11 
+            proc_ce_wp_tab[sp].state = DshWpInfo.SOPE_CJ_READY;          // P-11 
             proc_ce_wp_tab[sp].sub_state = -1;
             proc_ce_wp_tab[sp].next_state = -1;     // no change
             sp += 1;
             //
             proc_ce_wp_tab[sp].ceid = 15810;        // Setup->Processing WHEN AUTO-START R-11
-            proc_ce_wp_tab[sp].state = 11;          // P-11 
+            proc_ce_wp_tab[sp].state = DshWpInfo.SOPE_CJ_READY;          // P-11 
             proc_ce_wp_tab[sp].sub_state = -1;
-            proc_ce_wp_tab[sp].next_state = 12;     // P-12
+            proc_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_WAIT_FOR_PROC_START;     // P-12
             sp += 1;
             //
             proc_ce_wp_tab[sp].ceid = 15817;        // WatingForHost->Processing R-12
-            proc_ce_wp_tab[sp].state = 13;          // P-13 
+            proc_ce_wp_tab[sp].state = DshWpInfo.SOPE_WAIT_FOR_PROC_END;          // P-13 
             proc_ce_wp_tab[sp].sub_state = -1;
             proc_ce_wp_tab[sp].next_state = -1;     // P-13
             sp += 1;
             //
             proc_ce_wp_tab[sp].ceid = 15825;        // Processing->ProcessingCompleted
-            proc_ce_wp_tab[sp].state = 14;          // P-14
+            proc_ce_wp_tab[sp].state = DshWpInfo.SOPE_PRJ_COMPLETE;          // P-14
             proc_ce_wp_tab[sp].sub_state = -1;
-            proc_ce_wp_tab[sp].next_state = 14;     // P-14
+            proc_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_PRJ_COMPLETE;     // P-14
             sp += 1;
             //
             proc_ce_wp_tab[sp].ceid = 15826;        // ProcessingCompleted->Reserved
-            proc_ce_wp_tab[sp].state = 14;          // P-14
+            proc_ce_wp_tab[sp].state = DshWpInfo.SOPE_PRJ_COMPLETE;          // P-14
             proc_ce_wp_tab[sp].sub_state = -1;
-            proc_ce_wp_tab[sp].next_state = 15;     // P-15
+            proc_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_CJ_COMPLETE;     // P-15
             sp += 1;
             //
             proc_ce_wp_tab[sp].ceid = 15827;        // Reserved->ProcessingComplete R-17
-            proc_ce_wp_tab[sp].state = 15;          // P-15
+            proc_ce_wp_tab[sp].state = DshWpInfo.SOPE_CJ_COMPLETE;          // P-15
             proc_ce_wp_tab[sp].sub_state = -1;
-            proc_ce_wp_tab[sp].next_state = 16;     // P-16
+            proc_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_WAIT_FOR_CJ_DELETE;     // P-16
             sp += 1;
             //
             proc_ce_wp_tab[sp].ceid = 0;            // end of table
@@ -371,21 +371,21 @@ namespace PrinoRix
             //
             unload_ce_wp_tab[sp].ceid = 15828;        // ToNotAccess->InWaitingForHost R-18 [ * ] 
             // The sequence runs 102 -> 17 -> 18 -> 19, one CEID per step. No row is keyed on 19.
-            unload_ce_wp_tab[sp].state = 102;         // U-102 state
+            unload_ce_wp_tab[sp].state = DshWpInfo.SOPE_UNLOAD_IDLE;         // U-102 state
             unload_ce_wp_tab[sp].sub_state = -1;
-            unload_ce_wp_tab[sp].next_state = 17;     // U-17
+            unload_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_CLOSE_FOUP;     // U-17
             sp += 1;
             //
             unload_ce_wp_tab[sp].ceid = 15792;        // ToWaitingForHost->InAccess.R-25 [1:U-17/3:U-18->U-19]
-            unload_ce_wp_tab[sp].state = 17;          // U-17 state
+            unload_ce_wp_tab[sp].state = DshWpInfo.SOPE_CLOSE_FOUP;          // U-17 state
             unload_ce_wp_tab[sp].sub_state = -1;
-            unload_ce_wp_tab[sp].next_state = 18;     // U-18
+            unload_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_UNLOAD_START;     // U-18
             sp += 1;
             //
             unload_ce_wp_tab[sp].ceid = 15861;        // S6F11:CEID=15861
-            unload_ce_wp_tab[sp].state = 18;          // S-18 state 
+            unload_ce_wp_tab[sp].state = DshWpInfo.SOPE_UNLOAD_START;          // S-18 state 
             unload_ce_wp_tab[sp].sub_state = -1;
-            unload_ce_wp_tab[sp].next_state = 19;     // unload S-19
+            unload_ce_wp_tab[sp].next_state = DshWpInfo.SOPE_UNLOAD_END;     // unload S-19
             sp += 1;
             //
             unload_ce_wp_tab[sp].ceid = 0;            // end of table
