@@ -119,7 +119,7 @@ namespace ObdeLia
             // the completion callback; that callback frees it.
             IntPtr saveptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(sv) + IntPtr.Size);
             Marshal.StructureToPtr(sv, saveptr, false);
-            Marshal.WriteIntPtr(saveptr, Marshal.SizeOf(sv), GCHandle.ToIntPtr(GCHandle.Alloc(sv.callback)));
+            Marshal.WriteIntPtr(saveptr, Marshal.SizeOf(sv), DshLib.save_attr(sv.callback));
 
 
             int rt = prilavel_api.GemNotifyAlarm(this.eqid, this.alid, alflag,

@@ -1,6 +1,5 @@
 using System;
 using System.Runtime.InteropServices;
-using System.Collections.Generic;
 
 namespace ObdeLia
 /*
@@ -136,19 +135,15 @@ namespace ObdeLia
             TS6F23_attr_save save = new TS6F23_attr_save();
             save.callback = callback;
             save.upara = upara;
-            IntPtr save_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save));
+            IntPtr save_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
             Marshal.StructureToPtr(save, save_ptr, false);
             // The delegate is kept reachable until the reply arrives or the send fails.
-            lock (pending_callbacks) pending_callbacks[save_ptr] = callback;
+            Marshal.WriteIntPtr(save_ptr, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
 			// On success the native layer owns save_ptr until callback_S6F23 runs and frees it.
 			int status = prilavel_api.GemSendS6F23(eqid, RequestDataCode, ref rsda, cback_s6f23, save_ptr);
             // A negative status means no callback will ever come, so the block is freed here to
             // avoid a leak.
-            if (status < 0)
-            {
-                lock (pending_callbacks) pending_callbacks.Remove(save_ptr);
-                Marshal.FreeCoTaskMem(save_ptr);
-            }
+            if (status < 0) { DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(save))); Marshal.FreeCoTaskMem(save_ptr); }
             return status;
         }
 
@@ -158,8 +153,6 @@ namespace ObdeLia
         /// </summary>
         private static prilavel_api.CallbackS6F23Ptr cback_s6f23 = 
             new prilavel_api.CallbackS6F23Ptr(callback_S6F23);
-        private static readonly Dictionary<IntPtr, PrilavelCallback.callback_s6f23> pending_callbacks =
-            new Dictionary<IntPtr, PrilavelCallback.callback_s6f23>();
         static int callback_S6F23(int eqid, int end_status, ref int rsda, IntPtr save_ptr)
         {
             /* Marshalling Structure */
@@ -167,7 +160,7 @@ namespace ObdeLia
                 (save_ptr, typeof(TS6F23_attr_save));
             save.callback(eqid, end_status, ref rsda, save.upara);
             // Freed only after the user callback returns; the callback must not keep save_ptr.
-            lock (pending_callbacks) pending_callbacks.Remove(save_ptr);
+            DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS6F23_attr_save))));
             Marshal.FreeCoTaskMem(save_ptr);
             return 0;
         }

@@ -130,10 +130,9 @@ namespace ObdeLia
             save.callback = callback;
             save.upara = upara;
 
-            GCHandle cb_handle = GCHandle.Alloc(callback);
             IntPtr save_ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(save) + IntPtr.Size);
             Marshal.StructureToPtr(save, save_ptr, false);
-            Marshal.WriteIntPtr(save_ptr, Marshal.SizeOf(save), GCHandle.ToIntPtr(cb_handle));
+            Marshal.WriteIntPtr(save_ptr, Marshal.SizeOf(save), DshLib.save_attr(save.callback));
 
             // Each PPID is converted to an ANSI string in unmanaged memory because the native call
             // takes a pointer array.
@@ -145,7 +144,7 @@ namespace ObdeLia
 			int status = prilavel_api.GemSendS7F17(eqid, wk_list, count, ref ackc7, cback_s7f17, save_ptr);
             // On success save_ptr stays alive until callback_S7F17 frees it; only a failed send
             // frees it here.
-            if (status < 0) { cb_handle.Free(); Marshal.FreeCoTaskMem(save_ptr); }
+            if (status < 0) { DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(save))); Marshal.FreeCoTaskMem(save_ptr); }
             // The string copies are freed right after the call whether or not it succeeded, so the
             // native layer must have copied them before returning.
             for (int i = 0; i < count; i++)
@@ -167,7 +166,7 @@ namespace ObdeLia
             TS7F17_attr_save save = (TS7F17_attr_save)Marshal.PtrToStructure
                 (save_ptr, typeof(TS7F17_attr_save));
             save.callback(eqid, end_status, ref ackc7, save.upara);
-            GCHandle.FromIntPtr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS7F17_attr_save)))).Free();
+            DshLib.free_attr(Marshal.ReadIntPtr(save_ptr, Marshal.SizeOf(typeof(TS7F17_attr_save))));
             Marshal.FreeCoTaskMem(save_ptr);
             return 0;
         }
