@@ -128,8 +128,7 @@ namespace PrinoRix {
                 // In mode 1 the blocking send runs on a worker thread with its own copy of the
                 // message, text and ack, so the UI thread may change or dispose its fields.
                 DshTermMsg th_info = new DshTermMsg(cbTid.SelectedIndex + 1, txtMsg.Text);
-                string th_text = txtMsg.Text;
-                Thread th = new Thread(() => s10f3_thread(th_info, th_text));
+                Thread th = new Thread(() => s10f3_thread(th_info));
                 th.Start();
             } else {
                 // Unlike S10F1, here mode 0 sends with callback and every other mode except 1 does
@@ -142,14 +141,14 @@ namespace PrinoRix {
             }
         }
         //
-        void s10f3_thread(DshTermMsg info, string text) {
+        void s10f3_thread(DshTermMsg info) {
             DshS10F3Send s10f3_info = new DshS10F3Send(eqid, info);
             int ack = 0;
             int rc = s10f3_info.send_wait(ref ack);
             OutLog("  S10F3 send_wait() ei = " + rc);
             if(rc == 0) {
                 OutLog("    ackc10 = " + ack);
-                OutLog("    [text] = " + text);
+                OutLog("    [text] = " + info.text);
             }
             info.Dispose();
         }

@@ -109,8 +109,7 @@ Public Class formS10F1
             ' responsive and the repeating timer ticking. The thread gets its own copy of the
             ' message and text, so the form may change or dispose its fields meanwhile.
             Dim th_info As New DshTermMsg(cbTid.SelectedIndex + 1, txtMsg.Text)
-            Dim th_text As String = txtMsg.Text
-            Dim th As New Thread(Sub() s10f3_thread(th_info, th_text))
+            Dim th As New Thread(Sub() s10f3_thread(th_info))
             th.Start()
         Else
             Dim ei As Integer
@@ -122,14 +121,14 @@ Public Class formS10F1
         End If
     End Sub
 
-    Private Sub s10f3_thread(ByVal info As DshTermMsg, ByVal text As String) '１スレッド内の同期式関数の場合
+    Private Sub s10f3_thread(ByVal info As DshTermMsg) '１スレッド内の同期式関数の場合
         Dim s10f3_class As New DshS10F3Send(eqid, info)
         Dim ack As Integer = 0
         Dim ei As Integer = s10f3_class.send_wait(ack)
         OutLog("  S10F3 send_wait() ei = " & ei.ToString)
         If ei = 0 Then
             OutLog("    ackc10 = " & ack.ToString)
-            OutLog("    [text] = " & text)
+            OutLog("    [text] = " & info.text)
         End If
         info.Dispose()
     End Sub
