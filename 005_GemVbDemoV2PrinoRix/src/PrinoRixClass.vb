@@ -54,7 +54,7 @@ Public Class DshIdList
 		str_id_count = n2
 		If (n2 > 0) Then
 			ReDim str_id_list(n2 - 1)
-			id_count = n2
+			str_id_count = n2
 		End If
 
 		name_count = n3
@@ -565,14 +565,15 @@ Class dlg_id
 	''' after the user has finished.
 	''' </summary>
 	Public Shared Function DlgBox(ByVal tit As String, ByVal inst As String, ByVal msg As String, ByRef newmsg As String) As Integer
-		Dim f1 As New formDLG
-		f1.setCaption(tit)
-		f1.setLabCap(inst)
-		f1.setMsg(msg)
-		f1.ShowDialog()
+		Using f1 As New formDLG
+			f1.setCaption(tit)
+			f1.setLabCap(inst)
+			f1.setMsg(msg)
+			f1.ShowDialog()
 
-		newmsg = f1.newmsg
-		Return f1.result
+			newmsg = f1.newmsg
+			Return f1.result
+		End Using
 	End Function
 #End Region
 
@@ -581,10 +582,11 @@ Class dlg_id
 	''' Returns the form class's Shared result after the modal dialog closes, not a field of f1.
 	''' </summary>
 	Public Shared Function DlgConfirm(ByVal tit As String, ByVal inst As String) As Boolean
-		Dim f1 As New formDlgOkcancel
-		f1.caption = tit
-		f1.message = inst
-		f1.ShowDialog()
+		Using f1 As New formDlgOkcancel
+			f1.caption = tit
+			f1.message = inst
+			f1.ShowDialog()
+		End Using
 
 		Return formDlgOkcancel.result
 	End Function
