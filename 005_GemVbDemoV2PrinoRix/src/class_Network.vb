@@ -18,14 +18,14 @@ Friend Class class_Network
         host_name = Dns.GetHostName()
         hostEntry = Dns.GetHostEntry(host_name)
         ipAddresses = Dns.GetHostAddresses(host_name)
-        count = hostEntry.AddressList.Length
+        count = ipAddresses.Length
 
         If count > 0 Then
             ReDim ip_list(count - 1)
             For i = 0 To count - 1
                 Dim ip As IPAddress = ipAddresses(i)
                 If ipAddresses(i).AddressFamily = AddressFamily.InterNetwork Then
-                    ip_list(ip_count) = hostEntry.AddressList(i).ToString()
+                    ip_list(ip_count) = ipAddresses(i).ToString()
                     ip_count += 1
                 End If
             Next
