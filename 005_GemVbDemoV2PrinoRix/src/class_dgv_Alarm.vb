@@ -102,6 +102,7 @@ Class class_dgv_Alarm
     Dim str(N_CLM - 1) As String
     Dim r_no As Integer = 0
     Dim i As Integer
+    al_class.Dispose()
     For i = 0 To id_count - 1
 
       ' Each row uses its own PrilavelAlarm, disposed once its fields are copied.
