@@ -57,7 +57,7 @@ Friend Class class_dgv_v
     ''' <summary>
     ''' Not read by this class. get_v_list declares its own local v_class for case 3.
     ''' </summary>
-    Dim v_class As New ObdeLia.DshV                 ' class DshV オブジェクト
+    Dim v_class As ObdeLia.DshV = Nothing           ' class DshV オブジェクト
     Dim class_dgv As New DshDgvLib.DshDgv               ' データを表示するための DshDgv class
     '
     ' form(DataGridView) に表示する各タブのタイトル
@@ -190,6 +190,7 @@ Friend Class class_dgv_v
                     ReDim name_list(v_count - 1)
                     Call v_class.get_id_list(id_list, name_list, v_count)
                 End If
+                v_class.Dispose()
         End Select
         Return v_count
     End Function
