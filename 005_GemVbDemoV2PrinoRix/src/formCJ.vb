@@ -316,6 +316,7 @@ Public Partial Class formCJ
         Dim ei As Integer
 
         ' Needs a selected job. SelectedIndex is -1 when the list is empty.
+        If cbId.SelectedIndex < 0 Then Return
         ei = obj_info.get(id_list(cbId.SelectedIndex))
         OutLog(" obj_info.get() ei=" + ei.ToString())
 
@@ -329,6 +330,7 @@ Public Partial Class formCJ
 
         ' Same precondition as btnGetInfo. The lists are reloaded afterwards, so the deleted id
         ' drops out.
+        If cbId.SelectedIndex < 0 Then Return
         ei = obj_info.delete(id_list(cbId.SelectedIndex))
         OutLog(" obj_info.delete() ei=" + ei.ToString())
 
@@ -435,6 +437,7 @@ Public Partial Class formCJ
             Dim send_info As New PrilavelS14F9Send(eqid, cj)
             Dim ei As Integer
             ' The last argument is the upara value. The callbacks log the upara they receive.
+            errinfo9 = New ControlJobResponse()
             ei = send_info.send_S14F9(errinfo9, cback_s14f9, 1409UI)
             OutLog(" send_info.send_S14F9() ei = " + ei.ToString())
             If ei < 0 Then
@@ -455,7 +458,10 @@ Public Partial Class formCJ
 
         ' Re-enables the button disabled in the click handler, so only one S14F9 is outstanding at
         ' a time.
-        formid.fCJ(eqid).btnS14F9.Enabled = True
+        Dim f As formCJ = formid.fCJ(eqid)
+        If f IsNot Nothing AndAlso f.IsHandleCreated Then
+            f.BeginInvoke(New MethodInvoker(Sub() f.btnS14F9.Enabled = True))
+        End If
 
         errinfo.Dispose()
 
@@ -475,6 +481,7 @@ Public Partial Class formCJ
 
         Dim send_info As New PrilavelS14F11Send(eqid, cj)
         Dim ei As Integer
+        errinfo11 = New ControlJobResponse()
         ei = send_info.send_s14f11(errinfo11, cback_s14f11, 14011UI)
         OutLog(" send_info.send_s14f11() ei = " + ei.ToString())
         If ei < 0 Then
