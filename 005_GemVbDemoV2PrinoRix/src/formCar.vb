@@ -204,9 +204,9 @@ Partial Public Class formCAR
             Exit Sub
         End If
 
-        ' car_slot_id is refreshed only by set_slot_id inside setup_car_info. Slot boxes edited
-        ' since the last info set are therefore not picked up here.
-        obj_info.slot_list(slot_id).id = car_slot_id(slot_id)
+        ' The id is read from the slot box at slot_id, so edits made since the last info set are
+        ' picked up here.
+        obj_info.slot_list(slot_id).id = Convert.ToInt32(slot_text_blk(slot_id).Text)
         disp_car_info.disp_slot_info(slot_id, obj_info.slot_list(slot_id))
     End Sub
 
