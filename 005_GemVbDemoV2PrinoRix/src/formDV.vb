@@ -80,7 +80,7 @@ Public Class formDV
     End Function
 
     Private Sub btnGetList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetList.Click
-        Dim id As UInteger
+        Dim id As Integer
         Dim cnt As Integer
 
         ' The selected ID is logged before the arrays are refilled in place below. cbId is not
@@ -95,7 +95,7 @@ Public Class formDV
     End Sub
 
     Private Sub btnGetAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetAll.Click
-        Dim id As UInteger
+        Dim id As Integer
 
         id = get_id()
         disp_v_info.disp_DshDV(dv_class)
@@ -103,7 +103,7 @@ Public Class formDV
     End Sub
 
     Private Sub btnGetName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetName.Click
-        Dim id As UInteger
+        Dim id As Integer
 
         id = get_id()
         If dv_class.valid = False Then
@@ -115,7 +115,7 @@ Public Class formDV
 
     Private Sub btnSetVal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetVal.Click
         Dim err As Integer
-        Dim id As UInteger
+        Dim id As Integer
         Dim str As String
         Dim ptr As IntPtr
 
@@ -138,7 +138,7 @@ Public Class formDV
     End Sub
 
     Private Sub btnGetVal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetVal.Click
-        Dim id As UInteger
+        Dim id As Integer
         Dim str As String
 
         id = get_id()
@@ -271,10 +271,10 @@ Public Class formDV
 
     Private Sub btnGetNominal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetNominal.Click
         Dim str As String
-        Dim id As UInteger
+        Dim id As Integer
 
         id = get_id()
-        dv_class.set_id(id)
+        If id <> UNDEFID Then dv_class.set_id(id)
         If dv_class.valid = False Then
             Return
         End If
@@ -285,7 +285,7 @@ Public Class formDV
 
     Private Sub btnGetMin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetMin.Click
         Dim str As String
-        Dim id As UInteger
+        Dim id As Integer
 
         id = get_id()
         If dv_class.valid = False Then
@@ -299,7 +299,7 @@ Public Class formDV
 
     Private Sub btnGetMax_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetMax.Click
         Dim str As String
-        Dim id As UInteger
+        Dim id As Integer
 
         id = get_id()
         If dv_class.valid = False Then
@@ -311,10 +311,10 @@ Public Class formDV
     End Sub
 
     Private Sub btnGetFormat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetFormat.Click
-        Dim id As UInteger
+        Dim id As Integer
 
         id = get_id()
-        dv_class.set_id(id)
+        If id <> UNDEFID Then dv_class.set_id(id)
         If dv_class.valid = False Then
             Return
         End If
@@ -325,7 +325,7 @@ Public Class formDV
     End Sub
 
     Private Sub btnGetArraySize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetArraySize.Click
-        Dim id As UInteger
+        Dim id As Integer
 
         id = get_id()
         If dv_class.valid = False Then
@@ -337,7 +337,7 @@ Public Class formDV
 
     Private Sub btnCheckVal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCheckVal.Click
         Dim err As Integer
-        Dim id As UInteger
+        Dim id As Integer
         Dim str As String
         Dim ptr As IntPtr
 
@@ -366,7 +366,7 @@ Public Class formDV
     End Sub
 
     Private Sub btnGetUnits_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetUnits.Click
-        Dim id As UInteger
+        Dim id As Integer
 
         id = get_id()
         If dv_class.valid = False Then
@@ -383,7 +383,7 @@ Public Class formDV
     End Sub
 
     Private Sub refresh_val()
-        Dim id As UInteger
+        Dim id As Integer
         Dim val As String
 
         id = get_id()
