@@ -461,7 +461,7 @@ Public Class formDebug
                 ' txtLog is hidden while it is refilled, so it is not redrawn after every append.
                 txtLog.Visible = False
 
-                For i As Integer = 0 To LogList.Items.Count - 2
+                For i As Integer = 0 To LogList.Items.Count - 1
                     txtLog.AppendText(LogList.Items(i).ToString)
                 Next
                 txtLog.Visible = True
@@ -495,7 +495,7 @@ Public Class formDebug
 
         ' Each class is written as its index line and then a 1 or 0 line. Example: class 5 enabled
         ' gives "5" and then "1".
-        For i = 0 To 186
+        For i = 0 To 187
             enable_fg = PrilavelDebug.get_trace_flag(i)
             If (enable_fg) Then
                 n = 1
@@ -521,7 +521,7 @@ Public Class formDebug
         End If
         strmOptR = New System.IO.StreamReader(ena_file)
 
-        For i = 0 To 186
+        For i = 0 To 187
             st = strmOptR.ReadLine
 
             ' check
