@@ -238,12 +238,12 @@ Public Class formDgv
                 If sline Is Nothing = False Then
                     ' Convert.ToInt32 throws FormatException on non-numeric text.
                     Dim vi As Integer = Convert.ToInt32(sline)
-                    ' Values outside 0..10 fall back to 3.
-                    If (vi >= 0 AndAlso vi <= 10) = False Then
+                    ' Values outside 1..10 fall back to 3.
+                    If (vi >= 1 AndAlso vi <= 10) = False Then
                         vi = 3
                     End If
                     time_interval = vi
-                    timer1.Interval = vi
+                    timer1.Interval = vi * 1000
                 End If
             End If
 
