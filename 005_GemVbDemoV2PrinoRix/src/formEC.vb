@@ -14,13 +14,15 @@ Partial Public Class formEC
     Public eqid As Integer
     Private fm As formMain
     Public Shared h_ec As IntPtr
+    Private Shared h_ec_eq As New System.Collections.Hashtable
 
     Private Sub formEC_Load(ByVal sender As Object, _
                             ByVal e As System.EventArgs) _
                             Handles MyBase.Load
-        ' Stored in a Shared field, so every formEC instance writes the same handle and the
-        ' callbacks signal whichever window loaded last.
+        ' Stored in a Shared field, so every formEC instance writes the same handle; the
+        ' callbacks look up the window for their eqid in h_ec_eq.
         h_ec = Me.Handle
+        h_ec_eq(eqid) = Me.Handle
         fm = formid.fm
         Me.Top = 0
         Me.Left = fm.Left + fm.Width
@@ -50,6 +52,7 @@ Partial Public Class formEC
         ' Clearing the slot and re-enabling fm.btnEc lets the main form open a new window for this
         ' eqid.
         formid.fEC(eqid) = Nothing
+        h_ec_eq.Remove(eqid)
         fm.btnEc.Enabled = True
         ' Flags an open table view so it can close with this window.
         post_closing()
@@ -393,15 +396,18 @@ Partial Public Class formEC
     End Sub
 
     '===== EC要求選択への追加 =====
-    Private Shared vid_count As Integer = 0
+    Private vid_count As Integer = 0
     ''' <summary>
-    ''' Shared across all formEC instances, so Add and Reset in one window change the list used by
-    ''' every window. It holds at most MAX_ID IDs.
+    ''' Held by each formEC instance, so Add and Reset in one window change only that window's
+    ''' list. It holds at most MAX_ID IDs.
     ''' </summary>
-    Private Shared vid_list(MAX_ID - 1) As UInteger
+    Private vid_list(MAX_ID - 1) As UInteger
     Private Sub btnAdd_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) _
             Handles btnAdd.Click
+        If cbId.SelectedIndex < 0 Then
+            Exit Sub
+        End If
         Dim id As UInteger = id_list(cbId.SelectedIndex)
         lstId.Items.Add(cbId.Text)
         ' vid_list keeps the order of Add, mirroring lstId, and every send walks it in that order.
@@ -464,7 +470,10 @@ Partial Public Class formEC
         go_flag = 0
         ' WParam selects the button (BTN_S2F13) and LParam 1 means enable; WndProc applies this on
         ' the form.
-        ObdeLia.dsh_lib.SendMessage(h_ec, WM_btn, BTN_S2F13, 1)
+        Dim h As Object = h_ec_eq(eqid)
+        If h IsNot Nothing Then
+            ObdeLia.dsh_lib.SendMessage(CType(h, IntPtr), WM_btn, BTN_S2F13, 1)
+        End If
         Return 0
     End Function
 
@@ -507,8 +516,7 @@ Partial Public Class formEC
         If end_status = 0 Then
             DshLog.log(" eac = " & eac.ToString)
         End If
-        ' Any S2F15 reply also clears go_flag, which releases the timer for its next S2F13.
-        go_flag = 0
+        ' go_flag is left to the S2F13 reply, which releases the timer for its next S2F13.
         Return 0
     End Function
 
@@ -623,8 +631,8 @@ Partial Public Class formEC
     End Sub
 
     Private Sub refresh_val()
-        Dim id As UInteger = get_id()
-        If id = &HFFFFFFFFFFFFFFFFUL Then
+        Dim id As Integer = get_id()
+        If id = UNDEFID Then
             Exit Sub
         End If
         Me.txtVal.Text = ObdeLia.DshLib.ptr_to_string(ec_class.value, ec_class.format)
