@@ -97,6 +97,7 @@ Public Class formFPP
 	Private Sub btnSetInfo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSetInfo.Click
 		' Needs an entry selected in cbId, because SelectedIndex indexes id_list, which setup_list
 		' fills in the same order.
+		If cbId.SelectedIndex < 0 Then Return
 		fpp_class.id = id_list(cbId.SelectedIndex)
 		Dim ei As Integer = set_fppinfo()
 		' A nonzero result stops here, before anything is stored.
@@ -129,12 +130,14 @@ Public Class formFPP
 	End Function
 '-------------------------------------------  get information from server
 	Private Sub btnGetInfo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnGetInfo.Click
+		If cbId.SelectedIndex < 0 Then Return
 		Dim ei As Integer = fpp_class.get(id_list(cbId.SelectedIndex)) 	' ID
 		OutLog("  fpp_class.get() ei=" & ei.ToString)
 		If ei >= 0 Then disp_fpp_class()
 	End Sub
 '------------------------------------------  delete ID
 	Private Sub btnDelIno_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnDelIno.Click
+		If cbId.SelectedIndex < 0 Then Return
 		Dim ei As Integer = fpp_class.delete(id_list(cbId.SelectedIndex))
 		OutLog("  fpp_class.delete() ei=" & ei.ToString)
 		' Reloads the list whatever ei is, so cbId shows the server's current IDs.
@@ -142,8 +145,10 @@ Public Class formFPP
 	End Sub
 
 	Private Sub btnSetState_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSetState.Click
-		' Convert.ToInt32 throws a FormatException on empty or non-numeric text.
-		fpp_class.state = Convert.ToInt32(txtState.Text)
+		' Empty or non-numeric text is not applied.
+		Dim st As Integer
+		If Not Integer.TryParse(txtState.Text, st) Then Return
+		fpp_class.state = st
 	End Sub
 
 	Private Sub btnGetState_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnGetState.Click
@@ -216,12 +221,12 @@ Public Class formFPP
 		Else
 			ei = s7f25_class.send_wait(fpp_rsp)		' synchno mode
 			OutLog("  S7F25 send_wait(block mode) ei=" & ei.ToString)
-			' The reply is shown and disposed only when the send succeeds.
+			' The reply is shown only when the send succeeds, and disposed in either case.
 			If ei = 0 Then
 				disp_fpp_info.disp_DshFPP(fpp_rsp)
 				OutLog("")
-				fpp_rsp.Dispose()
 			End If
+			fpp_rsp.Dispose()
 		End If
 		s7f25_class.Dispose()
 	End Sub
