@@ -17,12 +17,12 @@ Public Partial Class formLIMIT
     Public Const UNDEFID As Integer = -1
 
     ''' <summary>
-    ''' vid_list and index are Shared, so every open formLIMIT (one per eqid) builds and resets the
-    ''' same list, while lstId is per form.
+    ''' vid_list and index belong to each form, so every open formLIMIT (one per eqid) builds and
+    ''' resets its own list, matching its lstId.
     ''' </summary>
-    Private Shared vid_list(256 - 1) As UInteger
+    Private vid_list(256 - 1) As UInteger
     Private vid_info As DshV
-    Private Shared index As Integer
+    Private index As Integer
 
     ' S2F46/46用
     Private rsp_list As PrilavelLimitRspList
@@ -197,6 +197,9 @@ Public Partial Class formLIMIT
             OutLog(" ! vid list overflow")
             Exit Sub
         End If
+        If cbId.SelectedIndex < 0 Then
+            Exit Sub
+        End If
         Dim tmp_id As UInteger = id_list(cbId.SelectedIndex)
         vid_list(index) = tmp_id
         lstId.Items.Add(cbId.Text)
@@ -324,7 +327,7 @@ Public Partial Class formLIMIT
         Me.clear_limit_text()
 
         Dim fmt As Integer = obj_info.format
-        For i As Integer = 0 To cnt - 1
+        For i As Integer = 0 To Math.Min(cnt, MAX_LMTID) - 1
             txtIdList(i).Text = obj_info.id_list(i).ToString
             txtUppList(i).Text = DshLib.DshPtrToFmtDataString(obj_info.upper_db(i), fmt, 1)
             txtLowList(i).Text = DshLib.DshPtrToFmtDataString(obj_info.lower_db(i), fmt, 1)
