@@ -444,7 +444,7 @@ Public Class formMonitor
         acc.add_port(1)   'AccP1
         acc.add_port(2)  'AccP2
 
-        ' einfoa is Shared, so each send replaces the response object the callback reads.
+        ' einfoa is Shared, so each send replaces the response object held in the field.
         einfoa = New DshPortAccessRsp
         Dim s27send As New PrilavelS3F27Send(eqid, acc)
         ei = s27send.send_s3f27(einfoa, cback_s3f27, 327)
@@ -457,7 +457,7 @@ Public Class formMonitor
         DshLog.log("  ! send_s3f27 callback end_status = " & end_status.ToString & vbCrLf)
         ' caack is logged only when the send ended with status 0.
         If end_status = 0 Then
-            OutLog("   caack = " & einfoa.caack.ToString & vbCrLf)
+            OutLog("   caack = " & einfo.caack.ToString & vbCrLf)
         End If
         einfo.Dispose()
         Return 0
