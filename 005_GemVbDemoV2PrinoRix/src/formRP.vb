@@ -312,7 +312,7 @@ Public Class formRP
         ' The message is rebuilt from the locally held links of every listed RPID, and i is the
         ' report position passed to add_vid.
         For i = 0 To id_count - 1
-            Dim rinfo = New DshReport(id_list(i))
+            Dim rinfo = New DshReport(eqid, id_list(i))
             s2f33_info.add_rpid(id_list(i))
             For j = 0 To rinfo.v_count - 1
                 s2f33_info.add_vid(i, rinfo.vid_list(j))
