@@ -59,7 +59,7 @@ Class s16f15_proc
             ' posted.
             If DshWpInfo.wp_proc IsNot Nothing Then
                 proc_state = DshWpInfo.get_proc_state()
-                If proc_state = 9 Then
+                If proc_state = 9 AndAlso mprj.count > 0 Then
                     Dim s16f16_com As New DshSV(eqid, 8227UI)
                     ret = s16f16_com.set_value(mprj.list(0).prjid)
 
