@@ -41,6 +41,7 @@ Class s16f17_proc
                 For i = 0 To (lst.count - 1)
                     Dim prj As New DshPrj(eqid)
                     ret = prj.delete(lst.list(i))
+                    prj.Dispose()
                     If ret < 0 Then
                         err_code_list(err_count) = i
                         err_text_list(err_count) = lst.list(i)
@@ -90,6 +91,7 @@ Class s16f17_proc
                         ok_id_list(System.Threading.Interlocked.Increment(id_cnt) - 1) = id_list(i)
                     End If
                 Next i
+                del_prj.Dispose()
                 If err_count = 0 Then
                     ack = 1
                 End If
