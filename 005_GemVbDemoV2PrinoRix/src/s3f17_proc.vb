@@ -80,6 +80,7 @@ Class s3f17_proc
                 Case Else
                     OutLog("  ??? action 不明")
                     rsp.caack = 1
+                    acka3 = 1
             End Select
             '-----------------------------------
             If (acka3 <> 0) Then
