@@ -77,6 +77,9 @@ Class s3f27_proc
             Dim rmsg As New ObdeLia.PortAccessResponder(eqid)
             ei = rmsg.response(trid, rsp)
 
+            rinfo.Dispose()
+            rsp.Dispose()
+            rmsg.Dispose()
         End If
     End Sub
 
