@@ -12,15 +12,18 @@ Class setup_id_list
         Dim al_class As DshAlarm
 
         al_class = New DshAlarm(eqid)
+        Try
+            alids = al_class.get_id_count()
+            If (alids <= 0) Then
+                Return 0
+            End If
 
-        alids = al_class.get_id_count()
-        If (alids <= 0) Then
-            Return 0
-        End If
-
-        id_list.init_list(alids, 0, alids)
-        al_class.get_id_list(id_list.id_list, id_list.name_list, alids)
-        Return id_list.get_id_count
+            id_list.init_list(alids, 0, alids)
+            al_class.get_id_list(id_list.id_list, id_list.name_list, alids)
+            Return id_list.get_id_count
+        Finally
+            al_class.Dispose()
+        End Try
 
     End Function
 
