@@ -19,7 +19,7 @@ Public Class wp_func
                 Thread.Sleep(10)
             End If
         End While
-        If (abort_flag <> 0) Then Return (-1) '  abort
+        If (p = IntPtr.Zero) Then Return (-1) '  abort
         wp_info = Runtime.InteropServices.Marshal.PtrToStructure(p, GetType(DshWpInfo.DSH_WP_MSG))
         ' Each queued message must be taken by exactly one call, since its block is freed here.
         Runtime.InteropServices.Marshal.FreeCoTaskMem(p)
