@@ -91,7 +91,7 @@ Partial Public Class formEC
     Private Sub btnGetList_Click(ByVal sender As System.Object, _
     ByVal e As System.EventArgs) Handles btnGetList.Click
         Me.OutLog("----- ECID List -----")
-        Dim id As UInteger = get_id()
+        Dim id As Integer = get_id()
         Dim count As Integer = ec_class.get_id_list(id_list, name_list, MAX_ID)
         For i As Integer = 0 To count - 1
             Me.OutLog(" " & DshLib.LeftPad(i.ToString, 3) & ". = " _
@@ -105,13 +105,13 @@ Partial Public Class formEC
     Private Sub btnGetAll_Click(ByVal sender As System.Object, _
            ByVal e As System.EventArgs) _
            Handles btnGetAll.Click
-        Dim id As UInteger = get_id()
+        Dim id As Integer = get_id()
         disp_v_info.disp_DshEC(ec_class)
     End Sub
 
     Private Sub btnGetName_Click(ByVal sender As Object, _
             ByVal e As System.EventArgs) Handles btnGetName.Click
-        Dim id As UInteger = get_id()
+        Dim id As Integer = get_id()
         If Not ec_class.valid Then
             Exit Sub
         End If
@@ -123,7 +123,7 @@ Partial Public Class formEC
     Private Sub btnSetVal_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) _
             Handles btnSetVal.Click
-        Dim id As UInteger = get_id()
+        Dim id As Integer = get_id()
         If Not ec_class.valid Then
             Exit Sub
         End If
@@ -145,7 +145,7 @@ Partial Public Class formEC
     '===== 値を取得して表示 =====
     Private Sub btnGetVal_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) Handles btnGetVal.Click
-        Dim id As UInteger = get_id()
+        Dim id As Integer = get_id()
         If Not ec_class.valid Then
             Exit Sub
         End If
@@ -266,8 +266,8 @@ Partial Public Class formEC
     Private Sub btnGetNominal_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) _
             Handles btnGetNominal.Click
-        Dim id As UInteger = get_id()
-        ec_class.set_id(id)
+        Dim id As Integer = get_id()
+        If id <> UNDEFID Then ec_class.set_id(id)
         If Not ec_class.valid Then
             Exit Sub
         End If
@@ -282,7 +282,7 @@ Partial Public Class formEC
     Private Sub btnGetMin_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) _
             Handles btnGetMin.Click
-        Dim id As UInteger = get_id()
+        Dim id As Integer = get_id()
         If Not ec_class.valid Then
             Exit Sub
         End If
@@ -297,7 +297,7 @@ Partial Public Class formEC
     Private Sub btnGetMax_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) _
             Handles btnGetMax.Click
-        Dim id As UInteger = get_id()
+        Dim id As Integer = get_id()
         If Not ec_class.valid Then
             Exit Sub
         End If
@@ -311,8 +311,8 @@ Partial Public Class formEC
     Private Sub btnGetFormat_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) _
             Handles btnGetFormat.Click
-        Dim id As UInteger = get_id()
-        ec_class.set_id(id)
+        Dim id As Integer = get_id()
+        If id <> UNDEFID Then ec_class.set_id(id)
 
         If Not ec_class.valid Then
             Exit Sub
@@ -325,7 +325,7 @@ Partial Public Class formEC
     Private Sub btnGetArraySize_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) _
             Handles btnGetArraySize.Click
-        Dim id As UInteger = get_id()
+        Dim id As Integer = get_id()
         If Not ec_class.valid Then
             Exit Sub
         End If
@@ -336,7 +336,7 @@ Partial Public Class formEC
     Private Sub btnCheckVal_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) _
             Handles btnCheckVal.Click
-        Dim id As UInteger = get_id()
+        Dim id As Integer = get_id()
         If Not ec_class.valid Then
             Exit Sub
         End If
@@ -366,7 +366,7 @@ Partial Public Class formEC
     Private Sub btnGetUnits_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) _
             Handles btnGetUnits.Click
-        Dim id As UInteger = get_id()
+        Dim id As Integer = get_id()
         If Not ec_class.valid Then
             Exit Sub
         End If
