@@ -3,7 +3,7 @@ Imports Xunit
 
 ''' <summary>
 ''' The object windows whose VB code was written for this simulator: formFPP (alloc, set), formSUBST
-''' (location history), formCJ (job info), formPP, formV, formSV.
+''' (location history), formCJ (job info), formCAR (slot map), formPP, formV, formSV.
 ''' </summary>
 <Collection("engine")>
 Public Class DataWindowTests
@@ -101,6 +101,28 @@ Public Class DataWindowTests
                         For Each v As String In {"OBJSPEC_T", "CAR_IN_T", "PRJ_CUR_T", "DCP_T", "CAR_SRC_T", "CAR_DST_T", "PRJ_PROC_T", "CTRL_T", "OUT_T"}
                             Assert.Contains(v, log)
                         Next
+                        Click(f, "btnDelIno")
+                        ' with no job selected (an empty list), Get Info and Delete do nothing
+                        Ctl(Of ComboBox)(f, "cbId").SelectedIndex = -1
+                        Click(f, "btnGetInfo")
+                        Click(f, "btnDelIno")
+                    Finally
+                        f.Close()
+                    End Try
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CarrierSlotMapTakesTheSlotBoxEditedAfterTheInfoWasSet()
+        sim.Run(Sub()
+                    sim.Side(1)
+                    Dim f As Form = sim.Open("btnCar", "formCAR")
+                    Try
+                        Answer(Sub() Click(f, "btnAlloc"), text:="CAR_T1")
+                        Assert.Contains(" obj_info.set() ei=0", sim.LogOf(Sub() Click(f, "btnSetInfo")))
+                        [Get](Of TextBox())(f, "slot_text_blk")(0).Text = "7"
+                        Ctl(Of TextBox)(f, "txtSlotPos").Text = "0"
+                        Assert.Contains("  0. slotid = 7", sim.LogOf(Sub() Click(f, "btnSetSlotMap")))
                         Click(f, "btnDelIno")
                     Finally
                         f.Close()
