@@ -291,6 +291,7 @@ namespace PrinoRix
 
         private void btnGetInfo_Click(object sender, EventArgs e)
         {
+            if (cbId.SelectedIndex < 0) return;
             int ei = obj_info.get(id_list[cbId.SelectedIndex]);
             OutLog(" obj_info.get() ei=" + ei.ToString());
 
@@ -301,6 +302,7 @@ namespace PrinoRix
 
         private void btnDelIno_Click(object sender, EventArgs e)
         {
+            if (cbId.SelectedIndex < 0) return;
             int ei = obj_info.delete(id_list[cbId.SelectedIndex]);
             OutLog(" obj_info.delete() ei=" + ei.ToString());
 
@@ -390,6 +392,7 @@ namespace PrinoRix
                 btnS14F9.Enabled = false;
 
                 PrilavelS14F9Send send_info = new PrilavelS14F9Send(eqid, ref cj);
+                errinfo9 = new ControlJobResponse();
                 int ei = send_info.send_S14F9(ref errinfo9, cback_s14f9, 1409u);
                 OutLog(" send_info.send_S14F9() ei = " + ei.ToString());
                 if (ei < 0)
@@ -413,7 +416,8 @@ namespace PrinoRix
                 disp_cj_info.disp_DshS14Rsp(10, ref errinfo);
             }
 
-            formid.fCJ[eqid].btnS14F9.Enabled = true;
+            formCJ f = formid.fCJ[eqid];
+            if (f != null && f.IsHandleCreated) f.BeginInvoke(new MethodInvoker(() => f.btnS14F9.Enabled = true));
 
             errinfo.Dispose();
             return 0;
@@ -431,6 +435,7 @@ namespace PrinoRix
             }
 
             PrilavelS14F11Send send_info = new PrilavelS14F11Send(eqid, ref cj);
+            errinfo11 = new ControlJobResponse();
             int ei = send_info.send_s14f11(ref errinfo11, cback_s14f11, 14011u);
             OutLog(" send_info.send_s14f11() ei = " + ei.ToString());
             if (ei < 0)
