@@ -10,21 +10,25 @@ namespace PrinoRix
         /// </summary>
         public static int DlgBox(string tit, string inst, string msg, ref string newmsg)
         {
-            formDLG box = new formDLG();
-            box.setCaption(tit);
-            box.setLabCap(inst);
-            box.setMsg(msg);
-            box.ShowDialog();
-            newmsg = box.newmsg;
-            return box.result;
+            using (formDLG box = new formDLG())
+            {
+                box.setCaption(tit);
+                box.setLabCap(inst);
+                box.setMsg(msg);
+                box.ShowDialog();
+                newmsg = box.newmsg;
+                return box.result;
+            }
         }
 
         public static bool DlgConfirm(string tit, string inst)
         {
-            formDlgOkCancel cfm = new formDlgOkCancel();
-            cfm.caption = tit;
-            cfm.message = inst;
-            cfm.ShowDialog();
+            using (formDlgOkCancel cfm = new formDlgOkCancel())
+            {
+                cfm.caption = tit;
+                cfm.message = inst;
+                cfm.ShowDialog();
+            }
             // The result is read from a static member of the form class rather than from this
             // instance.
             return formDlgOkCancel.result;
