@@ -23,7 +23,7 @@ namespace PrinoRix
 			IPHostEntry ipentry = Dns.GetHostEntry(host_name);
 			IPAddress[] _ipaddress = Dns.GetHostAddresses(host_name);
 
-			list_count = ipentry.AddressList.Length;
+			list_count = _ipaddress.Length;
 			if (list_count > 0)
 			{
 				// Sized for every address, so slots past ip_count stay null when IPv6 addresses
@@ -33,7 +33,7 @@ namespace PrinoRix
 				for (int i = 0; i < list_count; i++)
 				{
 					if (_ipaddress[i].AddressFamily == AddressFamily.InterNetwork)
-						ip_list[ip_count++] = ipentry.AddressList[i].ToString();
+						ip_list[ip_count++] = _ipaddress[i].ToString();
 				}
 			}
 		}
