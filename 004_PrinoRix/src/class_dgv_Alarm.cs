@@ -80,6 +80,7 @@ namespace PrinoRix {
       }
       string[] sdata = new string[N_CLM] ;
       int row_index = 0 ;      
+      al_class.Dispose() ;
       for( int i=0 ; i<id_count ; i++ ) {
         // This replaces the shared al_class instance, which is disposed at the end of each pass. A
         // later refresh still calls get_id_list on the last, disposed instance.
