@@ -48,7 +48,7 @@ namespace PrinoRix
 		private int v_count = 0;
 		private int v_index = 0;
 
-		private ObdeLia.DshV v_class = new ObdeLia.DshV();
+		private ObdeLia.DshV v_class = null;
 		private DshDgvLib.DshDgv class_dgv = new DshDgvLib.DshDgv();
 
 		/// <summary>
@@ -176,6 +176,7 @@ namespace PrinoRix
 
 						V_class.get_id_list(id_list, name_list, v_count);
 					}
+					V_class.Dispose();
 					break;
 			}
 
