@@ -204,7 +204,7 @@ namespace PrinoRix
             int slot_id = get_slot_id();
             if (slot_id == -1) return;
 
-            obj_info.slot_list[slot_id].id = car_slot_id[slot_id];
+            obj_info.slot_list[slot_id].id = Convert.ToInt32(slot_text_blk[slot_id].Text);
             disp_car_info.disp_slot_info(slot_id, ref obj_info.slot_list[slot_id]);
         }
 
