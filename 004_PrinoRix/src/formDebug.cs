@@ -318,7 +318,7 @@ namespace PrinoRix
                     // 先頭500行を捨てる
                     txtLog.Clear();
                     txtLog.Visible = false;
-                    for (int i = 0; i <= LogList.Items.Count - 2; i++)
+                    for (int i = 0; i <= LogList.Items.Count - 1; i++)
                         txtLog.AppendText(LogList.Items[i].ToString());
                     txtLog.Visible = true;
                 }
@@ -350,7 +350,7 @@ namespace PrinoRix
             // option file open
             strmOptW = new StreamWriter(ena_file);
 
-            for (int i = 0; i <= 186; i++)
+            for (int i = 0; i <= 187; i++)
             {
                 int n = PrilavelDebug.get_trace_flag(i) ? 1 : 0;
 
@@ -367,7 +367,7 @@ namespace PrinoRix
                 return;
             strmOptR = new StreamReader(ena_file);
 
-            for (int i = 0; i <= 186; i++)
+            for (int i = 0; i <= 187; i++)
             {
                 string st = strmOptR.ReadLine();
                 // check
