@@ -223,12 +223,12 @@ namespace PrinoRix
                     if (sline != null)
                     {
                         int vi = Convert.ToInt32(sline);
-                        if ((vi >= 0 && vi <= 10) == false)
+                        if ((vi >= 1 && vi <= 10) == false)
                         {
                             vi = 3;
                         }
                         time_interval = vi;
-                        timer1.Interval = vi;
+                        timer1.Interval = vi * 1000;
                     }
                 }
 
