@@ -31,6 +31,7 @@ namespace PrinoRix
 		public int eqid;
 		private formMain fm;
 		private static IntPtr h_this;
+		private static System.Collections.Hashtable h_this_eq = new System.Collections.Hashtable();
 		private int id_count;
 		private DshEC ec_class;
 	#endregion
@@ -116,8 +117,10 @@ namespace PrinoRix
 		private void formEC_Load(object sender, System.EventArgs e)
 		{
 			fm = formMain.fm;
-			// Stored in a static field so the static callbacks can post WM_btn back to this form.
+			// Stored in static fields so the static callbacks can post WM_btn back to this form;
+			// the S2F13 reply looks up the window for its eqid in h_this_eq.
 			h_this = this.Handle;	// My HANDLE
+			h_this_eq[eqid] = this.Handle;
 
 			this.Top = 0;
 			this.Left = fm.Left + fm.Width;
@@ -162,6 +165,7 @@ namespace PrinoRix
 			post_closing();
 														// [EC] Equipment Constant
 			formid.fEC[eqid] = null;
+			h_this_eq.Remove(eqid);
 			fm.btnEc.Enabled = true;
 
 			post_closing();
@@ -522,6 +526,7 @@ namespace PrinoRix
 		//------------------------
 		private void btnAdd_Click(object sender, System.EventArgs e)
 		{
+			if( cbId.SelectedIndex < 0 ) return;
 			uint ecid = id_list[cbId.SelectedIndex];
 			lstId.Items.Add(cbId.Text);
 			// No bound check: more than MAX_ID (512) adds in a row would go past the end of
@@ -533,8 +538,8 @@ namespace PrinoRix
 //**********************************
 // S2F13  Send
 //**********************************
-		private static int vid_count = 0;
-		private static uint[] vid_list = new uint[MAX_ID];
+		private int vid_count = 0;
+		private uint[] vid_list = new uint[MAX_ID];
 		private static PrilavelV_ValueList rsp_info213 = new PrilavelV_ValueList();
 
 		private static PrilavelS2F13Send send_class         = new PrilavelS2F13Send();
@@ -605,9 +610,10 @@ namespace PrinoRix
 			rsp_info.Dispose();
 
 			go_flag = 0;
-			// Passes the button id in WParam and 1 in LParam, so WndProc re-enables the S2F13
-			// button on the UI thread.
-			dsh_lib.SendMessage(h_this,WM_btn, BTN_S2F13, 1);
+			// Passes the button id in WParam and 1 in LParam, so WndProc of this eqid's window
+			// re-enables its S2F13 button on the UI thread.
+			object h = h_this_eq[eqid];
+			if( h != null ) dsh_lib.SendMessage((IntPtr)h,WM_btn, BTN_S2F13, 1);
 
 			return(0);
 		}
