@@ -118,6 +118,7 @@ namespace PrinoRix
         //------------------------------------------  set info to class
         private void btnSetInfo_Click(object sender, EventArgs e)
         {
+            if (cbId.SelectedIndex < 0) return;
             fpp_class.id = id_list[cbId.SelectedIndex];
             int ei = set_fppinfo();
             if (ei != 0) return;
@@ -156,6 +157,7 @@ namespace PrinoRix
         //-------------------------------------------  get information from server
         private void btnGetInfo_Click(object sender, EventArgs e)
         {
+            if (cbId.SelectedIndex < 0) return;
             int ei = fpp_class.get(id_list[cbId.SelectedIndex]);    // ID
             OutLog("  fpp_class.get() ei=" + ei.ToString());
             if (ei >= 0) disp_fpp_class();
@@ -164,6 +166,7 @@ namespace PrinoRix
         //------------------------------------------  delete ID
         private void btnDelIno_Click(object sender, EventArgs e)
         {
+            if (cbId.SelectedIndex < 0) return;
             int ei = fpp_class.delete(id_list[cbId.SelectedIndex]);
             OutLog("  fpp_class.delete() ei=" + ei.ToString());
             setup_list();
@@ -171,7 +174,8 @@ namespace PrinoRix
 
         private void btnSetState_Click(object sender, EventArgs e)
         {
-            fpp_class.state = Convert.ToInt32(txtState.Text);
+            if (!int.TryParse(txtState.Text, out int st)) return;
+            fpp_class.state = st;
         }
 
         private void btnGetState_Click(object sender, EventArgs e)
@@ -259,8 +263,8 @@ namespace PrinoRix
                 {
                     disp_fpp_info.disp_DshFPP(ref fpp_rsp);
                     OutLog("");
-                    fpp_rsp.Dispose();
                 }
+                fpp_rsp.Dispose();
             }
             s7f25_class.Dispose();
         }
