@@ -70,14 +70,14 @@ namespace PrinoRix
 		internal ComboBox cbCount;
 
 		/// <summary>
-		/// Static, so one VID list and its count are shared by every formLIMIT instance, whatever
-		/// its eqid.
+		/// Per instance, so each formLIMIT (one per eqid) keeps its own VID list and count, matching
+		/// its lstId.
 		/// </summary>
-		private static uint[] vid_list = new uint[256];
-		private static int index;
+		private uint[] vid_list = new uint[256];
+		private int index;
 
 		/// <summary>
-		/// Kept static for the same reason: the library calls it back after send() has returned.
+		/// Kept static because the library calls it back after send() has returned.
 		/// </summary>
 		private static callback_s2f45 cback_s2f45 = new callback_s2f45(callback_S2F45);
 
@@ -288,6 +288,7 @@ namespace PrinoRix
 			}
 			// vid_list and lstId grow together, so position index in one matches the same row in
 			// the other.
+			if (cbId.SelectedIndex < 0) return;
 			get_vid = id_list[cbId.SelectedIndex];
 			vid_list[index] = get_vid;
 
@@ -495,7 +496,7 @@ namespace PrinoRix
 
 			// リミットIDの表示
 			int format = obj_info.format;
-			for (int i = 0; i < count; i++)// 取得したリミットID数分表示
+			for (int i = 0; i < Math.Min(count, MAX_LMTID); i++)// 取得したリミットID数分表示
 			{
 				txtIdList[i].Text = obj_info.id_list[i].ToString();
 				txtUppList[i].Text = DshPtrToFmtDataString(obj_info.upper_db[i], format, 1);
