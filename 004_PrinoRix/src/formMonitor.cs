@@ -381,7 +381,7 @@ namespace PrinoRix
         {
             DshLog.log("  ! send_s3f27 callback end_status = " + end_status.ToString() + "\r\n");
             if (end_status == 0)
-                OutLog("   caack = " + einfoa.caack.ToString() + "\r\n");
+                OutLog("   caack = " + einfo.caack.ToString() + "\r\n");
             einfo.Dispose();
             return 0;
         }
