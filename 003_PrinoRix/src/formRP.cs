@@ -398,7 +398,7 @@ namespace PrinoRix
 			for (int id=0;id<id_count;id++){
 				// Each report's own index is used as its order in the request, so the VIDs line up
 				// with the RPID appended just before them.
-				DshReport obj = new DshReport(id_list[id]);
+				DshReport obj = new DshReport(eqid,id_list[id]);
 				s2f33_info.add_rpid(id_list[id]);
 				for (int v=0;v<obj.v_count;v++){
 					s2f33_info.add_vid(id,obj.vid_list[v]);
