@@ -60,7 +60,7 @@ namespace PrinoRix
             response.response(trid, ref sdata);
             if ((ack == 1) && (DshWpInfo.wp_proc != null))
             {
-                if (DshWpInfo.get_proc_state() == DshWpInfo.SOPE_WAIT_FOR_PRJ)
+                if (DshWpInfo.get_proc_state() == DshWpInfo.SOPE_WAIT_FOR_PRJ && prj.count > 0)
                 {
                     ObdeLia.DshSV sv = new ObdeLia.DshSV(eqid, 0x2023);
                     ei = sv.set_value(prj.list[0].prjid);
