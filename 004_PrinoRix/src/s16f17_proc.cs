@@ -30,6 +30,7 @@ namespace PrinoRix
                     {
                         ObdeLia.DshPrj prj = new ObdeLia.DshPrj(eqid);
                         ei = prj.delete(prlist.list[i]);
+                        prj.Dispose();
                         if (ei < 0)
                         {
                             err_codes[err_count] = i;
@@ -94,6 +95,7 @@ namespace PrinoRix
                         }
                         j++;
                     }
+                    prj.Dispose();
                     if (err_count == 0)
                     {
                         ack = 1;
