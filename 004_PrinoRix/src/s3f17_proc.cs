@@ -57,6 +57,7 @@ namespace PrinoRix
                     default:
                         OutLog("  ??? action 不明");
                         sdata.caack = 1;
+                        ack = 1;
                         break;
                 }
                 if (ack != 0)
