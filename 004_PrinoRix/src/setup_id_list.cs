@@ -14,10 +14,11 @@ namespace PrinoRix
             id_list.init_list(0, 0, 0);
             ObdeLia.DshAlarm alarm = new ObdeLia.DshAlarm(eqid);
             int count = alarm.get_id_count();
-            if (count <= 0) return 0;
+            if (count <= 0) { alarm.Dispose(); return 0; }
             //
             id_list.init_list(count, 0, count);
             alarm.get_id_list(id_list.id_list, id_list.name_list, count);
+            alarm.Dispose();
             // Returns the list's own count rather than id_count.
             return id_list.get_id_count();
         }
