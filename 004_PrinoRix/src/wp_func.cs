@@ -24,9 +24,9 @@ namespace PrinoRix
                 }
                 System.Threading.Thread.Sleep(10);
             }
-            // Abort is checked after the loop, so a set flag gives -1 even if a message was just
-            // taken.
-            if (abort_flag != 0)  return (-1);
+            // -1 only when no message was taken, so one taken just as abort is set is still
+            // returned and freed.
+            if (msg == IntPtr.Zero)  return (-1);
 
             wp_info = (DshWpInfo.DSH_WP_MSG)System.Runtime.InteropServices.Marshal.PtrToStructure(
                                             msg, typeof(DshWpInfo.DSH_WP_MSG));
