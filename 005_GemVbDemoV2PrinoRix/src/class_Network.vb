@@ -23,7 +23,6 @@ Friend Class class_Network
         If count > 0 Then
             ReDim ip_list(count - 1)
             For i = 0 To count - 1
-                Dim ip As IPAddress = ipAddresses(i)
                 If ipAddresses(i).AddressFamily = AddressFamily.InterNetwork Then
                     ip_list(ip_count) = ipAddresses(i).ToString()
                     ip_count += 1
