@@ -31,7 +31,7 @@ namespace PrinoRix
 		public int eqid;
 		private formMain fm;
 		private static IntPtr h_this;
-		private static System.Collections.Hashtable h_this_eq = new System.Collections.Hashtable();
+		private static IntPtr[] h_this_eq = new IntPtr[8];
 		private int id_count;
 		private DshEC ec_class;
 	#endregion
@@ -165,7 +165,7 @@ namespace PrinoRix
 			post_closing();
 														// [EC] Equipment Constant
 			formid.fEC[eqid] = null;
-			h_this_eq.Remove(eqid);
+			h_this_eq[eqid] = IntPtr.Zero;
 			fm.btnEc.Enabled = true;
 
 			post_closing();
@@ -612,8 +612,7 @@ namespace PrinoRix
 			go_flag = 0;
 			// Passes the button id in WParam and 1 in LParam, so WndProc of this eqid's window
 			// re-enables its S2F13 button on the UI thread.
-			object h = h_this_eq[eqid];
-			if( h != null ) dsh_lib.SendMessage((IntPtr)h,WM_btn, BTN_S2F13, 1);
+			if( h_this_eq[eqid] != IntPtr.Zero ) dsh_lib.SendMessage(h_this_eq[eqid],WM_btn, BTN_S2F13, 1);
 
 			return(0);
 		}

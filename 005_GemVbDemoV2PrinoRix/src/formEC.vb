@@ -13,16 +13,13 @@ Partial Public Class formEC
 
     Public eqid As Integer
     Private fm As formMain
-    Public Shared h_ec As IntPtr
-    Private Shared h_ec_eq As New System.Collections.Hashtable
+    Public Shared h_ec(7) As IntPtr
 
     Private Sub formEC_Load(ByVal sender As Object, _
                             ByVal e As System.EventArgs) _
                             Handles MyBase.Load
-        ' Stored in a Shared field, so every formEC instance writes the same handle; the
-        ' callbacks look up the window for their eqid in h_ec_eq.
-        h_ec = Me.Handle
-        h_ec_eq(eqid) = Me.Handle
+        ' Stored per eqid in a Shared field, so the callbacks signal the window of their eqid.
+        h_ec(eqid) = Me.Handle
         fm = formid.fm
         Me.Top = 0
         Me.Left = fm.Left + fm.Width
@@ -52,7 +49,7 @@ Partial Public Class formEC
         ' Clearing the slot and re-enabling fm.btnEc lets the main form open a new window for this
         ' eqid.
         formid.fEC(eqid) = Nothing
-        h_ec_eq.Remove(eqid)
+        h_ec(eqid) = IntPtr.Zero
         fm.btnEc.Enabled = True
         ' Flags an open table view so it can close with this window.
         post_closing()
@@ -470,9 +467,8 @@ Partial Public Class formEC
         go_flag = 0
         ' WParam selects the button (BTN_S2F13) and LParam 1 means enable; WndProc applies this on
         ' the form.
-        Dim h As Object = h_ec_eq(eqid)
-        If h IsNot Nothing Then
-            ObdeLia.dsh_lib.SendMessage(CType(h, IntPtr), WM_btn, BTN_S2F13, 1)
+        If h_ec(eqid) <> IntPtr.Zero Then
+            ObdeLia.dsh_lib.SendMessage(h_ec(eqid), WM_btn, BTN_S2F13, 1)
         End If
         Return 0
     End Function
