@@ -98,9 +98,6 @@ namespace ObdeLia
                 setup_rsp_info(eqid, ref attr.limit_rsp_list, ref rsp_info);
             }
             attr.callback(eqid, end_status, ref attr.limit_rsp_list, attr.upara);
-            // The native reply is freed only after a successful transaction, once the user
-            // callback has used it.
-            if (end_status == 0) dsh_lib.DshFreeTLIMIT_RSP_LIST(ref rsp_info);
 
             Marshal.FreeCoTaskMem(attr.erptr);
             DshLib.free_attr(save_ptr);
