@@ -1457,7 +1457,7 @@ namespace ObdeLia
             Byte[] pname,
             int fmt,
             int asize,
-            Byte pval
+            Byte[] pval
         );
         /// <summary>
         /// pval points to caller-owned unmanaged memory sized by fmt and asize.
