@@ -1200,11 +1200,10 @@ namespace ObdeLia
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
         public static extern int GemGetSubstId(int eqid, int index, byte[] substid);
         /// <summary>
-        /// The identifier goes out as an ANSI copy, so the result cannot come back through this
-        /// String.
+        /// substid receives the identifier; its capacity must hold it.
         /// </summary>
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
-        public static extern int GemGetSubstId(int eqid, int index, String substid);
+        public static extern int GemGetSubstId(int eqid, int index, System.Text.StringBuilder substid);
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
         public static extern int GemGetSubstIdIndex(int eqid, byte[] substid, ref int index);
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
@@ -1242,11 +1241,10 @@ namespace ObdeLia
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
         public static extern int GemGetSubstLotId(int eqid, byte[] substid, byte[] lotid);
         /// <summary>
-        /// lotid is a String and is marshaled in only, so it cannot return the lot id. The byte[]
-        /// overload receives data.
+        /// lotid receives the lot id; its capacity must hold it.
         /// </summary>
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
-        public static extern int GemGetSubstLotId(int eqid, String substid, String lotid);
+        public static extern int GemGetSubstLotId(int eqid, String substid, System.Text.StringBuilder lotid);
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
         public static extern int GemGetSubstLotIdX(int eqid, int index, byte[] lotid);
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
@@ -1258,10 +1256,10 @@ namespace ObdeLia
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
         public static extern int GemGetSubstLocId(int eqid, byte[] substid, byte[] location);
         /// <summary>
-        /// location is a String marshaled in only; use the byte[] overload to receive the value.
+        /// location receives the value; its capacity must hold it.
         /// </summary>
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
-        public static extern int GemGetSubstLocId(int eqid, String substid, String location);
+        public static extern int GemGetSubstLocId(int eqid, String substid, System.Text.StringBuilder location);
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
         public static extern int GemGetSubstLocIdX(int eqid, int index, byte[] location);
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
@@ -1273,10 +1271,10 @@ namespace ObdeLia
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
         public static extern int GemGetSubstSource(int eqid, byte[] substid, byte[] source);
         /// <summary>
-        /// source is marshaled in only; use the byte[] overload to receive the value.
+        /// source receives the value; its capacity must hold it.
         /// </summary>
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
-        public static extern int GemGetSubstSource(int eqid, String substid, String source);
+        public static extern int GemGetSubstSource(int eqid, String substid, System.Text.StringBuilder source);
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
         public static extern int GemGetSubstSourceX(int eqid, int index, byte[] source);
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
@@ -1288,10 +1286,10 @@ namespace ObdeLia
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
         public static extern int GemGetSubstDestination(int eqid, byte[] substid, byte[] dest);
         /// <summary>
-        /// dest is marshaled in only; use the byte[] overload to receive the value.
+        /// dest receives the value; its capacity must hold it.
         /// </summary>
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
-        public static extern int GemGetSubstDestination(int eqid, String substid, String dest);
+        public static extern int GemGetSubstDestination(int eqid, String substid, System.Text.StringBuilder dest);
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
         public static extern int GemGetSubstDestinationX(int eqid, int index, byte[] dest);
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
@@ -1303,10 +1301,10 @@ namespace ObdeLia
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
         public static extern int GemGetSubstBatchLocId(int eqid, byte[] substid, byte[] blocid);
         /// <summary>
-        /// blocid is marshaled in only; use the byte[] overload to receive the value.
+        /// blocid receives the value; its capacity must hold it.
         /// </summary>
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
-        public static extern int GemGetSubstBatchLocId(int eqid, String substid, String blocid);
+        public static extern int GemGetSubstBatchLocId(int eqid, String substid, System.Text.StringBuilder blocid);
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
         public static extern int GemGetSubstBatchLocIdX(int eqid, int index, byte[] blocid);
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
@@ -1318,10 +1316,10 @@ namespace ObdeLia
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
         public static extern int GemGetSubstPosInBatch(int eqid, byte[] substid, byte[] posid);
         /// <summary>
-        /// posid is marshaled in only; use the byte[] overload to receive the value.
+        /// posid receives the value; its capacity must hold it.
         /// </summary>
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
-        public static extern int GemGetSubstPosInBatch(int eqid, String substid, String posid);
+        public static extern int GemGetSubstPosInBatch(int eqid, String substid, System.Text.StringBuilder posid);
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
         public static extern int GemGetSubstPosInBatchX(int eqid, int index, byte[] posid);
         [System.Runtime.InteropServices.DllImport("dshgemlib64.dll", CharSet = System.Runtime.InteropServices.CharSet.Ansi)]
