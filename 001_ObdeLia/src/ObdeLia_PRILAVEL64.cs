@@ -439,7 +439,7 @@ namespace ObdeLia
 			if (DshLib.num_format_check(format, 8) != 0)
 				return -1;
 
-			return set_value(DshLib.DataToPtr((float)val), 1);
+			return set_value(DshLib.DataToPtr((Int64)val), 1);
 		}
 		
 		/// <summary>
@@ -944,7 +944,7 @@ namespace ObdeLia
             if (val == true)
                 bdata = 1;
 
-            return check_value(bdata);
+            return do_check_value(DshLib.DataToPtr(bdata));
         }
         
         /// <summary>
@@ -1022,7 +1022,7 @@ namespace ObdeLia
             if (!valid || format != DshLib.TDATA_U8)
 				return -1;
 
-			return do_check_value(DshLib.DataToPtr((float)val));
+			return do_check_value(DshLib.DataToPtr((Int64)val));
 		}
 		
 		/// <summary>

@@ -450,7 +450,7 @@ namespace ObdeLia
         public int set_value(ulong val)
         {
             if (DshLib.num_format_check(format, 8) != 0) return -1;
-            return set_value(DshLib.DataToPtr((float)val), 1);
+            return set_value(DshLib.DataToPtr((long)val), 1);
         }
 
         public int set_value(float val)
@@ -852,14 +852,14 @@ namespace ObdeLia
         }
 
         /// <summary>
-        /// A bool is checked as a single byte, 1 or 0, through the byte overload.
+        /// A bool is checked as a single byte, 1 or 0.
         /// </summary>
         public int check_value(bool val)
         {
             if (!valid || format != DshLib.FMT_BOOL) return -1;
             byte temp = 0;
             if (val) temp = 1;
-            return check_value(temp);
+            return do_check_value(DshLib.DataToPtr(temp));
         }
 
         public int check_value(short val)
@@ -895,7 +895,7 @@ namespace ObdeLia
         public int check_value(ulong val)
         {
             if (!valid || format != DshLib.FMT_UINT64) return -1;
-            return do_check_value(DshLib.DataToPtr((float)val));
+            return do_check_value(DshLib.DataToPtr((long)val));
         }
 
         public int check_value(float val)
