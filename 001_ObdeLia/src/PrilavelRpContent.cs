@@ -104,7 +104,7 @@ namespace ObdeLia
                 vid_list = new uint [vid_count];
                 for (int i = 0; i < vid_count; i++) {
                     vid_list[i] = drp.vid_list[i];
-                    DshV dv = new DshV(vid_list[i]);
+                    DshV dv = new DshV(eqid, vid_list[i]);
                     int vcount = add_v_value(dv.format, dv.size, dv.value);
                     if ((dv.format == 0) && (dv.size > 0)) {
                         int ret = DshReport.setup_v_L_list(eqid, ref dv, ref v_list[vcount]);

@@ -241,7 +241,7 @@ namespace PrinoRix
 		}
 		private static void limit_event_handler(int eqid, uint vid, IntPtr value, int direction)
 		{
-			DshV obj = new DshV(vid);
+			DshV obj = new DshV(eqid, vid);
 
 			// The value arrives as a pointer to an ANSI string.
 			string val = Marshal.PtrToStringAnsi(value);
