@@ -120,7 +120,7 @@ namespace PrinoRix
             cbAction.Items.Add("CancelCarrier");
             cbAction.Items.Add("CancelCarrierAtPort");
             cbAction.Items.Add("CancelCarrierNotification");
-            cbAction.Items.Add("CancelCarrierOu");
+            cbAction.Items.Add("CancelCarrierOut");
 
             cbAction.Items.Add("CarrierIn");
             cbAction.Items.Add("CarrierNotification");

@@ -66,7 +66,7 @@ Public Class formS3F17
     Private Sub setup_action()
         cbAction.Items.Clear()
         cbAction.Items.AddRange(New Object() {"Bind", "CancelBind", "CancelCarrier", "CancelCarrierAtPort", _
-            "CancelCarrierNotification", "CancelCarrierOu", "CarrierIn", "CarrierNotification", _
+            "CancelCarrierNotification", "CancelCarrierOut", "CarrierIn", "CarrierNotification", _
             "CarrierOut", "CarrierReCreate", "CarrierRelease", "ProceedWithCarrier"})
         cbAction.SelectedIndex = 0      ' Bind selected
     End Sub
