@@ -80,7 +80,8 @@ namespace PrinoRix
 			int i, j;
 
 			// Remembers the current selection before the list reload clears it. f == 0 selects the
-			// first ID, and any other value restores this index.
+			// first ID, and any other value restores this index, or the last ID when the list got
+			// shorter.
 			i = cbId.SelectedIndex;
 			if( i == -1 ) i = 0;
 			id_count = trace_class.get_id_list(id_list, name_list, MAX_ID);
@@ -90,7 +91,7 @@ namespace PrinoRix
 					cbId.Items.Add(id_list[j]);
 				}
 				if( f == 0 ) cbId.SelectedIndex = 0;
-				else         cbId.SelectedIndex = i;
+				else         cbId.SelectedIndex = Math.Min(i, id_count - 1);
 			} else {
 				// With no IDs, i becomes -1 so the final block below leaves nothing selected.
 				cbId.Text = "----";
