@@ -117,7 +117,7 @@ namespace PrinoRix
         [DllImport("kernel32.dll")]
         public static extern Int32 GetLastError();
         //
-        [DllImport("Kernel32.Dll")]			// Memory Copy			
+        [DllImport("Kernel32.Dll", EntryPoint = "RtlMoveMemory")]			// Memory Copy			
         public static extern void CopyMemory(
                                         IntPtr outDest, IntPtr inSrc, UInt32 inNumOfBytes);
     }

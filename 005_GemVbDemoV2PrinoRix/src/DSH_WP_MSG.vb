@@ -133,7 +133,7 @@ Public Class WinAPI
     ''' <summary>
     ''' No bounds are checked, so both blocks must hold at least inNumOfBytes bytes.
     ''' </summary>
-    Public Declare Sub CopyMemory Lib "Kernel32.Dll" _
+    Public Declare Sub CopyMemory Lib "Kernel32.Dll" Alias "RtlMoveMemory" _
        (ByVal outDest As IntPtr, _
         ByVal inSrc As IntPtr, _
         ByVal inNumOfBytes As UInt32)

@@ -1,14 +1,18 @@
 /*
  * Stand-in for kernel32.dll (Windows), which Mono cannot load: the event and mutex calls the
- * programs declare. Events are pthread based. A named mutex is a lock file /tmp/<name>.lock
+ * programs declare, and RtlMoveMemory, the export their CopyMemory declarations bind to.
+ * Events are pthread based. A named mutex is a lock file /tmp/<name>.lock
  * held with flock while a handle to it is open (closing it or the process ending frees it);
  * ownership is not kept, the programs only test whether the name already exists.
  * Built by stubs/Stubs.targets as libkernel32.so, which also writes ObdeLia.dll.config mapping
  * kernel32.dll to it (Mono's own dllmap sends kernel32.dll to the runtime, which has CopyMemory).
+ * The programs' own RtlMoveMemory declarations go to the runtime too, which finds the symbol here
+ * once ObdeLia has loaded this library (their start-up mutex).
  */
 #include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>
+#include <string.h>
 #include <errno.h>
 #include <fcntl.h>
 #include <unistd.h>
@@ -127,4 +131,9 @@ int CloseHandle(struct handle *h)
 		close(h->fd);
 	free(h);
 	return 1;
+}
+
+void RtlMoveMemory(void *dest, const void *src, size_t n)
+{
+	memmove(dest, src, n);
 }
