@@ -309,7 +309,9 @@ namespace PrinoRix
             {
                 disp_rcp_info.disp_DshS15Rsp(14, ref errinfo);
             }
-            formid.fRCP[eqid].btnS15F13.Enabled = true;
+            // The form's slot is null once the form was closed.
+            formRCP f = formid.fRCP[eqid];
+            if (f != null) f.btnS15F13.Enabled = true;
             errinfo.Dispose();
 
             return 0;

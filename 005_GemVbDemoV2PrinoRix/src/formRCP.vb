@@ -320,9 +320,10 @@ Public Class formRCP
             disp_rcp_info.disp_DshS15Rsp(14, errinfo)
         End If
         ' This callback is Shared and has no Me, so it reaches the form through formid.fRCP(eqid),
-        ' the slot that FormClosing sets to Nothing. It re-enables the button on every reply,
-        ' whatever end_status is.
-        formid.fRCP(eqid).btnS15F13.Enabled = True
+        ' the slot that FormClosing sets to Nothing. It re-enables the button of an open form on
+        ' every reply, whatever end_status is.
+        Dim f As formRCP = formid.fRCP(eqid)
+        If f IsNot Nothing Then f.btnS15F13.Enabled = True
         errinfo.Dispose()
 
         Return 0
