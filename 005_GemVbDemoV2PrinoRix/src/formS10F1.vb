@@ -152,6 +152,8 @@ Public Class formS10F1
 #Region " S10F5 ページの終りでないメッセージの場合 送信側のコーディング(複数文字列)"
     Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
         Dim n As Integer = txt_count
+        ' Once the 32 slots are full, further adds are ignored.
+        If n >= txt_list.Length Then Return
         txt_count += 1
         ' Stores into the next free slot; the previous count is the index.
         txt_list(n) = txtMsg.Text
