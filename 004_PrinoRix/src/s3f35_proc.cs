@@ -22,6 +22,13 @@ namespace PrinoRix
             {
                 ts3f36_err_info.rpmack = 1;
             }
+
+            byte[] buff = new byte[1034];
+            ObdeLia.DshMessage rmsg = new ObdeLia.DshMessage();
+            ObdeLia.dsh_lib.DshSetupMsgForSend(ref rmsg, 3, 36, 0, buff, buff.Length);
+            ObdeLia.dsh_lib.DshMakeS3F35Response(ref ts3f36_err_info, ref rmsg, buff, buff.Length);
+            ObdeLia.dsh_lib.DshResponseSxFy(eqid, trid, ref rmsg, ObdeLia.callback_def.cback_rsp);
+            ObdeLia.DshEngine.wait_rsp_sent(trid);
         }
 
         public static void disp_s3f35_info(ref ObdeLia.TS3F35_INFO info)

@@ -8,7 +8,7 @@ Class s3f35_proc
 
     ''' <summary>
     ''' Decodes a reticle transfer job request and displays it. The acknowledge code is taken from
-    ''' formAckSet entry 26, or set to 1 when decoding fails.
+    ''' formAckSet entry 26, or set to 1 when decoding fails, and answered with S3F36.
     ''' </summary>
     Public Shared Sub s3f35(ByVal eqid As Integer, ByVal trid As UInt32, ByRef smsg As DshMessage)
         '--------------------------------------------------------
@@ -30,6 +30,13 @@ Class s3f35_proc
             rinfo.rpmack = 1
 
         End If
+
+        Dim buff(1033) As Byte
+        Dim rmsg As New DshMessage
+        dsh_lib.DshSetupMsgForSend(rmsg, 3, 36, 0, buff, buff.Length)
+        dsh_lib.DshMakeS3F35Response(rinfo, rmsg, buff, buff.Length)
+        dsh_lib.DshResponseSxFy(eqid, trid, rmsg, callback_def.cback_rsp)
+        DshEngine.wait_rsp_sent(trid)
     End Sub
 
     Public Shared Sub disp_s3f35_info(ByRef info As TS3F35_INFO)
