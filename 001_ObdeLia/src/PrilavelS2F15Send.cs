@@ -224,11 +224,8 @@ public class PrilavelS2F15Send : IDisposable
 			}
 		}
 		res = prilavel_api.GemSendS2F15(eqid, ref val_list, ref eac, null, (IntPtr)0);
-		// In the waiting form the native list is freed only when the send returned 0.
-		if(res == 0)
-		{
-			dsh_lib.DshFreeTV_VALUE_LIST(ref val_list);
-		}
+		// The native list is freed whatever the result, as in the callback form.
+		dsh_lib.DshFreeTV_VALUE_LIST(ref val_list);
 		return res;
 	}
 
