@@ -145,10 +145,9 @@ namespace ObdeLia
 			return r;
 		}
 		/// <summary>
-		/// name and value are passed by value, so what this method assigns to them never reaches
-		/// the caller; only format and size come back.
+		/// name, format, size and a copy of the value come back to the caller.
 		/// </summary>
-		public int get_attr(int index, string name, ref int format, ref int size, IntPtr value) {
+		public int get_attr(int index, ref string name, ref int format, ref int size, ref IntPtr value) {
 			if(index >= attr_count) return -1;
 			name    = attr_list[index].name;
 			format  = attr_list[index].format;
