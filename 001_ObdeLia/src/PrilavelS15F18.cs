@@ -124,8 +124,6 @@ public class RecipeSectionResponse : IDisposable {
     public int add_m_secnm_attr(string name, int fmt, int size, IntPtr value) {
         // Rejects attributes until set_m_secnm has created m_secnm (r_count becomes 1).
         if(r_count == 0) return -1;
-        // The main section takes at most two attributes; a third call returns -1.
-        if(m_secnm.attr_count >= 2) return -1;
         m_secnm.add_attr(name, fmt,size, value);
         return 0;
     }
