@@ -95,12 +95,8 @@ namespace ObdeLia
 		{
             TS16F21_attr_save attr_save = (TS16F21_attr_save)Marshal.PtrToStructure(save_ptr, typeof(TS16F21_attr_save));
 
-            // The user callback runs only on a non-negative status. A failed request frees its
-            // state without notifying the caller.
-            if (end_status >= 0)
-            {
-                attr_save.callback(eqid, end_status, ref space, attr_save.upara);
-            }
+            // The user callback runs whatever the status, so a failed request is reported too.
+            attr_save.callback(eqid, end_status, ref space, attr_save.upara);
 
             // This is always freed, whether or not the user callback ran.
             Marshal.FreeCoTaskMem(save_ptr);
