@@ -1675,7 +1675,9 @@ namespace PrinoRix
 		private void timer_hsms_Tick(object sender, System.EventArgs e)
 		{
 			// Selection state 0 shows lime and any other value black. The tick reads the session
-			// selected by eqid, so that slot must hold a live session while the timer runs.
+			// selected by eqid; an empty slot (Eq Stop pressed with an eqid that has no session) is
+			// skipped.
+			if( eq_class[eqid] == null ) return;
 			int st = eq_class[eqid].HSMS_selection_state;
 			if( st == 0 ) this.lampHSMS.BackColor = Color.Lime;
 			else this.lampHSMS.BackColor = Color.Black;

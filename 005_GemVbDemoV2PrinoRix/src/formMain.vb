@@ -1290,7 +1290,9 @@ Public Class formMain
     ''  Timer 
     '' ++++++++++++++++++++++++++++++++++++++++++++++++++++++
     Private Sub timer_hsms_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timer_hsms.Tick
-        ' Selection state 0 lights the lamp; any other value turns it black.
+        ' Selection state 0 lights the lamp; any other value turns it black. An empty slot (Eq Stop
+        ' pressed with an eqid that has no session) is skipped.
+        If eq_class(eqid) Is Nothing Then Return
         Dim hsms_selection_state As Integer = eq_class(eqid).HSMS_selection_state
         If (hsms_selection_state = 0) Then
             lampHSMS.BackColor = Color.Lime
