@@ -355,8 +355,8 @@ namespace PrinoRix {
         /// </summary>
         private void btnSendS7F17_Click(object sender, EventArgs e) {
             PrilavelS7F17Send s7f17_class = new PrilavelS7F17Send(eqid);
-            // Every listed ID is appended to ppid in order with no separator. For the IDs "A1" and
-            // "B2", ppid becomes "A1B2". An empty list leaves ppid as the constructor set it.
+            // Every listed ID goes into the request as its own PPID, in order. An empty list sends
+            // an empty list.
             int count = lstId.Items.Count;
             for(int i=0;i<count;i++) {
                 s7f17_class.add_ppid(lstId.Items[i].ToString());
