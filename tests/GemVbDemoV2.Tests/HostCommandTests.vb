@@ -80,6 +80,10 @@ Public Class HostCommandTests
                         Assert.Contains("S3F18 CAACK=0", eng)
                         Assert.Empty(Ctl(Of ListBox)(f, "lstAttr").Items)
 
+                        Ctl(Of ComboBox)(f, "cbAction").SelectedIndex = 5
+                        Click(f, "btnInit")
+                        Assert.Contains("caction=""CancelCarrierOut""", sim.EngineOf(Sub() Click(f, "btnSend")))
+
                         Click(f, "btnSetAll")
                         Assert.Equal(11, Ctl(Of ListBox)(f, "lstAttr").Items.Count)
                     Finally

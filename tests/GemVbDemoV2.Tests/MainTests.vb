@@ -37,6 +37,11 @@ Public Class MainTests
                     Assert.Equal({"ｴﾝｼﾞﾝを停止してから終了してください。"}, Answer(Sub() sim.Main.Close()))
                     Assert.True(sim.Main.Visible, "visible")
 
+                    Ctl(Of ComboBox)(sim.Main, "cbEqid").SelectedIndex = 1
+                    Assert.Contains("!! EQ not active", sim.LogOf(Sub() Click(sim.Main, "btnEqStop")))
+                    Pump(200)
+                    Ctl(Of ComboBox)(sim.Main, "cbEqid").SelectedIndex = 0
+
                     sim.Open("btnSv", "formSV")
                     sim.Open("btnV", "formV")
                     Dim log As String = sim.LogOf(Sub() Click(sim.Main, "btnStop"))

@@ -92,6 +92,17 @@ Public Class ProcTests
     End Sub
 
     <Fact>
+    Public Sub EquipmentAnswersAReticleTransferJobRequest()
+        sim.Run(Sub()
+                    sim.Side(1)
+                    Dim eng As String = ""
+                    Dim log As String = sim.LogOf(Sub() eng = Receive("S3F35 W <L[7] <A ""PodIn""> <A ""POD1""> <U1 1> <U1 2> <L[0]> <L[0]> <L[0]>>"))
+                    Assert.Contains(" S3F35 : Reticle Transfer Job Request", log)
+                    Assert.Contains("S3F36 reply trid=", eng)
+                End Sub)
+    End Sub
+
+    <Fact>
     Public Sub HostAnswersEventAndAlarmReports()
         sim.Run(Sub()
                     sim.Side(0)

@@ -4,7 +4,7 @@ Imports Xunit
 
 ''' <summary>
 ''' formPP, formV, formSV, the refresh period of the grid view (formTimerValue), formTRACE's and
-''' formLIMIT's host sends, formPort's set-all, and the WP monitor panel.
+''' formLIMIT's host sends, formPort's set-all, formS10F1's text list, and the WP monitor panel.
 ''' </summary>
 <Collection("engine")>
 Public Class WindowTests
@@ -329,6 +329,24 @@ Public Class WindowTests
                         Assert.Equal("", Ctl(Of TextBox)(m, "txtTMsg").Text)
                     Finally
                         m.Close()
+                    End Try
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TerminalTextListTakesAtMost32Lines()
+        sim.Run(Sub()
+                    sim.Side(0)
+                    Dim f As Form = sim.Open("btnTermMsg", "formS10F1")
+                    Try
+                        For i As Integer = 1 To 33
+                            Click(f, "btnAdd")
+                        Next
+                        Dim log As String = sim.LogOf(Sub() Click(f, "btnSendS10F5"))
+                        Assert.Contains("S10F5 send_wait() ei = 0", log)
+                        Assert.Equal(32, Text.RegularExpressions.Regex.Matches(log, "This is a sample text.").Count)
+                    Finally
+                        f.Close()
                     End Try
                 End Sub)
     End Sub

@@ -78,6 +78,11 @@ public class HostSendTests
 			FormDriver.Click(f, "btnSend");
 			Assert.Contains("  S3F17 send_wait() ei = 0", sim.NewLog());
 			Assert.Contains("S3F17 ", sim.NewEngineLog());
+
+			Sim.Pick(f, "cbAction", "CancelCarrierOut");
+			FormDriver.Click(f, "btnInit");
+			FormDriver.Click(f, "btnSend");
+			Assert.Contains("caction=\"CancelCarrierOut\"", sim.NewEngineLog());
 		});
 	}
 

@@ -117,6 +117,7 @@ public class MainTests
 			sim.Combo("cbEqid").SelectedIndex = 1;
 			sim.Click("btnEqStop");
 			Assert.Contains("!! EQ not active", sim.NewLog());
+			Sim.Pump(200);
 			FormDriver.Call(sim.Main, "btnEnable_Click", sim.Main, EventArgs.Empty);
 			Assert.Contains("装置が開始していません", sim.NewLog());
 			sim.Combo("cbEqid").SelectedIndex = 0;
@@ -228,6 +229,16 @@ public class MainTests
 			{
 				FormDriver.Click(f, "btnDefault");
 			}
+		});
+	}
+
+	[Fact]
+	public void ReceivedReticleTransferJobIsAnswered()
+	{
+		sim.Run(() => {
+			sim.Ready(Sim.EQUIP);
+			string eng = sim.Receive("S3F35 W <L[7] <A \"PodIn\"> <A \"POD1\"> <U1 1> <U1 2> <L[0]> <L[0]> <L[0]>>");
+			Assert.Contains("S3F36 reply trid=", eng);
 		});
 	}
 

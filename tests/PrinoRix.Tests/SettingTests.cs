@@ -50,6 +50,12 @@ public class SettingTests
 			FormDriver.Click(f, "btnSet");
 			Assert.Contains(" !!-1  設定した情報を確認してください。", sim.NewLog());
 
+			Sim.EnterId("TRTEST2", () => FormDriver.Click(f, "btnAlloc"));
+			FormDriver.Click(f, "btnDel");
+			FormDriver.Click(f, "btnGet");
+			Assert.Contains("trace_class.get() ei = 0", sim.NewLog());
+			Assert.Equal("TRTEST", FormDriver.Get<ComboBox>(f, "cbId").Text);
+
 			FormDriver.Click(f, "btnDel");
 			Assert.Contains("trace_class.delete() ei = 0", sim.NewLog());
 		});
