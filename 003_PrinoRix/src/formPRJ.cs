@@ -293,6 +293,7 @@ namespace PrinoRix {
             // A new object is built on each press, so the appends to carid, car_class and ceid in
             // set_prj_info land on this object and not on one from an earlier press. 13 is the
             // value get_MF gives for CARRIER; init_set later sets the MF actually chosen.
+            if (cbId.SelectedIndex < 0) return;
             obj_info = new ObdeLia.DshPrj(this.eqid, this.id_list[this.cbId.SelectedIndex], 13);
 
             int ei = set_prj_info();
@@ -308,8 +309,9 @@ namespace PrinoRix {
 
         private void btnGetInfo_Click(object sender, System.EventArgs e) {
 
-            // Needs a selected PRJID. The combo index is used directly on id_list, and -1 has no
-            // entry; the set and delete handlers work the same way.
+            // Needs a selected PRJID, as the set and delete handlers do: with none there is
+            // nothing to read.
+            if (cbId.SelectedIndex < 0) return;
             int ei = obj_info.get(id_list[cbId.SelectedIndex]);
 
             OutLog("  obj_info.get() ei=" + ei.ToString());
@@ -324,6 +326,7 @@ namespace PrinoRix {
 
         private void btnDelIno_Click(object sender, System.EventArgs e) {
 
+            if (cbId.SelectedIndex < 0) return;
             int ei = obj_info.delete(id_list[cbId.SelectedIndex]);
 
             OutLog("  obj_info.delete() ei=" + ei.ToString());

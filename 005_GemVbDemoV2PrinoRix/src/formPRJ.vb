@@ -187,8 +187,9 @@ Partial Public Class formPRJ
     Private Sub btnSetInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetInfo.Click
         Dim ret As Integer
 
-        ' The 13 here is replaced by init_set, which passes the cbMF value. If no ID is selected,
-        ' SelectedIndex is -1 and indexing id_list throws.
+        ' The 13 here is replaced by init_set, which passes the cbMF value. With no ID selected
+        ' there is nothing to set.
+        If cbId.SelectedIndex < 0 Then Return
         obj_info = New DshPrj(eqid, id_list(cbId.SelectedIndex), 13)
         ret = set_prj_info()
 
@@ -205,6 +206,7 @@ Partial Public Class formPRJ
         Dim ret As Integer
 
         ' Needs a selected ID, for the same reason as in btnSetInfo_Click.
+        If cbId.SelectedIndex < 0 Then Return
         ret = obj_info.get(id_list(cbId.SelectedIndex))
         OutLog(" obj_info.get() ei=" & ret.ToString())
 
@@ -217,6 +219,7 @@ Partial Public Class formPRJ
     Private Sub btnDelIno_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelIno.Click
         Dim ret As Integer
 
+        If cbId.SelectedIndex < 0 Then Return
         ret = obj_info.delete(id_list(cbId.SelectedIndex))
         OutLog(" obj_info.delete() ei=" & ret.ToString())
         setup_list()
