@@ -109,6 +109,7 @@ namespace PrinoRix
 
         private void btnSetInfo_Click(object sender, EventArgs e)
         {
+            if (cbId.SelectedIndex < 0) return;
             rcp_class.set_id(id_list[cbId.SelectedIndex]);
             int ret = set_rcpinfo();
             if (ret != 0)
@@ -123,6 +124,7 @@ namespace PrinoRix
 
         private void btnGetInfo_Click(object sender, EventArgs e)
         {
+            if (cbId.SelectedIndex < 0) return;
             int ei = rcp_class.get(id_list[cbId.SelectedIndex]);
             OutLog(" rcp_class.get() ei=" + ei.ToString());
             if (ei >= 0)
@@ -133,6 +135,7 @@ namespace PrinoRix
 
         private void btnDelIno_Click(object sender, EventArgs e)
         {
+            if (cbId.SelectedIndex < 0) return;
             int ei = rcp_class.delete(id_list[cbId.SelectedIndex]);
             OutLog(" rcp_class.delete() ei=" + ei.ToString());
 

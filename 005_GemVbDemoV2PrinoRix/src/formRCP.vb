@@ -103,7 +103,9 @@ Public Class formRCP
     End Sub
 
     Private Sub btnSetInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetInfo.Click
-        ' cbId.SelectedIndex must point into the list loaded by setup_list.
+        ' cbId.SelectedIndex must point into the list loaded by setup_list; with none selected
+        ' there is nothing to set.
+        If cbId.SelectedIndex < 0 Then Return
         rcp_class.set_id(id_list(cbId.SelectedIndex))
         Dim ret As Integer = set_rcpinfo()
         If ret <> 0 Then
@@ -119,6 +121,7 @@ Public Class formRCP
 
     Private Sub btnGetInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetInfo.Click
         Dim ei As Integer
+        If cbId.SelectedIndex < 0 Then Return
         ei = rcp_class.get(id_list(cbId.SelectedIndex))
         OutLog(" rcp_class.get() ei=" & ei.ToString())
         ' Only a non-negative result is displayed. The result code is logged either way.
@@ -130,6 +133,7 @@ Public Class formRCP
 
     Private Sub btnDelIno_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelIno.Click
         Dim ei As Integer
+        If cbId.SelectedIndex < 0 Then Return
         ei = rcp_class.delete(id_list(cbId.SelectedIndex))
         OutLog(" rcp_class.delete() ei=" & ei.ToString())
 
