@@ -301,7 +301,7 @@ namespace PrinoRix
 				s2f33_info.add_rpid(cur_rpid);
 				set_flag = 2;
 				cv_count = 0;
-				cbOrderP.SelectedIndex = 0;
+				cbOrderP.SelectedIndex = cr_count;
 				lstVid.Items.Clear();
 				// A report with zero linked VIDs marks the request complete right away, without
 				// going through the add step.
@@ -315,8 +315,8 @@ namespace PrinoRix
 				OutLog("  !! do Link init");
 			}else{
 				uint v = vid_list[cbVid.SelectedIndex];
-				// The order chosen in cbOrderP selects which report entry receives the VID. It is
-				// reset to 0 whenever a new report starts.
+				// The order chosen in cbOrderP selects which report entry receives the VID. Each
+				// link init sets it to the report being filled.
 				int o = cbOrderP.SelectedIndex;
 				s2f33_info.add_vid(o, v);
 				lstVid.Items.Add(cbVid.Text);

@@ -227,7 +227,7 @@ Public Class formRP
             s2f33_info.add_rpid(cur_rpid)     'RPID
             set_flag = 2
             cv_count = 0                    'vid set count
-            cbOrderP.SelectedIndex = 0      'order
+            cbOrderP.SelectedIndex = cr_count   'order: the report being filled
             lstVid.Items.Clear()
         End If
     End Sub
