@@ -297,7 +297,9 @@ namespace PrinoRix
 			}else{
 				v_count = Convert.ToInt32(txtVidCount.Text);
 				// += appends cur_rpid as the next report entry. Entries keep the order of these
-				// calls, and add_vid refers to them by that position.
+				// calls, and add_vid refers to them by that position. Each report takes the RPID
+				// selected in cbId; a new-RPID list keeps the typed one.
+				if (newid_flag == 0) cur_rpid = id_list[cbId.SelectedIndex];
 				s2f33_info.add_rpid(cur_rpid);
 				set_flag = 2;
 				cv_count = 0;

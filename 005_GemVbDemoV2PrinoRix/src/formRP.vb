@@ -224,6 +224,8 @@ Public Class formRP
             ' This is read again for each report, so every RPID can link a different number of
             ' VIDs.
             v_count = Convert.ToInt32(txtVidCount.Text)
+            ' Each report takes the RPID selected in cbId; a new-RPID list keeps the typed one.
+            If newid_flag = 0 Then cur_rpid = id_list(cbId.SelectedIndex)
             s2f33_info.add_rpid(cur_rpid)     'RPID
             set_flag = 2
             cv_count = 0                    'vid set count
