@@ -256,6 +256,7 @@ namespace PrinoRix
 
 			/* 一番最近の情報を取得する */
 			setup_list(1);
+			if (cbId.SelectedIndex < 0) return;
 			trace_class.set_id(id_list[cbId.SelectedIndex]);
 			restore();
 
@@ -275,6 +276,7 @@ namespace PrinoRix
 		{
 			int  ei;
 			setup_list(1);
+			if (cbId.SelectedIndex < 0) return;
 			ei = trace_class.GetTraceInfo(id_list[cbId.SelectedIndex]);
 			OutLog("  trace_class.get() ei = " + ei.ToString());
 			if( ei >= 0 ) disp_trace_class();
@@ -286,6 +288,7 @@ namespace PrinoRix
 		private void btnDel_Click(object sender, System.EventArgs e)
 		{
 			int ei;
+			if (cbId.SelectedIndex < 0) return;
 			ei = trace_class.delete(id_list[cbId.SelectedIndex]);
 			OutLog("  trace_class.delete() ei = " + ei.ToString());
 		}
@@ -329,8 +332,7 @@ namespace PrinoRix
 
 			bool f = false;
 			int x = 0;
-			// Empty fields are rejected before Convert.ToInt32, so the conversions below only ever
-			// see non-blank text.
+			// Empty fields are rejected here, and non-numeric text below, so both give -1.
 			if( txtDsper_time.Text.Trim() == "" ) {
 				f = true;
 			}
@@ -355,9 +357,12 @@ namespace PrinoRix
 			while (dsp.Length < 8) {
 				dsp = "0" + dsp;
 			}
-			int totsmp  = Convert.ToInt32(txtTotSmp.Text);
-			int repgsz  = Convert.ToInt32(txtRepgsz.Text);
-			int svcount = Convert.ToInt32(txtSvCount.Text);
+			int totsmp, repgsz, svcount;
+			if( !int.TryParse(txtTotSmp.Text, out totsmp) || !int.TryParse(txtRepgsz.Text, out repgsz)
+				|| !int.TryParse(txtSvCount.Text, out svcount) ) {
+				OutLog(" !!-1  設定した情報を確認してください。");
+				return(-1);
+			}
 
 			// x reports which check failed, with the last matching check winning: 3 is a zero
 			// group size, 4 is a zero SV count, 5 is an SV count larger than the SVID list.
@@ -492,6 +497,7 @@ namespace PrinoRix
 			if( ei != 0 ) return;
 
 			/* 作業用のトレース情報を設定する。 */
+			if (cbId.SelectedIndex < 0) return;
 			trace_class.set_id(id_list[cbId.SelectedIndex]);
 			if( set_trinfo() != 0 ) return;
 

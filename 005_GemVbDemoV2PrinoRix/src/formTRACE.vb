@@ -128,6 +128,7 @@ Partial Public Class formTRACE
     End Sub
 
     Private Sub btnSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSet.Click
+        If cbId.SelectedIndex < 0 Then Return
         Me.trace_class.set_id(id_list(cbId.SelectedIndex))
 
         Dim ei As Integer = set_trinfo()
@@ -142,6 +143,7 @@ Partial Public Class formTRACE
     End Sub
 
     Private Sub btnGet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGet.Click
+        If cbId.SelectedIndex < 0 Then Return
         Dim ei As Integer = trace_class.GetTraceInfo(id_list(cbId.SelectedIndex))
         OutLog(" trace_class.get() ei = " & ei.ToString)
         ' The trace is shown only for a non-negative result.
@@ -149,6 +151,7 @@ Partial Public Class formTRACE
     End Sub
 
     Private Sub btnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDel.Click
+        If cbId.SelectedIndex < 0 Then Return
         Dim ei As Integer = Me.trace_class.delete(id_list(cbId.SelectedIndex))
         OutLog(" trace_class.delete() ei = " & ei.ToString)
         setup_list()
@@ -194,11 +197,13 @@ Partial Public Class formTRACE
             str = "0" & str
         Loop
 
-        ' Only blank fields are caught above; Convert.ToInt32 throws on non-numeric text such as
-        ' "abc".
-        Dim TotSmp As Integer = Convert.ToInt32(txtTotSmp.Text)
-        Dim Repgsz As Integer = Convert.ToInt32(txtRepgsz.Text)
-        Dim SvCount As Integer = Convert.ToInt32(txtSvCount.Text)
+        ' Non-numeric text such as "abc" is refused like a blank field.
+        Dim TotSmp, Repgsz, SvCount As Integer
+        If Not Integer.TryParse(txtTotSmp.Text, TotSmp) OrElse Not Integer.TryParse(txtRepgsz.Text, Repgsz) _
+            OrElse Not Integer.TryParse(txtSvCount.Text, SvCount) Then
+            OutLog(" !!-1 設定した情報を確認してください。")
+            Return -1
+        End If
 
         'エラーチェック
         err = False
@@ -258,6 +263,7 @@ Partial Public Class formTRACE
         If Not PrinoRix.dlg_id.DlgConfirm("トレース情報送信 [S2F23 Trace Initialize Send]", _
                 "トレース情報をEquipmentに送信します。" & vbLf & "よろしいですか。") Then Exit Sub
 
+        If cbId.SelectedIndex < 0 Then Return
         Me.trace_class.set_id(id_list(cbId.SelectedIndex))
         If set_trinfo() <> 0 Then Exit Sub
 
