@@ -264,11 +264,8 @@ namespace ObdeLia
             } else return(-1);
         }
 
-        /// <summary>
-        /// State is written through the same library call as the access status.
-        /// </summary>
         public int set_state(int st) {
-            if (prilavel_api.GemSetCarAccessStatus(eqid, carid, st) >= 0) {
+            if (prilavel_api.GemSetCarState(eqid, carid, st) >= 0) {
                 state = st;
                 return(0);
             } else return(-1);

@@ -598,6 +598,7 @@ CAR_INT(AccessStatus, acc_status)
 CAR_INT(Capacity, capacity)
 CAR_INT(IdStatus, id_status)
 CAR_INT(MapStatus, map_status)
+CAR_INT(State, state)
 CAR_STR(Location, location)
 CAR_STR(Usage, usage)
 
