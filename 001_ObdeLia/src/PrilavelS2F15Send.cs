@@ -152,15 +152,17 @@ public class PrilavelS2F15Send : IDisposable
 		IntPtr ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(my_data));  
 		Marshal.StructureToPtr(my_data, ptr, false); 
 		int cnt = v_list.count;
-		// Copies every managed value into the native list; a failed add stops copying but the send
-		// still goes ahead with what was added.
+		// Copies every managed value into the native list; a failed add frees what was built and
+		// returns its error without sending.
 		dsh_lib.DshInitTV_VALUE_LIST(ref val_list, cnt);
 		for(int icnt=0; icnt<cnt; icnt++)
 		{
 			res = dsh_lib.DshAddTV_VALUE_LIST(ref val_list, v_list.list[icnt].vid, v_list.list[icnt].format, v_list.list[icnt].size, v_list.list[icnt].value);
 			if(res < 0)
 			{
-				break;
+				dsh_lib.DshFreeTV_VALUE_LIST(ref val_list);
+				Marshal.FreeCoTaskMem(ptr);
+				return res;
 			}
 		}
 		res = prilavel_api.GemSendS2F15(eqid, ref val_list, ref eac, cback_s2f15, ptr);
@@ -220,7 +222,8 @@ public class PrilavelS2F15Send : IDisposable
 			res = dsh_lib.DshAddTV_VALUE_LIST(ref val_list, v_list.list[icnt].vid, v_list.list[icnt].format, v_list.list[icnt].size, v_list.list[icnt].value);
 			if(res < 0)
 			{
-				break;
+				dsh_lib.DshFreeTV_VALUE_LIST(ref val_list);
+				return res;
 			}
 		}
 		res = prilavel_api.GemSendS2F15(eqid, ref val_list, ref eac, null, (IntPtr)0);
