@@ -377,10 +377,16 @@ namespace PrinoRix
             } else {                                        // block mode     
                 ei = ss3f17.send_wait( ref rsp_info );
                 OutLog("  S3F17 send_wait() ei = " + ei.ToString());
-                // In block mode the reply is shown and disposed only when ei is 0.
+                // In block mode the reply is shown and disposed only when ei is 0, and continuous
+                // sending counts it and lets the next tick send, as the callback does.
                 if (ei == 0) {
                     disp_port.disp_DshCarActionRsp(ref rsp_info);
                     rsp_info.Dispose();
+                    if (t1_enabled) {
+                        send_count++;
+                        txtCount.Text = send_count.ToString();
+                        ready_flag = 1;
+                    }
                 }
             }
 

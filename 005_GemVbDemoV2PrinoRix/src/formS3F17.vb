@@ -199,6 +199,12 @@ Public Class formS3F17
             If ei = 0 Then
                 disp_port.disp_DshCarActionRsp(rsp_info)
                 rsp_info.Dispose()
+                ' Continuous sending counts the reply and lets the next tick send, as the callback does.
+                If t1_enabled Then
+                    send_count += 1
+                    txtCount.Text = send_count.ToString
+                    ready_flag = 1
+                End If
             End If
         End If
 
