@@ -468,12 +468,13 @@ namespace PrinoRix
 		{
          	this.timer_hsms.Enabled = false;
 
-         	// btnEqStop_Click works on the eqid selected in cbEqid, not on i. After that session
-         	// is gone, the remaining passes only log "EQ not active".
+         	// btnEqStop_Click works on the eqid selected in cbEqid, so each active slot is selected
+         	// before it is stopped.
          	for( int i = 0 ; i < 8 ; i++ )
          	{
          		if( active_eq_tab[i] != 0 )
          		{	// do equipment stop
+         			cbEqid.SelectedIndex = i;
          			this.btnEqStop_Click( sender, e );
          		}
          	}

@@ -287,9 +287,10 @@ Public Class formMain
         ''hsms timer stop
         timer_hsms.Enabled = False
 
-        ''' equipment stop
+        ''' equipment stop: btnEqStop_Click stops the eqid selected in cbEqid
         For i As Integer = 0 To 7
             If (active_eq_tab(i) <> 0) Then
+                cbEqid.SelectedIndex = i
                 Me.btnEqStop_Click(sender, e)
             End If
         Next
