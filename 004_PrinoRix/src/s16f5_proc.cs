@@ -18,7 +18,7 @@ namespace PrinoRix
             if (ei == 0)
             {
                 disp_prj_info.disp_DshPrjCmd(ref cmdinfo);
-                ack = formAckSet.get_ack_data(0x16);
+                ack = formAckSet.get_ack_data(formAckSet.ACK_S16F5);
                 if (ack == 0)
                 {
                     err_count = 2;

@@ -19,8 +19,7 @@ Class s16f5_proc
         Dim s16f6_ack As DshS16Rsp
         If ret = 0 Then
             disp_prj_info.disp_DshPrjCmd(prj_cmd)
-            ' Shares slot 22 with S16F11, so one setting drives both replies.
-            ack = formAckSet.get_ack_data(22)
+            ack = formAckSet.get_ack_data(formAckSet.ACK_S16F5)
             ' Ack 0 means rejected and adds two errors, codes 1 and 2.
             If ack = 0 Then
                 err_count = 2
