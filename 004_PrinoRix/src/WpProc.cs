@@ -716,6 +716,7 @@ namespace PrinoRix {
 
 			PrilavelS15F13Send sn = new PrilavelS15F13Send(eqid, 0, ref cp);
 
+			rsp_s15f13 = new RecipeResponse();	// a new one each send, as each is disposed below
 			rt = sn.send_wait(ref rsp_s15f13);
 			// rmack 0 is the only reply accepted as success.
 			if (rt == 0) {
@@ -757,6 +758,7 @@ namespace PrinoRix {
 				return -1;
 			}
 			PrilavelS16F11Send sn = new PrilavelS16F11Send(eqid, ref po);
+			s16f11_rsp = new DshS16Rsp();		// a new one each send, as each is disposed below
 			rt = sn.send_wait(ref s16f11_rsp);
 			sn.Dispose();
 

@@ -653,6 +653,7 @@ Public Class WpProc
         End If
 
         Dim s15f13 As New ObdeLia.PrilavelS15F13Send(eqid, 0, rc)
+        rsp_s15f13 = New ObdeLia.RecipeResponse()  ' a new one each send, as each is disposed below
         ret = s15f13.send_wait(rsp_s15f13)
         If ret = 0 Then
             If rsp_s15f13.rmack <> 0 Then
@@ -695,6 +696,7 @@ Public Class WpProc
             Return -1
         End If
         Dim s16f11 As New ObdeLia.PrilavelS16F11Send(eqid, prj)
+        s16f11_rsp = New ObdeLia.DshS16Rsp()  ' a new one each send, as each is disposed below
         ret = s16f11.send_wait(s16f11_rsp)
         s16f11.Dispose()
         If ret = 0 Then
