@@ -515,7 +515,7 @@ namespace PrinoRix
         private void s6f11_thread(object para)
         {
             uint ceid = (uint)para;
-            DshCE ce_obj = new DshCE(ceid);
+            DshCE ce_obj = new DshCE(eqid, ceid);
             DshS6F11Send s6f11_info = new DshS6F11Send(eqid, ceid);
             int ei = s6f11_info.send_wait(ceid);
             OutLog("  S6F11 send_wait() ceid =" + ceid.ToString() + "  " + ce_obj.name);

@@ -549,7 +549,7 @@ Partial Public Class formCE
 
         ' The thread parameter arrives boxed as Object and is unboxed back to the CEID.
         Dim ceid As UInteger = CType(para, UInt32)
-        Dim ce_obj As ObdeLia.DshCE = New ObdeLia.DshCE(ceid)
+        Dim ce_obj As ObdeLia.DshCE = New ObdeLia.DshCE(eqid, ceid)
         Dim s6f11_info As ObdeLia.DshS6F11Send = New ObdeLia.DshS6F11Send(eqid, ceid)
         Dim ei As Int32 = s6f11_info.send_wait(ceid)
         OutLog("  S6F11 send_wait() ceid =" & ceid.ToString & "  " & ce_obj.name)
