@@ -315,13 +315,14 @@ namespace PrinoRix
         private void btnSetAll_Click(object sender, System.EventArgs e)
         {
             // Each stream is reached by changing SelectedIndex so that cbStream.Text yields its
-            // number. The original selection is restored afterwards. Per-stream errors are not
-            // logged here.
+            // number, and each is set as Set does. The original selection is restored afterwards.
+            // Per-stream errors are not logged here.
             int ss = cbStream.SelectedIndex;
             for (int i = 0; i < cbStream.Items.Count; i++)
             {
                 cbStream.SelectedIndex = i;
                 set_a_stream(Convert.ToInt32(cbStream.Text, 10));
+                req_class.SetSpoolInfo(Convert.ToInt32(cbStream.Text, 10));
             }
             cbStream.SelectedIndex = ss;
 

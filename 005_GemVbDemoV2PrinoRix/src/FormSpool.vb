@@ -220,13 +220,14 @@ _RET:
            ByVal sender As System.Object, _
            ByVal e As System.EventArgs _
            ) Handles btnSetAll.Click
-        ' The loop selects each stream in turn so it can read the number from the combo's text.
-        ' The user's selection is restored afterwards.
+        ' The loop selects each stream in turn so it can read the number from the combo's text,
+        ' and sets each one as Set does. The user's selection is restored afterwards.
         Dim w_sel As Integer = cbStream.SelectedIndex
 
         For i As Integer = 0 To cbStream.Items.Count - 1
             cbStream.SelectedIndex = i
             set_a_stream(Convert.ToInt32(cbStream.Text, 10))
+            req_class.SetSpoolInfo(Convert.ToInt32(cbStream.Text, 10))
         Next i
 
         cbStream.SelectedIndex = w_sel
