@@ -98,11 +98,11 @@ Public Class WinAPI
     ''' string.
     ''' </summary>
     Declare Function CreateMutex Lib "kernel32.dll" _
-    Alias "CreateMutex" _
+    Alias "CreateMutexA" _
     (ByVal attr As IntPtr, ByVal own As Boolean, ByVal name() As Byte) As IntPtr
 
     Declare Function CreateMutex Lib "kernel32.dll" _
-   Alias "CreateMutex" _
+   Alias "CreateMutexA" _
    (ByVal attr As IntPtr, ByVal own As Boolean, ByVal name As String) As IntPtr
 
     ''' <summary>
@@ -110,7 +110,7 @@ Public Class WinAPI
     ''' IntPtr.Zero for evt_name makes it unnamed.
     ''' </summary>
     Public Declare Function CreateEvent Lib "kernel32.dll" _
-     Alias "CreateEvent" _
+     Alias "CreateEventA" _
     (ByVal security As Integer, ByVal man_reset As Boolean, ByVal init_state As Boolean, ByVal evt_name As IntPtr) As IntPtr
 
     Declare Function SetEvent Lib "kernel32.dll" (ByVal hevent As IntPtr) As Boolean
