@@ -111,12 +111,12 @@ namespace PrinoRix
 				cbSvId.Text = "----";
 			}
 			
-			// Reapplies the selection after the SVID combo is rebuilt. With an empty ID list, the
-			// selection stays at -1.
+			// Reapplies the selection after the SVID combo is rebuilt, or the last ID when the list
+			// got shorter. With an empty ID list, the selection stays at -1.
 			if( f == 0 ) {
 				if( i == -1 ) i = 0;
 				if( id_count == 0 ) i = -1; 
-				cbId.SelectedIndex = i;
+				cbId.SelectedIndex = Math.Min(i, id_count - 1);
 			}
 		}
 
