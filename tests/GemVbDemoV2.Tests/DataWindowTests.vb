@@ -3,13 +3,61 @@ Imports Xunit
 
 ''' <summary>
 ''' The object windows whose VB code was written for this simulator: formFPP (alloc, set), formSUBST
-''' (location history), formCJ (job info), formCAR (slot map), formPP, formV, formSV.
+''' (location history), formCJ (job info), formCAR (slot map), formPP, formV, formSV; formPRJ, formRCP
+''' and formTRACE with no ID selected, formSPOOL's Set All.
 ''' </summary>
 <Collection("engine")>
 Public Class DataWindowTests
     Private ReadOnly sim As Sim
     Public Sub New(s As Sim)
         sim = s
+    End Sub
+
+    <Fact>
+    Public Sub IdButtonsDoNothingWhileNoIdIsSelected()
+        sim.Run(Sub()
+                    sim.Side(1)
+                    For Each w As String() In {({"btnPrj", "formPRJ", "btnSetInfo", "btnGetInfo", "btnDelIno"}),
+                                               ({"btnRcp", "formRCP", "btnSetInfo", "btnGetInfo", "btnDelIno"}),
+                                               ({"btnTrace", "formTRACE", "btnSet", "btnGet", "btnDel"})}
+                        Dim f As Form = sim.Open(w(0), w(1))
+                        Try
+                            Dim ids As ComboBox = Ctl(Of ComboBox)(f, "cbId")
+                            ' formTRACE with no trace registered; the other two with a typed ID
+                            While w(1) = "formTRACE" AndAlso ids.Items.Count > 0
+                                Click(f, "btnDel")
+                            End While
+                            ids.SelectedIndex = -1
+                            Assert.DoesNotContain(" ei", sim.LogOf(Sub()
+                                                                       For i As Integer = 2 To 4
+                                                                           Click(f, w(i))
+                                                                       Next
+                                                                   End Sub))
+                        Finally
+                            f.Close()
+                        End Try
+                    Next
+                    sim.Restart(1)
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SpoolSetAllSetsEachStreamInTheEngine()
+        sim.Run(Sub()
+                    sim.Side(1)
+                    Dim f As Form = sim.Open("btnSpool", "formSPOOL")
+                    Try
+                        Click(f, "btnErase")
+                        Click(f, "btnAdd")
+                        Click(f, "btnAdd")
+                        Click(f, "btnSetAll")
+                        Click(f, "btnErase")
+                        Assert.Contains(" f count = 2", sim.LogOf(Sub() Click(f, "btnGet")))
+                    Finally
+                        f.Close()
+                        sim.Restart(1)
+                    End Try
+                End Sub)
     End Sub
 
     <Fact>

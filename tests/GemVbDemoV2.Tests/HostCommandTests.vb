@@ -78,6 +78,11 @@ Public Class HostCommandTests
                         Assert.Contains("S3F17 {carspec=""CARID_00"" ptn=1 caction=""ProceedWithCarrier""", eng)
                         Assert.Contains("cp_list=[{attr_index=2 cattrdata=25},{attr_index=6 cattrdata=""AtSource""}]", eng)
                         Assert.Contains("S3F18 CAACK=0", eng)
+
+                        Ctl(Of ComboBox)(f, "cbInterval").SelectedIndex = 3
+                        Click(f, "btnCont")
+                        Assert.True(PumpUntil(Function() CInt(Ctl(Of TextBox)(f, "txtCount").Text) >= 2, 5000), "block mode sends again")
+                        Click(f, "btnCont")
                         Assert.Empty(Ctl(Of ListBox)(f, "lstAttr").Items)
 
                         Ctl(Of ComboBox)(f, "cbAction").SelectedIndex = 5

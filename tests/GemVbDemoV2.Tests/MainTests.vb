@@ -44,7 +44,9 @@ Public Class MainTests
 
                     sim.Open("btnSv", "formSV")
                     sim.Open("btnV", "formV")
+                    Ctl(Of ComboBox)(sim.Main, "cbEqid").SelectedIndex = 1
                     Dim log As String = sim.LogOf(Sub() Click(sim.Main, "btnStop"))
+                    Ctl(Of ComboBox)(sim.Main, "cbEqid").SelectedIndex = 0
                     Assert.Contains("---- Equipment Stopped", log)
                     Assert.Contains("---- Engine Stopped", log)
                     Assert.Null(Win("formSV"))

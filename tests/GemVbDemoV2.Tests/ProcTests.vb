@@ -68,8 +68,10 @@ Public Class ProcTests
                     Dim ack As Form = sim.Open("btnAck", "formAckSet")
                     Try
                         Ctl(Of ComboBox)(ack, "cbS2F41").SelectedIndex = 2
+                        Ctl(Of ComboBox)(ack, "cbS16F5").SelectedIndex = 0
                         Click(ack, "btnSet")
                         eng = Receive(cmd)
+                        Assert.Contains(" <L[4] <A ""PRJ1""> <I4 0>", Receive("S16F5 W <L[4] <U4 1> <A ""PRJ1""> <A ""START""> <L[0]>>"))
                         Click(ack, "btnDefault")
                     Finally
                         ack.Close()

@@ -4,7 +4,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Window jobs run from the program's start: the step-by-step S2F35, formV's array sizes, formSV's
-''' values of another format, formPort's S3F27, formAL's grid window, the values S2F13 got.
+''' values of another format, formPort's S3F27, formAL's grid window, the values S2F13 got, formRP's
+''' step-by-step S2F33, formCE's S6F11 from equipment 1.
 ''' </summary>
 <Collection("engine")>
 Public Class WindowFaultTests
@@ -48,6 +49,54 @@ Public Class WindowFaultTests
                         Assert.Contains("S2F35 {count=1 ce_list=[{ceid=999 count=0 rpid_list=[]}]}", sim.EngineOf(Sub() Click(f, "btnS2F35")))
                     Finally
                         f.Close()
+                    End Try
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ReportLinkS2F33TakesEachReportsSelectedRpidAndItsVids()
+        sim.Run(Sub()
+                    sim.Side(0)
+                    Dim f As Form = sim.Open("btnRp", "formRP")
+                    Try
+                        Ctl(Of TextBox)(f, "txtCount").Text = "2"
+                        Ctl(Of TextBox)(f, "txtVidCount").Text = "1"
+                        For Each link As String() In {({"ControlReport", "WaferID"}), ({"AccessReport", "ProcessTime"})}
+                            Pick(f, "cbId", link(0))
+                            If link(0) = "ControlReport" Then Click(f, "btnInit")
+                            Click(f, "btnInitLink")
+                            Pick(f, "cbVid", link(1))
+                            Click(f, "btnAddVid")
+                        Next
+                        Assert.Contains("S2F33 {count=2 rp_list=[{rpid=1 count=1 vid_list=[9001]},{rpid=30 count=1 vid_list=[9002]}]}",
+                                        sim.EngineOf(Sub() Click(f, "btnS2F33")))
+                    Finally
+                        f.Close()
+                        sim.Restart(0)
+                    End Try
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EventNoticeOfEquipment1NamesTheCeOfItsOwnEquipment()
+        sim.Run(Sub()
+                    If Not Ctl(Of Button)(sim.Main, "btnStart").Enabled Then Click(sim.Main, "btnStop")
+                    Dim eqid As ComboBox = Ctl(Of ComboBox)(sim.Main, "cbEqid")
+                    eqid.SelectedIndex = 1
+                    Try
+                        sim.Side(1)
+                        Dim f As Form = sim.Open("btnCe", "formCE")
+                        Try
+                            Pick(f, "cbId", "ReadyToLoad")
+                            Dim n As Integer = sim.LogText().Length
+                            Click(f, "btnNEvent")
+                            Assert.True(PumpUntil(Function() sim.LogText().Substring(n).Contains("S6F11 send_wait() ceid =15600  ReadyToLoad"), 5000))
+                        Finally
+                            f.Close()
+                        End Try
+                    Finally
+                        Click(sim.Main, "btnStop")
+                        eqid.SelectedIndex = 0
                     End Try
                 End Sub)
     End Sub

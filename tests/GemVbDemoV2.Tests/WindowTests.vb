@@ -207,6 +207,8 @@ Public Class WindowTests
                                                               Assert.Contains(" !!-2 設定した情報を確認してください。 x=5", sim.LogOf(Sub() Answer(Sub() Click(f, "btnS2F23"))))
                                                               Ctl(Of TextBox)(f, "txtSvCount").Text = ""
                                                               Assert.Contains(" !!-1 設定した情報を確認してください。", sim.LogOf(Sub() Answer(Sub() Click(f, "btnS2F23"))))
+                                                              Ctl(Of TextBox)(f, "txtSvCount").Text = "abc"
+                                                              Assert.Contains(" !!-1 設定した情報を確認してください。", sim.LogOf(Sub() Answer(Sub() Click(f, "btnS2F23"))))
                                                           End Sub)
                         Assert.DoesNotContain("S2F23", eng)
                     Finally

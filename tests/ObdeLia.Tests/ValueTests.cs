@@ -4,7 +4,7 @@ using System.Runtime.InteropServices;
 using ObdeLia;
 using Xunit;
 
-/// <summary>Values of each format, on an equipment of their own, and the attributes that replies carry.</summary>
+/// <summary>Values of each format, on an equipment of their own, the attributes that replies carry, and a carrier's states.</summary>
 [Collection("engine")]
 public class ValueTests
 {
@@ -72,5 +72,16 @@ public class ValueTests
 			Assert.Equal(0, rsp.add_m_secnm_attr(n, format, size, value));
 		}
 		Assert.Equal(3, rsp.m_secnm.attr_count);
+	}
+
+	[Fact]
+	public void CarrierStateAndAccessStatusAreSetApart()
+	{
+		DshCar car = new DshCar(EQ2);
+		Assert.True(car.alloc_id("CAR1") >= 0);
+		Assert.Equal(0, car.set_acc_status(1));
+		Assert.Equal(0, car.set_state(2));
+		Assert.Equal(0, car.get("CAR1"));
+		Assert.Equal(new[] { 2, 1 }, new[] { car.state, car.acc_status });
 	}
 }

@@ -52,6 +52,18 @@ public class EventTests
 			sim.WaitLog("GemNotifyEventCallback() end_status = 0");
 			Assert.Contains("S6F11 ceid=15600", sim.NewEngineLog());
 			sim.SendMode(1);
+
+			sim.Click("btnStop");
+			sim.Combo("cbEqid").SelectedIndex = 1;
+			sim.Click("btnStart");
+			sim.Click("btnEqStart");
+			sim.Click("btnEnable");
+			Assert.True(FormDriver.PumpUntil(() => sim.Lamp == System.Drawing.Color.Lime, 5000), "equipment 1 communicating");
+			sim.Mark();
+			f = sim.Open<formCE>("btnCe");
+			Sim.Pick(f, "cbId", "ReadyToLoad");
+			FormDriver.Click(f, "btnNEvent");
+			sim.WaitLog("S6F11 send_wait() ceid =15600  ReadyToLoad");
 		});
 	}
 
@@ -116,6 +128,29 @@ public class EventTests
 			Assert.Contains("   vcount = 2", log);
 			Assert.Contains("vid= 9002 ProcessTime", log);
 			Assert.Contains("vid= 9001 WaferID", log);
+
+			// two reports: each link init takes the RPID selected then, and its VIDs go to it
+			Sim.Type(f, "txtNewRpid", "61");
+			FormDriver.Click(f, "btnNewRpid");
+			Sim.Type(f, "txtVidCount", "1");
+			FormDriver.Click(f, "btnInitLink");
+			FormDriver.Click(f, "btnAddVid");
+			FormDriver.Click(f, "btnS2F33");
+			ComboBox ids = FormDriver.Get<ComboBox>(f, "cbId");
+			uint[] idList = FormDriver.Get<uint[]>(f, "id_list");
+			Sim.Type(f, "txtCount", "2");
+			Sim.Type(f, "txtVidCount", "1");
+			foreach (var (rpid, v) in new[] { (60u, "WaferID"), (61u, "ProcessTime") })
+			{
+				ids.SelectedIndex = System.Array.IndexOf(idList, rpid);
+				if (rpid == 60u) FormDriver.Click(f, "btnInit");
+				FormDriver.Click(f, "btnInitLink");
+				Sim.Pick(f, "cbVid", v);
+				FormDriver.Click(f, "btnAddVid");
+			}
+			sim.Mark();
+			FormDriver.Click(f, "btnS2F33");
+			Assert.Contains("S2F33 {count=2 rp_list=[{rpid=60 count=1 vid_list=[9001]},{rpid=61 count=1 vid_list=[9002]}]}", sim.NewEngineLog());
 		});
 	}
 }

@@ -83,6 +83,12 @@ public class HostSendTests
 			FormDriver.Click(f, "btnInit");
 			FormDriver.Click(f, "btnSend");
 			Assert.Contains("caction=\"CancelCarrierOut\"", sim.NewEngineLog());
+
+			FormDriver.Get<ComboBox>(f, "cbInterval").SelectedIndex = 3;
+			TextBox count = FormDriver.Get<TextBox>(f, "txtCount");
+			FormDriver.Click(f, "btnCont");
+			Assert.True(FormDriver.PumpUntil(() => int.Parse(count.Text) >= 2, 5000), "block mode sends again");
+			FormDriver.Click(f, "btnCont");
 		});
 	}
 

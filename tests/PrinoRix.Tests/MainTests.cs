@@ -136,6 +136,12 @@ public class MainTests
 			formMain.fm = sim.Main;
 			formMain.h_main = sim.Main.Handle;
 			FormDriver.Set(typeof(formMain), "sys_err", 0);
+
+			sim.MarkLog();
+			sim.Combo("cbEqid").SelectedIndex = 1;
+			sim.Click("btnStop");
+			Assert.Contains("GemTerminateEquipment() done", sim.NewLog());
+			sim.Ready(Sim.EQUIP);
 		});
 	}
 
@@ -224,6 +230,11 @@ public class MainTests
 				string trid = System.Text.RegularExpressions.Regex.Match(eng, @"received S2F41 W trid=(\d+)").Groups[1].Value;
 				Assert.Contains("S2F42 reply trid=" + trid + " <L[4] <I4 2>", eng);
 				sim.WaitLog("-----> S2F41 trid = " + trid);
+
+				FormDriver.Get<ComboBox>(f, "cbS16F5").SelectedIndex = 0;
+				FormDriver.Click(f, "btnSet");
+				eng = sim.Receive("S16F5 W <L[4] <U4 1> <A \"PRJ1\"> <A \"START\"> <L[0]>>");
+				Assert.Contains(" reply trid=" + System.Text.RegularExpressions.Regex.Match(eng, @"received S16F5 W trid=(\d+)").Groups[1].Value + " <L[4] <A \"PRJ1\"> <I4 0>", eng);
 			}
 			finally
 			{

@@ -42,6 +42,15 @@ public class ObjectTests
 		Assert.DoesNotContain(id, ids.Items.Cast<object>());
 	}
 
+	/// <summary>With a typed ID that is not in the list, Set, Get and Delete do nothing.</summary>
+	void NoIdSelected(Form f)
+	{
+		FormDriver.Get<ComboBox>(f, "cbId").SelectedIndex = -1;
+		sim.MarkLog();
+		foreach (string b in new[] { "btnSetInfo", "btnGetInfo", "btnDelIno" }) FormDriver.Click(f, b);
+		Assert.DoesNotContain("ei=", sim.NewLog());
+	}
+
 	[Fact]
 	public void ProcessProgramIsAllocatedSetReadAndDeleted()
 	{
@@ -63,6 +72,7 @@ public class ObjectTests
 			AllocSetGetDelete(f, "RCPTEST", () => { Sim.Type(f, "txtRcpBody", "rcp body test"); Sim.Type(f, "txtParaN1", "TEMP"); Sim.Type(f, "txtParaV1", "150"); },
 				"rcp_class.alloc_id() ei = 0", "rcp_class.set() ei=0", "rcp_class.get() ei=0", "rcp_class.delete() ei=0",
 				"    id        = RCPTEST", "    rcpbody   = rcp body test", "attr name  = TEMP", "        attr value = 150");
+			NoIdSelected(f);
 		});
 	}
 
@@ -105,6 +115,7 @@ public class ObjectTests
 				},
 				"obj_info.alloc_id() ei = 0", "obj_info.set()  ei=0", "obj_info.get() ei=0", "obj_info.delete() ei=0",
 				"    prjid          = PRJTEST", "    rcpid          = RCPID_00", "       0. CARID_00");
+			NoIdSelected(f);
 
 		});
 	}

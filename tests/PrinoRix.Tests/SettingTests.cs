@@ -49,6 +49,10 @@ public class SettingTests
 			Sim.Type(f, "txtRepgsz", " ");
 			FormDriver.Click(f, "btnSet");
 			Assert.Contains(" !!-1  設定した情報を確認してください。", sim.NewLog());
+			sim.MarkLog();
+			Sim.Type(f, "txtRepgsz", "abc");
+			FormDriver.Click(f, "btnSet");
+			Assert.Contains(" !!-1  設定した情報を確認してください。", sim.NewLog());
 
 			Sim.EnterId("TRTEST2", () => FormDriver.Click(f, "btnAlloc"));
 			FormDriver.Click(f, "btnDel");
@@ -58,6 +62,12 @@ public class SettingTests
 
 			FormDriver.Click(f, "btnDel");
 			Assert.Contains("trace_class.delete() ei = 0", sim.NewLog());
+			FormDriver.Click(f, "btnGetList");
+			FormDriver.Click(f, "btnDel");
+			sim.MarkLog();
+			foreach (string b in new[] { "btnGet", "btnSet", "btnDel" }) FormDriver.Click(f, b);
+			Assert.Empty(FormDriver.Get<ComboBox>(f, "cbId").Items);
+			Assert.DoesNotContain("trace_class", sim.NewLog());
 		});
 	}
 
@@ -137,6 +147,13 @@ public class SettingTests
 			for (int i = 0; i < 17; i++) FormDriver.Click(f, "btnAdd");
 			Assert.Contains("  !! function list full S=6", sim.NewLog());
 			Assert.Equal(16, funcs.Items.Count);
+
+			FormDriver.Click(f, "btnSetAll");
+			FormDriver.Click(f, "btnErase");
+			sim.MarkLog();
+			FormDriver.Click(f, "btnGet");
+			Assert.Contains("    f count   = 16", sim.NewLog());
+			FormDriver.Click(f, "btnReset");
 		});
 	}
 }
