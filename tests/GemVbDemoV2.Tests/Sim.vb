@@ -92,14 +92,16 @@ Public Class Sim
     End Sub
 
     ''' <summary>
-    ''' Engine, equipment and communication running on side 0 (host) or 1 (equipment), as formMain's
-    ''' buttons start them; a change of side stops the engine first.
+    ''' Engine, equipment eqid (0 unless named) and communication running on side 0 (host) or 1
+    ''' (equipment), as formMain's buttons start them; a change of side or eqid stops the engine first.
     ''' </summary>
-    Public Sub Side(s As Integer)
+    Public Sub Side(s As Integer, Optional eqid As Integer = 0)
         Dim cbSide As ComboBox = Ctl(Of ComboBox)(Main, "cbSide")
-        If Not Ctl(Of Button)(Main, "btnStart").Enabled AndAlso cbSide.SelectedIndex = s Then Return
+        Dim cbEqid As ComboBox = Ctl(Of ComboBox)(Main, "cbEqid")
+        If Not Ctl(Of Button)(Main, "btnStart").Enabled AndAlso cbSide.SelectedIndex = s AndAlso cbEqid.SelectedIndex = eqid Then Return
         If Not Ctl(Of Button)(Main, "btnStart").Enabled Then Click(Main, "btnStop")
         cbSide.SelectedIndex = s
+        cbEqid.SelectedIndex = eqid
         Click(Main, "btnStart")
         Click(Main, "btnEqStart")
         Click(Main, "btnEnable")

@@ -80,23 +80,15 @@ Public Class WindowFaultTests
     <Fact>
     Public Sub EventNoticeOfEquipment1NamesTheCeOfItsOwnEquipment()
         sim.Run(Sub()
-                    If Not Ctl(Of Button)(sim.Main, "btnStart").Enabled Then Click(sim.Main, "btnStop")
-                    Dim eqid As ComboBox = Ctl(Of ComboBox)(sim.Main, "cbEqid")
-                    eqid.SelectedIndex = 1
+                    sim.Side(1, 1)
+                    Dim f As Form = sim.Open("btnCe", "formCE")
                     Try
-                        sim.Side(1)
-                        Dim f As Form = sim.Open("btnCe", "formCE")
-                        Try
-                            Pick(f, "cbId", "ReadyToLoad")
-                            Dim n As Integer = sim.LogText().Length
-                            Click(f, "btnNEvent")
-                            Assert.True(PumpUntil(Function() sim.LogText().Substring(n).Contains("S6F11 send_wait() ceid =15600  ReadyToLoad"), 5000))
-                        Finally
-                            f.Close()
-                        End Try
+                        Pick(f, "cbId", "ReadyToLoad")
+                        Dim n As Integer = sim.LogText().Length
+                        Click(f, "btnNEvent")
+                        Assert.True(PumpUntil(Function() sim.LogText().Substring(n).Contains("S6F11 send_wait() ceid =15600  ReadyToLoad"), 5000))
                     Finally
-                        Click(sim.Main, "btnStop")
-                        eqid.SelectedIndex = 0
+                        f.Close()
                     End Try
                 End Sub)
     End Sub

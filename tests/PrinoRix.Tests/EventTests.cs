@@ -53,13 +53,7 @@ public class EventTests
 			Assert.Contains("S6F11 ceid=15600", sim.NewEngineLog());
 			sim.SendMode(1);
 
-			sim.Click("btnStop");
-			sim.Combo("cbEqid").SelectedIndex = 1;
-			sim.Click("btnStart");
-			sim.Click("btnEqStart");
-			sim.Click("btnEnable");
-			Assert.True(FormDriver.PumpUntil(() => sim.Lamp == System.Drawing.Color.Lime, 5000), "equipment 1 communicating");
-			sim.Mark();
+			sim.Ready(Sim.EQUIP, 1);
 			f = sim.Open<formCE>("btnCe");
 			Sim.Pick(f, "cbId", "ReadyToLoad");
 			FormDriver.Click(f, "btnNEvent");

@@ -154,10 +154,10 @@ public class Sim : IDisposable
 
 	public Color Lamp { get { return FormDriver.Get<Button>(Main, "lampGEMconnection").BackColor; } }
 
-	/// <summary>Engine started on side, equipment 0 started and communicating.</summary>
-	public void Ready(int side)
+	/// <summary>Engine started on side, equipment eqid (0 unless named) started and communicating.</summary>
+	public void Ready(int side, int eqid = 0)
 	{
-		if (Running && Main.SIDE == side && formMain.active_eq_tab[0] != 0 && Lamp == Color.Lime)
+		if (Running && Main.SIDE == side && formMain.active_eq_tab[eqid] != 0 && Lamp == Color.Lime)
 		{
 			return;
 		}
@@ -166,7 +166,7 @@ public class Sim : IDisposable
 			Click("btnStop");
 		}
 		Combo("cbSide").SelectedIndex = side;
-		Combo("cbEqid").SelectedIndex = 0;
+		Combo("cbEqid").SelectedIndex = eqid;
 		Combo("cbBlock").SelectedIndex = 1;
 		Click("btnStart");
 		Click("btnEqStart");
