@@ -321,8 +321,9 @@ namespace PrinoRix
             for (int i = 0; i < cbStream.Items.Count; i++)
             {
                 cbStream.SelectedIndex = i;
-                set_a_stream(Convert.ToInt32(cbStream.Text, 10));
-                req_class.SetSpoolInfo(Convert.ToInt32(cbStream.Text, 10));
+                int s = Convert.ToInt32(cbStream.Text, 10);
+                set_a_stream(s);
+                req_class.SetSpoolInfo(s);
             }
             cbStream.SelectedIndex = ss;
 

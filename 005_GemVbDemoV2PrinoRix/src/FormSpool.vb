@@ -226,8 +226,9 @@ _RET:
 
         For i As Integer = 0 To cbStream.Items.Count - 1
             cbStream.SelectedIndex = i
-            set_a_stream(Convert.ToInt32(cbStream.Text, 10))
-            req_class.SetSpoolInfo(Convert.ToInt32(cbStream.Text, 10))
+            Dim s As Integer = Convert.ToInt32(cbStream.Text, 10)
+            set_a_stream(s)
+            req_class.SetSpoolInfo(s)
         Next i
 
         cbStream.SelectedIndex = w_sel
