@@ -598,10 +598,12 @@ namespace PrinoRix
 			}
 			else
 			{	// stop equip lib
-				// On failure the session object is stopped but stays in eq_class[eqid]. Another
-				// Start for this eqid is then refused with "EQ already active".
+				// On failure the session object is stopped and the slot cleared, so Eq Start can
+				// be pressed again.
 				btnEqStart.Enabled = true;
 				this.eq_class[eqid].stop();
+				this.eq_class[eqid].Dispose();
+				this.eq_class[eqid] = null;
 			}
 		}
 

@@ -405,6 +405,9 @@ Public Class formMain
         Else
             btnEqStart.Enabled = True
             eq_class(eqid).stop()
+            ' The slot is cleared, so Eq Start can be pressed again.
+            eq_class(eqid).Dispose()
+            eq_class(eqid) = Nothing
             OutLog("---- Equipment Start Failed -----------------")
         End If
     End Sub
