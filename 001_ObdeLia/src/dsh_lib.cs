@@ -859,14 +859,13 @@ namespace ObdeLia
         );
 
         /// <summary>
-        /// This overload passes cp_name as a string, which is marshalled in only. A name written by
-        /// native code does not reach the caller through it.
+        /// cp_name receives the name; its capacity must hold it.
         /// </summary>
         [DllImport("dshgemlib64.dll")]
         public static extern int DshGetTERCMD_PARA(
             ref TERCMD_INFO info,
             int pindex,
-            string cp_name,
+            System.Text.StringBuilder cp_name,
             ref int count
         );
 
@@ -915,7 +914,7 @@ namespace ObdeLia
             ref TERCMD_INFO info,
             int pindex,
             int pxindex,
-            string cp_name,
+            System.Text.StringBuilder cp_name,
             ref int fmt,
             ref int asize,
             IntPtr cp_val
@@ -2133,7 +2132,7 @@ namespace ObdeLia
         [DllImport("dshgemlib64.dll")]
         public static extern int DshDecodeS7F25(
             ref DshMessage smsg,
-            string ppid,
+            System.Text.StringBuilder ppid,
             int buffsize
         );
 
