@@ -1066,11 +1066,12 @@ namespace ObdeLia
 			if (val == null)
 				val = "";
 
-			// The unmanaged copy of the string is freed inside do_check_value.
+			// The checked string's own length is passed, not the cached value's size.
 			int ret;
 			IntPtr p_val  = Marshal.StringToCoTaskMemAnsi(val);
 
-			ret = do_check_value(p_val);
+			ret = prilavel_api.GemCheckEcVal(eqid, id, p_val, val.Length);
+			Marshal.FreeCoTaskMem(p_val);
 
 			return ret;
 		}

@@ -911,8 +911,7 @@ namespace ObdeLia
         }
 
         /// <summary>
-        /// Null is checked as an empty string. The temporary ANSI buffer is freed by
-        /// do_check_value.
+        /// Null is checked as an empty string. The temporary ANSI buffer is freed here.
         /// </summary>
         public int check_value(string val)
         {
@@ -920,7 +919,9 @@ namespace ObdeLia
             if (val == null) val = "";
 
             System.IntPtr ptr = Marshal.StringToCoTaskMemAnsi(val);
-            int ret = do_check_value(ptr);
+            // The checked string's own length is passed, not the cached value's size.
+            int ret = prilavel_api.GemCheckDvVal(eqid, id, ptr, val.Length);
+            Marshal.FreeCoTaskMem(ptr);
 
             return ret;
         }
