@@ -328,7 +328,13 @@ namespace PrinoRix
         {
             PrilavelS15F17Send send_info = new PrilavelS15F17Send(eqid);
             string cur_rcpid = cbId.Text;
-            int rcpseccode = Convert.ToInt32(txtSecCode.Text, 10);
+            // Text that is not a base-10 integer, for example "" or "1a", sends nothing.
+            int rcpseccode;
+            if (!int.TryParse(txtSecCode.Text, out rcpseccode))
+            {
+                OutLog(" !! rcpseccode = " + txtSecCode.Text);
+                return;
+            }
 
             errinfo17 = new RecipeSectionResponse();
 

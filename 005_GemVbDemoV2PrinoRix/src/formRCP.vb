@@ -342,9 +342,13 @@ Public Class formRCP
         Dim ei As Integer
         Dim cur_rcpid As String
         cur_rcpid = cbId.Text
-        ' Convert.ToInt32 throws on text that is not a base-10 integer or does not fit in Int32,
-        ' for example "1a" or "99999999999".
-        Dim rcpseccode As Integer = Convert.ToInt32(txtSecCode.Text, 10)
+        ' Text that is not a base-10 integer or does not fit in Int32, for example "", "1a" or
+        ' "99999999999", sends nothing.
+        Dim rcpseccode As Integer
+        If Not Integer.TryParse(txtSecCode.Text, rcpseccode) Then
+            OutLog(" !! rcpseccode = " + txtSecCode.Text)
+            Return
+        End If
 
         errinfo17 = New RecipeSectionResponse()
 
