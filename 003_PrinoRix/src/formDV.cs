@@ -589,6 +589,11 @@ namespace PrinoRix {
             setup_vid_list();
             uint dvid = get_id();
             int max_list = int.Parse(txtVidCount.Text.Trim());
+            // list_vid holds 8 ids, so a larger count sets nothing.
+            if (max_list > list_vid.Length) {
+                OutLog("set_L_VidList() error  count=" + max_list);
+                return;
+            }
             for (int i = 0; i < max_list; i++) {
                 // Sets one list slot at a time: slot i receives list_vid[i].
                 irc = dv_class.set_L_VidList(list_vid[i], i);
@@ -609,6 +614,10 @@ namespace PrinoRix {
 
             setup_vid_list();
             uint dvid = get_id();
+            if (size > list_vid.Length) {
+                OutLog("set_L_VidList() error  count=" + size);
+                return;
+            }
             
             // Passes the whole array with a count, so the library reads the first size entries.
             irc = dv_class.set_L_VidList(list_vid, size);
