@@ -232,6 +232,8 @@ namespace PrinoRix
 		private void btnS6F19_Click(object sender, System.EventArgs e)
 		{
 			int ei;
+			// With no report selected, for example when none is defined, nothing is sent.
+			if (cbId.SelectedIndex < 0) return;
 			rspinfo = new PrilavelRpContent(eqid);
 			PrilavelS6F19Send s6f19_info = new PrilavelS6F19Send(eqid);
 			uint id = id_list[cbId.SelectedIndex];

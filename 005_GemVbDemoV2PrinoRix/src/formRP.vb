@@ -165,6 +165,8 @@ Public Class formRP
     ''' </summary>
     Private Shared cback_s6f19 As New PrilavelCallback.callback_s6f19(AddressOf callback_S6F19)
     Private Sub btnS6F19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS6F19.Click
+        ' With no report selected, for example when none is defined, nothing is sent.
+        If cbId.SelectedIndex < 0 Then Return
         rspinfo = New PrilavelRpContent(eqid)
         Dim r = New PrilavelS6F19Send(eqid)
         Dim rpid = id_list(cbId.SelectedIndex)
