@@ -370,7 +370,7 @@ namespace PrinoRix {
         
         /// <summary>
         /// Fills obj_info from the form. Returns -1 and logs when no carrier or recipe is selected,
-        /// and 0 otherwise. Convert.ToInt32 throws FormatException when cbPr, cbStart or a count
+        /// or when the MID count is above the listed MIDs, and 0 otherwise. Convert.ToInt32 throws FormatException when cbPr, cbStart or a count
         /// box holds non-numeric text.
         /// </summary>
         private int set_prj_info() {
@@ -418,7 +418,11 @@ namespace PrinoRix {
                 count_mid = Convert.ToInt32(this.txtMidCount.Text);
 
                 // MIDs are read from the top of cbMid, MID-0 up to MID-(count-1). cbMid holds 25
-                // items.
+                // items, so a larger count is refused.
+                if (count_mid > this.cbMid.Items.Count) {
+                    OutLog(" !! material not set");
+                    return -1;
+                }
                 for (i = 0; i < count_mid; i++)
                     sMid[i] = this.cbMid.Items[i].ToString();
             }

@@ -307,8 +307,11 @@ Partial Public Class formPRJ
         Else
             mid_count = Convert.ToInt32(txtMidCount.Text)
 
-            ' The count is not checked against cbMid, which holds 25 items. Any count above 25
-            ' makes Items(i) throw.
+            ' cbMid holds 25 items, so a larger count is refused like a missing carrier.
+            If mid_count > cbMid.Items.Count Then
+                OutLog(" !! material not set")
+                Return -1
+            End If
             For i = 0 To mid_count - 1
                 m_id(i) = cbMid.Items(i).ToString
             Next
