@@ -4,7 +4,7 @@ Imports Xunit
 ''' <summary>
 ''' The object windows whose VB code was written for this simulator: formFPP (alloc, set), formSUBST
 ''' (location history), formCJ (job info), formCAR (slot map), formPP, formV, formSV; formPRJ, formRCP
-''' and formTRACE with no ID selected, formSPOOL's Set All.
+''' and formTRACE with no ID selected, formPRJ's material count, formSPOOL's Set All.
 ''' </summary>
 <Collection("engine")>
 Public Class DataWindowTests
@@ -90,6 +90,23 @@ Public Class DataWindowTests
                         Next
                         Click(f, "btnDelIno")
                         Assert.DoesNotContain("FPP_T1", cb.Items.Cast(Of String)())
+                    Finally
+                        f.Close()
+                    End Try
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ProcessJobRefusesMoreMaterialsThanItsWindowLists()
+        sim.Run(Sub()
+                    sim.Side(1)
+                    Dim f As Form = sim.Open("btnPrj", "formPRJ")
+                    Try
+                        Answer(Sub() Click(f, "btnAlloc"), text:="PRJ_T1")
+                        Ctl(Of ComboBox)(f, "cbMF").SelectedIndex = 1
+                        Ctl(Of TextBox)(f, "txtMidCount").Text = "26"
+                        Assert.Contains(" !! material not set", sim.LogOf(Sub() Click(f, "btnSetInfo")))
+                        Click(f, "btnDelIno")
                     Finally
                         f.Close()
                     End Try

@@ -54,6 +54,14 @@ Public Class MainTests
                     Assert.True(Ctl(Of Button)(sim.Main, "btnStart").Enabled, "start")
                     Assert.False(Ctl(Of Button)(sim.Main, "btnEqStart").Enabled, "eqstart")
                     Assert.Contains("GemTerminateLibrary", sim.EngineLog())
+
+                    ' equip02.cnf does not exist: the failed start leaves the slot free for the next one.
+                    Click(sim.Main, "btnStart")
+                    Ctl(Of ComboBox)(sim.Main, "cbEqid").SelectedIndex = 2
+                    Assert.Contains("Equipment Start Failed", sim.LogOf(Sub() Click(sim.Main, "btnEqStart")))
+                    Ctl(Of ComboBox)(sim.Main, "cbEqid").SelectedIndex = 0
+                    Assert.Contains("Equipment Started Successfully", sim.LogOf(Sub() Click(sim.Main, "btnEqStart")))
+                    Click(sim.Main, "btnStop")
                 End Sub)
     End Sub
 

@@ -70,6 +70,8 @@ Public Class WindowFaultTests
                         Next
                         Assert.Contains("S2F33 {count=2 rp_list=[{rpid=1 count=1 vid_list=[9001]},{rpid=30 count=1 vid_list=[9002]}]}",
                                         sim.EngineOf(Sub() Click(f, "btnS2F33")))
+                        Ctl(Of ComboBox)(f, "cbId").SelectedIndex = -1
+                        Assert.DoesNotContain("S6F19", sim.EngineOf(Sub() Click(f, "btnS6F19")))
                     Finally
                         f.Close()
                         sim.Restart(0)

@@ -4,7 +4,8 @@ Imports Xunit
 
 ''' <summary>
 ''' formPP, formV, formSV, the refresh period of the grid view (formTimerValue), formTRACE's and
-''' formLIMIT's host sends, formPort's set-all, formS10F1's text list, and the WP monitor panel.
+''' formLIMIT's host sends, formPort's set-all, formS10F1's text list, formRCP's S15F17,
+''' and the WP monitor panel.
 ''' </summary>
 <Collection("engine")>
 Public Class WindowTests
@@ -347,6 +348,23 @@ Public Class WindowTests
                         Dim log As String = sim.LogOf(Sub() Click(f, "btnSendS10F5"))
                         Assert.Contains("S10F5 send_wait() ei = 0", log)
                         Assert.Equal(32, Text.RegularExpressions.Regex.Matches(log, "This is a sample text.").Count)
+                    Finally
+                        f.Close()
+                    End Try
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RecipeS15F17IsSentOnlyWithANumericSecurityCode()
+        sim.Run(Sub()
+                    sim.Side(0)
+                    Dim f As Form = sim.Open("btnRcp", "formRCP")
+                    Try
+                        Ctl(Of TextBox)(f, "txtSecCode").Text = ""
+                        Assert.DoesNotContain("send_S15F17() ei", sim.LogOf(Sub() Click(f, "btnS15F17")))
+                        Ctl(Of TextBox)(f, "txtSecCode").Text = "1"
+                        Click(f, "btnS15F17")
+                        Assert.True(PumpUntil(Function() sim.LogText().Contains("send_S15F17() end_status = 0"), 3000), sim.LogText())
                     Finally
                         f.Close()
                     End Try

@@ -18,7 +18,8 @@ public class ValueTests
 		File.WriteAllLines(cnf, new[] {
 			"EC 100 Flag  BOOL 1 - - - - 0", "EC 101 Big  U8 1 - 0 10 0 0",
 			"DV 200 DFlag BOOL 1 - - - - 0", "DV 201 DBig U8 1 - 0 10 0 0",
-			"V 300 Only U4 1 - - - - 42", "RP 30 OnlyReport 300" });
+			"V 300 Only U4 1 - - - - 42", "RP 30 OnlyReport 300",
+			"EC 102 Name A 8 - - - - abc", "DV 202 DName A 8 - - - - abc" });
 		eq2 = new DshEquipment(EQ2, @"\dshgemlib-64\cnf\formats.cnf", 0);
 		Assert.Equal(0, eq2.start(""));
 	}
@@ -42,6 +43,15 @@ public class ValueTests
 		Assert.Equal(0, dv.set_value((ulong)7));
 		dv.get_value(ref u8);
 		Assert.Equal(7UL, u8);
+	}
+
+	[Fact]
+	public void TextIsCheckedAtItsOwnLengthNotTheHeldValues()
+	{
+		Assert.Equal(0, new DshEC(EQ2, 102).check_value("abcdefgh"));
+		Assert.Equal(-1, new DshEC(EQ2, 102).check_value("abcdefghi"));
+		Assert.Equal(0, new DshDV(EQ2, 202).check_value("abcdefgh"));
+		Assert.Equal(-1, new DshDV(EQ2, 202).check_value("abcdefghi"));
 	}
 
 	[Fact]

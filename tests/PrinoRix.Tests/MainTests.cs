@@ -141,6 +141,16 @@ public class MainTests
 			sim.Combo("cbEqid").SelectedIndex = 1;
 			sim.Click("btnStop");
 			Assert.Contains("GemTerminateEquipment() done", sim.NewLog());
+
+			// equip02.cnf does not exist: the failed start leaves the slot free for the next one.
+			sim.Click("btnStart");
+			sim.Combo("cbEqid").SelectedIndex = 2;
+			sim.Click("btnEqStart");
+			Assert.Contains("eq_class[2].start = -", sim.NewLog());
+			sim.MarkLog();
+			sim.Combo("cbEqid").SelectedIndex = 0;
+			sim.Click("btnEqStart");
+			Assert.Contains("eq_class[0].start = 0", sim.NewLog());
 			sim.Ready(Sim.EQUIP);
 		});
 	}

@@ -110,6 +110,11 @@ public class ObjectTests
 					Sim.Type(f, "txtCarCount", "2");
 					FormDriver.Click(f, "btnSetInfo");
 					Assert.Contains(" !! carrier not set", sim.NewLog());
+					FormDriver.Get<ComboBox>(f, "cbMF").SelectedIndex = 1;
+					Sim.Type(f, "txtMidCount", "26");
+					FormDriver.Click(f, "btnSetInfo");
+					Assert.Contains(" !! material not set", sim.NewLog());
+					FormDriver.Get<ComboBox>(f, "cbMF").SelectedIndex = 0;
 					Sim.Type(f, "txtCarCount", "1");
 					Sim.Pick(f, "cbRcpid", "RCPID_00");
 				},

@@ -56,7 +56,18 @@ public class VariableTests
 	{
 		sim.Run(() => {
 			sim.Ready(Sim.EQUIP);
-			SetRead(sim.Open<formDV>("btnDv"), "ProcessTime", "300", null);
+			formDV f = sim.Open<formDV>("btnDv");
+			SetRead(f, "ProcessTime", "300", null);
+
+			// The window has 8 VIDs to put into a list, whatever size the list is given.
+			Select(f, "WaferList");
+			Sim.Type(f, "txtListSize", "10");
+			FormDriver.Click(f, "btnVidListSize");
+			Sim.Type(f, "txtVidCount", "9");
+			sim.MarkLog();
+			FormDriver.Click(f, "btnSetListOne");
+			FormDriver.Click(f, "btnSetListAll");
+			Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(sim.NewLog(), "error  count=9").Count);
 		});
 	}
 

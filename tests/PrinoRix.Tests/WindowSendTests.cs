@@ -46,10 +46,10 @@ public class WindowSendTests
 			sim.Ready(Sim.HOST);
 			Sends("btnCe", new[] { "btnS2F37", "btnS6F15", "btnS2F35AllSend" }, "S2F37", "S6F15", "S2F35");
 			Sends("btnAl", new[] { "btnS5F3", "btnAdd", "btnS5F5" }, "S5F3", "S5F5");
-			Sends("btnRp", new[] { "btnS6F19", "btnS2F33AllSend" }, "S6F19", "S2F33");
+			Sends("btnRp", f => { FormDriver.Get<ComboBox>(f, "cbId").SelectedIndex = -1; FormDriver.Click(f, "btnS6F19"); FormDriver.Get<ComboBox>(f, "cbId").SelectedIndex = 0; }, new[] { "btnS6F19", "btnS2F33AllSend" }, "S6F19", "S2F33");
 			Sends("btnEc", new[] { "btnAdd", "btnS2F13", "btnS2F15", "btnS2F29" }, "S2F13", "S2F15", "S2F29");
 			Sends("btnPp", new[] { "btnSendS7F1", "btnSendS7F3", "btnSendS7F5", "btnAdd", "btnSendS7F17", "btnSendS7F19" }, "S7F1", "S7F3_Ext", "S7F5", "S7F17", "S7F19");
-			Sends("btnRcp", new[] { "btnS15F3", "btnS15F7", "btnS15F9", "btnS15F13", "btnS15F17" }, "S15F3", "S15F7", "S15F9", "S15F13", "S15F17");
+			Sends("btnRcp", f => { Sim.Type(f, "txtSecCode", ""); FormDriver.Click(f, "btnS15F17"); Sim.Type(f, "txtSecCode", "1"); }, new[] { "btnS15F3", "btnS15F7", "btnS15F9", "btnS15F13", "btnS15F17" }, "S15F3", "S15F7", "S15F9", "S15F13", "S15F17");
 			Sends("btnPrj", new[] { "btnS16F19", "btnS16F21" }, "S16F19", "S16F21");
 			Sends("btnSpool", new[] { "btnS2F43", "btnS6F23" }, "S2F43", "S6F23");
 			Sends("btnTermMsg", new[] { "btnAdd", "btnSendS10F3", "btnSendS10F5" }, "S10F3", "S10F5");
