@@ -370,8 +370,8 @@ namespace PrinoRix {
         
         /// <summary>
         /// Fills obj_info from the form. Returns -1 and logs when no carrier or recipe is selected,
-        /// or when the MID count is above the listed MIDs, and 0 otherwise. Convert.ToInt32 throws FormatException when cbPr, cbStart or a count
-        /// box holds non-numeric text.
+        /// or when the MID count is above the listed MIDs, and 0 otherwise. Convert.ToInt32 throws
+        /// FormatException when cbPr, cbStart or a count box holds non-numeric text.
         /// </summary>
         private int set_prj_info() {
             int i;
